@@ -1,0 +1,37 @@
+<Serializable()>
+Public Class Comments
+    Private __numberOfComments As Integer
+
+    ''' <summary>
+    ''' Set and get the array size + 1
+    ''' </summary>
+    Public Property NumberOfComments() As Integer
+        Get
+            Return __numberOfComments
+        End Get
+        Set(value As Integer)
+            ' This stores value - 1, so the getter returns the last index. Setting 3 gives
+            ' Comment(0 to 2) and reads back 2. Preserve keeps existing entries.
+            __numberOfComments = value - 1
+            ReDim Preserve Comment(__numberOfComments)
+        End Set
+    End Property
+
+    <System.Xml.Serialization.XmlElement("Comment")> _
+    Public Comment() As CommentType
+
+    Public Class CommentType
+        <System.Xml.Serialization.XmlAttribute()> _
+        Public X As Decimal
+
+
+        <System.Xml.Serialization.XmlAttribute()>
+        Public Y As Decimal
+
+
+        <System.Xml.Serialization.XmlElement()>
+        Public CommentText As String
+
+    End Class
+
+End Class

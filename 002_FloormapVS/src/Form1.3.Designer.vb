@@ -1,0 +1,51 @@
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PictureBox3 As PictureBox
+    Friend WithEvents PictureBox4 As PictureBox
+    Friend WithEvents Label40 As Label
+    Friend WithEvents Label35 As Label
+    Friend WithEvents Label34 As Label
+    Friend WithEvents Label33 As Label
+    Friend WithEvents Label32 As Label
+    Friend WithEvents Label41 As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents Label29 As Label
+    Friend WithEvents Label39 As Label
+    Friend WithEvents Label36 As Label
+    Friend WithEvents Label38 As Label
+    Friend WithEvents Label37 As Label
+    Friend WithEvents Label42 As Label
+    Friend WithEvents TrackBar7 As TrackBar
+    Friend WithEvents Label43 As Label
+    Friend WithEvents TrackBar8 As TrackBar
+    Friend WithEvents Label44 As Label
+    Friend WithEvents RadioButton5 As RadioButton
+    Friend WithEvents RadioButton6 As RadioButton
+    Friend WithEvents Panel20 As Panel
+    Friend WithEvents CheckBox5 As CheckBox
+    Friend WithEvents TrackBar9 As TrackBar
+    Friend WithEvents Button24 As Button
+    Friend WithEvents TrackBar10 As TrackBar
+    Friend WithEvents TrackBar11 As TrackBar
+    Friend WithEvents Button25 As Button
+    Friend WithEvents GroupBox23 As GroupBox
+    Friend WithEvents TrackBar12 As TrackBar
+    Friend WithEvents CheckBox6 As CheckBox
+    Friend WithEvents HorScaleBox As PictureBox
+    Friend WithEvents VerScaleBox As PictureBox
+    Friend WithEvents Panel21 As Panel
+    Friend WithEvents CheckBox7 As CheckBox
+    Friend WithEvents CheckBox8 As CheckBox
+    Friend WithEvents TrackBar13 As TrackBar
+    Friend WithEvents TrackBar14 As TrackBar
+    Friend WithEvents Panel22 As Panel
+    Friend WithEvents Label46 As Label
+    Friend WithEvents PictureBox6 As PictureBox
+    Friend WithEvents Label47 As Label
+    Friend WithEvents TankMenu As ContextMenu
+    Friend WithEvents MenuItem10 As MenuItem
+    Friend WithEvents Button26 As Button
+    Friend WithEvents PictureBox7 As PictureBox
+End Class

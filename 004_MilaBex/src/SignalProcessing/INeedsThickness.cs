@@ -1,0 +1,10 @@
+namespace MilaBex.SignalProcessing
+{
+    public interface INeedsThickness
+    {
+        /// <summary>
+        /// Thickness is decimal, so exact values arrive without float rounding.
+        /// </summary>
+        void SetThickness(decimal thickness);
+    }
+}
