@@ -10,9 +10,8 @@ Imports System.Runtime.Serialization
 Public Class Common
 
     ''' <summary>
-    ''' CommonAtt is a Shared field of a value type, so CommonAtt.Member = x changes the shared
-    ''' state in place. Assigning CommonAtt to a variable copies every instance field, but bitmaps,
-    ''' fonts, arrays and other reference members in that copy still point to the same objects.
+    ''' Every member of CommonAttributes is Shared, so CommonAtt.Member, CommonAttributes.Member and
+    ''' the bare Member (through the project import) all read and write the one set of values.
     ''' </summary>
     Public Shared CommonAtt As CommonAttributes
 
@@ -36,13 +35,9 @@ Public Class Common
     Public Structure Settings
         Dim CurrentUnits As Unit
     End Structure
-    ''' <summary>
-    ''' Serialization writes only instance fields. Const members and Shared members such as
-    ''' HorScaleBMP and DataSet are not part of a serialized value.
-    ''' </summary>
     <Serializable()>
-    Public Structure CommonAttributes
-        Public AssemblyName As String
+    Public Class CommonAttributes
+        Public Shared AssemblyName As String
         ''' <summary>
         ''' Single cannot hold 6.3 exactly, so comparing these constants with a Double 6.3 gives
         ''' False. Compare them as Single or with a tolerance.
@@ -52,17 +47,17 @@ Public Class Common
         Public Const Vendor As String = ""
         Public Const Title As String = "Milabex Inspection Mapping System"
         Public Const TitleSmall As String = "SIMS"
-        Public Colour_BackColour As Color
-        Public Colour_ForeColourLight As Color
-        Public Colour_ForeColourDark As Color
-        Public Colour_ButtonColour As Color
-        Public Colour_SelectedButtonColour As Color
-        Public Colour_GroupBoxBackColour As Color
-        Public Colour_GroupBoxForeColour As Color
+        Public Shared Colour_BackColour As Color
+        Public Shared Colour_ForeColourLight As Color
+        Public Shared Colour_ForeColourDark As Color
+        Public Shared Colour_ButtonColour As Color
+        Public Shared Colour_SelectedButtonColour As Color
+        Public Shared Colour_GroupBoxBackColour As Color
+        Public Shared Colour_GroupBoxForeColour As Color
 
         Public Const Overlap_default As Integer = 10
 
-        Public ExportOptions As DefectListExportSettings
+        Public Shared ExportOptions As DefectListExportSettings
 
         Public Const RadiusDivisor As Integer = 100
         Public Const BatchSize As Integer = 64
@@ -80,56 +75,56 @@ Public Class Common
         Public Const ImporterDir As String = "\Floormap3DExporter"
         Public Const ConvertedFileExtension As String = ".FM3top"
         Public Const TempFolder As String = "TEMP_EXPORT"
-        Public TempFileLocation_3D As String
-        Public TrackToMove_Index As Integer
-        Public MoveTrackDirection As MoveTrackDirection
-        Public CustomisePlateText As Boolean
-        Public CustomisePlate_Curent_Count As Integer
-        Public CustomisePlate_Curent_Row As Integer
-        Public CustomisePlate_Curent_Plate As Integer
+        Public Shared TempFileLocation_3D As String
+        Public Shared TrackToMove_Index As Integer
+        Public Shared MoveTrackDirection As MoveTrackDirection
+        Public Shared CustomisePlateText As Boolean
+        Public Shared CustomisePlate_Curent_Count As Integer
+        Public Shared CustomisePlate_Curent_Row As Integer
+        Public Shared CustomisePlate_Curent_Plate As Integer
 
-        Public DrawUTProveUps As Boolean
+        Public Shared DrawUTProveUps As Boolean
 
-        Public CurrentUnits As Unit
-        Public PreviousUnits As Unit
-        Public UnitTxt As String
-        Public dp As Integer
+        Public Shared CurrentUnits As Unit
+        Public Shared PreviousUnits As Unit
+        Public Shared UnitTxt As String
+        Public Shared dp As Integer
         Public Const dp_inch As Integer = 3
         Public Const dp_mm As Integer = 0
 
-        Public LabelText_PlateView As String
-        Public LabelText_PlateView_NotMessage As String
-        Public LabelText_EditPlateView As String
-        Public MeasurePatchPlateCentre As Boolean
+        Public Shared LabelText_PlateView As String
+        Public Shared LabelText_PlateView_NotMessage As String
+        Public Shared LabelText_EditPlateView As String
+        Public Shared MeasurePatchPlateCentre As Boolean
 
-        Public NotForeColor As Color
-        Public NotBackColor As Color
-        Public NotCOMMENTForeColor As Color
-        Public NotCOMMENTBackColor As Color
+        Public Shared NotForeColor As Color
+        Public Shared NotBackColor As Color
+        Public Shared NotCOMMENTForeColor As Color
+        Public Shared NotCOMMENTBackColor As Color
         ''' <summary>
         ''' Any value joined with this separator must not contain it itself, or splitting on it
         ''' gives more parts than were joined.
         ''' </summary>
         Public Const SplitString As String = " -*=*- "
         Public Const DefaultZoomValue As Integer = 6
-        Public SnapTo_top As Boolean
-        Public SnapTo_left As Boolean
-        Public Snap_top_sides As Boolean
-        Public Snap_left_sides As Boolean
-        Public Snap As Boolean
-        Public DefectsInFillGraphicsData As Boolean
-        Public mm_of_defect_to_remove As Integer
-        Public mm_of_defect_to_remove_count As Integer
-        Public fifteen_mm_of_defect_to_remove_count As Integer
-        Public Select_Plate_Move_Method As Integer
-        Public LayoutRow_SnapTo As Integer
-        Public LayoutPlate_SnapTo As Integer
-        Public no_defects_in_plate_temp As Integer
+        Public Shared SnapTo_top As Boolean
+        Public Shared SnapTo_left As Boolean
+        Public Shared Snap_top_sides As Boolean
+        Public Shared Snap_left_sides As Boolean
+        Public Shared Snap As Boolean
+        Public Shared DefectsInFillGraphicsData As Boolean
+        Public Shared mm_of_defect_to_remove As Integer
+        Public Shared mm_of_defect_to_remove_count As Integer
+        Public Shared fifteen_mm_of_defect_to_remove_count As Integer
+        Public Shared Select_Plate_Move_Method As Integer
+        Public Shared LayoutRow_SnapTo As Integer
+        Public Shared LayoutPlate_SnapTo As Integer
+        Public Shared no_defects_in_plate_temp As Integer
 
         Public Const NotAvailableString As String = "-=-NOT_AVAILABLE_PLATE-=-"
         Public Const DefaultWidth As Integer = 1000
 
-        Public importThreshold As Integer
+        Public Shared importThreshold As Integer
 
         Public Const Temp_DIR As String = "Temp_SIMS"
         Public Const Pictures_filename As String = "Pictures.dat"
@@ -138,53 +133,53 @@ Public Class Common
         ''' 0.005 is 0.5 percent as a fraction; applied to 1000, for example, it gives 5.
         ''' </summary>
         Public Const PlateLockPercentage As Single = 0.005
-        Public DrawPatchesOnTanks As Boolean
+        Public Shared DrawPatchesOnTanks As Boolean
         Public Const DefectDraw_Offset_Correction As Double = 7.5
-        Public Show_Picture_references As Boolean
-        Public Annular_type As Integer
-        Public annular_ring_number As Integer
+        Public Shared Show_Picture_references As Boolean
+        Public Shared Annular_type As Integer
+        Public Shared annular_ring_number As Integer
 
-        Public OverrideImport_Flag As Boolean
-        Public OverrideImport_DirectoryString As String
+        Public Shared OverrideImport_Flag As Boolean
+        Public Shared OverrideImport_DirectoryString As String
 
-        Public Log As String
-        Public EditPlateScale As Double
-        Public EditOffsetX As Integer
-        Public EditOffsety As Integer
+        Public Shared Log As String
+        Public Shared EditPlateScale As Double
+        Public Shared EditOffsetX As Integer
+        Public Shared EditOffsety As Integer
 
-        Public FilterOn As Boolean
+        Public Shared FilterOn As Boolean
         Public Const FilterThreshold As Integer = 4
         ''' <summary>
         ''' As a multiplier, 1.15 adds 15 percent; for example, 200 becomes 230.
         ''' </summary>
         Public Const AveragingRatio As Single = 1.15
-        Public ToInches As Boolean
-        Public Trackfill As Boolean
-        Public NorthAngle As Integer
-        Public ShowNorth As Boolean
-        Public PrintPreview As Boolean
-        Public NoLogo As Boolean
-        Public AboutSplash As Boolean
-        Public InitSuccessful As Boolean
-        Public TimerExit As Boolean
-        Public LoadFlag As Boolean
+        Public Shared ToInches As Boolean
+        Public Shared Trackfill As Boolean
+        Public Shared NorthAngle As Integer
+        Public Shared ShowNorth As Boolean
+        Public Shared PrintPreview As Boolean
+        Public Shared NoLogo As Boolean
+        Public Shared AboutSplash As Boolean
+        Public Shared InitSuccessful As Boolean
+        Public Shared TimerExit As Boolean
+        Public Shared LoadFlag As Boolean
 
-        Public CompMouseX As Integer
-        Public CompMouseY As Integer
+        Public Shared CompMouseX As Integer
+        Public Shared CompMouseY As Integer
 
-        Public CompPlateOffsetX As Integer
-        Public CompPlateOffsetY As Integer
+        Public Shared CompPlateOffsetX As Integer
+        Public Shared CompPlateOffsetY As Integer
 
-        Public CompMaxDefecs As Boolean
+        Public Shared CompMaxDefecs As Boolean
 
-        Public CommonFont As System.Drawing.Font
+        Public Shared CommonFont As System.Drawing.Font
 
-        Public NumberOfChannelsToConsume As Integer
-        Public DefectWidthinMM As Integer
-        Public SideOffset As Integer
+        Public Shared NumberOfChannelsToConsume As Integer
+        Public Shared DefectWidthinMM As Integer
+        Public Shared SideOffset As Integer
         Public Const TrackWidth As Integer = 250
         Public Const TrackWidth_3D As Integer = 300
-        Public TrackWidth_Draw As Integer
+        Public Shared TrackWidth_Draw As Integer
         Public Const SideOffset_3D As Integer = 10
         Public Const SideOffset_VS2i As Integer = 25
         ''' <summary>
@@ -193,102 +188,100 @@ Public Class Common
         ''' </summary>
         Public Const DefectWidthinMM_3D_Physical As Double = 4.6875
         Public Const DefectWidthinMM_VS2i As Double = 15
-        Public DefectWidthinMM_3D As Double
-        Public TrackWidth3D As Integer
-        Public CaptureInterval_3D As Integer
-        Public CurrentImportResolution As ImportResolution
-        Public DefectLengthinMM_3D As Single
-        Public defect_offset_3D As Double
-        Public DefaultStartOffset_3D As Integer
-        Public NotJumpTrigger_3D As Integer
-        Public NumberOfChannels_3D As Integer
-        Public ChannelStart_3D As Integer
-        Public ChannelEnd_3D As Integer
-        Public NumberOfReadingsPerDefectBlock_3D As Integer
+        Public Shared DefectWidthinMM_3D As Double
+        Public Shared TrackWidth3D As Integer
+        Public Shared CaptureInterval_3D As Integer
+        Public Shared CurrentImportResolution As ImportResolution
+        Public Shared DefectLengthinMM_3D As Single
+        Public Shared defect_offset_3D As Double
+        Public Shared DefaultStartOffset_3D As Integer
+        Public Shared NotJumpTrigger_3D As Integer
+        Public Shared NumberOfChannels_3D As Integer
+        Public Shared ChannelStart_3D As Integer
+        Public Shared ChannelEnd_3D As Integer
+        Public Shared NumberOfReadingsPerDefectBlock_3D As Integer
 
-        Public DataDivisor_3D As Single
-        Public CurrentSurface_3D As SurfaceType
+        Public Shared DataDivisor_3D As Single
+        Public Shared CurrentSurface_3D As SurfaceType
 
 
-        Public PrintoutSurfaceText As String
-        Public PrintTankIdentifyTopBottomInformation As Boolean
-        Public PrintPlateTopAndBottom As Boolean
-        Public PrintPlateTop As Boolean
-        Public PrintPlateBottom As Boolean
-        Public PrintTankopAndBottom As Boolean
-        Public PrintTankTop As Boolean
-        Public PrintTankBottom As Boolean
+        Public Shared PrintoutSurfaceText As String
+        Public Shared PrintTankIdentifyTopBottomInformation As Boolean
+        Public Shared PrintPlateTopAndBottom As Boolean
+        Public Shared PrintPlateTop As Boolean
+        Public Shared PrintPlateBottom As Boolean
+        Public Shared PrintTankopAndBottom As Boolean
+        Public Shared PrintTankTop As Boolean
+        Public Shared PrintTankBottom As Boolean
 
-        Public MachineUsed As MachineType
+        Public Shared MachineUsed As MachineType
         Public Const DeviceFM2000 As String = "Floormap 2000"
         Public Const DeviceFMVS As String = "FloormapVS"
 
-        Public defect_offset As Double
+        Public Shared defect_offset As Double
 
-        Public DefectSelectionPoint_StartMM As Point
-        Public DefectSelectionPoint_EndMM As Point
-        Public DefectSelectionPoint_StartForDrawing As Point
-        Public DefectSelectionPoint_EndForDrawing As Point
-        Public DefectSelectionPoint_InitialForDrawing As Point
+        Public Shared DefectSelectionPoint_StartMM As Point
+        Public Shared DefectSelectionPoint_EndMM As Point
+        Public Shared DefectSelectionPoint_StartForDrawing As Point
+        Public Shared DefectSelectionPoint_EndForDrawing As Point
+        Public Shared DefectSelectionPoint_InitialForDrawing As Point
 
-        Public DefectSelectionRect As Rectangle
-        Public DefectSelectionRect_Prev As Rectangle
+        Public Shared DefectSelectionRect As Rectangle
+        Public Shared DefectSelectionRect_Prev As Rectangle
 
-        Public ScrollOffsetX As Double
-        Public ScrollOffsetY As Double
-        Public ScrollOffsetX_Tank_temp As Double
-        Public ScrollOffsetY_Tank_temp As Double
-        Public prev_tabcontrol1_selected_index As Double
-        Public DeleteAreaOfDefects As Boolean
-        Public SurfaceOrigin_AreaOfDefects As Boolean
-        Public SurfaceOrigin_WindowType As EditSurface.DefectChange_WindowOption
-        Public graphics_Toggle As Integer
-        Public SurfaceOriginApplyVal As SurfaceSetting.SurfaceDataSetting
+        Public Shared ScrollOffsetX As Double
+        Public Shared ScrollOffsetY As Double
+        Public Shared ScrollOffsetX_Tank_temp As Double
+        Public Shared ScrollOffsetY_Tank_temp As Double
+        Public Shared prev_tabcontrol1_selected_index As Double
+        Public Shared DeleteAreaOfDefects As Boolean
+        Public Shared SurfaceOrigin_AreaOfDefects As Boolean
+        Public Shared SurfaceOrigin_WindowType As EditSurface.DefectChange_WindowOption
+        Public Shared graphics_Toggle As Integer
+        Public Shared SurfaceOriginApplyVal As SurfaceSetting.SurfaceDataSetting
 
-        Public CentreRow As Integer
-        Public MaxPlatesInLongestRow As Integer
-        Public TotalMaxLength As Double
-        Public TotalMaxLengthToUse As Double
-        Public ScaledTotalMaxLength As Double
-        Public DefectCheck As Boolean
+        Public Shared CentreRow As Integer
+        Public Shared MaxPlatesInLongestRow As Integer
+        Public Shared TotalMaxLength As Double
+        Public Shared TotalMaxLengthToUse As Double
+        Public Shared ScaledTotalMaxLength As Double
+        Public Shared DefectCheck As Boolean
 
-        Public DefectLength As Double
-        Public DefectWidth As Double
+        Public Shared DefectLength As Double
+        Public Shared DefectWidth As Double
 
-        Public Scale As Double
-        Public ZoomFactor As Double
-        Public ZoomFactor_Tank_Temp As Double
+        Public Shared Scale As Double
+        Public Shared ZoomFactor As Double
+        Public Shared ZoomFactor_Tank_Temp As Double
 
         Public Const DefectPercentage As Integer = 20
 
         Public Const RefHatchStyle As System.Drawing.Drawing2D.HatchStyle = System.Drawing.Drawing2D.HatchStyle.DarkUpwardDiagonal
-        Public RefColour As Color
-        Public TrackColour As Color
-        Public TrackColourTransparent As Color
-        Public PlateColour As Color
-        Public CoordinateText As Color
-        Public MinLossThreshold As Integer
-        Public MaxLossThreshold As Integer
+        Public Shared RefColour As Color
+        Public Shared TrackColour As Color
+        Public Shared TrackColourTransparent As Color
+        Public Shared PlateColour As Color
+        Public Shared CoordinateText As Color
+        Public Shared MinLossThreshold As Integer
+        Public Shared MaxLossThreshold As Integer
 
-        Public XAnnularOffset As Double
-        Public YAnnularOffset As Double
+        Public Shared XAnnularOffset As Double
+        Public Shared YAnnularOffset As Double
 
-        Public InnerDiameter As Double
-        Public BloatedDefectSize As Integer
-        Public ShowBloatedDefects As Boolean
-        Public ShowMaxTrack As Boolean
-        Public ShowMaxTrackPrint As Boolean
-        Public DrawTracksCheckBox As Boolean
-        Public DrawTankPlateReference As Boolean
-        Public RowPlateText As Boolean
-        Public ShowReference As Boolean
-        Public AppruancesCheck As Boolean
-        Public TextCheck As Boolean
+        Public Shared InnerDiameter As Double
+        Public Shared BloatedDefectSize As Integer
+        Public Shared ShowBloatedDefects As Boolean
+        Public Shared ShowMaxTrack As Boolean
+        Public Shared ShowMaxTrackPrint As Boolean
+        Public Shared DrawTracksCheckBox As Boolean
+        Public Shared DrawTankPlateReference As Boolean
+        Public Shared RowPlateText As Boolean
+        Public Shared ShowReference As Boolean
+        Public Shared AppruancesCheck As Boolean
+        Public Shared TextCheck As Boolean
 
         ''' <summary>
-        ''' These Shared members exist once for the whole program, not once per CommonAttributes
-        ''' value. Copying CommonAtt does not copy them, and a copy cannot hold its own scale
-        ''' bitmaps.
+        ''' These Shared members exist once for the whole program.
         ''' </summary>
         Public Shared HorScaleBMP As Bitmap
         Public Shared HScaleIsDrawn As Boolean
@@ -296,67 +289,67 @@ Public Class Common
         Public Shared VertScaleBMP As Bitmap
         Public Shared VScaleIsDrawn As Boolean
         Public Shared PrevVScalePos As Integer
-        Public DrawAnnularPlate As Boolean
+        Public Shared DrawAnnularPlate As Boolean
 
-        Public NewHScroll As Integer
-        Public NewVScroll As Integer
+        Public Shared NewHScroll As Integer
+        Public Shared NewVScroll As Integer
 
         ''' <summary>
         ''' MouseEventArgs members start as Nothing. Read X or Y only after one has been assigned.
         ''' </summary>
-        Public Pic3Mouse As MouseEventArgs
-        Public Pic3Mouse_previous As MouseEventArgs
+        Public Shared Pic3Mouse As MouseEventArgs
+        Public Shared Pic3Mouse_previous As MouseEventArgs
 
-        Public PlateMouseX As Integer
-        Public PlateMouseY As Integer
+        Public Shared PlateMouseX As Integer
+        Public Shared PlateMouseY As Integer
 
-        Public DrawCompare As Boolean 'to signify the display of 2 tanks side by side
+        Public Shared DrawCompare As Boolean 'to signify the display of 2 tanks side by side
 
-        Public ShowTankDatum As Boolean
+        Public Shared ShowTankDatum As Boolean
 
-        Public WithoutAnnularsBMP As Bitmap
-        Public FSBMP As Bitmap 'full size tank data
-        Public BMP As Bitmap
-        Public THUMBBMP As Bitmap
-        Public MAXTRACKBMP As Bitmap
+        Public Shared WithoutAnnularsBMP As Bitmap
+        Public Shared FSBMP As Bitmap 'full size tank data
+        Public Shared BMP As Bitmap
+        Public Shared THUMBBMP As Bitmap
+        Public Shared MAXTRACKBMP As Bitmap
 
-        Public ProgressLOGO As Bitmap
-        Public AppBMP As Bitmap
-        Public Background As System.Drawing.Image
+        Public Shared ProgressLOGO As Bitmap
+        Public Shared AppBMP As Bitmap
+        Public Shared Background As System.Drawing.Image
 
-        Public ShowProgress As Boolean
+        Public Shared ShowProgress As Boolean
 
-        Public ThreadExecuting As Boolean
+        Public Shared ThreadExecuting As Boolean
 
-        Public CurrPlate As Integer
-        Public CurrRow As Integer
+        Public Shared CurrPlate As Integer
+        Public Shared CurrRow As Integer
 
-        Public HScroll As Scroll
-        Public VScroll As Scroll
-        Public PreviousHScrollBarValue As Integer
-        Public PreviousVScrollBarValue As Integer
-        Public HScrollPlate As Scroll
-        Public VScrollPlate As Scroll
-        Public PreviousHScrollBarValuePlate As Integer
-        Public PreviousVScrollBarValuePlate As Integer
+        Public Shared HScroll As Scroll
+        Public Shared VScroll As Scroll
+        Public Shared PreviousHScrollBarValue As Integer
+        Public Shared PreviousVScrollBarValue As Integer
+        Public Shared HScrollPlate As Scroll
+        Public Shared VScrollPlate As Scroll
+        Public Shared PreviousHScrollBarValuePlate As Integer
+        Public Shared PreviousVScrollBarValuePlate As Integer
 
 
-        Public Pic1Mouse As MouseEventArgs
-        Public AnnularCenterOffset As Integer
+        Public Shared Pic1Mouse As MouseEventArgs
+        Public Shared AnnularCenterOffset As Integer
 
-        Public ZoomBoxMouse As MouseEventArgs
+        Public Shared ZoomBoxMouse As MouseEventArgs
 
-        Public cell As Cells
-        Public VacMouse As MouseEventArgs
-        Public VacRow As Integer
-        Public VacPlate As Integer
-        Public CurrentVacRow As Integer
-        Public CurrectVacPlate As Integer
-        Public ShowVacPlate As Boolean
+        Public Shared cell As Cells
+        Public Shared VacMouse As MouseEventArgs
+        Public Shared VacRow As Integer
+        Public Shared VacPlate As Integer
+        Public Shared CurrentVacRow As Integer
+        Public Shared CurrectVacPlate As Integer
+        Public Shared ShowVacPlate As Boolean
 
-        Public BarePlate As Bitmap
-        Public VACBMP As Bitmap
-        Public CurrentSide As Integer
+        Public Shared BarePlate As Bitmap
+        Public Shared VACBMP As Bitmap
+        Public Shared CurrentSide As Integer
 
         ''' <summary>
         ''' Shared like the scale bitmaps, so a single DataSet serves all code that reaches it
@@ -368,173 +361,172 @@ Public Class Common
         ''' Array members such as SP, PolygonPoints, polyPoints, PrintableAnnulars and
         ''' PrevLayoutRect start as Nothing. Allocate them before indexing or reading Length.
         ''' </summary>
-        Public SP As SelectedPlates()
+        Public Shared SP As SelectedPlates()
 
-        Public ExportAllDefectsToSingleCSVFile As Boolean
+        Public Shared ExportAllDefectsToSingleCSVFile As Boolean
 
-        Public InnerDTextBox As TextBox
+        Public Shared InnerDTextBox As TextBox
 
-        Public HorStart As Double
-        Public HorEnd As Double
-        Public VertStart As Double
-        Public VertEnd As Double
+        Public Shared HorStart As Double
+        Public Shared HorEnd As Double
+        Public Shared VertStart As Double
+        Public Shared VertEnd As Double
 
-        Public CurrentAnnular As Integer
-        Public CurrRadius As Double
-        Public CurrAngle As Double
-        Public AnnMouseX As Integer
-        Public AnnMouseY As Integer
+        Public Shared CurrentAnnular As Integer
+        Public Shared CurrRadius As Double
+        Public Shared CurrAngle As Double
+        Public Shared AnnMouseX As Integer
+        Public Shared AnnMouseY As Integer
 
-        Public IsZoomFramePlate As Boolean
-        Public FramePlateDrawn As Boolean
+        Public Shared IsZoomFramePlate As Boolean
+        Public Shared FramePlateDrawn As Boolean
         Public Shared PLATEBMP As Bitmap
         Public Shared ReversableFrameBMP As Bitmap
 
-        Public BlankBackground As System.Drawing.Image
+        Public Shared BlankBackground As System.Drawing.Image
 
-        Public PrintGrid As Boolean
+        Public Shared PrintGrid As Boolean
 
-        Public LoRow As Integer
-        Public HiRow As Integer
-        Public LoPlate As Integer
-        Public HiPlate As Integer
+        Public Shared LoRow As Integer
+        Public Shared HiRow As Integer
+        Public Shared LoPlate As Integer
+        Public Shared HiPlate As Integer
 
-        Public CompanyLogo As System.Drawing.Image
+        Public Shared CompanyLogo As System.Drawing.Image
 
-        Public AllPlates As Boolean
-        Public PrintCompleteTank As Boolean
-
-
-        Public PrintLayout As Boolean
-        Public PrintSymbols As Boolean
-        Public PrintPlates As Boolean
-        Public PrintStats As Boolean
-        Public PrintTankIdentifyTopBottom As Boolean
-        Public PrintPlateDefectList As Boolean
-        Public PrintPlateAnnularList As Boolean
-
-        Public PrintCover As Boolean
-        Public PrintMaxTrack As Boolean
-        Public PrintVacPlate As Boolean
-
-        Public PrintPatchList As Boolean
-        Public Ignore_Threshold As Boolean
-        Public PrintNumberingSystem As Boolean
-        Public PrintPageCount As Boolean
-        Public PlateNumberingPrinting As Boolean
+        Public Shared AllPlates As Boolean
+        Public Shared PrintCompleteTank As Boolean
 
 
+        Public Shared PrintLayout As Boolean
+        Public Shared PrintSymbols As Boolean
+        Public Shared PrintPlates As Boolean
+        Public Shared PrintStats As Boolean
+        Public Shared PrintTankIdentifyTopBottom As Boolean
+        Public Shared PrintPlateDefectList As Boolean
+        Public Shared PrintPlateAnnularList As Boolean
 
-        Public HEIGHTMAP As Bitmap
-        Public RightContextMenuFlag As Boolean
-        Public SMALLTANKBMP As Bitmap
-        Public SideLOGO As Bitmap
-        Public MainLOGO As Bitmap
+        Public Shared PrintCover As Boolean
+        Public Shared PrintMaxTrack As Boolean
+        Public Shared PrintVacPlate As Boolean
 
-        Public DeleteDefect As Boolean
-        Public EDITPLATEBMP As Bitmap
-        Public EditMouse As MouseEventArgs
-        Public EditMouseDefect As MouseEventArgs
-        Public PRIcompBMP As Bitmap
-        Public SECcompBMP As Bitmap
+        Public Shared PrintPatchList As Boolean
+        Public Shared Ignore_Threshold As Boolean
+        Public Shared PrintNumberingSystem As Boolean
+        Public Shared PrintPageCount As Boolean
+        Public Shared PlateNumberingPrinting As Boolean
 
-        Public ComparisonLoaded As Boolean
 
-        Public PriCurrPlate As Integer
-        Public PriCurrRow As Integer
-        Public SecCurrPlate As Integer
-        Public SecCurrRow As Integer
 
-        Public PRIcompPlate As Bitmap
-        Public SECcompPlate As Bitmap
-        Public SinglePlateAvailable As Boolean ' show temp Patch Plate
+        Public Shared HEIGHTMAP As Bitmap
+        Public Shared RightContextMenuFlag As Boolean
+        Public Shared SMALLTANKBMP As Bitmap
+        Public Shared SideLOGO As Bitmap
+        Public Shared MainLOGO As Bitmap
 
-        Public PreviousRect As RectangleF
+        Public Shared DeleteDefect As Boolean
+        Public Shared EDITPLATEBMP As Bitmap
+        Public Shared EditMouse As MouseEventArgs
+        Public Shared EditMouseDefect As MouseEventArgs
+        Public Shared PRIcompBMP As Bitmap
+        Public Shared SECcompBMP As Bitmap
+
+        Public Shared ComparisonLoaded As Boolean
+
+        Public Shared PriCurrPlate As Integer
+        Public Shared PriCurrRow As Integer
+        Public Shared SecCurrPlate As Integer
+        Public Shared SecCurrRow As Integer
+
+        Public Shared PRIcompPlate As Bitmap
+        Public Shared SECcompPlate As Bitmap
+        Public Shared SinglePlateAvailable As Boolean ' show temp Patch Plate
+
+        Public Shared PreviousRect As RectangleF
 
 
 
         ''' <summary>
-        ''' Every copy of CommonAttributes shares this Matrix object, so changing it through one
-        ''' copy changes it for all.
+        ''' One Matrix object for the whole program.
         ''' </summary>
-        Public PreviousTransform As Drawing2D.Matrix
+        Public Shared PreviousTransform As Drawing2D.Matrix
 
-        Public prevX As Integer
-        Public PrevY As Integer
-        Public ZoomAppru As Double
+        Public Shared prevX As Integer
+        Public Shared PrevY As Integer
+        Public Shared ZoomAppru As Double
 
-        Public PrevShape As Shape 'temp storage for undo line/ without end bits
-        Public BMPWithoutShapes As Bitmap
+        Public Shared PrevShape As Shape 'temp storage for undo line/ without end bits
+        Public Shared BMPWithoutShapes As Bitmap
 
-        Public Drawline As Boolean 'for line function on copy of bmp
-        Public PreviousLineRect As Rectangle
+        Public Shared Drawline As Boolean 'for line function on copy of bmp
+        Public Shared PreviousLineRect As Rectangle
 
 
         ''' <summary>
         ''' VB names ignore case, so inside this structure the field font hides the Font type. The
         ''' type must therefore be written in full here.
         ''' </summary>
-        Public font As System.Drawing.Font
+        Public Shared font As System.Drawing.Font
 
-        Public PrinterAvailable As Boolean
+        Public Shared PrinterAvailable As Boolean
 
-        Public DrawMouse As MouseEventArgs
+        Public Shared DrawMouse As MouseEventArgs
 
-        Public ImportPorgress As Integer
-        Public PrevPercentModify As Integer
-        Public PrevPercentModifyTop As Integer
-        Public PrevPercentModifyBottom As Integer
-        Public PrevPercentModifyBoth As Integer
-        Public PercentModify As Integer
-        Public PrevPercentModify_Annular As Integer
-        Public PercentModify_Annular As Integer
+        Public Shared ImportPorgress As Integer
+        Public Shared PrevPercentModify As Integer
+        Public Shared PrevPercentModifyTop As Integer
+        Public Shared PrevPercentModifyBottom As Integer
+        Public Shared PrevPercentModifyBoth As Integer
+        Public Shared PercentModify As Integer
+        Public Shared PrevPercentModify_Annular As Integer
+        Public Shared PercentModify_Annular As Integer
 
-        Public AnnularScale As Single
-        Public AnnularIndexLock As Integer
+        Public Shared AnnularScale As Single
+        Public Shared AnnularIndexLock As Integer
 
-        Public AnnularViewX As Single
-        Public AnnularViewY As Single
-        Public PrevAnnularViewX As Single
-        Public PrevAnnularViewY As Single
-        Public AnnDefectOrigin As Point
+        Public Shared AnnularViewX As Single
+        Public Shared AnnularViewY As Single
+        Public Shared PrevAnnularViewX As Single
+        Public Shared PrevAnnularViewY As Single
+        Public Shared AnnDefectOrigin As Point
 
-        Public VacMouseDown As Boolean
-        Public PolygonPoints() As Point
-        Public PrevPoint As Point
-        Public NewPolygon As Boolean
-        Public polyPoints() As Point 'for polygon points
-        Public PolyLoss As Integer
-        Public PolyMessage As DialogResult
-        Public AnnularIndex As Integer
-        Public SelectedPoly As Integer
-        Public SingleDefect As Boolean
-        Public PolyString As String
-        Public PolySurface As SurfaceSetting.SurfaceDataSetting
+        Public Shared VacMouseDown As Boolean
+        Public Shared PolygonPoints() As Point
+        Public Shared PrevPoint As Point
+        Public Shared NewPolygon As Boolean
+        Public Shared polyPoints() As Point 'for polygon points
+        Public Shared PolyLoss As Integer
+        Public Shared PolyMessage As DialogResult
+        Public Shared AnnularIndex As Integer
+        Public Shared SelectedPoly As Integer
+        Public Shared SingleDefect As Boolean
+        Public Shared PolyString As String
+        Public Shared PolySurface As SurfaceSetting.SurfaceDataSetting
 
-        Public PrintUTProveUPList As Boolean
+        Public Shared PrintUTProveUPList As Boolean
 
-        Public AllAnnulars As Boolean
-        Public PrintAnnulars As Boolean
-        Public PrintPlateList As Boolean
-        Public PrintPatchPlateList As Boolean 'allow partitions of annular lists
-        Public PrintAnnularIndex As Integer
-        Public PrintableAnnulars() As Integer
+        Public Shared AllAnnulars As Boolean
+        Public Shared PrintAnnulars As Boolean
+        Public Shared PrintPlateList As Boolean
+        Public Shared PrintPatchPlateList As Boolean 'allow partitions of annular lists
+        Public Shared PrintAnnularIndex As Integer
+        Public Shared PrintableAnnulars() As Integer
 
-        Public AnnularNumber As Integer
-        Public PrintPatchesOnTank As Boolean
+        Public Shared AnnularNumber As Integer
+        Public Shared PrintPatchesOnTank As Boolean
 
         Public Const TRANSERROR As Integer = 250
 
 
-        Public a3DWindowed As Boolean
-        Public ShowPatches As Boolean
-        Public ShowPatchNumbers As Boolean
+        Public Shared a3DWindowed As Boolean
+        Public Shared ShowPatches As Boolean
+        Public Shared ShowPatchNumbers As Boolean
 
-        Public ManwayDiameter As Integer
+        Public Shared ManwayDiameter As Integer
 
-        Public Success As Boolean
+        Public Shared Success As Boolean
 
-        Public LAYOUTBMP As Bitmap
+        Public Shared LAYOUTBMP As Bitmap
 
         ''' <summary>
         ''' Both are 0, so adding them to a coordinate changes nothing. Const values are fixed at
@@ -543,79 +535,79 @@ Public Class Common
         Public Const XOffset As Single = 0
         Public Const YOffset As Single = 0
 
-        Public LayoutRow As Integer
-        Public LayoutPlate As Integer
-        Public LayoutMouse As MouseEventArgs
+        Public Shared LayoutRow As Integer
+        Public Shared LayoutPlate As Integer
+        Public Shared LayoutMouse As MouseEventArgs
 
-        Public ReferenceLayoutX As Single
-        Public ReferenceLayoutY As Single
-        Public PrevLayoutRect() As Rectangle
-        Public LayoutDiffX As Double
-        Public LayoutDiffY As Double
-        Public LayoutScale As Double
-        Public LayoutScalePrevious As Double
-        Public LayoutScrollOffsetX As Double
-        Public LayoutScrollOffsetY As Double
-        Public PreviousLayoutVScrollBarValue As Double
-        Public PreviousLayoutHScrollBarValue As Double
-        Public LayoutVScrollBarValue As Double
-        Public LayoutHScrollBarValue As Double
+        Public Shared ReferenceLayoutX As Single
+        Public Shared ReferenceLayoutY As Single
+        Public Shared PrevLayoutRect() As Rectangle
+        Public Shared LayoutDiffX As Double
+        Public Shared LayoutDiffY As Double
+        Public Shared LayoutScale As Double
+        Public Shared LayoutScalePrevious As Double
+        Public Shared LayoutScrollOffsetX As Double
+        Public Shared LayoutScrollOffsetY As Double
+        Public Shared PreviousLayoutVScrollBarValue As Double
+        Public Shared PreviousLayoutHScrollBarValue As Double
+        Public Shared LayoutVScrollBarValue As Double
+        Public Shared LayoutHScrollBarValue As Double
 
-        Public LayoutHScroll As Scroll
-        Public LayoutVScroll As Scroll
+        Public Shared LayoutHScroll As Scroll
+        Public Shared LayoutVScroll As Scroll
 
-        Public xtemp As Integer
-        Public ytemp As Integer
-        Public LayoutXMovment As Integer
-        Public LayoutYMovment As Integer
-        Public PatchXMovement As Integer
-        Public PatchYMovement As Integer
-        Public CursorDiffX As Integer
-        Public CursorDiffY As Integer
-        Public CursorDiffX_loop() As Integer
-        Public CursorDiffY_loop() As Integer
+        Public Shared xtemp As Integer
+        Public Shared ytemp As Integer
+        Public Shared LayoutXMovment As Integer
+        Public Shared LayoutYMovment As Integer
+        Public Shared PatchXMovement As Integer
+        Public Shared PatchYMovement As Integer
+        Public Shared CursorDiffX As Integer
+        Public Shared CursorDiffY As Integer
+        Public Shared CursorDiffX_loop() As Integer
+        Public Shared CursorDiffY_loop() As Integer
 
-        Public XAddition As Integer
-        Public YAddition As Integer
-        Public prevXOffset As Integer
-        Public prevYOffset As Integer
+        Public Shared XAddition As Integer
+        Public Shared YAddition As Integer
+        Public Shared prevXOffset As Integer
+        Public Shared prevYOffset As Integer
 
-        Public PreviousLayoutScrollOffsetX As Integer
-        Public PreviousLayoutScrollOffsetY As Integer
+        Public Shared PreviousLayoutScrollOffsetX As Integer
+        Public Shared PreviousLayoutScrollOffsetY As Integer
 
-        Public RowCount_PrintDefectList As Integer
-        Public RowCount As Integer
-        Public PlateCount As Integer
-        Public TotalPlateCount As Integer
-        Public TrackCount As Integer
-        Public TotalNumberOfDefects_List As Integer
-        Public PatchCount As Integer
-        Public RunPatchListOnce As Boolean
+        Public Shared RowCount_PrintDefectList As Integer
+        Public Shared RowCount As Integer
+        Public Shared PlateCount As Integer
+        Public Shared TotalPlateCount As Integer
+        Public Shared TrackCount As Integer
+        Public Shared TotalNumberOfDefects_List As Integer
+        Public Shared PatchCount As Integer
+        Public Shared RunPatchListOnce As Boolean
 
-        Public CurrLogo As Bitmap
+        Public Shared CurrLogo As Bitmap
 
-        Public TotalNoOfPatches As Integer
+        Public Shared TotalNoOfPatches As Integer
 
-        Public AnnularCount As Integer
-        Public AnnularPatchCount As Integer
-        Public PrintArrowIdentifier As Boolean
+        Public Shared AnnularCount As Integer
+        Public Shared AnnularPatchCount As Integer
+        Public Shared PrintArrowIdentifier As Boolean
 
-        Public PatchAngle As Integer
-        Public AllowSymbolsModifier As Boolean
+        Public Shared PatchAngle As Integer
+        Public Shared AllowSymbolsModifier As Boolean
 
-        Public PlateToFront As Boolean
-        Public HideTransverse As Boolean
-        Public HidePlateTracks As Boolean
-        Public OverlayAllDefectsOnTracksPrint As Boolean
-        Public OverlayAllDefectsOnTracksPlateView As Boolean
-        Public AnnXOffsetTrackBarVal As Integer
-        Public AnnYOffsetTrackBarVal As Integer
-        Public NotCommentMessage As DrawPlate.CommentMessage
-        Public MeasureUTProveUpCentre As Boolean
-        Public MeasureDefectRectanglesCentre As Boolean
-        Public CurrentDefectInformation As DataStruct.RectangleInformation
+        Public Shared PlateToFront As Boolean
+        Public Shared HideTransverse As Boolean
+        Public Shared HidePlateTracks As Boolean
+        Public Shared OverlayAllDefectsOnTracksPrint As Boolean
+        Public Shared OverlayAllDefectsOnTracksPlateView As Boolean
+        Public Shared AnnXOffsetTrackBarVal As Integer
+        Public Shared AnnYOffsetTrackBarVal As Integer
+        Public Shared NotCommentMessage As DrawPlate.CommentMessage
+        Public Shared MeasureUTProveUpCentre As Boolean
+        Public Shared MeasureDefectRectanglesCentre As Boolean
+        Public Shared CurrentDefectInformation As DataStruct.RectangleInformation
 
-    End Structure
+    End Class
 
     ''' <summary>
     ''' A field of this type starts as Both, the 0 member, until it is assigned.

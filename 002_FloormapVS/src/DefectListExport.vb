@@ -6,13 +6,6 @@ Public Class DefectListExport
     ''' </summary>
     Private DLES As New DefectListExportSettings
     Public CurrentDefectID As Integer = -1
-    ''' <summary>
-    ''' Written by the export thread and read by the polling loop in Button_OK_Click. They are
-    ''' Shared, so every instance of this dialog sees the same values.
-    ''' </summary>
-    Public Shared ProgVal As Integer
-    Public Shared UpperLabel As String
-    Public Shared LowerLabel As String
 #End Region
 
 
@@ -33,11 +26,11 @@ Public Class DefectListExport
 
 #Region "Export"
     Private Sub UpdateProgress(ByVal FileName As String, ByVal ProgressRatio As Double, ByRef ProgressCounter As Integer)
-        UpperLabel = ""
-        LowerLabel = FileName
+        Form1.UpperLabel = ""
+        Form1.LowerLabel = FileName
         ' ProgressRatio is 0 to 1 and is scaled to a 0 to 100 bar value. Example: the 3rd of 12
         ' plates gives 3 / 12 = 0.25, so ProgVal is 25.
-        ProgVal = 100 * ProgressRatio
+        Form1.ProgVal = 100 * ProgressRatio
         ' ProgressCounter is ByRef so the caller's file counter advances. When a literal 1 is
         ' passed, the increment is lost.
         ProgressCounter += 1
@@ -89,7 +82,7 @@ Public Class DefectListExport
                 ExportString = ".json"
         End Select
 
-        ProgVal = 0
+        Form1.ProgVal = 0
         Dim NoOfInnerPlates As Integer = Forms.FormParent.TotalNumberOfPlates
         Dim NoOfAnnularPlates As Integer = TankData.Tank.Annular.NoOfPlates
         ' Progress for the everything mode counts inner and annular plates together, so the bar
@@ -329,9 +322,9 @@ Public Class DefectListExport
             While DefList.IsAlive
 
                 'Change the progressbar value and label text to track the progress
-                ProgressBarDialog.ProgressBar1.Value = ProgVal
-                ProgressBarDialog.Label1.Text = UpperLabel
-                ProgressBarDialog.Label2.Text = LowerLabel
+                ProgressBarDialog.ProgressBar1.Value = Form1.ProgVal
+                ProgressBarDialog.Label1.Text = Form1.UpperLabel
+                ProgressBarDialog.Label2.Text = Form1.LowerLabel
                 Application.DoEvents()
                 System.Threading.Thread.Sleep(20)
             End While

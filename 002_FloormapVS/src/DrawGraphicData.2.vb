@@ -654,7 +654,7 @@ Partial Public Class DrawGraphicData
                                 LabelPlates = flipFlop.ToString
                             End If
 
-                            gr.AddString(LabelPlates, font.FontFamily, CInt(FontStyle.Bold), 14, r1, StringFormat.GenericTypographic)
+                            gr.AddString(LabelPlates, CommonAtt.font.FontFamily, CInt(FontStyle.Bold), 14, r1, StringFormat.GenericTypographic)
 
                         End If
 

@@ -1,4 +1,5 @@
 Partial Public Class FillGraphicData
+	Inherits GraphicsData
 	Private CanvasWidth, CanvasHeight As Double
 	Private CanvasLeft As Double
 	Private CanvasRight As Double

@@ -11,6 +11,14 @@ Partial Public Class Form1
     Dim WindowsVersion As Version
     Dim S As Splash
     ''' <summary>
+    ''' Progress of the running load, import, save or export: written by the worker thread and
+    ''' read by the polling loop that fills the Progress form. Shared, so every caller sees the
+    ''' same values.
+    ''' </summary>
+    Public Shared ProgVal As Integer
+    Public Shared UpperLabel As String
+    Public Shared LowerLabel As String
+    ''' <summary>
     ''' Shared so other forms can reuse the icon. It stays Nothing if the icon resource fails to
     ''' load, because that failure is swallowed.
     ''' </summary>

@@ -8,7 +8,6 @@ Imports MilaBex
 
 Partial Public Class GetNewData
 
-    Private Row()() As Int32
 
 
 

@@ -3,7 +3,6 @@ Imports Newtonsoft.Json
 
 Partial Public Class GetNewData
 
-    Private Row()() As Int32
 
 
     ''' <summary>

@@ -15,7 +15,7 @@ Public Class Plate
     Private __column As Integer
     Private __index As Integer
 
-    Public DatumLocated As DatumLocated
+    Public DatumLocated As DatumLocation
     'These objects are not serialised as they are held in separate files
     <XmlIgnore>
     Public Scans() As Scan
@@ -23,7 +23,7 @@ Public Class Plate
     Public Obst As Obstructions
 
     Public Raster As Boolean
-    Public MeasurmentUnit As MeasurmentUnits
+    Public MeasurmentUnit As Measurement
     Public InspectionDate As Date
     Public DatumX As Single
     Public DatumY As Single

@@ -285,7 +285,7 @@ Partial Public Class Printing
         IndxedPlateCountPrint = 0
     End Sub
 
-    Private Sub PrintReport(sender As Object, e As System.Drawing.Printing.PrintEventArgs) Handles DocTank.PrintPage, DocTank.BeginPrint
+    Private Sub PrintReport(sender As Object, e As System.Drawing.Printing.PrintEventArgs) Handles DocTank.BeginPrint
         SetUpPrint()
         FinishedAnnularsVerification = False
         PageCount = 0
