@@ -15,9 +15,15 @@ Public Class Common
     ''' </summary>
     Public Shared CommonAtt As CommonAttributes
 
+    ''' <summary>
+    ''' FileSorter reads a value below 3 as .fm2 (FloormapVS) data and 3 or more as FM3D data.
+    ''' </summary>
     Public Enum ImportType
         Plate
         Tank
+        FloormapVS
+        FM3D
+        RecentInspection
     End Enum
 
     ''' <summary>
@@ -38,6 +44,7 @@ Public Class Common
     <Serializable()>
     Public Class CommonAttributes
         Public Shared AssemblyName As String
+        Public Shared Database As String
         ''' <summary>
         ''' Single cannot hold 6.3 exactly, so comparing these constants with a Double 6.3 gives
         ''' False. Compare them as Single or with a tolerance.
@@ -634,6 +641,13 @@ Public Class Common
     Public Enum MachineType
         VS2
         FM3D
+        ' Names the drawing and import code gives machine 0: each branch taken for them matches the
+        ' one other files take for MachineUsed = 0.
+        NS_7 = VS2
+        CorrosionTRAK = VS2
+        VS1 = VS2
+        SPS = VS2
+        FM4T = VS2
     End Enum
 
     ''' <summary>

@@ -394,7 +394,7 @@ Public Class DefectListExport
         SinglePlateStruct.PlateCoor.Plate = Settings.SelectedPlate + 1
         Settings.WhatToExport = DefectListExportSettings.ExportMode.SinglePlate
         ' Cleared before each list is built so no earlier selection carries over.
-        CurrentDefectID = -1
+        Forms.FormParent.CurrentDefectID = -1
 
         ' Perform calculations
         Dim DR As New DefectRectangles
@@ -498,7 +498,7 @@ Public Class DefectListExport
         Common.CommonAtt.AnnularIndex = Settings.SelectedAnnular
 
         'Quantity calculations
-        CurrentDefectID = -1
+        Forms.FormParent.CurrentDefectID = -1
         Dim Blob As New DefectRectangles
         Blob.GetDefectBlobs_Single_Annular(Settings.SelectedAnnular)
         Dim Grid As New System.Windows.Forms.DataGridView

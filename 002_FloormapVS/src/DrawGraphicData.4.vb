@@ -579,7 +579,7 @@ Partial Public Class DrawGraphicData
 
             Catch ex As Exception
             End Try
-            If Common.Show_Picture_references Then
+            If Common.CommonAtt.Show_Picture_references Then
                 Dim i1 As Integer
                 Dim j1 As Integer
                 Dim k1 As Integer

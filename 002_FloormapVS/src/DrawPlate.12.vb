@@ -143,7 +143,7 @@ Partial Public Class DrawPlate
     End Sub
 
     Public Sub OnlyDraw(Ctrl As Control)
-        Draw(Ctrl, True)
+        DrawPlate(Ctrl, True)
     End Sub
     Private Sub FillPlateCoordinates(Ctrl As Control)
         Dim Offset As Integer = SinglePlateStruct.PlateCoor.HorScroll
@@ -197,7 +197,7 @@ Partial Public Class DrawPlate
     ''' and it applies no vertical offset.
     ''' </summary>
     Private Sub FillPlateCoordinatesPRINT(Ctrl As Control, PrintOffsetX As Double)
-        Dim TR As New SinglePlateStruct
+        Dim TR As New SinglePlateStruct.SinglePlate
         TR = SinglePlateStruct.PlateCoor
         SinglePlateStruct.PlateCoor.PlateDimens.Y = CSng(Ctrl.Height / 2 - SinglePlateStruct.PlateCoor.PlateWidth * SinglePlateStruct.PlateCoor.Scale / 2)
         SinglePlateStruct.PlateCoor.PlateDimens.Width = CSng(SinglePlateStruct.PlateCoor.PlateLen * SinglePlateStruct.PlateCoor.Scale)
@@ -245,7 +245,7 @@ Partial Public Class DrawPlate
         ' Any error while drawing the reference mark is swallowed, so nothing is drawn.
         Try
 
-            Dim CoordsForPlate As New SinglePlateStruct
+            Dim CoordsForPlate As New SinglePlateStruct.SinglePlate
             CoordsForPlate = SinglePlateStruct.PlateCoor
 
             Dim Ref As String = CoordsForPlate.PlateRef
@@ -295,7 +295,7 @@ Partial Public Class DrawPlate
     ''' </summary>
     Private Sub DrawPlateRefPRINT(g As Graphics)
 
-        Dim CoordsForPlate As New SinglePlateStruct
+        Dim CoordsForPlate As New SinglePlateStruct.SinglePlate
         CoordsForPlate = SinglePlateStruct.PlateCoor
 
         Dim Ref As String = CoordsForPlate.PlateRef

@@ -16,7 +16,7 @@ Partial Public Class DrawPlate
         ' Only track 0 is placed from the right edge. Every later track is placed from the one
         ' before it, so tracks must be handled in ascending TrackLoop order.
         If TrackLoop = 0 Then
-            If Common.CommonAtt.MachineUsed = AttConnected.FOR_12_TRACK_MACHINE Then
+            If Common.CommonAtt.MachineUsed = MachineType.VS2 Then
                 ' RowIndex and PlateIndex are one-based.
                 Plate.Track(TrackLoop).Rect.X = PlateRight - ScaledTrackWidth - TankData.Tank.Row(RowIndex - 1).Plates(PlateIndex - 1).SideOffset * scale
 
@@ -39,7 +39,7 @@ Partial Public Class DrawPlate
                     Plate.Track(TrackLoop).Rect.X = PlateRight - ScaledTrackWidth - TankData.Tank.Row(RowIndex - 1).Plates(PlateIndex - 1).SideOffset * scale
                 End If
             End If
-        ElseIf Common.CommonAtt.MachineUsed = AttConnected.FOR_12_TRACK_MACHINE Then
+        ElseIf Common.CommonAtt.MachineUsed = MachineType.VS2 Then
             ' Overlap is ignored here, so tracks sit edge to edge.
             Plate.Track(TrackLoop).Rect.X = Plate.Track(TrackLoop - 1).Rect.X - ScaledTrackWidth
         Else

@@ -9,7 +9,6 @@ Imports FloormapVS.Common.CommonAttributes
 Imports FloormapVS.Forms.FormSetting
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports System.Drawing.Point
 Imports System.Math
 
 

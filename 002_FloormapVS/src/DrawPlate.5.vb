@@ -28,11 +28,11 @@ Partial Public Class DrawPlate
             Dim widthOffset As Double = 0
 
             ' The width offset is applied only when the plate has a positive
-            ' FloormapDataWidthOffset and the machine is not TOFD. In every other case widthOffset
+            ' FloormapDataWidthOffset and the machine is not VS2. In every other case widthOffset
             ' stays 0 and tracks sit exactly at DistanceX. Because widthOffset is zero or
             ' negative, left-referenced tracks subtract it and right-referenced tracks add it.
             ' Either way the track moves away from the reference edge.
-            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> Common.Machines.TOFD Then
+            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> MachineType.VS2 Then
                 ' The offset in mm is turned into a number of tracks, then into pixels. Example:
                 ' offset 30, DefectWidthinMM_3D 10 gives 3. With Scale 0.5, DefectWidthinMM 10 and
                 ' NumberOfChannelsToConsume 2, chanWidth is 10 and widthOffset becomes -30.
@@ -289,7 +289,7 @@ Partial Public Class DrawPlate
         Dim defX As Double
         Dim DefChan As Integer
 
-        If TankData.Tank.Row(ReDoRow).Plates(ReDoPlate).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> Common.Machines.TOFD Then
+        If TankData.Tank.Row(ReDoRow).Plates(ReDoPlate).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> MachineType.VS2 Then
             Dim offsetOfTracks As Double = TankData.Tank.Row(ReDoRow).Plates(ReDoPlate).FloormapDataWidthOffset / CommonAtt.DefectWidthinMM_3D
             widthOffset -= offsetOfTracks * chanWidth
         End If

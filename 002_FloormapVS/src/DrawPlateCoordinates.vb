@@ -30,9 +30,9 @@ Partial Public Class DrawPlate
 
         SinglePlateCoor = New SinglePlateStruct
         PenDefectDataWidthOffset = 0.0# : resolutionip = 0.0#
-        ' This applies to display output only. On the printer PenDefectDataWidthOffset stays 0, so
+        ' This applies to machines other than VS2 only. On VS2 PenDefectDataWidthOffset stays 0, so
         ' adding or subtracting it below changes nothing there.
-        If TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> Common.MachineTypeForm.Printer Then
+        If TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0 And CommonAtt.MachineUsed <> MachineType.VS2 Then
             Dim DataWidthOffsetChannels As Double = (TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset / CommonAtt.DefectWidthinMM_3D) ' Offset between the guide rail and the edge of Floormap
             ' The offset in mm divided by mm per channel gives channels, and times DefectWidth
             ' gives drawing units. For example, 30 mm / 10 mm = 3 channels, and at DefectWidth 4
@@ -104,11 +104,11 @@ Partial Public Class DrawPlate
                             ' Right 450, DefectY 36 and DefectLength 6 give a cell from 414 to
                             ' 420.
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                            ' Printer and display place the same channel one cell apart. With
-                            ' Bottom 200, DefectWidth 4 and Channel 2, the printer top is 192
-                            ' (cell 192–196) and the display top is 188 (cell 188–192). On the
-                            ' display, channel 0 therefore sits just above the bottom edge.
-                            If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                            ' VS2 and the other machines place the same channel one cell apart.
+                            ' With Bottom 200, DefectWidth 4 and Channel 2, the VS2 top is 192
+                            ' (cell 192–196) and the other top is 188 (cell 188–192). On the
+                            ' other machines, channel 0 therefore sits just above the bottom edge.
+                            If CommonAtt.MachineUsed = MachineType.VS2 Then
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Y = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                             Else
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Y = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -132,7 +132,7 @@ Partial Public Class DrawPlate
                                 ' the cell spans PlateLeft + DefectY to that value plus
                                 ' DefectLength.
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -150,7 +150,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -176,9 +176,9 @@ Partial Public Class DrawPlate
                             ' The cell ends at the scaled distance. Left 50, DefectY 36 and
                             ' DefectLength 6 give a cell from 80 to 86.
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY - SinglePlateStruct.PlateCoor.DefectLength - resolutionip
-                            ' Both branches give the same top, so printer and display agree here
+                            ' Both branches give the same top, so all machines agree here
                             ' and channel 0 starts at the track top.
-                            If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                            If CommonAtt.MachineUsed = MachineType.VS2 Then
                                 DefectTop = PlateBottom - PlateHeight + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel)) + PenDefectDataWidthOffset
                             Else
                                 DefectTop = PlateBottom - PlateHeight + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel)) + PenDefectDataWidthOffset
@@ -198,7 +198,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -217,7 +217,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY - SinglePlateStruct.PlateCoor.DefectLength - resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - PlateHeight + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel)) + PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - PlateHeight + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel)) + PenDefectDataWidthOffset
@@ -240,10 +240,10 @@ Partial Public Class DrawPlate
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY - SinglePlateStruct.PlateCoor.DefectLength - resolutionip
-                            ' The printer shifts by Channel - 1, so channel 1 lands at the track
-                            ' top, while on the display channel 0 does. With Top 100, DefectWidth
-                            ' 4 and Channel 2, the printer top is 104 and the display top is 108.
-                            If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                            ' VS2 shifts by Channel - 1, so channel 1 lands at the track top,
+                            ' while on other machines channel 0 does. With Top 100, DefectWidth 4
+                            ' and Channel 2, the VS2 top is 104 and the other top is 108.
+                            If CommonAtt.MachineUsed = MachineType.VS2 Then
                                 DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel - (1))) + PenDefectDataWidthOffset
                             Else
                                 DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * Channel) + PenDefectDataWidthOffset
@@ -263,7 +263,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -282,7 +282,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY - SinglePlateStruct.PlateCoor.DefectLength - resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel - (1))) + PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel)) + PenDefectDataWidthOffset
@@ -305,7 +305,7 @@ Partial Public Class DrawPlate
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                             SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                            If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                            If CommonAtt.MachineUsed = MachineType.VS2 Then
                                 DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                             Else
                                 DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset
@@ -325,7 +325,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY
-                                ' Printer and display share one formula here, so channel 0 starts
+                                ' All machines share one formula here, so channel 0 starts
                                 ' at the track top. Top 100, DefectWidth 4 and Channel 2 give 108.
                                 DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * Channel) + PenDefectDataWidthOffset
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Y = DefectTop
@@ -341,7 +341,7 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateRight - DefectY + resolutionip
-                                If CommonAtt.MachineUsed = MachineTypeForm.Printer Then
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * Channel) - PenDefectDataWidthOffset
                                 Else
                                     DefectTop = PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * (Channel + 1)) - PenDefectDataWidthOffset

@@ -1,9 +1,9 @@
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
-Imports TankData4.DataStruct
-Imports TankData4.Common
+Imports FloormapVS.DataStruct
+Imports FloormapVS.Common
 Imports Newtonsoft.Json
-Imports TankData4
+Imports FloormapVS
 ''' <summary>
 ''' Edit-screen helper for one floor or annular plate. It holds the shared edit state (XEditCoor,
 ''' YEditCoor, EditDataTemp) and reads the plate being edited from SinglePlateStruct.EditPlate.
@@ -914,7 +914,7 @@ CheckTrackVertical:
         PPla = SinglePlateStruct.EditPlate.Plate
         Dim PorO As String = SinglePlateStruct.EditPlate.PlateOrient
         Dim PRe As String = SinglePlateStruct.EditPlate.PlateRef
-        Dim PD As Row_Plate = TankData.Tank.Row(PRow).Plates(PPla)
+        Dim PD As DataStruct.Plate = TankData.Tank.Row(PRow).Plates(PPla)
         Dim TotalTrans As Integer = 1
         Try
             TotalTrans = TankData.Tank.Row(PRow).Plates(PPla).Transverse.Length

@@ -468,7 +468,7 @@ Public Class EditDataStats
             ' EditDataTemp-based methods below subtract 1 from Row, Plate and Track.
             Dim Row As Integer = Form1.EditRow
             Dim Plate As Integer = Form1.EditPlate
-            Dim tempPlate As SinglePlateStruct = SinglePlateStruct.EditPlate
+            Dim tempPlate As SinglePlateStruct.SinglePlate = SinglePlateStruct.EditPlate
 
             ' Transverse defects are only touched when they are shown, so hidden ones are never
             ' caught by a selection.

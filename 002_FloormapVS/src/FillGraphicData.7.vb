@@ -35,9 +35,9 @@ Partial Public Class FillGraphicData
         ScaledChannelWidth = Common.CommonAtt.DefectWidth * Common.CommonAtt.NumberOfChannelsToConsume
         Dim WidthAjustment As Double = 0
         ' The shift applies only when the plate has a positive FloormapDataWidthOffset and the
-        ' machine is not Manual. Otherwise WidthAjustment stays 0 and strips sit exactly at
+        ' machine is not VS2. Otherwise WidthAjustment stays 0 and strips sit exactly at
         ' DistanceX.
-        If TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0 And Common.CommonAtt.MachineUsed <> Common.Machine.Manual Then
+        If TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0 And Common.CommonAtt.MachineUsed <> Common.MachineType.VS2 Then
             Dim Translate As Double
             '####################################################################################
             'Konvertering från W  till 3D

@@ -89,6 +89,8 @@ End Class
 Public Class AnnularStruct
 
     Structure Annular
+        Dim Row As Integer
+        Dim Plate As Integer
         Dim PlateViewScale As Double
         Dim Width As Integer
         Dim NoOfAnnulars As Integer

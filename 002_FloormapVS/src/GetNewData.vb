@@ -465,7 +465,7 @@ Partial Public Class GetNewData
                         Else
                             Dim result As DialogResult = MessageBox.Show("No Tank Identification found, Continue?", "Tank Description error", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
                             If result = DialogResult.No Then
-                                FloormapVS.Form1.ThreadExecuting = False
+                                Common.CommonAtt.ThreadExecuting = False
                                 Return Temp
                             End If
                         End If

@@ -134,7 +134,7 @@ Public Class Import
             Dim ObContent As New GetOldData.ObtainOldData
 
             Try
-                Dim a As OpenFileDialog = ObContent.SelectFile(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
+                Dim a As Array = ObContent.SelectFile(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
                 If a Is Nothing Then
                     CommonAtt.LoadFlag = False
                     Return (False)
@@ -168,7 +168,7 @@ Public Class Import
             Dim ObContent As New GetNewData
 
             Try
-                Dim a As OpenFileDialog = ObContent.SelectFile(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
+                Dim a As Array = ObContent.SelectFile(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
                 If a Is Nothing Then
                     CommonAtt.LoadFlag = False
                     Return (False)
@@ -199,7 +199,7 @@ Public Class Import
             Dim ObContent As New GetNewData
 
             Try
-                Dim a As OpenFileDialog = ObContent.SelectFM3File(CommonAtt.TempFileLocation_3D, False)
+                Dim a As Array = ObContent.SelectFM3File(CommonAtt.TempFileLocation_3D, False)
                 If a Is Nothing Then
                     CommonAtt.LoadFlag = False
                     Return (False)
@@ -227,7 +227,7 @@ Public Class Import
         Forms.FormParent.ApplyVS2iSettings()
         Dim ObContent As New GetNewData
         Try
-            Dim a As OpenFileDialog = ObContent.SelectFile_additional(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
+            Dim a As Array = ObContent.SelectFile_additional(Forms.FormParent.OpenFileDialog1, Forms.FormParent)
             If a Is Nothing Then
                 CommonAtt.LoadFlag = False
                 Return (False)
@@ -244,7 +244,7 @@ Public Class Import
         Dim ObContent As New GetNewData
         Try
             ' Passes True where imp_FM3 passes False.
-            Dim a As OpenFileDialog = ObContent.SelectFM3File(CommonAtt.TempFileLocation_3D, True)
+            Dim a As Array = ObContent.SelectFM3File(CommonAtt.TempFileLocation_3D, True)
             If a Is Nothing Then
                 CommonAtt.LoadFlag = False
                 Return (False)

@@ -21,11 +21,14 @@ Public Class Patch
     Dim BorderWidth As Integer = 0
     Private CommonDT As DataTable
     ''' <summary>
-    ''' Square rounds all four corners. Tombstone rounds only the top two.
+    ''' Square, Rectangle and Circle round all four corners by the patch radius. Tombstone rounds
+    ''' only the top two.
     ''' </summary>
     Public Enum PatchShape
         Square
         Tombstone
+        Rectangle
+        Circle
     End Enum
     ''' <summary>
     ''' Converts a mouse position on the single-plate view to millimetres from the plate's top-left
@@ -1137,11 +1140,11 @@ endPath:
             ' A plate marked "H" runs its length along X. Any other orientation swaps length and
             ' width. This comparison is case-sensitive.
             If TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateOrientation = "H" Then
-                Dim TPlate As FilledPlateStruct
+                Dim TPlate As DataStruct.Plate
                 TPlate = TankData.Tank.Row(RowIndex).Plates(PlateIndex)
                 plateLength = TPlate.PlateLength
             Else
-                Dim TPlate As FilledPlateStruct
+                Dim TPlate As DataStruct.Plate
                 TPlate = TankData.Tank.Row(RowIndex).Plates(PlateIndex)
                 plateLength = TPlate.PlateWidth
             End If
@@ -1190,11 +1193,11 @@ endPath:
             ' Same orientation rule as the X distance. An "H" plate has its width along Y, and
             ' otherwise the length is used.
             If TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateOrientation = "H" Then
-                Dim TPlate As FilledPlateStruct
+                Dim TPlate As DataStruct.Plate
                 TPlate = TankData.Tank.Row(RowIndex).Plates(PlateIndex)
                 plateWidth = TPlate.PlateWidth
             Else
-                Dim T As FilledPlateStruct
+                Dim T As DataStruct.Plate
                 T = TankData.Tank.Row(RowIndex).Plates(PlateIndex)
                 plateWidth = T.PlateLength
             End If

@@ -362,7 +362,7 @@ Partial Public Class Printing
 
         Dim TD As New TankData
         DocTank.OriginAtMargins = True
-        DocTank.DocumentName = " 'Report of tank " & Tank.TankID & "'"
+        DocTank.DocumentName = " 'Report of tank " & TankData.Tank.TankID & "'"
 
         Dim g As Graphics
         g = e.Graphics
@@ -442,7 +442,7 @@ Partial Public Class Printing
 
         Dim TD As New TankData
         DocTank.OriginAtMargins = True
-        DocTank.DocumentName = " 'Report of tank " & Tank.TankID & "'"
+        DocTank.DocumentName = " 'Report of tank " & TankData.Tank.TankID & "'"
 
         Dim g As Graphics
         g = e.Graphics
@@ -510,7 +510,7 @@ Partial Public Class Printing
 
         Dim TD As New TankData
         DocTank.OriginAtMargins = True
-        DocTank.DocumentName = " 'Report of tank " & Tank.TankID & "'"
+        DocTank.DocumentName = " 'Report of tank " & TankData.Tank.TankID & "'"
 
         CommonAtt.PrintSymbols = True
 
@@ -721,18 +721,18 @@ Partial Public Class Printing
         DateTankICoverPageRect.Y = DateTankICoverPageRect.Y + DateTankICoverPageRect.Height
         ' Labels sit at 1/30 of the width and values at 1/3, so the values line up in one column.
         g.DrawString("Client:", BoldFont, Brushes.Black, DateTankICoverPageRect.Width / 30, DateTankICoverPageRect.Y)
-        g.DrawString(Tank.Client, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
+        g.DrawString(TankData.Tank.Client, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
         DateTankICoverPageRect.Y = DateTankICoverPageRect.Y + DateTankICoverPageRect.Height
         g.DrawString("Location:", BoldFont, Brushes.Black, DateTankICoverPageRect.Width / 30, DateTankICoverPageRect.Y)
-        g.DrawString(Tank.Location, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
+        g.DrawString(TankData.Tank.Location, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
 
 
         DateTankICoverPageRect.Y = DateTankICoverPageRect.Y + DateTankICoverPageRect.Height
         g.DrawString("Tank ID:", BoldFont, Brushes.Black, DateTankICoverPageRect.Width / 30, DateTankICoverPageRect.Y)
-        g.DrawString(Tank.TankID, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
+        g.DrawString(TankData.Tank.TankID, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
         DateTankICoverPageRect.Y = DateTankICoverPageRect.Y + DateTankICoverPageRect.Height
         g.DrawString("Inspection Date:", BoldFont, Brushes.Black, DateTankICoverPageRect.Width / 30, DateTankICoverPageRect.Y)
-        g.DrawString(Tank.InspDate, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
+        g.DrawString(TankData.Tank.InspDate, RegularFont, Brushes.Black, DateTankICoverPageRect.Width / 3, DateTankICoverPageRect.Y)
 
         PrintPageNumber(g, e, Location.Bottom_Right)
 

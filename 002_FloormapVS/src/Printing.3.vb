@@ -642,23 +642,23 @@ Partial Public Class Printing
                 RectPara.X = 0
                 RectPara.Y += measure.Height
 
-                ' TOP and LEFT sides report the X range, and BOTTOM and RIGHT report the Y range.
-                ' For any other side, the previous discontinuity's values are reused, or empty
-                ' strings on the first one.
+                ' TOP and BOTTOM sides report the X range, and RIGHT and LEFT report the Y range,
+                ' the fields VacCaption stores for each side. For any other side, the previous
+                ' discontinuity's values are reused, or empty strings on the first one.
                 Select Case TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).Side
                     Case SideType.TOP
                         ChannelStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).X1
                         ChannelEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).X2
 
-                    Case SideType.BOTTOM
+                    Case SideType.RIGHT
                         ChannelStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).Y1
                         ChannelEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).Y2
 
-                    Case SideType.LEFT
+                    Case SideType.BOTTOM
                         ChannelStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).X1
                         ChannelEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).X2
 
-                    Case SideType.RIGHT
+                    Case SideType.LEFT
                         ChannelStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).Y1
                         ChannelEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Vacuum(Vac).Y2
 

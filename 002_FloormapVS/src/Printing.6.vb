@@ -511,7 +511,7 @@ Partial Public Class Printing
 
                                             ' Any StartCorner other than BottomLeft prints as
                                             ' Bottom-Right.
-                                            If TankData.Annular_tracks.Annular(pl).StartCorner = AnnCorner.BottomLeft Then
+                                            If TankData.Annular_tracks.Annular(pl).StartCorner = Location.Bottom_Left Then
                                                 TransferString = "Bottom-Left"
                                             Else
                                                 TransferString = "Bottom-Right"

@@ -25,6 +25,15 @@ Partial Public Class Printing
         ''' </summary>
         Top_Right = 1
     End Enum
+    ''' <summary>
+    ''' The plate side a discontinuity lies on, numbered as Vacuum.Side stores it.
+    ''' </summary>
+    Enum SideType
+        TOP = 1
+        RIGHT = 2
+        BOTTOM = 3
+        LEFT = 4
+    End Enum
 
 
     Function get_color(ByVal loss As Integer) As System.Drawing.Color

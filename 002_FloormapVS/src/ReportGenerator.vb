@@ -81,7 +81,7 @@ Partial Public Class ReportGenerator
     Friend WithEvents Button5 As Button
     Friend WithEvents Button6 As Button
 
-    Dim PT As Printing
+    Dim PT As New Printing(Forms.FormParent.PictureBox1)
     ''' <summary>
     ''' A Boolean field, so it is False from construction until this class sets it.
     ''' </summary>

@@ -134,13 +134,13 @@ Public Class UTProveUP
     End Function
     ''' <summary>
     ''' Same normalising as FinalizeDimensions, for the annular patch list chosen by
-    ''' Common.AnnularIndex.
+    ''' Common.CommonAtt.AnnularIndex.
     ''' </summary>
     Public Function FinalizeAnnularDimensions(ByVal CurrentPatch As Integer) As Boolean
         Dim SP As New SinglePlateStruct
 
-        Dim StartPoint As PointF = AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).StartPt
-        Dim EndPoint As PointF = AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).EndPt
+        Dim StartPoint As PointF = AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).StartPt
+        Dim EndPoint As PointF = AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).EndPt
         Dim SPF As New PointF
         Dim LPF As New PointF
 
@@ -167,19 +167,19 @@ Public Class UTProveUP
 
             Try
                 ' As in FinalizeDimensions, the last element is the one removed.
-                ReDim Preserve AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate.Length - 2)
+                ReDim Preserve AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate.Length - 2)
             Catch
             End Try
             Return False
 
         End If
         FinalizeAnnularDimensions = True
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).X = SPF.X
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).Y = SPF.Y
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).Width = LPF.X - SPF.X
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).Height = LPF.Y - SPF.Y
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).StartPt = New System.Drawing.PointF
-        AnnularPatch.AnnularPatches.Annular_Patch(Common.AnnularIndex).PatchPlate(CurrentPatch).EndPt = New System.Drawing.PointF
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).X = SPF.X
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Y = SPF.Y
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Width = LPF.X - SPF.X
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Height = LPF.Y - SPF.Y
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).StartPt = New System.Drawing.PointF
+        AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).EndPt = New System.Drawing.PointF
 
 
     End Function
@@ -347,7 +347,7 @@ Public Class UTProveUP
                 ' A failing marker is skipped and the rest are still drawn.
                 Try
                     g.ResetTransform()
-                    Dim RotationAngle As Integer = 360 - Annular_tracks.Annular(AnnularNumber).FloormapDrawAngle
+                    Dim RotationAngle As Integer = 360 - Annular_tracks.Annular(AnnularNumber).Theta
 
 
                     tempPatchPlateRect.Width = CInt(Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.Width * Scale)
@@ -386,7 +386,7 @@ Public Class UTProveUP
                     ShapeMatrix.Reset()
 
 
-                    Dim RotaionX As Single = Annular_tracks.Annular(AnnularNumber).FloormapDrawAngle - CInt(AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft)
+                    Dim RotaionX As Single = Annular_tracks.Annular(AnnularNumber).Theta - CInt(AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft)
 
                     Dim EndPoint = CSng(((AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft) * Scale) / 2)
                     Dim SCen_NOT_USED As New Point(AnnularBL.X + EndPoint, AnnularBL.Y - EndPoint)
@@ -501,7 +501,7 @@ Public Class UTProveUP
 
 
                         'Check if centre checkbox is enabled or disabled
-                        If Common.MeasureUTProveUpCentre Then
+                        If Common.CommonAtt.MeasureUTProveUpCentre Then
                             NewtempPatchPlateRect.Width = CInt(tempPatchPlateRect.Width * 10 / 24 / 86)
                             NewtempPatchPlateRect.Height = CInt(tempPatchPlateRect.Height * 10 / 24 / 86)
 
@@ -800,7 +800,7 @@ Public Class UTProveUP
             ' The glyphs become part of the path, so under the default alternate fill mode they
             ' show as unfilled holes in the marker. A failure here is ignored and the outline
             ' alone is returned.
-            buildPath.AddString(PatchNumber.ToString, Common.font.FontFamily, Common.font.Style, CSng(textSize * scale), PointNumber, StringFormat.GenericDefault)
+            buildPath.AddString(PatchNumber.ToString, Common.CommonAtt.font.FontFamily, Common.CommonAtt.font.Style, CSng(textSize * scale), PointNumber, StringFormat.GenericDefault)
 
         Catch ex As Exception
 
@@ -824,7 +824,7 @@ FinishedProcess:
         If isAnnular Then
             Annular_tracks.Annular(AnnularNumber).UTProveUp(selectedPatch).Comment = radius
             Dim DrawAn As New DrawAnnulars
-            Dim AnnularScale = Common.AnnularScale
+            Dim AnnularScale = Common.CommonAtt.AnnularScale
 
             CommonAttributes.PLATEBMP = DrawAn.DrawAnnular(Forms.FormParent.PictureBox3, AnnularScale, AnnularIndex, False, False).Clone
             Forms.FormParent.PictureBox3.Image = CommonAttributes.PLATEBMP

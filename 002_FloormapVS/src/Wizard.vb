@@ -90,11 +90,11 @@ Public Class Wizard
     Private Sub loadPictures()
         Dim TheAssembly As Assembly = Assembly.GetExecutingAssembly()
 
-        InnerRadius = Image.FromStream(TheAssembly.GetManifestResourceStream(AssemblyName & ".diameter.jpg"))
-        Angle = Image.FromStream(TheAssembly.GetManifestResourceStream(AssemblyName & ".Angle.jpg"))
-        NoOfAnnulars = Image.FromStream(TheAssembly.GetManifestResourceStream(AssemblyName & ".NoOfAnnulars.jpg"))
-        AnnularWidth = Image.FromStream(TheAssembly.GetManifestResourceStream(AssemblyName & ".Annular Width.jpg"))
-        LoadBMP = Image.FromStream(TheAssembly.GetManifestResourceStream(AssemblyName & ".harddisk.jpg"))
+        InnerRadius = Image.FromStream(TheAssembly.GetManifestResourceStream(CommonAtt.AssemblyName & ".diameter.jpg"))
+        Angle = Image.FromStream(TheAssembly.GetManifestResourceStream(CommonAtt.AssemblyName & ".Angle.jpg"))
+        NoOfAnnulars = Image.FromStream(TheAssembly.GetManifestResourceStream(CommonAtt.AssemblyName & ".NoOfAnnulars.jpg"))
+        AnnularWidth = Image.FromStream(TheAssembly.GetManifestResourceStream(CommonAtt.AssemblyName & ".Annular Width.jpg"))
+        LoadBMP = Image.FromStream(TheAssembly.GetManifestResourceStream(CommonAtt.AssemblyName & ".harddisk.jpg"))
     End Sub
 
 
@@ -227,7 +227,7 @@ Public Class Wizard
     ''' still holds files survives and is reused. Returns False on any exception, and the caller
     ''' then skips the import.
     ''' </summary>
-    Private Function SetTempFolderPermision(ByRef TempFolder As String, ByRef DeleteFolder As Boolean) As Boolean
+    Public Shared Function SetTempFolderPermision(ByRef TempFolder As String, ByRef DeleteFolder As Boolean) As Boolean
         Try
             If DeleteFolder Then
                 Try
