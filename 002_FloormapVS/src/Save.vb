@@ -300,12 +300,14 @@ Public Class Save
                 Try
                     myfsPart = New IO.FileStream(sPath & "\Direction.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
                     bfSave.Serialize(myfsPart, TankData.North)
+                    myfsPart.Close()
                 Catch
                 End Try
 
                 Try
                     myfsPart = New IO.FileStream(sPath & "\Direction_Show.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
                     bfSave.Serialize(myfsPart, CommonAtt.ShowNorth)
+                    myfsPart.Close()
                 Catch
                 End Try
 
@@ -412,6 +414,7 @@ Public Class Save
                             myfsPart = New IO.FileStream(temp, IO.FileMode.Create, IO.FileAccess.ReadWrite)
 
                             bfSave.Serialize(myfsPart, (TankData.Tank.Row(I).Plates(j)))
+                            myfsPart.Close()
                         Catch ex As Exception
                             ' A failed plate is reported only in the progress label, and the loop
                             ' moves on to the next plate.
@@ -425,6 +428,7 @@ Public Class Save
                 Try
                     myfsPart = New IO.FileStream(sPath & "\pictures.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
                     bfSave.Serialize(myfsPart, (TankData.Real_Pictures))
+                    myfsPart.Close()
                 Catch ex As Exception
                     MsgBox(ex.ToString)
                 End Try
@@ -447,6 +451,7 @@ Public Class Save
                 Try
                     myfsPart = New IO.FileStream(sPath & "\annular_type.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
                     bfSave.Serialize(myfsPart, CommonAtt.Annular_type)
+                    myfsPart.Close()
                 Catch
                 End Try
 
@@ -455,6 +460,7 @@ Public Class Save
                 Try
                     myfsPart = New IO.FileStream(sPath & "\Import_Threshold.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
                     bfSave.Serialize(myfsPart, CommonAtt.importThreshold)
+                    myfsPart.Close()
                 Catch
                 End Try
 

@@ -89,8 +89,10 @@ namespace MilaBex
                     MessageBox.Show("Translator timeout");
                     return;
                 }
-                // ReadMode can only be set on a connected pipe, so this must follow Connect.
-                _pipeClient.ReadMode = PipeTransmissionMode.Message;
+                // ReadMode can only be set on a connected pipe, so this must follow Connect. Message
+                // mode exists only on Windows pipes; elsewhere the pipe stays a byte stream.
+                if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+                    _pipeClient.ReadMode = PipeTransmissionMode.Message;
                 // Each reply is decoded from this buffer as UTF-8.
                 _byteBuffer = new byte[_pipeClient.InBufferSize];
             }
