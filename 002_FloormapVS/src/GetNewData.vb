@@ -237,6 +237,7 @@ Partial Public Class GetNewData
 
         FloormapVS.Form1.UpperLabel = "Importing Floormap3D top surface data"
         Dim allfiles2() As String = IO.Directory.GetFiles(DirectoryStringWithData, "*.FM3top")
+        Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
         For Each sfilename In allfiles2
 
             j = j + 1
@@ -478,6 +479,7 @@ Partial Public Class GetNewData
             Dim sFilename2 As String = ""
 
             Dim allfiles2() As String = IO.Directory.GetFiles(Path.GetDirectoryName(DirectoryString), "*.fm2")
+            Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
             For Each sFilename2 In allfiles2
                 i = i + 1
 
@@ -602,6 +604,7 @@ Partial Public Class GetNewData
 
 
             Dim allfiles2() As String = IO.Directory.GetFiles(Path.GetDirectoryName(DirectoryString), "*.fm2")
+            Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
             For Each sfilename In allfiles2
 
                 j = j + 1
