@@ -10,6 +10,19 @@ Imports MilaBex.GradientFill
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' True when a load also draws the tank and fills the edit data (LoadTank); the tank
+    ''' comparison loads its second tank with it False.
+    ''' </summary>
+    Public Shared DrawWithLoad As Boolean
+    Dim LoadCanceled As Boolean
+    Dim ResizeForm As Boolean
+    ''' <summary>
+    ''' Default zoom of the tank and plate trackbars (tenths of the zoom factor), the value they
+    ''' start with.
+    ''' </summary>
+    Const PlateZoomDefault As Integer = 8
+
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Cursor = Cursors.Arrow

@@ -6,6 +6,17 @@ Imports System.Xml.XPath
 Partial Public Class Form1
     Inherits Form
 
+    ''' <summary>
+    ''' The menu group box being expanded or collapsed and its number, set before the scroll
+    ''' thread starts and read by it.
+    ''' </summary>
+    Private TempGB As GroupBox
+    Private GroupBoxID As Integer
+    ''' <summary>
+    ''' Margin (px) kept below the lowest control of an expanded group box.
+    ''' </summary>
+    Const ExtraScroll As Integer = 8
+
 
     ''' <summary>
     ''' Collapses the panel chosen by GroupBoxID (5, 6, 7, 20 or 23) and restacks the buttons and

@@ -7,6 +7,21 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Set by the Progress form's Cancel button; the load and import loops read it when the
+    ''' worker ends.
+    ''' </summary>
+    Public cancelled As Boolean
+    ''' <summary>
+    ''' Set by the import worker when the import succeeded; decides whether the import log is shown.
+    ''' </summary>
+    Dim import_successful As Boolean
+    ''' <summary>
+    ''' The polling loops run DoEvents only when no input or posted message is waiting.
+    ''' </summary>
+    Private Declare Function GetQueueStatus Lib "user32" (ByVal flags As Integer) As Integer
+    Const MessageFlag As Integer = &H4FF 'QS_ALLINPUT
+
+    ''' <summary>
     ''' Runs an FM2000 import on a worker thread while this thread keeps the form responsive. The
     ''' worker only writes ProgVal, UpperLabel and LowerLabel, and the loop below copies them into
     ''' the Progress form.

@@ -31,16 +31,17 @@ Partial Public Class Form1
     ''' Shared by every instance. PictureBox1_MouseMove does nothing while this is False.
     ''' </summary>
     Public Shared CoverSquashed As Boolean
+    ''' <summary>
+    ''' True while the logo is squashed (Logo.LogoSquash); Logo.LogoStretch animates only then.
+    ''' </summary>
+    Public Shared LogoSquashed As Boolean
 
     ''' <summary>
     ''' Max threshold saved before max-value mode forces MaxScroll(100), so normal mode can put the
     ''' slider back.
     ''' </summary>
     Private TempMaxThresholdVal As Integer
-    ''' <summary>
-    ''' Must be assigned before DrawTank runs, because SyncLock on Nothing throws.
-    ''' </summary>
-    Private DrawingLock As Object
+    Private DrawingLock As New Object
     Private DGD As DrawGraphicData
     Private DrawingInProgress As Boolean
     Public X As Integer

@@ -36,6 +36,11 @@ Partial Public Class Form1
     ''' This is a demo version and has no data saving
     ''' </summary>
     Public Shared DEMO As Boolean
+    ''' <summary>
+    ''' The Floormap 2000 Plus edition: its title, serial screen and wizard layout, without the VS
+    ''' menus.
+    ''' </summary>
+    Public Shared TWO_THOUSAND_PLUS As Boolean
 
     Friend WithEvents Label164 As System.Windows.Forms.Label
     Friend WithEvents StatusBar1 As System.Windows.Forms.StatusBar
@@ -63,7 +68,7 @@ Partial Public Class Form1
                 End If
             End If
 
-            SearchRowPlate.k(CommonAtt.Pic1Mouse)
+            SearchRowPlate.SearchRowPlate(CommonAtt.Pic1Mouse)
             Dim CurrentRow As Integer = CommonAtt.cell.Row
             Dim CurrentPlate As Integer = CommonAtt.cell.Plate
 

@@ -9,6 +9,29 @@ Imports MilaBex.Telerik.WinControls
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Re-entry guard of PictureBox3_MouseMove.
+    ''' </summary>
+    Private MouseMoveInProgress As Boolean
+    ''' <summary>
+    ''' Patch plate drag on the plate view: PictureBox3 in screen coordinates, the area the mouse
+    ''' may move in, whether the patch outgrows the manway, and the outline and mouse of the last
+    ''' move.
+    ''' </summary>
+    Private ScreenRect As Rectangle
+    Private MouseBoundry As RectangleF
+    Private LengthExceeds, HeightExceeds, DimensionExceeds As Boolean
+    Private PrevPatchRectangle As Rectangle
+    Private PrevPatchMouse As MouseEventArgs
+    ''' <summary>
+    ''' Looks up the discontinuity under the mouse on the plate view (MouseOverBlobThread2).
+    ''' </summary>
+    Private MouseOver_Defect_Thread As Thread
+    ''' <summary>
+    ''' Polygon last reported under the mouse on the annular and plate views (0 = none).
+    ''' </summary>
+    Private PreviousAnnularIndex, PreviousPlateIndex As Integer
+
 
 
     Private Sub PictureBox3_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseMove
@@ -694,8 +717,8 @@ CheckPlateDrag:
 
         If TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly Is Nothing Then
         Else
-            Dim voice As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly.Item(pt).Loss.ToString) & " %" & vbNewLine
-            voice = voice & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly.Item(pt).Type
+            Dim voice As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Loss.ToString) & " %" & vbNewLine
+            voice = voice & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Type
 
             ' A miss sets PreviousAnnularIndex to 0 above, so a result of 0 never gets past this
             ' test. The text built from item 0 is then discarded.
@@ -730,15 +753,15 @@ CheckPlateDrag:
                     ' In edit mode the lookup uses the EditRow and EditPlate fields instead of the
                     ' parameters, and negative results are ignored.
                     If pt > 0 Then
-                        Dim voice As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly.Item(pt).Loss.ToString) & " %" & vbNewLine
-                        voice = voice & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly.Item(pt).Type.ToString()
+                        Dim voice As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
+                        voice = voice & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Type.ToString()
 
                         Common.CommonAtt.LabelText_EditPlateView = voice
                         PreviousPlateIndex = pt
                     End If
                 Else
-                    Dim voice As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly.Item(pt).Loss.ToString) & " %" & vbNewLine
-                    voice = voice & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly.Item(pt).Type
+                    Dim voice As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
+                    voice = voice & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Type
 
                     Common.CommonAtt.LabelText_PlateView = voice
 

@@ -96,40 +96,40 @@ Partial Public Class Form1
         Try
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 If AddPatch Then
-                    If DrawAnnularPlate Then
+                    If CommonAtt.DrawAnnularPlate Then
 
                         Try
                             ' Grow the annular list so AnnularIndex is a valid slot. The catch
                             ' covers an array that is not yet allocated.
-                            If AnnularIndex >= Annular_Patch.Length Then
-                                ReDim Preserve Annular_Patch(AnnularIndex + 1)
+                            If AnnularIndex >= AnnularPatches.Annular_Patch.Length Then
+                                ReDim Preserve AnnularPatches.Annular_Patch(AnnularIndex + 1)
                             End If
                         Catch ex As Exception
-                            ReDim Preserve Annular_Patch(AnnularIndex + 1)
+                            ReDim Preserve AnnularPatches.Annular_Patch(AnnularIndex + 1)
                         End Try
 
                         ' An unallocated PatchPlate array is created with one element, so the
                         ' first real patch lands at index 1. Slot 0 is never a patch, which is why
                         ' the selection loops stop at 1.
                         Try
-                            CurrentPatch = Annular_Patch(AnnularIndex).PatchPlate.Length
+                            CurrentPatch = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate.Length
                         Catch aex As Exception
-                            ReDim Annular_Patch(AnnularIndex).PatchPlate(0)
-                            CurrentPatch = Annular_Patch(AnnularIndex).PatchPlate.Length
+                            ReDim AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(0)
+                            CurrentPatch = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate.Length
                         End Try
 
                         ' Grow by one and put the new patch in the last slot.
-                        ReDim Preserve Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch)
+                        ReDim Preserve AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch)
                         ' Comment holds the trackbar value; selection reads it back into the
                         ' trackbar.
-                        Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch).Comment = TrackBar21.Value
+                        AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch).Comment = TrackBar21.Value
 
                         Dim pnt As New Patch
                         Dim StartPt As New PointF
                         ' StartPt is stored in millimetres. PPStartPt keeps the raw pixel click
                         ' for the drag that follows.
                         StartPt = pnt.Get_Point_In_MM_Annular(e)
-                        Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch).StartPt = StartPt
+                        AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch).StartPt = StartPt
 
                         PPStartPt.X = e.X
                         PPStartPt.Y = e.Y
@@ -190,18 +190,18 @@ Partial Public Class Form1
                     Dim recPatch As Rectangle = New Rectangle
 
                     Try
-                        If DrawAnnularPlate Then
+                        If CommonAtt.DrawAnnularPlate Then
                             ' Walk from the newest patch down to 1 and stop at the first hit, so
                             ' the last-added patch wins where patches overlap.
-                            For i = Annular_Patch(AnnularIndex).PatchPlate.Length - 1 To 1 Step -1
+                            For i = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate.Length - 1 To 1 Step -1
 
-                                recPatch.Width = Annular_Patch(AnnularIndex).PatchPlate(i).Width * AnnPlate.PlateViewScale
-                                recPatch.Height = Annular_Patch(AnnularIndex).PatchPlate(i).Height * AnnPlate.PlateViewScale
+                                recPatch.Width = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Width * AnnularStruct.AnnPlate.PlateViewScale
+                                recPatch.Height = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Height * AnnularStruct.AnnPlate.PlateViewScale
                                 ' Annular Y is flipped: the patch's Y is the distance from the
                                 ' plate bottom to the patch's lower edge. Rectangle fields are
                                 ' Integer, so the scaled values are rounded.
-                                recPatch.X = AnnPlate.innerLeft + Annular_Patch(AnnularIndex).PatchPlate(i).X * AnnPlate.PlateViewScale
-                                recPatch.Y = AnnPlate.bottom - recPatch.Height - Annular_Patch(AnnularIndex).PatchPlate(i).Y * AnnPlate.PlateViewScale
+                                recPatch.X = AnnularStruct.AnnPlate.innerLeft + AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).X * AnnularStruct.AnnPlate.PlateViewScale
+                                recPatch.Y = AnnularStruct.AnnPlate.bottom - recPatch.Height - AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Y * AnnularStruct.AnnPlate.PlateViewScale
 
 
                                 ' Runs for every patch examined, not only the hit one. Values
@@ -209,7 +209,7 @@ Partial Public Class Form1
                                 ' and fall back to 1.
                                 Try
                                     Dim tempCom As Integer
-                                    tempCom = Annular_Patch(AnnularIndex).PatchPlate(i).Comment
+                                    tempCom = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Comment
                                     If tempCom > TrackBar21.Maximum Then
                                         tempCom = TrackBar21.Maximum
                                     End If
@@ -225,14 +225,14 @@ Partial Public Class Form1
                                 mx.Reset()
                                 ' RotateAt takes degrees and turns about the patch centre. The hit
                                 ' test uses the rotated outline, not the axis-aligned rectangle.
-                                mx.RotateAt(Annular_Patch(AnnularIndex).PatchPlate(i).Rotaton, pt)
+                                mx.RotateAt(AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Rotaton, pt)
                                 MyPath.Transform(mx)
 
                                 If MyPath.IsVisible(e.X, e.Y) Then
                                     SelectedPatch = i
-                                    PatchAngle = Annular_Patch(AnnularIndex).PatchPlate(i).Rotaton
-                                    currValH = Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch).Height
-                                    currValW = Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch).Width
+                                    PatchAngle = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(i).Rotaton
+                                    currValH = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch).Height
+                                    currValW = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch).Width
                                     CurrentPatch = SelectedPatch
                                     Update_PatChRadius()
                                     TextBox26.Text = Measure_Display(currValW)
@@ -243,7 +243,7 @@ Partial Public Class Form1
                                     Label141.Text = "Selected Patch: " & CurrentPatch
 
                                     ' Keeps the selected patch for a later paste.
-                                    CopiedPatchPlate = Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch)
+                                    CopiedPatchPlate = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(SelectedPatch)
 
                                     ' Dragging is enabled only while patches are shown.
                                     ' prevPatchX/Y are the starting point for the move deltas.
@@ -363,9 +363,9 @@ Partial Public Class Form1
     ''' point to an existing patch on the current plate or annular segment.
     ''' </summary>
     Public Sub CopyCurrentPatchPlate(CurrentPatch As Integer)
-        If DrawAnnularPlate Then
+        If CommonAtt.DrawAnnularPlate Then
             Label141.Text = "Selected Patch: " & CurrentPatch
-            CopiedPatchPlate = Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch)
+            CopiedPatchPlate = AnnularPatches.Annular_Patch(AnnularIndex).PatchPlate(CurrentPatch)
         Else
             Label141.Text = "Selected Patch: " & CurrentPatch
             CopiedPatchPlate = Tank.Row(PlateCoor.Row - 1).Plates(PlateCoor.Plate - 1).PatchPlate(CurrentPatch)

@@ -8,6 +8,16 @@ Imports System.IO.IsolatedStorage
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' The plate's Operator text split at spaces: the first word is the operator, the last the
+    ''' equipment serial.
+    ''' </summary>
+    Private OperatorEquipment As String()
+    ''' <summary>
+    ''' True while a combo box is being refilled, so its change handlers do nothing.
+    ''' </summary>
+    Private ComboFillInProgress As Boolean
+
     Private Sub PictureBox3_MouseUp(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles PictureBox3.MouseUp
         ' An empty rectangle releases the cursor clip, so the pointer can leave the picture box
         ' again.
@@ -145,14 +155,14 @@ Partial Public Class Form1
                                 'chunks - take the last created first
                                 'it is on top of all others
                                 'get the proper loction of the current viewable plate
-                                rec.Width = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Width * AnnPlate.PlateViewScale
-                                rec.Height = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Height * AnnPlate.PlateViewScale
-                                rec.X = AnnPlate.innerLeft + (AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).X * AnnPlate.PlateViewScale)
+                                rec.Width = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Width * AnnularStruct.AnnPlate.PlateViewScale
+                                rec.Height = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Height * AnnularStruct.AnnPlate.PlateViewScale
+                                rec.X = AnnularStruct.AnnPlate.innerLeft + (AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).X * AnnularStruct.AnnPlate.PlateViewScale)
                                 ' Patch Y is measured upward from the plate bottom, but screen Y
                                 ' grows downward, so the height is subtracted to get the top edge.
                                 ' For example, bottom 500, Y 10, scale 2 and height 20 px give
                                 ' rec.Y = 500 - 20 - 20 = 460.
-                                rec.Y = AnnPlate.bottom - (AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Y * AnnPlate.PlateViewScale) - rec.Height
+                                rec.Y = AnnularStruct.AnnPlate.bottom - (AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(i).Y * AnnularStruct.AnnPlate.PlateViewScale) - rec.Height
                                 pth2.AddRectangle(rec)
                                 Dim point_center As PointF = New PointF(rec.X + rec.Width / 2, rec.Y + rec.Height / 2)
                                 ' The matrix is reset for each patch, so rotations never build up
@@ -369,7 +379,7 @@ Partial Public Class Form1
                 End Try
                 Exit Sub
             Else
-                CurrPos.k(CommonAtt.Pic1Mouse)
+                CurrPos.SearchRowPlate(CommonAtt.Pic1Mouse)
             End If
             CommonAtt.CurrRow = CommonAtt.cell.Row
             CommonAtt.CurrPlate = CommonAtt.cell.Plate

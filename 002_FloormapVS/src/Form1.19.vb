@@ -7,6 +7,12 @@ Imports MilaBex
 Partial Public Class Form1
 	Inherits System.Windows.Forms.Form
 
+	''' <summary>
+	''' Discontinuity picked in the defect list, drawn highlighted on the plate and annular views (-1
+	''' = none).
+	''' </summary>
+	Public CurrentDefectID As Integer = -1
+
 	Private Sub MenuItem10_Click(sender As Object, e As EventArgs)
 
 
@@ -748,13 +754,13 @@ Partial Public Class Form1
 
 			' Dashed lines mark the centre and the centre shifted by the Y offset. An arrow
 			' between them is drawn at one tenth of the width.
-			PicGraphics.DrawLine(BluePen, 0, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY, PictureBox1.Width, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY)
-			PicGraphics.DrawLine(BluePen, 0, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset, PictureBox1.Width, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset)
+			PicGraphics.DrawLine(BluePen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
+			PicGraphics.DrawLine(BluePen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset))
 
 			BluePen.StartCap = Drawing2D.LineCap.ArrowAnchor
 			BluePen.EndCap = Drawing2D.LineCap.ArrowAnchor
 
-			PicGraphics.DrawLine(BluePen, PictureBox1.Width / 10, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset, PictureBox1.Width / 10, RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY)
+			PicGraphics.DrawLine(BluePen, CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
 
 		Catch ex As Exception
 
@@ -785,14 +791,14 @@ Partial Public Class Form1
 
 			Dim RgnCoor As New RegionCoordinates
 
-			PicGraphics.DrawLine(BluePen, (RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), 0, RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX, PictureBox1.Height)
+			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), PictureBox1.Height)
 			' The X offset is multiplied by CommonAtt.Scale to get pixels. CentreX minus
 			' PictureBox1.Left puts the line in control coordinates.
-			PicGraphics.DrawLine(BluePen, RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale, 0, RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale, PictureBox1.Height)
+			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), PictureBox1.Height)
 
 			BluePen.StartCap = Drawing2D.LineCap.ArrowAnchor
 			BluePen.EndCap = Drawing2D.LineCap.ArrowAnchor
-			PicGraphics.DrawLine(BluePen, RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX, PictureBox1.Height / 20, RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale, PictureBox1.Height / 20)
+			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), CSng(PictureBox1.Height / 20), CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), CSng(PictureBox1.Height / 20))
 
 			PicGraphics.Dispose()
 

@@ -530,6 +530,7 @@ Partial Public Class Form1
             Common.CommonAtt.CurrPlate = 1
 
             ' Loading Timer for loading screen (Splash Screen)...
+            S = New Splash
             Dim tmr As New Timer
             AddHandler tmr.Tick, AddressOf Me.TimerEventProcessor
 

@@ -10,6 +10,11 @@ Imports System.Drawing.Printing.PrinterSettings
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Finds the polygon under the mouse on the plate views (CheckPoly_Plate).
+    ''' </summary>
+    Private DP_CheckPoly_Plate As New DrawPlate
+
 #Region "Statistics Section"
 
     Private Sub CheckBox9_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox9.CheckedChanged

@@ -9,6 +9,10 @@ Partial Public Class Form1
     ''' EditRow and EditPlate index TankData.Tank.Row and Plates directly, so they are 0-based.
     ''' </summary>
     Public Shared EditRow As Integer
+    ''' <summary>
+    ''' Annular shown in the edit view (EditData.FillAnnularComboEditData).
+    ''' </summary>
+    Public Shared EditAnnular As Integer
     Public Shared PlateDoubleClicked As Boolean
     ''' <summary>
     ''' When True, Button29 applies the values as an edit of the picked defect; when False it adds a

@@ -10,6 +10,19 @@ Imports System.Windows.Forms.ListView
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Overlay comparison state of the primary (PictureBox15) and secondary (PictureBox16)
+    ''' plate views: the compare box in pixels, the box and cross-hair position drawn last (erased
+    ''' on the next move), the views' graphics and the lock that keeps one redraw at a time.
+    ''' </summary>
+    Private CompareBox_Scaled As Integer
+    Private CompareRect15, CompareRect16 As Rectangle
+    Private PrevMousePos15, PrevMousePos16 As Point
+    Private PMg, SMg As Graphics
+    Private PriMouseLayer, SecMouseLayer As Graphics
+    Private CompareBrush As New SolidBrush(Color.Empty)
+    Private Semaphore As New Object
+
     Sub GetPlateInfo()
         Try
             ' CompareBox is scaled to picture pixels. For example, CompareBox 10 at Scale 1.5

@@ -23,6 +23,22 @@ Imports MilaBex.ServerData
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Tank customisation (PictureBox17) shape editing: the press and drag state, the last mouse
+    ''' position of a drag, the press point of a new line and the path used for hit tests.
+    ''' </summary>
+    Private ShapeMouseDown As Boolean
+    Private MouseDrawMove As Boolean
+    Private PrevDrawMousePos As MouseEventArgs
+    Private StartLine As Point
+    Private pathHitTest As Drawing2D.GraphicsPath
+    Private MouseChangeX, MouseChangeY As Double
+    ''' <summary>
+    ''' Region and scale saved by SaveTempCoordinates and put back by LoadTempCoordinates.
+    ''' </summary>
+    Private CoorCentreX, CoorCentreY, CoorCtrlLeft, CoorCtrlRight, CoorCtrlWidth, CoorCtrlTop, CoorCtrlBottom, CoorCtrlHeight As Double
+    Private TEMPScaledTotalMaxLength, TEMPScale As Double
+
 
     Private Sub PictureBox17_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox17.MouseMove
         Try
@@ -113,7 +129,7 @@ Partial Public Class Form1
             ' The new shape always goes in the last slot, so it is drawn last and is the first one
             ' HitTest finds.
             Tank.shapes.Shapes(Tank.shapes.Shapes.Length - 1) = ShapeTemp
-            DrawObj.ToXYRelatives(Tank.shapes.Shapes(Tank.shapes.Shapes().Length - 1), PictureBox17)
+            DrawObj.ToXYRelatives(Tank.shapes.Shapes(Tank.shapes.Shapes.Length - 1), PictureBox17)
             DrawObj.DrawShapes(gr1, PictureBox17, False, False)
             gr2.DrawImage(AppBMP, 0, 0)
         Else

@@ -15,6 +15,15 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Fills the tank customisation view (ReDrawShapePicture).
+    ''' </summary>
+    Private FGD_TankCustomisation As New FillGraphicData
+    ''' <summary>
+    ''' Plate count read when the arrow keys step the custom plate numbering.
+    ''' </summary>
+    Private NumberofPlatesTemp As Integer
+
+    ''' <summary>
     ''' Copies the current checkbox states into the flags used when the tank view is redrawn.
     ''' </summary>
     Private Sub ResetTankViewDrawingAttributes()
@@ -103,7 +112,7 @@ Partial Public Class Form1
                         EnableAnnularSelector()
                         ' The defect list is hidden for annular plates.
                         If Panel_DefectList.Visible = True Then Panel_DefectList.Visible = False
-                        If DrawAnnularPlate = True Then
+                        If CommonAtt.DrawAnnularPlate = True Then
                             StatusBar1.Panels(0).Text = "Rendering Annular Plate"
                             DrawAnnularInPlateView()
                             ComboBox13.Text = CurrentAnnular.ToString
@@ -128,8 +137,8 @@ Partial Public Class Form1
 
                             If CurrRow = 0 Then CurrRow = 1
                             If CurrPlate = 0 Then CurrPlate = 1
-                            cell.Row = CurrRow
-                            cell.Plate = CurrPlate
+                            CommonAtt.cell.Row = CurrRow
+                            CommonAtt.cell.Plate = CurrPlate
 
                             If CurrPlate = 0 Then CurrPlate = 1
 
@@ -271,7 +280,7 @@ Partial Public Class Form1
                             EditPlateScale = TrackBar20.Value / 10
                             TrackBar22.Value = 6
                         End If
-                        If DrawAnnularPlate = True Then
+                        If CommonAtt.DrawAnnularPlate = True Then
                             ' Annular editing takes its scale from TrackBar22 for both values. For
                             ' example, value 6 gives 0.6.
                             EditPlateScale = TrackBar22.Value / 10
@@ -450,7 +459,7 @@ Partial Public Class Form1
         Dim temp_graph As Graphics
         temp_graph = PictureBox17.CreateGraphics()
         temp_graph.Clear(Color.White)
-        DrawControlApp(temp_graph, PictureBox17, True, False, False)
+        DGD.DrawControlApp(temp_graph, PictureBox17, True, False, False)
 
         ' The Graphics from CreateGraphics belongs to this method and is disposed here.
         temp_graph.Dispose()

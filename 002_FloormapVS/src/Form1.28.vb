@@ -7,6 +7,11 @@ Imports Newtonsoft.Json
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Name of the annular layout radio button chosen last (RadioButton21, 22 or 23).
+    ''' </summary>
+    Private PrevAnnularType As String
+
 #Region " Annular Plate Defect "
     Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
         Try
@@ -34,7 +39,7 @@ Partial Public Class Form1
             ' PolyMessage, PolyLoss, PolyString and PolySurface.
             OpenAnnular.ShowDialog(Forms.FormParent)
             MenuItem72.Text = "Add Single discontinuity"
-            If (DrawAnnularPlate = True) Then
+            If (CommonAtt.DrawAnnularPlate = True) Then
                 ' On cancel the points are zeroed and nothing is added to the tank.
                 If (PolyMessage = Windows.Forms.DialogResult.Cancel) Then
                     Array.Clear(CommonAtt.PolygonPoints, 0, CommonAtt.PolygonPoints.Length)
@@ -163,7 +168,7 @@ Partial Public Class Form1
         ' polyPoints is kept one entry longer than PolygonPoints.
         ReDim Preserve polyPoints(PolyNumber + 1)
         Application.DoEvents()
-        If DrawAnnularPlate = True Then
+        If CommonAtt.DrawAnnularPlate = True Then
             RedrawAnnularPlate()
         Else
             RedrawEditPlate()
@@ -228,8 +233,8 @@ Partial Public Class Form1
             ' Coordinates are filled only when the last edit mouse position lies inside the
             ' annular outline. Otherwise the boxes keep their old text.
             If path.IsVisible(CommonAtt.EditMouse.X, CommonAtt.EditMouse.Y) Then
-                TextBox31.Text = Measure_Display(XPosOverAnnular)
-                TextBox32.Text = Measure_Display(YPosOverAnnular)
+                TextBox31.Text = Measure_Display(EditData.XEditCoor)
+                TextBox32.Text = Measure_Display(EditData.YEditCoor)
             End If
         End If
 
@@ -386,7 +391,7 @@ Partial Public Class Form1
 
             ElseIf RadioButton23.Checked Then
                 AppruancesCheck = False
-                DrawAnnularPlate = False
+                CommonAtt.DrawAnnularPlate = False
                 Label147.Enabled = False
                 ComboBox13.Enabled = False
                 RadioButton20.Enabled = False
@@ -434,7 +439,7 @@ Partial Public Class Form1
                 PrevAnnularType = "RadioButton23"
             ElseIf RadioButton22.Checked Then
 
-                DrawAnnularPlate = False
+                CommonAtt.DrawAnnularPlate = False
                 AppruancesCheck = True
                 Label147.Enabled = False
                 ComboBox13.Enabled = False
@@ -537,7 +542,7 @@ Partial Public Class Form1
             ProgressMonitor.Close()
 
             FillAnnularComboBoxPlateView(True)
-            DrawAnnularPlate = False
+            CommonAtt.DrawAnnularPlate = False
         End If
 
         If Success Then
@@ -664,7 +669,7 @@ Partial Public Class Form1
         End If
 
         Try
-            If DrawAnnularPlate Then
+            If CommonAtt.DrawAnnularPlate Then
                 Dim clsDrawAnnulars As New DrawAnnulars
                 ' Redraws in the current mode so the ShowPatches change shows. Drawing errors are
                 ' ignored.

@@ -7,6 +7,22 @@ Imports System.Drawing.Printing
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' True while the patch list (DataGrid2) covers the plate view.
+    ''' </summary>
+    Private ShowPatchList As Boolean
+    ''' <summary>
+    ''' Patch list cell entered last and its value then, committed when the next cell is entered.
+    ''' </summary>
+    Private prevRow, prevCol As Integer
+    Private prevVal As String
+    Private count As Integer
+    Private LayoutPrevMouseScrollPos As MouseEventArgs
+    ''' <summary>
+    ''' True while the patch rotation dialog (PatchRot) is open.
+    ''' </summary>
+    Public ChangingPatch As Boolean
+
     Private Sub LayoutPic_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LayoutPic.MouseUp
         Dim OffsetX, OffsetY As Double
 

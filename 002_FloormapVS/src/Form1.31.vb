@@ -12,6 +12,14 @@ Imports System.Net.Sockets
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Where the comment being edited in TextBox30 belongs, set when a comment is picked on the
+    ''' edit view: the plate (Row, Plate) itself when Comment_onPlate is True, otherwise the
+    ''' indication Comment_NotID on track or transverse Comment_Track (Comment_Trans True).
+    ''' </summary>
+    Private Comment_onPlate, Comment_Trans As Boolean
+    Private Comment_Row, Comment_Plate, Comment_Track, Comment_NotID As Integer
+
 
         Private Sub GroupBox1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
             Me.Cursor = System.Windows.Forms.Cursors.Arrow

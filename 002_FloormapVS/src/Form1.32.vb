@@ -10,6 +10,15 @@ Imports MilaBex
 Imports Newtonsoft.Json.Linq
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Size (mm) of a single discontinuity added on an annular (TextBox34 and TextBox35), and the
+    ''' last size that was valid.
+    ''' </summary>
+    Private Width_of_Single_Discontinuity_For_Annular As Double = 50
+    Private Height_of_Single_Discontinuity_For_Annular As Double = 50
+    Private Prev_Width_of_Single_Discontinuity_For_Annular As Double = 50
+    Private Prev_Height_of_Single_Discontinuity_For_Annular As Double = 50
     Private Sub VacMenu_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles VacMenu.Popup
         ' Menu item 0 is shown only when FULL_VERSION is True.
         If FULL_VERSION = True Then
@@ -21,7 +30,7 @@ Partial Public Class Form1
     Private Sub Button53_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button53.Click
         ' Any exception ends the handler with no message and no redraw.
         Try
-            If DrawAnnularPlate Then
+            If CommonAtt.DrawAnnularPlate Then
                 ' The default button is No, so pressing Enter does not delete.
                 If MessageBox.Show("Do you wish to delete all discontinuity's on this annular plate?", "Confirm Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                     ' After the clear, ReDim replaces Poly with a new one-element array, so the
@@ -521,7 +530,7 @@ Partial Public Class Form1
 
     Private Sub Button56_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button56.Click
         ' The target depends on the current view: the annular plate or the edit plate.
-        If DrawAnnularPlate = True Then
+        If CommonAtt.DrawAnnularPlate = True Then
             AddSingleAnnularDefect()
             Exit Sub
         End If

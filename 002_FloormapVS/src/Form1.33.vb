@@ -187,7 +187,7 @@ Partial Public Class Form1
             '-----------------------------------
             ' Mouse move when annular plate
             '-----------------------------------
-            If DrawAnnularPlate = True Then
+            If CommonAtt.DrawAnnularPlate = True Then
                 If addPicture = False Then
                     Dim AnnularStruct As New AnnularStruct
                     If Not NewPolygon Then

@@ -16,6 +16,59 @@ Imports System.Data.SqlClient
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' UT verification area picked by the last right click on the edit view (-1 = none); the
+    ''' area context menu items act on it.
+    ''' </summary>
+    Private SelectedUTProveupID As Integer = -1
+
+    ''' <summary>
+    ''' Annular start corners (Annular_tracks.Annular().StartCorner) as UTProveUP places the areas:
+    ''' from corner 3 X runs leftwards from the inner right edge, otherwise rightwards from the
+    ''' inner left edge.
+    ''' </summary>
+    Private Enum STARTCORNER
+        BOTTOMRIGHT = 2
+        TOPRIGHT = 3
+    End Enum
+
+    ''' <summary>
+    ''' Ticks "Validate UT Verification" on the plate edit menu when the picked area is validated.
+    ''' </summary>
+    Private Sub ChangeTickOnUTProveUP()
+        MenuItem92.Checked = TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).UTProveUp(SelectedUTProveupID).Validate = DataStruct.Validation.Validated
+    End Sub
+
+    ''' <summary>
+    ''' Ticks "Validate UT Verification" on the annular edit menu when the picked area is validated.
+    ''' </summary>
+    Private Sub ChangeTickOnUTProveUP_Annular()
+        MenuItem93.Checked = TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).UTProveUp(SelectedUTProveupID).Validate = DataStruct.Validation.Validated
+    End Sub
+
+    ''' <summary>
+    ''' Drops the UT verification areas of zero width or height (a click without a drag) from the
+    ''' annular's list. Slot 0 is never an area and stays.
+    ''' </summary>
+    Private Sub CheckForZeroUTVerificationAreas(ByVal AnnularIndex As Integer)
+        TankData.Annular_tracks.Annular(AnnularIndex).UTProveUp = WithoutZeroAreas(TankData.Annular_tracks.Annular(AnnularIndex).UTProveUp)
+    End Sub
+
+    ''' <summary>
+    ''' The same for the areas of a plate (0-based row and plate).
+    ''' </summary>
+    Private Sub CheckForZeroUTVerificationAreas(ByVal Row As Integer, ByVal Plate As Integer)
+        TankData.Tank.Row(Row).Plates(Plate).UTProveUp = WithoutZeroAreas(TankData.Tank.Row(Row).Plates(Plate).UTProveUp)
+    End Sub
+
+    Private Function WithoutZeroAreas(ByVal Areas As DataStruct.RectangleInformation()) As DataStruct.RectangleInformation()
+        Dim Kept As New List(Of DataStruct.RectangleInformation)
+        For i As Integer = 0 To Areas.Length - 1
+            If i = 0 OrElse (Areas(i).Rect.Width > 0 AndAlso Areas(i).Rect.Height > 0) Then Kept.Add(Areas(i))
+        Next
+        Return Kept.ToArray()
+    End Function
+
 
     ''' <summary>
     ''' Handles a mouse release on the edit view. The steps run in this order: the right-click track
@@ -373,7 +426,7 @@ Partial Public Class Form1
 
 
                     'ANNULAR
-                    If DrawAnnularPlate = True Then
+                    If CommonAtt.DrawAnnularPlate = True Then
                         If NewPolygon Then
                             MenuItem28.Enabled = False
                             MenuItem29.Enabled = True
@@ -671,7 +724,7 @@ skip:
                         End Try
                         StatusBar1.Panels(1).Text = Measure_Display(tempX) & " " & Measure_Display(tempY)
                         Dim RepPic As New Real_Representation_tool
-                        If DrawAnnularPlate Then
+                        If CommonAtt.DrawAnnularPlate Then
                             ' Annular picture records take their position from the ring number and
                             ' annular index. Row and plate are passed as 0.
                             RepPic.Add(0, 0, tempX, tempY, annular_ring_number, AnnularIndex, True)
@@ -690,7 +743,7 @@ skip:
                         End If
                     End If
 
-                    If DrawAnnularPlate Then
+                    If CommonAtt.DrawAnnularPlate Then
                         If Common.CommonAtt.SingleDefect Then
                             AddSingleAnnularDefect(e.X, e.Y)
                         Else

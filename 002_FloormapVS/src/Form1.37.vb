@@ -27,6 +27,11 @@ Imports FloormapVS.TankData
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' True while an area is being selected on the edit view, to change the surface of its
+    ''' discontinuities (or add a UT verification) or to delete them.
+    ''' </summary>
+    Private SurfaceOriginArea_Toggle, deleteArea_Toggle As Boolean
 
     ''' <summary>
     ''' Both buttons share SurfaceOriginArea_Toggle. The second call ends the mode whatever
@@ -454,7 +459,7 @@ Partial Public Class Form1
         Dim ExitCodeGenerator As Integer
 
         Dim ImportFiles As Boolean = False
-        SetTempFolderPermision(TempDirectory, ImportFiles)
+        Wizard.SetTempFolderPermision(TempDirectory, ImportFiles)
 
         Dim AppDirectory As String = (System.Windows.Forms.Application.StartupPath)
         ' The process-wide current directory moves to the generator folder so the relative paths
@@ -590,7 +595,7 @@ Partial Public Class Form1
             Next
 
 
-            ReDim Preserve Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly.Length - 2)
+            ReDim Preserve TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly.Length - 2)
 
             ConditionPlateMaximum()
 
@@ -720,7 +725,7 @@ Partial Public Class Form1
 
 
                 ' Conversion runs only when SetTempFolderPermision returns True for TEMP_EXPORT.
-                If SetTempFolderPermision(TempDirectory, ImportFiles) = True Then
+                If Wizard.SetTempFolderPermision(TempDirectory, ImportFiles) = True Then
 
                     Start3DAcquisitionConversion(OpenFileDialog1.FileName, TempDirectory, ImportType.Tank)
 

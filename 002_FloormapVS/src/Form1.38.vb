@@ -4,6 +4,18 @@ Imports FloormapVS.Classes
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Shape given to new and changed patch plates (ComboBox17).
+    ''' </summary>
+    Private PatchPlateType As Patch.PatchShape
+    ''' <summary>
+    ''' Where the last patch plate was pasted (-1 = not there): another paste there is moved by
+    ''' OffsetForCopiedPatch (mm) so it does not cover the previous copy.
+    ''' </summary>
+    Private PlatePatch_LastAnnular As Integer = -1, PlatePatch_LastRow As Integer = -1, PlatePatch_LastPlate As Integer = -1
+    Const OffsetForCopiedPatch As Integer = 50
+    Private TempStringToDouble As Double
+
 #Region "Imperial/Metric Functions"
     Sub SetMetric()
         Me.Cursor = Cursors.WaitCursor

@@ -83,6 +83,23 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' True fills the discontinuity list (DataGridView1) for the plate or annular on the plate view
+    ''' and shows its panel; False hides the panel.
+    ''' </summary>
+    Public Sub ShowList(ByVal Show As Boolean)
+        If Show Then
+            Dim DR As New DefectRectangles
+            DR.CreateList(DataGridView1, CommonAtt.DrawAnnularPlate)
+            Panel_DefectList.BringToFront()
+        End If
+        Panel_DefectList.Visible = Show
+    End Sub
+
+    Private Sub Button70_Click(sender As Object, e As EventArgs) Handles Button70.Click
+        ShowList(Not Panel_DefectList.Visible)
+    End Sub
+
     Private Sub Button_Export_List_Click(sender As Object, e As EventArgs) Handles Button_Export_List.Click
 
         ' Annular or plate mode follows what is currently drawn; the surface filter is then forced

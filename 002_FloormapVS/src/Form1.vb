@@ -23,6 +23,10 @@ Partial Public Class Form1
     ''' load, because that failure is swallowed.
     ''' </summary>
     Public Shared AppIcon As System.Drawing.Icon
+    ''' <summary>
+    ''' Fill of the picture reference markers drawn on the tank, plate and annular views.
+    ''' </summary>
+    Public Image_Ref_brush As Brush = New SolidBrush(Color.Blue)
 
     Dim DefaultHeight As Integer
     Dim DefaultWidth As Integer

@@ -18,6 +18,8 @@ int32_t GetMenuItemCount(HANDLE hMenu) { return 0; }
 BOOL DrawMenuBar(HANDLE hWnd) { return 1; }
 int32_t RemoveMenu(HANDLE hMenu, int32_t nPosition, int32_t wFlags) { return 1; }
 int64_t SetCursorPos(int64_t x, int64_t y) { return 1; }
+/* No message waits in a queue this stand-in can see: 0 lets the polling loops call DoEvents. */
+int32_t GetQueueStatus(int32_t flags) { return 0; }
 int64_t SystemParametersInfoA(int64_t uAction, int64_t uParam, int64_t lpvParam, int64_t fuWinIni) { return 1; }
 
 /* kernel32: the counter is in nanoseconds, so the frequency is 1e9 per second. */
