@@ -1,0 +1,27 @@
+''' <summary>
+''' Runs a piece of the program while a timer answers the modal windows it opens (message boxes,
+''' dialogs), so a test never waits for a person. Each window is passed once to answer, which
+''' sets what it needs and closes it; the windows' titles are returned for checks.
+''' </summary>
+Public Module TestUi
+    Public Function Answering(ByVal answer As Action(Of Form), ByVal work As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim done As New HashSet(Of Form)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If f.Modal AndAlso f.Visible AndAlso done.Add(f) Then
+                                       seen.Add(f.Text)
+                                       If answer Is Nothing Then f.Close() Else answer(f)
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            work()
+        Finally
+            t.Stop()
+        End Try
+        Return seen
+    End Function
+End Module
