@@ -10,4 +10,27 @@ Public Class AppCheck
         End If
     End Sub
 
+    ''' <summary>
+    ''' The activation check: True when a licence file, in the user's licence folder or the old
+    ''' one beside the program, holds the activation code that Serial computes from its user,
+    ''' company and Floormap version on this computer, compared as Serial compares it. A licence
+    ''' that cannot be read or checked does not activate.
+    ''' </summary>
+    Public Function IsActivated() As Boolean
+        Dim SNO As New SerialNumberObject
+        For Each LicenceFile As String In {SNO.GetUserFolderLicenceDirectory, SNO.GetOLDFolderLicenceDirectory}
+            Try
+                If File.Exists(LicenceFile) Then
+                    Dim Licence As SerialNumberObject = SNO.ReadSerialFile(LicenceFile)
+                    Dim Enc As New Encoder
+                    Dim Code As String = Enc.CallEncode(Licence.User & "", Licence.Company & "", Licence.FloormapVersion & "", New ClientSerial().GetSysInfo)
+                    If String.Compare(Code.ToLower.Trim(" "c).Replace(",", "."), (Licence.ActivationCode & "").ToLower.Trim(" "c).Replace(",", ".")) = 0 Then Return True
+                End If
+            Catch ex As Exception
+
+            End Try
+        Next
+        Return False
+    End Function
+
 End Class

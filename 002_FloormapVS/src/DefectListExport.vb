@@ -136,8 +136,13 @@ Public Class DefectListExport
             End If
 
             Close()
-            ' Opening a folder path with Process.Start shows it in the file explorer.
-            Process.Start(Filename)
+            ' Opening a folder path with Process.Start shows it in the file explorer. Where none can
+            ' be started (Mono throws Win32Exception) the folder just stays closed: an exception on
+            ' this export thread would end the program before Button_OK_Click merges the files.
+            Try
+                Process.Start(Filename)
+            Catch ex As System.ComponentModel.Win32Exception
+            End Try
 #End Region
 
 #Region "All Plates Only"
@@ -163,7 +168,10 @@ Public Class DefectListExport
                 Next
             Next
             Close()
-            Process.Start(Filename)
+            Try
+                Process.Start(Filename)
+            Catch ex As System.ComponentModel.Win32Exception
+            End Try
 #End Region
 
 #Region "Single Plates Only"
@@ -206,7 +214,10 @@ Public Class DefectListExport
                         ExportSingleAnnular(AnnularSettings, FileNameAddress)
                     Next
                     Close()
-                    Process.Start(Filename)
+                    Try
+                        Process.Start(Filename)
+                    Catch ex As System.ComponentModel.Win32Exception
+                    End Try
                 ElseIf DLES.WhatToExport = DefectListExportSettings.ExportMode.SingleAnnular Then
                     Dim AnnularSettings As DefectListExportSettings = DLES.Clone
                     AnnularSettings.WhatToExport = DefectListExportSettings.ExportMode.SingleAnnular

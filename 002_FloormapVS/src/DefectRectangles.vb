@@ -82,10 +82,13 @@ Public Class DefectRectangles
         BackBufferDrawPlate = New Bitmap(Picturebox_GenerateBlobs.Width, Picturebox_GenerateBlobs.Height)
         g = Graphics.FromImage(BackBufferDrawPlate)
         ' Defects are painted white on black so the blob detector sees them as the only bright
-        ' regions.
+        ' regions. Antialiased, a defect thinner than a pixel (a 1 mm cell is 0.5 px here) still
+        ' lights the pixels it covers: without it libgdiplus (Mono) paints nothing for such cells.
         g.Clear(Color.Black)
+        g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
         dp.DefectDrawing(SinglePlate, g, RowIndex, PlateIndex, ColourClass.DefectDrawingColour.White, Common.CommonAtt.ShowBloatedDefects)
+        g.SmoothingMode = Drawing2D.SmoothingMode.Default
         BDI = New MilaBex.SignalProcessing.BlobDetection_Image
         ' Rectangles are in canvas pixels here. GetBlobStats must run before the conversion below,
         ' because it compares these pixel rectangles with the track cell rectangles.
@@ -314,8 +317,8 @@ Public Class DefectRectangles
                     'This Sub will help to search all plates for defects
                     RectCollection = GetDefectBlobs_Plate(RowIndex, PlateIndex, False)
 
-                    If RectCollection Is Nothing Then
-                        TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).DefectRectangles = RectCollection
+                    If RectCollection IsNot Nothing Then
+                        TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectRectangles = RectCollection
                     End If
                 Next
             Next
@@ -381,6 +384,8 @@ Public Class DefectRectangles
         BackBufferDrawPlate = New Bitmap(Picturebox_GenerateBlobs.Width, Picturebox_GenerateBlobs.Height)
         g = Graphics.FromImage(BackBufferDrawPlate)
         g.Clear(Color.Black)
+        ' As in GetDefectBlobs_Plate, so these blobs are the same ones.
+        g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
         dp.DefectDrawing(SinglePlate, g, RowIndex, PlateIndex, ColourClass.DefectDrawingColour.White, Common.CommonAtt.ShowBloatedDefects)
         BDI = New MilaBex.SignalProcessing.BlobDetection_Image

@@ -35,6 +35,8 @@ Partial Public Class Form1
 
         If FULL_VERSION = False Then
             UnregisterThisSoftwareToolStripMenuItem.Visible = False
+        Else
+            ActivateThisSoftwareToolStripMenuItem.Visible = False
         End If
 
 
@@ -79,12 +81,16 @@ Partial Public Class Form1
 
     End Sub
 
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click, MenuItem2.Click
+        ExitSoftware()
+    End Sub
+
     Private Sub SetupProgressLogo(p As Progress, t As System.Windows.Forms.Timer)
 
     End Sub
 
 
-    Private Sub MenuItem4_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem4_Click(sender As Object, e As EventArgs) Handles MenuItem4.Click, LoadTankToolStripMenuItem.Click
 
         LoadTank()
 

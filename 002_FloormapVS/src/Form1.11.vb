@@ -893,7 +893,7 @@ Private Sub ResetStatisticsData()
     End Sub
 
 
-    Private Sub MenuItem7_Click(sender As Object, e As System.EventArgs)
+    Private Sub MenuItem7_Click(sender As Object, e As System.EventArgs) Handles MenuItem7.Click, Floormap2000DataToolStripMenuItem.Click
         Try
             Dim ImportWindow As New Import
             ' setThreshold receives this form before the import runs.

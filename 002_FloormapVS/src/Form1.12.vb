@@ -272,7 +272,7 @@ Partial Public Class Form1
         End Try
 
     End Sub
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click, FloormapVSDataToolStripMenuItem.Click
 
         ImportFMVSdata()
     End Sub
@@ -888,7 +888,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click, SaveToolStripMenuItem.Click
         SaveTank()
     End Sub
 
@@ -898,7 +898,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
 
             ' ScrollButton returns the group box's new expanded state, and that value is stored
@@ -911,7 +911,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
         Try
             GB2Expanded = ScrollButton(Button2, GroupBox2, 2, GB2Expanded)
@@ -923,7 +923,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         Try
             GB3Expanded = ScrollButton(Button3, GroupBox3, 3, GB3Expanded)
@@ -936,7 +936,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
 
         Try
             GB4Expanded = ScrollButton(Button4, GroupBox4, 4, GB4Expanded)
@@ -948,7 +948,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
 
         If Common.CommonAtt.LoadFlag Then
             ' CBool on a CheckState maps Unchecked (0) to False, and both Checked (1) and
@@ -966,7 +966,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
 
 
         If Common.CommonAtt.LoadFlag Then
@@ -996,7 +996,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
 
         ' The numbering flags are updated even when no tank is loaded. Only the redraw depends on
         ' LoadFlag.
@@ -1021,7 +1021,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Label12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label12.Click
 
     End Sub
 

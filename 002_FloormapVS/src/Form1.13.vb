@@ -562,9 +562,9 @@ Partial Public Class Form1
             'do nothing
         End Try
     End Function
-    Private Sub PictureBox1_ClientSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_ClientSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.ClientSizeChanged
     End Sub
-    Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
         Try
 
             ' On any other tab, drag state and the cursor clip are cleared so the next press
@@ -762,7 +762,7 @@ Partial Public Class Form1
             'ignore
         End Try
     End Sub
-    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
     End Sub
     ''' <summary>
     ''' Applies the drag as scroll movement and redraws at the new position.
@@ -787,7 +787,7 @@ Partial Public Class Form1
     End Sub
 
     'this is a Mouse Move on the Tank_View PictureBox1.
-    Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PictureBox1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
 
         ' Drag tracking is skipped while another scroll runs or while CoverSquashed is False.
         If Not ScrollInProgress Then

@@ -290,7 +290,7 @@ Partial Public Class Form1
         AddPatch = False
     End Sub
 
-    Private Sub PictureBox5_Click(sender As Object, e As System.EventArgs)
+    Private Sub PictureBox5_Click(sender As Object, e As System.EventArgs) Handles PictureBox5.Click
 
     End Sub
 
@@ -322,7 +322,7 @@ Partial Public Class Form1
     ''' Annulars are only searched when an annular plate lies above the floor plates; otherwise the
     ''' hit is resolved as a floor plate.
     ''' </summary>
-    Private Sub PictureBox1_DoubleClick(sender As Object, e As System.EventArgs)
+    Private Sub PictureBox1_DoubleClick(sender As Object, e As System.EventArgs) Handles PictureBox1.DoubleClick
         PictureBox18.Visible = False
         Try
             DisablePatchPlateWidthHeight()
@@ -532,11 +532,11 @@ Partial Public Class Form1
         VerScaleBox.Update()
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As System.EventArgs)
+    Private Sub Button5_Click(sender As Object, e As System.EventArgs) Handles Button5.Click
         GB5Expanded = ScrollButton2(Me.Button5, GroupBox5, 5, GB5Expanded)
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As System.EventArgs)
+    Private Sub Button6_Click(sender As Object, e As System.EventArgs) Handles Button6.Click
         GB6Expanded = ScrollButton2(Me.Button6, GroupBox6, 6, GB6Expanded)
     End Sub
 
@@ -560,7 +560,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As System.EventArgs)
+    Private Sub Button7_Click(sender As Object, e As System.EventArgs) Handles Button7.Click
         GB23Expanded = ScrollButton2(Me.Button7, GroupBox23, 23, GB23Expanded)
         ' The small tank view is redrawn only when the group box opens.
         If GB23Expanded Then

@@ -17,7 +17,7 @@ Partial Public Class Form1
 
 
 	End Sub
-	Private Sub Panel2_Paint(sender As Object, e As PaintEventArgs)
+	Private Sub Panel2_Paint(sender As Object, e As PaintEventArgs) Handles Panel2.Paint
 
 		Exit Sub
 
@@ -51,7 +51,7 @@ Partial Public Class Form1
 		End If
 
 	End Sub
-	Private Sub PictureBox1_MouseDown(sender As Object, e As MouseEventArgs)
+	Private Sub PictureBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseDown
 
 		'If left click pan
 
@@ -94,7 +94,7 @@ Partial Public Class Form1
 		End Try
 
 	End Sub
-	Private Sub GroupBox1_Enter(sender As Object, e As EventArgs)
+	Private Sub GroupBox1_Enter(sender As Object, e As EventArgs) Handles GroupBox1.Enter
 
 
 	End Sub
@@ -253,7 +253,7 @@ Partial Public Class Form1
 
 	End Sub
 
-	Private Sub PictureBox5_MouseDown(sender As Object, e As MouseEventArgs)
+	Private Sub PictureBox5_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox5.MouseDown
 
 		X = e.X
 		Y = e.Y
@@ -617,7 +617,7 @@ Partial Public Class Form1
 
 	End Sub
 
-	Private Sub PictureBox1_MouseWheel(sender As Object, e As MouseEventArgs)
+	Private Sub PictureBox1_MouseWheel(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseWheel
 
 	End Sub
 
@@ -696,7 +696,7 @@ Partial Public Class Form1
 
 	End Sub
 
-	Private Sub Label1_Click(sender As Object, e As EventArgs)
+	Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
 
 		If CommonAtt.LoadFlag Then
 			Dim Screen As New Logo
@@ -814,7 +814,7 @@ Partial Public Class Form1
 
 	End Sub
 
-	Private Sub GroupBox4_Enter(sender As Object, e As EventArgs)
+	Private Sub GroupBox4_Enter(sender As Object, e As EventArgs) Handles GroupBox4.Enter
 
 	End Sub
 

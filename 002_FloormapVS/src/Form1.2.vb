@@ -32,14 +32,16 @@ Partial Public Class Form1
             Catch ex As Exception ' No printers found on system
                 Common.CommonAtt.PrinterAvailable = False
                 MenuItem17.Enabled = False
+                PrintReportToolStripMenuItem.Enabled = False
                 Exit Function
             End Try
 
-            ' PrinterSettings reports this text as the name when no default printer is set, so it
-            ' is treated the same as having no printers.
-            If prnNameStr = "<no default printer>" Then
+            ' PrinterSettings reports this text (Mono: an empty name) when no default printer is
+            ' set, so it is treated the same as having no printers.
+            If prnNameStr = "<no default printer>" Or prnNameStr = "" Then
                 Common.CommonAtt.PrinterAvailable = False
                 MenuItem17.Enabled = False
+                PrintReportToolStripMenuItem.Enabled = False
                 Exit Function
             Else
                 Common.CommonAtt.PrinterAvailable = True
@@ -267,6 +269,10 @@ Partial Public Class Form1
             MenuItem5.Enabled = False     'Save_under_another_name
             MenuItem5.Visible = False     'Save_under_another_name
             MenuItem34.Visible = False    ' 3D PLOT
+            ImportToolStripMenuItem.Visible = False
+            CreateNewTankToolStripMenuItem.Visible = False
+            ToolStripSeparator4.Visible = False
+            ToolStripSeparator9.Visible = False
         End If
 
         If TWO_THOUSAND_PLUS = True Then
@@ -538,6 +544,9 @@ Partial Public Class Form1
             tmr.Interval = 30
             TimerCount = 0 ' Ensure timer count starts at 0.
             tmr.Start()
+            ' The timer ticks only while messages are pumped, so its first step, which shows the
+            ' splash, runs here at once.
+            TimerEventProcessor(tmr, EventArgs.Empty)
 
 
             Dim TD As New TankData
@@ -557,6 +566,8 @@ Partial Public Class Form1
             WindowsVersion = Environment.OSVersion.Version      'check the operating system version
 
             Dim AC As New AppCheck()            'Application Activation Check
+            ' Only a licence activated on this computer makes the full version.
+            If DEMO = False AndAlso AC.IsActivated() Then FULL_VERSION = True
 
             InitializeComponent()
 

@@ -473,7 +473,7 @@ Partial Public Class Form1
         ReportDialog.StartPosition = FormStartPosition.CenterParent
         ReportDialog.ShowDialog(FormParent)
     End Sub
-    Private Sub MenuItem17_Click(sender As Object, e As EventArgs) Handles MenuItem17.Click
+    Private Sub MenuItem17_Click(sender As Object, e As EventArgs) Handles MenuItem17.Click, PrintReportToolStripMenuItem.Click
         PrintReport()
     End Sub
 
@@ -494,9 +494,15 @@ Partial Public Class Form1
             poindDocOBJ.DocPlate.DefaultPageSettings = Printing.PageSettings
             Dim ReportDialog As New ReportGenerator
             ReportDialog.PrintPreviewDialog1.Document = poindDocOBJ.DocPlate
+            ' Mono's preview does not print from its Print button: that button closes it with OK.
+            For Each Bar As ToolBar In ReportDialog.PrintPreviewDialog1.Controls.OfType(Of ToolBar)()
+                AddHandler Bar.ButtonClick, Sub(s, ev) If ev.Button.ToolTipText = "Print" Then ReportDialog.PrintPreviewDialog1.DialogResult = DialogResult.OK
+            Next
             Dim res = ReportDialog.PrintPreviewDialog1.ShowDialog(FormParent)
             ' The plate is sent to the printer only when the preview dialog returns OK.
             If res = DialogResult.OK Then
+                ' The preview left its own controller on the document; the printer's takes over again.
+                poindDocOBJ.DocPlate.PrintController = New System.Drawing.Printing.StandardPrintController
                 poindDocOBJ.DocPlate.Print()
             Else
 
@@ -506,7 +512,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub MenuItem18_Click(sender As Object, e As EventArgs) Handles MenuItem18.Click
+    Private Sub MenuItem18_Click(sender As Object, e As EventArgs) Handles MenuItem18.Click, PrintCurrentPlateToolStripMenuItem.Click
         PrintCurrentPlate()
     End Sub
 

@@ -115,7 +115,7 @@ Partial Public Class Form1
     Public Shared LoadComp As Boolean
 
 
-    Private Sub MenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem23.Click
+    Private Sub MenuItem23_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem23.Click, OpenWizardToolStripMenuItem.Click
         OpenWizard()
 
 
@@ -265,11 +265,11 @@ Partial Public Class Form1
         RedrawComparisonTank()
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         GB11Expanded = Me.ScrollComp(Button11, GroupBox11, 11, GB11Expanded)
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         GB12Expanded = Me.ScrollComp(Button12, GroupBox12, 12, GB12Expanded)
     End Sub
 
@@ -474,6 +474,18 @@ Partial Public Class Form1
         PictureBox15.Update()
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Plate comparison context menu: shows the chosen surface on both compared plates.
+    ''' </summary>
+    Private Sub ComparePlateSurface_Click(sender As Object, e As EventArgs) Handles ShowTopAndBottomToolStripMenuItem.Click, ShowTopToolStripMenuItem.Click, ShowBottomToolStripMenuItem.Click, IdentifyTopAndBottomToolStripMenuItem.Click
+        Dim Surface As SurfaceType = SurfaceType.Both
+        If sender Is ShowTopToolStripMenuItem Then Surface = SurfaceType.Top
+        If sender Is ShowBottomToolStripMenuItem Then Surface = SurfaceType.Bottom
+        If sender Is IdentifyTopAndBottomToolStripMenuItem Then Surface = SurfaceType.IdentifyTopBottom
+        SelectedSufrace(Surface)
+        DrawPriAndSecPlates()
     End Sub
 
 

@@ -489,7 +489,7 @@ Track:
         GB19Expanded = ScrollAppru(Button19, GroupBox19, 19, GB19Expanded)
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click, FileToolStripMenuItem.Click
 
         ' In DEMO these items are hidden on every call, and nothing here shows them again.
         If DEMO Then
@@ -502,6 +502,10 @@ Track:
             Me.MenuItem9.Visible = False
             Me.MenuItem8.Visible = False
             Me.MenuItem20.Visible = False
+            LoadTankToolStripMenuItem.Visible = False
+            LoadTestExampleToolStripMenuItem.Visible = False
+            OpenWizardToolStripMenuItem.Visible = False
+            SaveToolStripMenuItem.Visible = False
         End If
 
         ' The print items are retitled and enabled only when SetupPrintMargins returns True.
@@ -527,6 +531,7 @@ Track:
         ' is False, even if margin setup fails.
         If FULL_VERSION = False Then
             MenuItem5.Visible = False
+            ImportToolStripMenuItem.Visible = False
         End If
 
 

@@ -31,7 +31,7 @@ Partial Public Class Form1
         TextCheck = CheckBox2.CheckState
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         ' The print items are disabled on every tab change. Only Plate View turns them back on,
         ' and only when a printer is available.
         MenuItem18.Enabled = False

@@ -118,7 +118,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Panel32_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Panel32_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel32.Paint
 
     End Sub
 
@@ -166,7 +166,7 @@ Partial Public Class Form1
     Private Sub TextBox7_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox7.TextChanged
     End Sub
 
-    Private Sub TabControl1_RightToLeftChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_RightToLeftChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.RightToLeftChanged
 
     End Sub
 
@@ -618,7 +618,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub PictureBox1_DockChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PictureBox1_DockChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.DockChanged
     End Sub
 
     Private Sub RadioButton19_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton19.CheckedChanged

@@ -298,7 +298,7 @@ Partial Public Class Form1
         AboutDlg.ShowDialog(Forms.FormParent)
     End Sub
 
-    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click
+    Private Sub MenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem12.Click, AboutToolStripMenuItem.Click
         ShowAbout()
 
     End Sub
@@ -315,7 +315,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
+    Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click, FloormapDocumentationToolStripMenuItem.Click
         ShowDocumentation()
     End Sub
 
@@ -332,7 +332,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub MenuItem36_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem36.Click
+    Private Sub MenuItem36_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem36.Click, VisitMilabexUKLTDWebsiteVisitMilabexUKLTDWebsiteToolStripMenuItem.Click
         VisitWebsite()
     End Sub
 
@@ -496,7 +496,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem37.Click
+    Private Sub MenuItem37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem37.Click, LoadTestExampleToolStripMenuItem.Click
         LoadTestExample()
     End Sub
     Public Sub LoadTestExample()
@@ -548,6 +548,10 @@ Partial Public Class Form1
         If Success Then
             enableForm(False)
             ReInitialiseTankNumbering()
+            ' The Edit Data row and plate boxes, as LoadProcess fills them after a load.
+            Dim ed As New EditData
+            ed.FillRowComboEditData()
+            ed.FillTankData()
             Try
                 CurrentSurface_3D = SurfaceType.Both
                 DrawTankSelectedSide(CurrentSurface_3D)
@@ -563,9 +567,10 @@ Partial Public Class Form1
         End If
         ' Runs after LoadFlag is set on success, so the layout controls match the loaded tank.
         ChangeAnnular()
-        ' There is one track entry per annular plate. With zero plates the previous array is kept.
+        ' There is one track entry per annular plate, keeping the loaded tracks. With zero plates the
+        ' previous array is kept.
         If TankData.Tank.Annular.NoOfPlates > 0 Then
-            ReDim Annular_tracks.Annular(TankData.Tank.Annular.NoOfPlates - 1)
+            ReDim Preserve Annular_tracks.Annular(TankData.Tank.Annular.NoOfPlates - 1)
         End If
         Me.Update()
         CloseTankCompare()
@@ -586,7 +591,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
         If RadioButton2.Checked Then
             Panel53.Visible = True
 
@@ -607,7 +612,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub RadioButton33_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton33_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton33.CheckedChanged
         If RadioButton33.Checked Then
             Panel53.Visible = True
 
@@ -661,7 +666,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub CheckBox10_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox10_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox10.CheckedChanged
         If CheckBox10.Checked = True Then
             ShowPatches = True
         Else

@@ -443,11 +443,11 @@ Partial Public Class Form1
         Common.CommonAtt.LayoutScalePrevious = Common.CommonAtt.LayoutScale
     End Sub
 
-    Private Sub DataGrid2_Navigate(ByVal sender As System.Object, ByVal ne As System.Windows.Forms.NavigateEventArgs)
+    Private Sub DataGrid2_Navigate(ByVal sender As System.Object, ByVal ne As System.Windows.Forms.NavigateEventArgs) Handles DataGrid2.Navigate
 
     End Sub
 
-    Private Sub DataGrid2_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid2_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.CurrentCellChanged
         Try
             Dim MyGridCell As DataGridCell = DataGrid2.CurrentCell
             Dim temp As Patch
@@ -475,17 +475,17 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub DataGrid2_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid2_EnabledChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.EnabledChanged
 
     End Sub
 
-    Private Sub DataGrid2_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid2_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.GotFocus
     End Sub
 
-    Private Sub DataGrid2_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid2_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.LostFocus
     End Sub
 
-    Private Sub DataGrid2_TabStopChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DataGrid2_TabStopChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid2.TabStopChanged
         Try
             count += 1
             StatusBar1.Panels(0).Text = count
@@ -545,7 +545,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub GroupBox5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GroupBox5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox5.Enter
 
     End Sub
 
@@ -605,7 +605,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub MenuItem1_Select(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem1_Select(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Select
         If DEMO = True Then
             MenuItem4.Visible = False
             MenuItem37.Visible = False

@@ -21,11 +21,11 @@ Partial Public Class Form1
     Private Comment_Row, Comment_Plate, Comment_Track, Comment_NotID As Integer
 
 
-        Private Sub GroupBox1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+        Private Sub GroupBox1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles GroupBox1.MouseMove
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
         End Sub
 
-        Private Sub Panel1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+        Private Sub Panel1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Panel1.MouseMove
             Me.Cursor = System.Windows.Forms.Cursors.Arrow
         End Sub
 
@@ -51,7 +51,7 @@ Partial Public Class Form1
 
         End Sub
 
-        Private Sub MenuItem50_Click(sender As System.Object, e As System.EventArgs) Handles MenuItem50.Click
+        Private Sub MenuItem50_Click(sender As System.Object, e As System.EventArgs) Handles MenuItem50.Click, FilterToolStripMenuItem.Click
             ' The menu check mark always mirrors CommonAtt.FilterOn.
             If CommonAtt.FilterOn Then
                 CommonAtt.FilterOn = False
@@ -62,6 +62,7 @@ Partial Public Class Form1
 
 
             End If
+            FilterToolStripMenuItem.Checked = CommonAtt.FilterOn
 
         End Sub
 

@@ -69,6 +69,66 @@ Partial Public Class Form1
         Return Kept.ToArray()
     End Function
 
+    ''' <summary>
+    ''' The UT verification areas of the annular or plate on the edit view.
+    ''' </summary>
+    Private Function EditViewUTProveUps() As DataStruct.RectangleInformation()
+        If Common.CommonAtt.DrawAnnularPlate Then Return TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).UTProveUp
+        Return TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).UTProveUp
+    End Function
+
+    ''' <summary>
+    ''' Deletes, validates or unvalidates the picked UT verification area, then redraws the edit
+    ''' view. A deleted area is given zero width, which CheckForZeroUTVerificationAreas drops.
+    ''' </summary>
+    Private Sub ChangeUTProveUp(ByVal Change As UTChangeType)
+        Dim Areas As DataStruct.RectangleInformation() = EditViewUTProveUps()
+        Select Case Change
+            Case UTChangeType.Delete
+                Areas(SelectedUTProveupID).Rect.Width = 0
+                If Common.CommonAtt.DrawAnnularPlate Then
+                    CheckForZeroUTVerificationAreas(Common.CommonAtt.AnnularIndex)
+                Else
+                    CheckForZeroUTVerificationAreas(SinglePlateStruct.EditPlate.Row, SinglePlateStruct.EditPlate.Plate)
+                End If
+                SelectedUTProveupID = -1
+            Case UTChangeType.MarkAsValidated
+                Areas(SelectedUTProveupID).Validate = DataStruct.Validation.Validated
+            Case UTChangeType.MarkAsUnvalidated
+                Areas(SelectedUTProveupID).Validate = DataStruct.Validation.UnValidated
+        End Select
+        If Common.CommonAtt.DrawAnnularPlate Then
+            DrawAnnular(PictureBox10.CreateGraphics, PictureBox10, True)
+        Else
+            RedrawEditPlate()
+        End If
+    End Sub
+
+    Private Sub MenuItem89_Click(sender As Object, e As EventArgs) Handles MenuItem89.Click, MenuItem91.Click
+        ChangeUTProveUp(UTChangeType.Delete)
+    End Sub
+
+    ''' <summary>
+    ''' Validate UT Verification is ticked while the picked area is validated; a click flips it.
+    ''' </summary>
+    Private Sub MenuItem92_Click(sender As Object, e As EventArgs) Handles MenuItem92.Click, MenuItem93.Click
+        ChangeUTProveUp(If(CType(sender, MenuItem).Checked, UTChangeType.MarkAsUnvalidated, UTChangeType.MarkAsValidated))
+    End Sub
+
+    ''' <summary>
+    ''' Edit Comment: the verification dialog opens with the picked area's comment; Apply stores the
+    ''' edited text.
+    ''' </summary>
+    Private Sub MenuItem94_Click(sender As Object, e As EventArgs) Handles MenuItem94.Click, MenuItem102.Click
+        Dim Areas As DataStruct.RectangleInformation() = EditViewUTProveUps()
+        Dim dialog As New EditSurface()
+        dialog.StartPosition = FormStartPosition.CenterParent
+        dialog.WindowType = EditSurface.DefectChange_WindowOption.ProveUp
+        dialog.TextBox1.Text = Areas(SelectedUTProveupID).Comment
+        dialog.ShowDialog()
+        If Common.CommonAtt.SurfaceOriginApplyVal <> -1 Then Areas(SelectedUTProveupID).Comment = dialog.ProveUpComment
+    End Sub
+
 
     ''' <summary>
     ''' Handles a mouse release on the edit view. The steps run in this order: the right-click track

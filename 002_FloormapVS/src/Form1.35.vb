@@ -176,8 +176,10 @@ Partial Public Class Form1
     End Sub
 
     Sub SetThickness()
+        Dim ThicknessDialog As New Thickness_set
+        ThicknessDialog.ShowDialog(FormParent)
     End Sub
-    Private Sub MenuItem54_Click(sender As Object, e As EventArgs) Handles MenuItem54.Click
+    Private Sub MenuItem54_Click(sender As Object, e As EventArgs) Handles MenuItem54.Click, NominalPlateThicknessToolStripMenuItem.Click
 
 
 

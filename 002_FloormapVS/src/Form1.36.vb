@@ -163,7 +163,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub MenuItem61_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem61.Click
+    Private Sub MenuItem61_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem61.Click, AdditionalFloormapVSDataToolStripMenuItem.Click
         'Show new plates to import
         ImportAdditionalFMVSdata()
     End Sub
@@ -507,7 +507,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub StatusBar1_PanelClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.StatusBarPanelClickEventArgs)
+    Private Sub StatusBar1_PanelClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.StatusBarPanelClickEventArgs) Handles StatusBar1.PanelClick
 
     End Sub
 
@@ -519,7 +519,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
 
     End Sub
 
@@ -652,7 +652,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub RadioButton32_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton32_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton32.CheckedChanged
         ' This flag stays True while the annular combo is refilled. Every error inside is caught,
         ' so it is always cleared at the end.
         ComboFillInProgress = True
@@ -687,11 +687,11 @@ Partial Public Class Form1
         ComboFillInProgress = False
     End Sub
 
-    Private Sub ComboBox12_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox12_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox12.SelectedIndexChanged
 
     End Sub
 
-    Private Sub ComboBox12_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox12_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox12.SelectionChangeCommitted
         ' The combo index is 0-based, while annular numbers start at 1.
         Dim iloop As Integer = ComboBox12.SelectedIndex + 1
         Try
@@ -708,7 +708,7 @@ Partial Public Class Form1
     Private Sub PictureBox12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
     End Sub
 
-    Private Sub MenuItem68_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuItem68_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem68.Click
         ' Comments can only be edited for areas that were not scanned.
         If Comment_onPlate = True Then
             Try
@@ -727,10 +727,10 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TabControl1_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
+    Private Sub TabControl1_Selecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles TabControl1.Selecting
     End Sub
 
-    Private Sub ComboBox13_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox13_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox13.SelectedIndexChanged
         Try
             'First we need to disable the patch plate user entering in a patch plate width / height from clicking the 3 points
             DisablePatchPlateWidthHeight()
@@ -785,7 +785,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Button65_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button65_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button65.Click
         Toggle_defectArea()
     End Sub
 

@@ -108,11 +108,11 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub PictureBox17_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub PictureBox17_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox17.Paint
 
     End Sub
 
-    Private Sub PictureBox1_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub PictureBox1_SizeChanged(sender As Object, e As EventArgs) Handles PictureBox1.SizeChanged
 
     End Sub
 
@@ -124,7 +124,7 @@ Partial Public Class Form1
     Private Sub TrackBar19_MouseUp(sender As Object, e As MouseEventArgs) Handles TrackBar19.MouseUp
         DrawZoomingMouseUp()
     End Sub
-    Private Sub ComboBox13_Click(sender As Object, e As EventArgs)
+    Private Sub ComboBox13_Click(sender As Object, e As EventArgs) Handles ComboBox13.Click
 
 
         Try
@@ -169,7 +169,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub TextBox34_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox34_TextChanged(sender As Object, e As EventArgs) Handles TextBox34.TextChanged
         Try
             ' If conversion throws on partial or invalid text, the previous width is kept. The
             ' same applies to the height below.
@@ -180,7 +180,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub TextBox35_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox35_TextChanged(sender As Object, e As EventArgs) Handles TextBox35.TextChanged
         Try
             Height_of_Single_Discontinuity_For_Annular = (Measure_ConvertToMM(TextBox35.Text))
 
@@ -212,7 +212,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub MenuItem32_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem32_Click(sender As Object, e As EventArgs) Handles MenuItem32.Click
         SwitchOverlayAllDefects()
 
 
@@ -227,27 +227,27 @@ Partial Public Class Form1
 
 
 
-    Private Sub CheckBox22_Click(sender As Object, e As EventArgs)
+    Private Sub CheckBox22_Click(sender As Object, e As EventArgs) Handles CheckBox22.Click
         TransparentTracks(False)
         RefreshDraw_TankCustomisation()
     End Sub
 
-    Private Sub CheckBox23_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox23_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox23.CheckedChanged
 
     End Sub
 
-    Private Sub CheckBox23_Click(sender As Object, e As EventArgs)
+    Private Sub CheckBox23_Click(sender As Object, e As EventArgs) Handles CheckBox23.Click
         ' CheckBox23 already shows its clicked state here. SwitchOverlayAllDefects then rewrites
         ' it from the flipped overlay flag.
         CommonAtt.DefectCheck = CheckBox23.Checked
         SwitchOverlayAllDefects()
         DrawZoomingMouseUp()
     End Sub
-    Private Sub ComboBox14_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox14_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox14.SelectedIndexChanged
 
     End Sub
 
-    Private Sub ComboBox14_SelectionChangeCommitted(sender As Object, e As EventArgs)
+    Private Sub ComboBox14_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox14.SelectionChangeCommitted
         Try
             Dim row As Integer
             Dim plate As Integer
@@ -277,7 +277,7 @@ Partial Public Class Form1
 
         End Try
     End Sub
-    Private Sub ComboBox15_SelectionChangeCommitted(sender As Object, e As EventArgs)
+    Private Sub ComboBox15_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox15.SelectionChangeCommitted
 
         Dim NewEditData As New EditData
         Try
@@ -297,7 +297,7 @@ Partial Public Class Form1
     Private Sub Label141_Click(sender As Object, e As EventArgs) Handles Label141.Click
 
     End Sub
-    Private Sub RadioButton34_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioButton34_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton34.CheckedChanged
         ' CheckedChanged also fires on the button being unchecked, so only the newly checked
         ' button acts.
         If RadioButton34.Checked Then
@@ -316,7 +316,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub RadioButton35_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioButton35_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton35.CheckedChanged
         If RadioButton35.Checked Then
             Common.CommonAtt.MeasurePatchPlateCentre = True
             Try
@@ -361,18 +361,21 @@ Partial Public Class Form1
     ''' Scrolling only records the size. The tank is redrawn on MouseUp or KeyUp, so dragging does
     ''' not redraw at each step.
     ''' </summary>
-    Private Sub TrackBar23_Scroll(sender As Object, e As EventArgs)
+    Private Sub TrackBar23_Scroll(sender As Object, e As EventArgs) Handles TrackBar23.Scroll
 
         Label183.Text = "Setting: " + TrackBar23.Value.ToString
 
         Common.CommonAtt.BloatedDefectSize = TrackBar23.Value
 
     End Sub
-    Private Sub RadioButton36_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioButton36_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton36.CheckedChanged
         If RadioButton36.Checked = True And TabControl1.SelectedTab.Text = "Tank View" Then
             ShowEnhancedDiscontinuitiesOptions(DrawType.DrawTank)
         End If
 
+    End Sub
+    Private Sub RadioButton37_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton37.CheckedChanged
+        If RadioButton37.Checked = True And TabControl1.SelectedTab.Text = "Tank Comparison" Then ShowEnhancedDiscontinuitiesOptions(DrawType.DrawTankComparison)
     End Sub
     Public Sub ShowEnhancedDiscontinuitiesOptions(ByVal WhatToDraw As DrawType)
         Common.CommonAtt.ShowMaxTrack = False
@@ -411,7 +414,7 @@ Partial Public Class Form1
 
         End If
     End Sub
-    Private Sub TrackBar23_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub TrackBar23_MouseUp(sender As Object, e As MouseEventArgs) Handles TrackBar23.MouseUp
         Common.CommonAtt.BloatedDefectSize = TrackBar23.Value
         If Common.CommonAtt.LoadFlag = True Then
 
@@ -427,7 +430,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub TrackBar23_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub TrackBar23_KeyUp(sender As Object, e As KeyEventArgs) Handles TrackBar23.KeyUp
         Common.CommonAtt.BloatedDefectSize = TrackBar23.Value
         If Common.CommonAtt.LoadFlag = True Then
 
@@ -444,7 +447,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub MenuItem34_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem34_Click(sender As Object, e As EventArgs) Handles MenuItem34.Click, CreateNewTankToolStripMenuItem.Click
         CreateNewTank()
     End Sub
 
@@ -510,7 +513,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem64_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem64_Click(sender As Object, e As EventArgs) Handles MenuItem64.Click
         If GB49Expanded = False Then
             Button49.PerformClick()
 
@@ -548,7 +551,7 @@ Partial Public Class Form1
         MenuItem94.Visible = Visible
 
     End Sub
-    Private Sub MenuItem71_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem71_Click(sender As Object, e As EventArgs) Handles MenuItem71.Click
 
         MenuItem29.PerformClick()
 
@@ -566,11 +569,11 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub ComboBox15_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox15_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox15.SelectedIndexChanged
 
 
     End Sub
-    Private Sub MenuItem72_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem72_Click(sender As Object, e As EventArgs) Handles MenuItem72.Click
         If GB49Expanded = False Then
             Button49.PerformClick()
         End If
@@ -578,7 +581,7 @@ Partial Public Class Form1
         Button54.PerformClick()
     End Sub
 
-    Private Sub MenuItem73_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem73_Click(sender As Object, e As EventArgs) Handles MenuItem73.Click
         MenuItem30.PerformClick()
     End Sub
     ''' <summary>
@@ -586,7 +589,7 @@ Partial Public Class Form1
     ''' shrinking the array. With 5 points and SelectedPoly = 1, points 2..4 move to 1..3 and the
     ''' upper bound becomes 3.
     ''' </summary>
-    Private Sub MenuItem74_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem74_Click(sender As Object, e As EventArgs) Handles MenuItem74.Click
         Try
             Dim i As Integer
 
@@ -625,10 +628,10 @@ Partial Public Class Form1
 
             Select Case ImportType
 
-                Case Common.ImportType.RecentInspection
+                Case Common.ImportType.Plate, Common.ImportType.RecentInspection
                     ' Each argument is wrapped in Chr(34) double quotes so paths containing spaces
-                    ' arrive as single arguments. RecentInspection passes a fourth "true"; the
-                    ' other types pass three arguments.
+                    ' arrive as single arguments. A single plate passes a fourth "true", the
+                    ' exporter's single-plate mode; the other types pass three arguments.
                     arguments = " " + Chr(34) + fm3inspFile + Chr(34) + " " + Chr(34) + tempOutputFolder + Chr(34) + " " + Chr(34) + "true" + Chr(34) + " " + Chr(34) + "true" + Chr(34)
                 Case Common.ImportType.Tank
                     arguments = Chr(34) + fm3inspFile + Chr(34) + " " + Chr(34) + tempOutputFolder + Chr(34) + " " + Chr(34) + "true" + Chr(34)
@@ -702,9 +705,9 @@ Partial Public Class Form1
     ''' Imports a 3D inspection. A fresh import converts a chosen .fm3insp into
     ''' %UserProfile%\TEMP_EXPORT. Recovery reuses whatever an earlier conversion left in that
     ''' folder. Cancelling the threshold dialog in either mode makes the form visible again and
-    ''' stops.
+    ''' stops. Additional adds the converted plates to the loaded tank.
     ''' </summary>
-    Public Sub ImportFloormap3D(ByVal RecoverPreviousConvertedData As Boolean)
+    Public Sub ImportFloormap3D(ByVal RecoverPreviousConvertedData As Boolean, Optional ByVal Additional As Boolean = False)
         OpenFileDialog1.Filter = "FM3D Inspection File |*.fm3insp"
         OpenFileDialog1.ShowReadOnly = False
         OpenFileDialog1.CheckFileExists = True
@@ -744,7 +747,7 @@ Partial Public Class Form1
 
                             Else
                                 Common.CommonAtt.TempFileLocation_3D = Filename
-                                ImportFM3DProcess()
+                                If Additional Then ImportAdditional3DProcess() Else ImportFM3DProcess()
                                 Exit Sub
 
                             End If
@@ -793,8 +796,16 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem76_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem76_Click(sender As Object, e As EventArgs) Handles MenuItem76.Click, Floormap3DDataToolStripMenuItem.Click
+        ImportFloormap3D(False)
+    End Sub
 
+    Private Sub MenuItem98_Click(sender As Object, e As EventArgs) Handles MenuItem98.Click, AdditionalFloormap3DDataToolStripMenuItem.Click
+        ImportFloormap3D(False, True)
+    End Sub
+
+    Private Sub RecoverImportedFloormap3DDataToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RecoverImportedFloormap3DDataToolStripMenuItem.Click
+        ImportFloormap3D(True)
     End Sub
 
     Private Sub MenuItem78_Click(sender As Object, e As EventArgs) Handles MenuItem78.Click
@@ -802,13 +813,17 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub MenuItem77_Click(sender As Object, e As EventArgs)
+    Private Sub MenuItem77_Click(sender As Object, e As EventArgs) Handles MenuItem77.Click
         DrawPlateSelectedSide(SurfaceType.Both)
 
     End Sub
     Private Sub MenuItem79_Click(sender As Object, e As EventArgs) Handles MenuItem79.Click
         DrawPlateSelectedSide(SurfaceType.Bottom)
 
+    End Sub
+
+    Private Sub MenuItem97_Click(sender As Object, e As EventArgs) Handles MenuItem97.Click
+        DrawPlateSelectedSide(SurfaceType.IdentifyTopBottom)
     End Sub
     Public Sub DrawPlateSelectedSide(ByVal Surface As SurfaceType)
 
@@ -958,6 +973,10 @@ Partial Public Class Form1
         DrawTankSelectedSide(SurfaceType.Bottom)
 
     End Sub
+
+    Private Sub MenuItem95_Click(sender As Object, e As EventArgs) Handles MenuItem95.Click
+        DrawTankSelectedSide(SurfaceType.IdentifyTopBottom)
+    End Sub
     Public Sub DrawTankSelectedSide(ByVal Surface As SurfaceType)
 
         SelectedSufrace(Surface)
@@ -1000,14 +1019,14 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub MenuItem106_Click(sender As Object, e As EventArgs) Handles MenuItem106.Click
+    Private Sub MenuItem106_Click(sender As Object, e As EventArgs) Handles MenuItem106.Click, MenuItem96.Click
 
         DrawEditPlateSelectedSide(SurfaceType.IdentifyTopBottom)
 
     End Sub
     ''' <summary>
-    ''' MenuItem84-86 and MenuItem103-106 both route here. Only MenuItem106 selects
-    ''' IdentifyTopBottom.
+    ''' MenuItem84-86, MenuItem96 and MenuItem103-106 route here. Only MenuItem96 and MenuItem106
+    ''' select IdentifyTopBottom.
     ''' </summary>
     Public Sub DrawEditPlateSelectedSide(ByVal Surface As SurfaceType)
 

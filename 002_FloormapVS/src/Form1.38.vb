@@ -47,6 +47,10 @@ Partial Public Class Form1
         TrackBar21.SmallChange = 20
     End Sub
 
+    Private Sub MillimetersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MillimetersToolStripMenuItem.Click
+        SetMetric()
+    End Sub
+
     Private Sub ImperialToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImperialToolStripMenuItem.Click
         SetImperial()
     End Sub
@@ -252,7 +256,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Label176_Click(sender As Object, e As EventArgs)
+    Private Sub Label176_Click(sender As Object, e As EventArgs) Handles Label176.Click
 
     End Sub
 
@@ -423,7 +427,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Panel2_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub Panel2_MouseEnter(sender As Object, e As EventArgs) Handles Panel2.MouseEnter
         Label113.Visible = False
         Label113.Update()
     End Sub
@@ -544,10 +548,10 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub TabControl1_SizeChanged(sender As Object, e As EventArgs)
+    Private Sub TabControl1_SizeChanged(sender As Object, e As EventArgs) Handles TabControl1.SizeChanged
     End Sub
 
-    Private Sub TabControl1_QueryContinueDrag(sender As Object, e As QueryContinueDragEventArgs)
+    Private Sub TabControl1_QueryContinueDrag(sender As Object, e As QueryContinueDragEventArgs) Handles TabControl1.QueryContinueDrag
 
     End Sub
 

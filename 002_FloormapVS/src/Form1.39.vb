@@ -41,6 +41,16 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' The read-only version's way to the full one: the Serial form writes the licence when the
+    ''' key matches, and the activation check at the next start reads it. Cancel there ends the
+    ''' program, as the form has it.
+    ''' </summary>
+    Private Sub ActivateThisSoftwareToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ActivateThisSoftwareToolStripMenuItem.Click
+        Dim SerialForm As New Serial
+        SerialForm.ShowDialog(Me)
+    End Sub
+
     Private Sub Button72_Click(sender As Object, e As EventArgs) Handles Button72.Click
         Panel65.Visible = False
     End Sub
@@ -84,12 +94,17 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' True fills the discontinuity list (DataGridView1) for the plate or annular on the plate view
-    ''' and shows its panel; False hides the panel.
+    ''' True finds the blobs of the plate or annular on the plate view, fills the discontinuity list
+    ''' (DataGridView1) with them and shows its panel; False hides the panel.
     ''' </summary>
     Public Sub ShowList(ByVal Show As Boolean)
         If Show Then
             Dim DR As New DefectRectangles
+            If CommonAtt.DrawAnnularPlate Then
+                DR.GetDefectBlobs_Single_Annular(CommonAtt.AnnularIndex)
+            Else
+                DR.GetDefectBlobs_Single_Plate(PlateCoor.Row - 1, PlateCoor.Plate - 1)
+            End If
             DR.CreateList(DataGridView1, CommonAtt.DrawAnnularPlate)
             Panel_DefectList.BringToFront()
         End If
@@ -98,6 +113,28 @@ Partial Public Class Form1
 
     Private Sub Button70_Click(sender As Object, e As EventArgs) Handles Button70.Click
         ShowList(Not Panel_DefectList.Visible)
+    End Sub
+
+    ''' <summary>
+    ''' Draw Blobs: finds the blobs of every plate and annular again and redraws the view.
+    ''' </summary>
+    Private Sub Button68_Click(sender As Object, e As EventArgs) Handles Button68.Click
+        Dim DR As New DefectRectangles
+        DR.GetDefectBlobs_All_Plates_and_Annulars(False)
+        DrawPlate_or_Annular()
+    End Sub
+
+    ''' <summary>
+    ''' Draw Blobs current plate: shows in PictureBox3 the detection image of the plate or annular on
+    ''' the plate view, each blob outlined in red.
+    ''' </summary>
+    Private Sub Button69_Click(sender As Object, e As EventArgs) Handles Button69.Click
+        Dim DR As New DefectRectangles
+        If CommonAtt.DrawAnnularPlate Then
+            DR.GetDefectBlobs_Annular(CommonAtt.AnnularIndex, True)
+        Else
+            DR.GetDefectBlobs_Plate(PlateCoor.Row - 1, PlateCoor.Plate - 1, True)
+        End If
     End Sub
 
     Private Sub Button_Export_List_Click(sender As Object, e As EventArgs) Handles Button_Export_List.Click
@@ -183,7 +220,7 @@ Partial Public Class Form1
         End If
 
         'LOOPING THROUGH USER DEFINED COLUMNS IN CONFIG XML FILE.
-        For i As Integer = 0 To DataGrid.Columns.GetColumnCount(DataGridViewElementStates.None) - 2
+        For i As Integer = 0 To DataGrid.Columns.Count - 2
             Dim column = DataGrid.Columns(i)
             OutputString = OutputString & column.HeaderText & ","
         Next
@@ -245,7 +282,7 @@ Partial Public Class Form1
                 End If
 
                 'LOOPING THROUGH COLUMNS THAT WERE DISPLAYED IN XML.
-                For i As Integer = 0 To DataGrid.Columns.GetColumnCount(DataGridViewElementStates.None) - 2
+                For i As Integer = 0 To DataGrid.Columns.Count - 2
 
                     Try
                         Dim DGCell As DataGridViewCell = DGrow.Cells(i)
@@ -377,6 +414,10 @@ Partial Public Class Form1
 
             ' Each export starts with an empty file name in the dialog.
             SaveFileDialog1.FileName = ""
+            ' The identifier columns name the plate or annular on the plate view.
+            DLES.SelectedAnnular = CommonAtt.AnnularIndex
+            DLES.SelectedRow = PlateCoor.Row - 1
+            DLES.SelectedPlate = PlateCoor.Plate - 1
 
             Select Case OutputType
 

@@ -735,6 +735,7 @@ Partial Class Form1
         Me.FloormapDocumentationToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VisitMilabexUKLTDWebsiteVisitMilabexUKLTDWebsiteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.UnregisterThisSoftwareToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ActivateThisSoftwareToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Label66 = New System.Windows.Forms.Label()
         Me.Label191 = New System.Windows.Forms.Label()
         Me.Timer_MouseHover = New System.Windows.Forms.Timer(Me.components)

@@ -1439,7 +1439,7 @@ Partial Public Class Form1
         '
         'HelpToolStripMenuItem
         '
-        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutToolStripMenuItem, Me.FloormapDocumentationToolStripMenuItem, Me.VisitMilabexUKLTDWebsiteVisitMilabexUKLTDWebsiteToolStripMenuItem, Me.UnregisterThisSoftwareToolStripMenuItem})
+        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutToolStripMenuItem, Me.FloormapDocumentationToolStripMenuItem, Me.VisitMilabexUKLTDWebsiteVisitMilabexUKLTDWebsiteToolStripMenuItem, Me.UnregisterThisSoftwareToolStripMenuItem, Me.ActivateThisSoftwareToolStripMenuItem})
         Me.HelpToolStripMenuItem.Name = "HelpToolStripMenuItem"
         Me.HelpToolStripMenuItem.Size = New System.Drawing.Size(44, 20)
         Me.HelpToolStripMenuItem.Text = "Help"
@@ -1467,6 +1467,12 @@ Partial Public Class Form1
         Me.UnregisterThisSoftwareToolStripMenuItem.Name = "UnregisterThisSoftwareToolStripMenuItem"
         Me.UnregisterThisSoftwareToolStripMenuItem.Size = New System.Drawing.Size(372, 22)
         Me.UnregisterThisSoftwareToolStripMenuItem.Text = "Deactivate this software"
+        '
+        'ActivateThisSoftwareToolStripMenuItem
+        '
+        Me.ActivateThisSoftwareToolStripMenuItem.Name = "ActivateThisSoftwareToolStripMenuItem"
+        Me.ActivateThisSoftwareToolStripMenuItem.Size = New System.Drawing.Size(372, 22)
+        Me.ActivateThisSoftwareToolStripMenuItem.Text = "Activate this software"
         '
         'Label66
         '

@@ -60,6 +60,7 @@ Partial Public Class Form1
     Friend WithEvents MenuItem112 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem113 As System.Windows.Forms.MenuItem
     Friend WithEvents UnregisterThisSoftwareToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActivateThisSoftwareToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Panel65 As System.Windows.Forms.Panel
     Friend WithEvents Button72 As System.Windows.Forms.Button
     Friend WithEvents Label194 As System.Windows.Forms.Label

@@ -375,7 +375,7 @@ endorz:
                     ' This name must match the one written in the load loop, or the plate stays
                     ' empty. Windows accepts the mixed separators.
                     PlateFilename2 = (ppath & "/r" & j + 1 & "p" & i + 1 & FileName)
-                    strmPlateFile2 = New FileStream(PlateFilename2, FileMode.Open, FileAccess.Read)
+                    strmPlateFile2 = New FileStream(PlateFilename2, FileMode.Open, FileAccess.ReadWrite)
 
                     CurrentLength = strmPlateFile2.Length
                     ' The whole file stays locked while it is being deserialized.

@@ -351,7 +351,7 @@ Partial Public Class GetNewData
     End Sub
 
     Function SelectFile(ByVal Diag As OpenFileDialog, ByVal Form1 As Form) As Array
-        Dim Temp() As String = {""}
+        Dim Temp() As String
         Diag.Filter = "Plate Files *.fm2|*.fm2"
 
         Diag.ShowReadOnly = False
@@ -456,7 +456,7 @@ Partial Public Class GetNewData
                 Next
                 ' .ini files are only read when neither location held an .ivs file. The prompt
                 ' appears for each .ini file that fails to parse. Answering No clears
-                ' ThreadExecuting and returns {""} without importing any plates.
+                ' ThreadExecuting and returns Nothing without importing any plates.
                 If sfilename = Nothing Then
                     allfiles = IO.Directory.GetFiles(DirectoryStringWithData, "*.ini")
                     For Each sfilename In allfiles
@@ -543,7 +543,7 @@ Partial Public Class GetNewData
     End Function
 
     Function SelectFile_additional(ByVal Diag As OpenFileDialog, ByVal Form1 As Form) As Array
-        Dim Temp() As String = {""}
+        Dim Temp() As String
         Dim Val1 As Integer = 0
         Dim TempString As String
         Dim Returncode As Integer = 0

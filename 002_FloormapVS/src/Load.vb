@@ -23,12 +23,24 @@ Public Class Load
     End Function
 
     ''' <summary>
-    ''' Loads the demo tank shipped beside the program (Demo\Demo.tkf and its part files in Demo\).
+    ''' Loads the demo tank shipped beside the program file (Demo\Demo.tkf and its part files in Demo\).
     ''' Runs on LoadTestExample's worker thread: sets Success and clears ThreadExecuting, which ends
     ''' LoadTestExample's wait loop.
     ''' </summary>
     Public Sub LoadTESTData()
-        CommonAtt.Success = LoadTKF(Application.StartupPath & "\Demo\Demo.tkf")
+        CommonAtt.Success = LoadTKF(Path.GetDirectoryName(GetType(Load).Assembly.Location) & "\Demo\Demo.tkf")
+        If CommonAtt.Success Then
+            ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes
+            ' ChangeAnnular reads, as LoadProcess and LoadThread do after LoadTNKData; LoadTestExample
+            ' then draws it.
+            Dim Fill As New FillGraphicData
+            Fill.FillControl(FormParent.PictureBox1, True, False, False)
+            FormParent.setProfileText()
+            FormParent.TextBox1.Text = TankData.Tank.Annular.NoOfPlates
+            FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
+            FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
+            FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
+        End If
         Form1.ProgVal = 100
         CommonAtt.ThreadExecuting = False
     End Sub
@@ -82,6 +94,8 @@ Public Class Load
         TankData.Tank.TotalNoOfRows = newTank.TotalNoOfRows
         TankData.Tank.shapes.Shapes = newTank.shapes.Shapes
         TankData.Tank.FileVersion = newTank.FileVersion
+        ' ChangeAnnular takes the annular plate count from AnnularNumberTemp, as the wizard leaves it.
+        Form1.AnnularNumberTemp = TankData.Tank.Annular.NoOfPlates
 
         ' Each part is read on its own; a missing or unreadable part leaves that structure as it was.
         Try
@@ -117,6 +131,9 @@ Public Class Load
             CommonAtt.NumberOfReadingsPerDefectBlock_3D = S(14)
             CommonAtt.DataDivisor_3D = S(15)
             CommonAtt.CurrentSurface_3D = S(16)
+            ' The 3D defect width is not saved: Apply3DSettings sets the offset to half of it, and
+            ' ApplyVS2iSettings sets it to 1.
+            CommonAtt.DefectWidthinMM_3D = If(CommonAtt.MachineUsed = MachineType.FM3D, 2 * CommonAtt.defect_offset_3D, 1)
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try

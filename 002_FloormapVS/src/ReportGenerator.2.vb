@@ -185,6 +185,8 @@ Partial Public Class ReportGenerator
             PT.DocTank.OriginAtMargins = True
             ' Prints to the printer chosen in the dialog.
             PT.DocTank.PrinterSettings.PrinterName = PrintDialog1.PrinterSettings.PrinterName
+            ' Mono's preview leaves its own controller on the document; the printer's takes over again.
+            PT.DocTank.PrintController = New StandardPrintController
             PT.DocTank.Print()
             ' This runs only after Print returns. Cancelling the dialog or an exception leaves
             ' Show_Picture_references False until FormClosing restores the value saved at load.

@@ -25,6 +25,13 @@ Public Class SerialNumberObject
     End Sub
 
     ''' <summary>
+    ''' The licence as WriteSerialFile wrote it.
+    ''' </summary>
+    Public Function ReadSerialFile(ByVal FilePath As String) As SerialNumberObject
+        Return JsonConvert.DeserializeObject(Of SerialNumberObject)(File.ReadAllText(FilePath))
+    End Function
+
+    ''' <summary>
     ''' Where a new activation is written: the licence file in the user's licence folder.
     ''' </summary>
     Public Function GetDefaultLicenceFileLocation() As String

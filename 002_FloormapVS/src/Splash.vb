@@ -18,7 +18,7 @@ Public Class Splash
         Me.Label1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.Label1.Size = New System.Drawing.Size(400, 40)
         Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.Label1.Text = Common.CommonAtt.AssemblyName & "  " & Application.ProductVersion
+        Me.Label1.Text = Common.CommonAtt.Title & " | Version: " & Common.CommonAtt.VERSION_NUMBER
         Me.ClientSize = New System.Drawing.Size(400, 240)
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.Label1)

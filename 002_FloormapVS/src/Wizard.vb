@@ -224,8 +224,8 @@ Public Class Wizard
 
     ''' <summary>
     ''' Deletes the folder first when asked. Directory.Delete is not recursive, so a folder that
-    ''' still holds files survives and is reused. Returns False on any exception, and the caller
-    ''' then skips the import.
+    ''' still holds files survives and is reused. Returns False on any exception but a platform
+    ''' without access lists, and the caller then skips the import.
     ''' </summary>
     Public Shared Function SetTempFolderPermision(ByRef TempFolder As String, ByRef DeleteFolder As Boolean) As Boolean
         Try
@@ -263,6 +263,8 @@ Public Class Wizard
 
             ' Set new access rights
             folder.SetAccessControl(wappend)
+        Catch ex As PlatformNotSupportedException
+            ' Without Windows access lists (Mono) the folder keeps the rights the system gives it.
         Catch ex As Exception
             Return False
         End Try
