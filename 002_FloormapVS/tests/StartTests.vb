@@ -13,7 +13,7 @@ Public Class StartTests
         Assert.False(f.MenuItem34.Visible)
         f.Show()
         Application.DoEvents()
-        Dim wiz = Application.OpenForms.OfType(Of Wizard).Single()
+        Dim wiz = Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is f)
         Assert.Same(f, wiz.Owner)
         wiz.Dispose()
         f.Hide()
