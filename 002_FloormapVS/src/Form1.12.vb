@@ -832,7 +832,8 @@ Partial Public Class Form1
         Catch ex As Exception
 
         End Try
-        enableForm(False)
+        ' On the form's thread, which pumps messages while it waits for this worker.
+        Invoke(New MethodInvoker(Sub() enableForm(False)))
         ThreadExecuting = False
     End Sub
 
@@ -857,7 +858,9 @@ Partial Public Class Form1
             ' The Progress button stays disabled while the save runs.
             p.Button1.Enabled = False
 
-            While ShowProgress = False
+            ' saveTNK sets ShowProgress once it starts writing; a cancelled dialog or a refused
+            ' overwrite ends the worker without it.
+            While ShowProgress = False AndAlso ThreadExecuting
                 Application.DoEvents()
             End While
 

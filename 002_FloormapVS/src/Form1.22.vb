@@ -131,12 +131,15 @@ Partial Public Class Form1
                     End Select
 
                     Dim FomReturn As Integer
-                    ' Only DialogResult.OK (1) appends a vacuum entry. Any other result leaves the
-                    ' plate data unchanged.
+                    ' The new entry is added before the dialog, which writes its start, end and
+                    ' caption into the last entry. Any result other than DialogResult.OK (1) drops
+                    ' it again, leaving the plate data unchanged.
+                    ReDim Preserve TankData.Tank.Row(CommonAtt.CurrentVacRow - 1).Plates(CommonAtt.CurrectVacPlate - 1).Vacuum(VacLen)
                     FomReturn = ShowCap.ShowDialog(FormParent)
 
-                    If FomReturn = 1 Then
-                        ReDim Preserve TankData.Tank.Row(CommonAtt.CurrentVacRow - 1).Plates(CommonAtt.CurrectVacPlate - 1).Vacuum(VacLen)
+                    If FomReturn <> 1 Then
+                        ReDim Preserve TankData.Tank.Row(CommonAtt.CurrentVacRow - 1).Plates(CommonAtt.CurrectVacPlate - 1).Vacuum(VacLen - 1)
+                    Else
                         TankData.Tank.Row(CommonAtt.CurrentVacRow - 1).Plates(CommonAtt.CurrectVacPlate - 1).Vacuum(VacLen).Side = VacRect.Prevside
                         VacRect.SetCoorVac()
                         Dim G As Graphics = Graphics.FromImage(CommonAtt.BarePlate)

@@ -596,12 +596,12 @@ Partial Public Class Form1
             Panel53.Visible = True
 
             Panel55.Visible = True
-            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(CurrRow, CurrPlate)
             RowPlateText = False
             ' Plain numbering turns the raster, numbering and custom text flags all off.
             Tank.RowPlateRasterText = False
             Tank.RowPlateNumbering = False
             Tank.RowPlateCUSTOMText = False
+            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(CurrRow, CurrPlate)
             ' Redraws only once a tank is loaded.
             If LoadFlag = True Then
                 Me.Cursor = Cursors.WaitCursor
@@ -617,12 +617,12 @@ Partial Public Class Form1
             Panel53.Visible = True
 
             Panel55.Visible = True
-            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(CurrRow, CurrPlate)
             RowPlateText = False
             ' Raster numbering turns on only the raster text flag.
             Tank.RowPlateRasterText = True
             Tank.RowPlateNumbering = False
             Tank.RowPlateCUSTOMText = False
+            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(CurrRow, CurrPlate)
             If LoadFlag = True Then
                 Me.Cursor = Cursors.WaitCursor
                 DrawTank()

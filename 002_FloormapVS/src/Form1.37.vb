@@ -649,7 +649,9 @@ Partial Public Class Form1
             Process.StartInfo.UseShellExecute = False
 
             Process.StartInfo.Arguments = arguments
-            Process.StartInfo.FileName = Floormap3DPath
+            ' Under Mono the exporter finds the assemblies beside it only through a path with the
+            ' system's own separator.
+            Process.StartInfo.FileName = Floormap3DPath.Replace("\", Path.DirectorySeparatorChar)
             Process.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             ' The output folder is emptied before each run so only this conversion's files are
             ' read afterwards. If the delete fails, the old folder stays and CreateDirectory

@@ -438,11 +438,11 @@ Partial Public Class Form1
         If RadioButton38.Checked = True Then
             Panel53.Visible = True
             Panel55.Visible = True
-            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(Common.CommonAtt.CurrRow, Common.CommonAtt.CurrPlate)
             Common.CommonAtt.RowPlateText = False
             TankData.Tank.RowPlateRasterText = False
             TankData.Tank.RowPlateNumbering = False
             TankData.Tank.RowPlateCUSTOMText = True
+            ComboBox15.Text = RowPlateNumberingClass.RowPlateToNumber(Common.CommonAtt.CurrRow, Common.CommonAtt.CurrPlate)
             ' Redrawing is skipped until loading has set LoadFlag.
             If Common.CommonAtt.LoadFlag = True Then
                 Me.Cursor = Cursors.WaitCursor

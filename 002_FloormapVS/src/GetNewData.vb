@@ -543,7 +543,7 @@ Partial Public Class GetNewData
     End Function
 
     Function SelectFile_additional(ByVal Diag As OpenFileDialog, ByVal Form1 As Form) As Array
-        Dim Temp() As String
+        Dim Temp() As String = {""}
         Dim Val1 As Integer = 0
         Dim TempString As String
         Dim Returncode As Integer = 0

@@ -108,8 +108,8 @@ Module GetOldData
                 TankData.Tank.Stats.S90100 = 0
 
                 'getting folder names
-                My.Forms.Form1.TabControl1.SelectedTab = My.Forms.Form1.TabControl1.TabPages(0)
-                My.Forms.Form1.TabControl1.Select()
+                Forms.FormParent.TabControl1.SelectedTab = Forms.FormParent.TabControl1.TabPages(0)
+                Forms.FormParent.TabControl1.Select()
                 FloormapVS.Form1.UpperLabel = "Importing Floormap 2000 data"
                 FloormapVS.Form1.ProgVal = 10
                 FloormapVS.Form1.ShowProgress = True

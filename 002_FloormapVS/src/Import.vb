@@ -150,7 +150,7 @@ Public Class Import
 
             Catch ex As Exception
                 CommonAtt.LoadFlag = False
-                imp_FM2000 = False
+                Return (False)
             End Try
             imp_FM2000 = True
         Else
@@ -181,7 +181,7 @@ Public Class Import
                 CommonAtt.PercentModify = 0
             Catch ex As Exception
                 CommonAtt.LoadFlag = False
-                imp_FMVS = False
+                Return (False)
             End Try
             Return (True)
         Else
@@ -212,7 +212,7 @@ Public Class Import
                 CommonAtt.PrevPercentModifyBottom = 0
             Catch ex As Exception
                 CommonAtt.LoadFlag = False
-                imp_FM3 = False
+                Return (False)
             End Try
             Return (True)
         Else

@@ -32,14 +32,17 @@ Public Class Load
         If CommonAtt.Success Then
             ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes
             ' ChangeAnnular reads, as LoadProcess and LoadThread do after LoadTNKData; LoadTestExample
-            ' then draws it.
-            Dim Fill As New FillGraphicData
-            Fill.FillControl(FormParent.PictureBox1, True, False, False)
-            FormParent.setProfileText()
-            FormParent.TextBox1.Text = TankData.Tank.Annular.NoOfPlates
-            FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
-            FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
-            FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
+            ' then draws it. Done on the form's thread, which pumps messages while it waits.
+            FormParent.Invoke(New MethodInvoker(
+                Sub()
+                    Dim Fill As New FillGraphicData
+                    Fill.FillControl(FormParent.PictureBox1, True, False, False)
+                    FormParent.setProfileText()
+                    FormParent.TextBox1.Text = TankData.Tank.Annular.NoOfPlates
+                    FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
+                    FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
+                    FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
+                End Sub))
         End If
         Form1.ProgVal = 100
         CommonAtt.ThreadExecuting = False

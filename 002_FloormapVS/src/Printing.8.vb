@@ -25,10 +25,9 @@ Partial Public Class Printing
         ' With OriginAtMargins False, drawing coordinates start at the printable area's top-left
         ' corner, so marginX and marginY in the list printers are measured from there.
         DocPatchPlate.OriginAtMargins = False
-        e.PageSettings.Margins.Left = e.PageSettings.Bounds.Left + 1
-        e.PageSettings.Margins.Top = e.PageSettings.Bounds.Top + 1
-        e.PageSettings.Margins.Bottom = e.PageSettings.Bounds.Bottom - 1
-        e.PageSettings.Margins.Right = e.PageSettings.Bounds.Right - 1
+        ' Margins of 1/100 inch all round. Mono takes the margins off PageSettings.Bounds, which
+        ' the list is laid out in, so margins measured from the page edges would leave no room.
+        e.PageSettings.Margins = New System.Drawing.Printing.Margins(1, 1, 1, 1)
         PrintPatchPlateInfo(e, e.Graphics)
         If PlateListMorePages Then
             e.HasMorePages = True

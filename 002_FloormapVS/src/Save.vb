@@ -132,7 +132,9 @@ Public Class Save
         FormParent.SaveFileDialog1.Filter = "Tank Files (*.tkf)|*.tkf"
         Debug.WriteLine("tankdata path " & FormParent.SaveFileDialog1.InitialDirectory)
 
-        If FormParent.SaveFileDialog1.ShowDialog(FormParent) = DialogResult.Cancel Then
+        ' SaveTank runs this on a worker thread; the dialogs are shown on the main form's thread,
+        ' since windows drawn from two threads at once can crash the program under Mono.
+        If CType(FormParent.Invoke(New Func(Of DialogResult)(Function() FormParent.SaveFileDialog1.ShowDialog(FormParent))), DialogResult) = DialogResult.Cancel Then
             GC.Collect()
             FormParent.Cursor = Cursors.Default
             Exit Sub
@@ -157,18 +159,21 @@ Public Class Save
         Dim fi As String
         For Each fi In aryFI
             If fi = di.FullName Then
-                Dim SaveOverwrite As New SaveOverwrite
-                SaveOverwrite.TopMost = True
-                SaveOverwrite.Owner = FormParent
-                SaveOverwrite.Label1.Text = "'" & di.Name & "' File already exists, Do you wish to overwrite?"
-                SaveOverwrite.Text = "Overwrite file '" & di.Name & "'"
-                ' The prompt width is the measured text width plus twice the panel width. For
-                ' example, a 300-pixel message with a 20-pixel panel gives a width of 340.
-                Dim SF As SizeF = SaveOverwrite.CreateGraphics.MeasureString(SaveOverwrite.Label1.Text, SaveOverwrite.Label1.Font)
-                SaveOverwrite.Width = CInt((SF.Width + SaveOverwrite.Panel1.Width * 2))
-                SaveOverwrite.Label1.Width = CInt(SF.Width)
-                SaveOverwrite.StartPosition = FormStartPosition.CenterParent
-                Dim result As DialogResult = SaveOverwrite.ShowDialog(FormParent)
+                Dim result As DialogResult = CType(FormParent.Invoke(New Func(Of DialogResult)(
+                    Function()
+                        Dim SaveOverwrite As New SaveOverwrite
+                        SaveOverwrite.TopMost = True
+                        SaveOverwrite.Owner = FormParent
+                        SaveOverwrite.Label1.Text = "'" & di.Name & "' File already exists, Do you wish to overwrite?"
+                        SaveOverwrite.Text = "Overwrite file '" & di.Name & "'"
+                        ' The prompt width is the measured text width plus twice the panel width. For
+                        ' example, a 300-pixel message with a 20-pixel panel gives a width of 340.
+                        Dim SF As SizeF = SaveOverwrite.CreateGraphics.MeasureString(SaveOverwrite.Label1.Text, SaveOverwrite.Label1.Font)
+                        SaveOverwrite.Width = CInt((SF.Width + SaveOverwrite.Panel1.Width * 2))
+                        SaveOverwrite.Label1.Width = CInt(SF.Width)
+                        SaveOverwrite.StartPosition = FormStartPosition.CenterParent
+                        Return SaveOverwrite.ShowDialog(FormParent)
+                    End Function)), DialogResult)
                 Application.DoEvents()
                 ' Only an explicit No cancels the save. Any other result from the prompt lets the
                 ' save continue.

@@ -1387,17 +1387,17 @@ Public Class Vacuum
 
 
     ''' <summary>
-    ''' Returns True when the point lies within 20 px of the segment, half the width of the 40 px
-    ''' pen used to widen it. Any exception gives False.
+    ''' Returns True when the point lies within 20 px of the segment, the band a 40 px pen would
+    ''' draw along it. Any exception gives False.
     ''' </summary>
     Private Function IsonRectangleSide(ByVal e As System.Windows.Forms.MouseEventArgs, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer) As Boolean
         Try
 
-            Dim p As New Pen(Color.Red, 40)
-            Dim gp As New System.Drawing.Drawing2D.GraphicsPath
-            gp.AddLine(x1, y1, x2, y2)
-            gp.Widen(p)
-            Dim result As Boolean = gp.IsVisible(e.X, e.Y)
+            ' The sides are level or upright, so the band is a rectangle (libgdiplus's Widen leaves
+            ' a single line unchanged).
+            Dim band As RectangleF = RectangleF.FromLTRB(Math.Min(x1, x2), Math.Min(y1, y2), Math.Max(x1, x2), Math.Max(y1, y2))
+            If x1 = x2 Then band.Inflate(20, 0) Else band.Inflate(0, 20)
+            Dim result As Boolean = band.Contains(e.X, e.Y)
             If result Then
                 Return True
             Else

@@ -57,6 +57,8 @@ Public Class EventJoinTests
     ''' </summary>
     Private Shared Function CancelSaveQuestion(item As ToolStripItem) As List(Of String)
         Common.CommonAtt.LoadFlag = True
+        ' No load has succeeded on this form (an earlier test's may have).
+        Common.CommonAtt.Success = False
         Try
             Return TestUi.Answering(Sub(w) w.Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick(), Sub() item.PerformClick())
         Finally

@@ -1,0 +1,238 @@
+Imports System.Runtime.Serialization.Formatters.Binary
+
+''' <summary>
+''' The data jobs from their menus: save, load, the demo tank shipped in Demo\, replacing one plate and
+''' creating a new tank. Each test starts a fresh Form1 and answers its windows with the files given.
+''' </summary>
+Public Class DataJobTests
+    Implements IDisposable
+
+    Private ReadOnly Folder As String = ImportFiles.NewFolder()
+    Private Main As Form1
+
+    ''' <summary>
+    ''' Starts the program's main form; Full starts it as the licensed version.
+    ''' </summary>
+    Private Sub Start(Optional ByVal Full As Boolean = False)
+        Form1.FULL_VERSION = Full
+        Common.CommonAtt.LoadFlag = False
+        Forms.FormParent = New Form1
+        Main = Forms.FormParent
+        ' Mono's file dialogs start in the folder they last showed, which may be gone.
+        Main.OpenFileDialog1.InitialDirectory = Folder
+        Main.SaveFileDialog1.InitialDirectory = Folder
+        Main.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form1.FULL_VERSION = False
+        If Main IsNot Nothing Then Main.Dispose()
+        ' libgdiplus frees fonts unsafely while another thread makes them: finalize them here, at rest.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Directory.Delete(Folder, True)
+    End Sub
+
+    ''' <summary>
+    ''' Answers a file dialog with FileName and any other window with the first of Replies among its
+    ''' buttons (or closes it), then returns the windows' titles.
+    ''' </summary>
+    Private Shared Function Run(ByVal work As Action, ByVal FileName As String, ParamArray Replies() As String) As List(Of String)
+        Return TestUi.Answering(
+            Sub(f)
+                Dim all = Controls(f)
+                Dim named = Function(t As String) all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = t)
+                If f.GetType().Name = "DialogForm" Then
+                    all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                    Dim button = If(named("Open"), named("Save"))
+                    f.BeginInvoke(New Action(AddressOf button.PerformClick))
+                Else
+                    Dim reply = Replies.Select(named).FirstOrDefault(Function(b) b IsNot Nothing)
+                    If reply Is Nothing Then f.BeginInvoke(New Action(AddressOf f.Close)) Else f.BeginInvoke(New Action(AddressOf reply.PerformClick))
+                End If
+            End Sub, work)
+    End Function
+
+    Private Shared Function Controls(ByVal c As Control) As List(Of Control)
+        Dim all As New List(Of Control) From {c}
+        For Each child As Control In c.Controls
+            all.AddRange(Controls(child))
+        Next
+        Return all
+    End Function
+
+    Private Shared Function Bytes(ByVal value As Object) As Byte()
+        Using m As New MemoryStream
+            Dim f As New BinaryFormatter
+            f.Serialize(m, value)
+            Return m.ToArray()
+        End Using
+    End Function
+
+    Private Sub LoadDemo(Optional ByVal Full As Boolean = False)
+        Start(Full)
+        Run(Sub() Main.LoadTestExampleToolStripMenuItem.PerformClick(), "", "No")
+    End Sub
+
+    Private Function Save(ByVal FileName As String, ParamArray Replies() As String) As List(Of String)
+        Return Run(Sub() Main.SaveToolStripMenuItem.PerformClick(), FileName, Replies)
+    End Function
+
+    <Fact>
+    Public Sub LoadDemoTankShowsTheDemoShippedBesideTheProgram()
+        LoadDemo()
+
+        Assert.True(Common.CommonAtt.Success)
+        Assert.Equal("Demo", TankData.Tank.TankID)
+        Assert.Equal({2, 3, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
+        Assert.Equal(8, TankData.Tank.Annular.NoOfPlates)
+        Assert.NotEmpty(TankData.Tank.Row(1).Plates(0).DefectRectangles)
+        Dim view As New Drawing.Bitmap(Main.PictureBox1.Image)
+        Assert.Contains(Enumerable.Range(0, view.Width), Function(x) view.GetPixel(x, view.Height \ 2).ToArgb() <> Drawing.Color.White.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheTankFileAndItsPartsIntoAFolderNamedAfterIt()
+        LoadDemo()
+
+        Dim seen = Save(Path.Combine(Folder, "T1.tkf"), "OK")
+
+        Assert.Contains("Save Tank", seen)
+        Dim saved = Directory.GetFiles(Path.Combine(Folder, "T1")).Select(Function(f) Path.GetFileName(f))
+        For Each part In {"T1.tkf", "Annular_Patches.dat", "Direction.dat", "Direction_Show.dat", "Setup.dat", "Common.dat", "CompanyLogo.dat",
+                          "Thickness.dat", "Outer_rings.dat", "Annular_tracks.dat", "Comments.dat", "r1p1.plf", "r2p3.plf", "r3p2.plf",
+                          "pictures.dat", "annular_type.dat", "Import_Threshold.dat"}
+            Assert.Contains(part, saved)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SavingOverAnExistingTankAsksAndNoKeepsIt()
+        LoadDemo()
+        Save(Path.Combine(Folder, "T1.tkf"), "OK")
+        Dim tkf = Path.Combine(Folder, "T1", "T1.tkf")
+        Dim before = File.ReadAllBytes(tkf)
+        TankData.Tank.TankID = "Changed"
+
+        Dim seen = Save(tkf, "OK", "No")
+
+        Assert.Contains("Overwrite file 'T1.tkf'", seen)
+        Assert.Equal(before, File.ReadAllBytes(tkf))
+    End Sub
+
+    <Fact>
+    Public Sub LoadReadsBackTheSavedTankEqual()
+        LoadDemo()
+        TankData.Tank.TankID = "Round trip"
+        Common.CommonAtt.importThreshold = 35
+        Dim plates = TankData.Tank.Row.SelectMany(Function(r) r.Plates).Select(Function(p) Bytes(p)).ToList()
+        Dim annulars = Bytes(TankData.Annular_tracks)
+        Save(Path.Combine(Folder, "T1.tkf"), "OK")
+        TankData.Tank = New DataStruct.Tank
+        TankData.Annular_tracks = New DataStruct.Outer_Annulars_track_data
+        Common.CommonAtt.importThreshold = 0
+
+        Run(Sub() Main.LoadTankToolStripMenuItem.PerformClick(), Path.Combine(Folder, "T1", "T1.tkf"), "No")
+
+        Assert.Equal("Round trip", TankData.Tank.TankID)
+        Assert.Equal(35, Common.CommonAtt.importThreshold)
+        Assert.Equal(plates, TankData.Tank.Row.SelectMany(Function(r) r.Plates).Select(Function(p) Bytes(p)).ToList())
+        Assert.Equal(annulars, Bytes(TankData.Annular_tracks))
+    End Sub
+
+    <Fact>
+    Public Sub LoadingAFileThatIsNoTankFailsAndKeepsTheTank()
+        LoadDemo()
+        Dim bad = Path.Combine(Folder, "Bad.tkf")
+        File.WriteAllText(bad, "not a tank")
+
+        Dim seen = Run(Sub() Main.LoadTankToolStripMenuItem.PerformClick(), bad, "No", "OK")
+
+        Assert.Contains("Input Error", seen)
+        Assert.Equal("Demo", TankData.Tank.TankID)
+    End Sub
+
+    <Fact>
+    Public Sub TankComparisonLoadsASavedTankBesideTheCurrentOne()
+        LoadDemo()
+        TankData.Tank.TankID = "Second"
+        Save(Path.Combine(Folder, "T2.tkf"), "OK")
+        TankData.Tank.TankID = "Demo"
+        Main.TabControl1.SelectedIndex = 3
+
+        Run(Sub() Main.Button20.PerformClick(), Path.Combine(Folder, "T2", "T2.tkf"), "No")
+
+        Assert.Equal("Second", TankData.SecTank.TankID)
+        Assert.Equal("Demo", TankData.Tank.TankID)
+        Assert.True(Main.Button11.Enabled)
+    End Sub
+
+    ''' <summary>
+    ''' Picks row 2, plate 1 on the Edit Data tab and replaces it with File through Button55.
+    ''' </summary>
+    Private Sub ReplacePlate(ByVal File As String)
+        Main.TabControl1.SelectedIndex = 2
+        Main.ComboBox7.Text = "2"
+        Main.ComboBox6.Text = "1"
+        Run(Sub() Main.Button55.PerformClick(), File, "OK")
+    End Sub
+
+    <Fact>
+    Public Sub ReplacePlateTakesThePlateFromAnFm2File()
+        LoadDemo(Full:=True)
+        Dim others = Bytes(TankData.Tank.Row(0).Plates)
+        ImportFiles.WriteVsPlate(Folder, 2, 1, 60)
+
+        ReplacePlate(Path.Combine(Folder, "r2p1.fm2"))
+
+        Assert.Equal(2000.0, TankData.Tank.Row(1).Plates(0).PlateLength)
+        Assert.Equal(1000.0, TankData.Tank.Row(1).Plates(0).PlateWidth)
+        Assert.Equal(others, Bytes(TankData.Tank.Row(0).Plates))
+    End Sub
+
+    <Fact>
+    Public Sub ReplacePlateLeavesThePlateWhenTheFileHasNoPlateHeader()
+        LoadDemo(Full:=True)
+        Dim before = Bytes(TankData.Tank.Row(1).Plates(0))
+        ImportFiles.WriteVsPlate(Folder, 2, 1, 60, firstWord:="Line")
+
+        ReplacePlate(Path.Combine(Folder, "r2p1.fm2"))
+
+        Assert.Equal(before, Bytes(TankData.Tank.Row(1).Plates(0)))
+    End Sub
+
+    ''' <summary>
+    ''' Runs Create New Tank from the test's folder, which holds TankFileGenerator\. The generator is a
+    ''' program of its own: its window gets Key from outside (Return creates, Escape cancels).
+    ''' </summary>
+    Private Sub CreateNewTank(ByVal Key As String)
+        Dim here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim press = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ""Create a new tank"" windowfocus --sync key " & Key) With {.UseShellExecute = False})
+        Try
+            Run(Sub() Main.CreateNewTankToolStripMenuItem.PerformClick(), "", "OK")
+        Finally
+            Environment.CurrentDirectory = here
+            If Not press.HasExited Then press.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CreateNewTankImportsTheTankTheGeneratorWrites()
+        Start(Full:=True)
+
+        CreateNewTank("Return")
+
+        Assert.Equal("New tank", TankData.Tank.TankID)
+        Assert.Equal({3, 3}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
+    End Sub
+
+    <Fact>
+    Public Sub CreateNewTankImportsNothingWhenTheGeneratorIsCancelled()
+        LoadDemo(Full:=True)
+
+        CreateNewTank("Escape")
+
+        Assert.Equal("Demo", TankData.Tank.TankID)
+    End Sub
+End Class

@@ -1,0 +1,90 @@
+Imports System.Drawing.Printing
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' Printing the demo tank: Print Report (options dialog, preview, print) and Print Current Plate
+''' (preview, then its Print button), on the default printer: CUPS-PDF's "PDF", which writes each
+''' job as a PDF in ~/PDF (.ci/run sets it up).
+''' </summary>
+Public Class PrintingTests
+    Private Shared Function DemoTank() As Form1
+        Forms.FormParent = New Form1
+        Forms.FormParent.Show()
+        Common.CommonAtt.LoadFlag = False
+        TestUi.Answering(Nothing, Sub() Forms.FormParent.LoadTestExample())
+        Return Forms.FormParent
+    End Function
+
+    ''' <summary>
+    ''' Waits for the PDF printer to finish a PDF written after since, and returns its page count.
+    ''' </summary>
+    Private Shared Function PrintedPages(since As DateTime) As Integer
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        For i = 1 To 150
+            Threading.Thread.Sleep(200)
+            If Not Directory.Exists(folder) Then Continue For
+            For Each pdf In New DirectoryInfo(folder).GetFiles("*.pdf").Where(Function(x) x.LastWriteTimeUtc >= since)
+                Dim content = File.ReadAllText(pdf.FullName, System.Text.Encoding.ASCII)
+                If content.TrimEnd().EndsWith("%%EOF") Then Return Regex.Matches(content, "/Type\s*/Page[^s]").Count
+            Next
+        Next
+        Return 0
+    End Function
+
+    <Fact>
+    Public Sub PrintReportPreviewsAndPrintsTheTankMapAndEachPlateInTheThresholds()
+        Dim f = DemoTank()
+        Dim lo = Common.CommonAtt.MinLossThreshold, hi = Common.CommonAtt.MaxLossThreshold
+        ' The tank map, then one page per plate with a defect inside the loss thresholds.
+        Dim expected = 1 + TankData.Tank.Row.SelectMany(Function(r) r.Plates).Count(
+            Function(p) p.Track IsNot Nothing AndAlso p.Track.Any(
+                Function(t) t.DefectArr IsNot Nothing AndAlso t.DefectArr.Any(Function(d) d.Loss >= lo AndAlso d.Loss <= hi)))
+        Dim previewed As PrintDocument = Nothing
+        Dim since = DateTime.UtcNow
+        TestUi.Answering(
+            Sub(w)
+                If TypeOf w Is ReportGenerator Then
+                    Dim rg = DirectCast(w, ReportGenerator)
+                    rg.CheckBox9.Checked = True ' Complete tank
+                    rg.CheckBox1.Checked = True ' Plates
+                    ' Preview, then Print, once this answer has returned.
+                    rg.BeginInvoke(New Action(Sub()
+                                                  rg.Button40.PerformClick()
+                                                  rg.Button37.PerformClick()
+                                                  rg.Close()
+                                              End Sub))
+                ElseIf TypeOf w Is PrintPreviewDialog Then
+                    previewed = DirectCast(w, PrintPreviewDialog).Document
+                    w.Close()
+                ElseIf w.Text = "Print" Then
+                    w.AcceptButton.PerformClick() ' the print dialog, on the default printer
+                Else
+                    w.Close() ' a window another test left open
+                End If
+            End Sub, Sub() f.PrintReportToolStripMenuItem.PerformClick())
+        ' The previewed document's pages, rendered once more without a printer.
+        Dim pages As New PreviewPrintController
+        previewed.PrintController = pages
+        previewed.Print()
+        Assert.Equal(expected, pages.GetPreviewPageInfo().Length)
+        Assert.Equal(expected, PrintedPages(since))
+    End Sub
+
+    <Fact>
+    Public Sub PrintCurrentPlatePrintsOnePageFromThePreviewsPrintButton()
+        Dim f = DemoTank()
+        Dim tabs = f.TabControl1.Handle ' tab changes are raised once the tab control has its window
+        f.TabControl1.SelectedIndex = 1 ' Plate View, on the tank's first plate
+        Assert.True(f.PrintCurrentPlateToolStripMenuItem.Enabled)
+        Dim since = DateTime.UtcNow
+        TestUi.Answering(
+            Sub(w)
+                If Not TypeOf w Is PrintPreviewDialog Then w.Close() : Return ' a window another test left open
+                Dim bar = w.Controls.OfType(Of ToolBar)().First()
+                Dim print = bar.Buttons.Cast(Of ToolBarButton)().First(Function(b) b.ToolTipText = "Print")
+                GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ToolBarButtonClickEventArgs(print)})
+            End Sub, Sub() f.PrintCurrentPlateToolStripMenuItem.PerformClick())
+        Assert.Equal(1, PrintedPages(since))
+    End Sub
+End Class
