@@ -326,7 +326,8 @@ Partial Public Class DrawGraphicData
 
             End If
 
-            For i = 0 To NoOfAnnulars - 1
+            ' A counter of its own: the class's field I is also the counter of AnnularTrackDrawing's loops.
+            For i As Integer = 0 To NoOfAnnulars - 1
                 NS = "A " & CStr(i + 1)
 
                 mat.Reset()

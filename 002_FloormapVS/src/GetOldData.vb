@@ -67,7 +67,8 @@ Module GetOldData
             Diag.Filter = "Plate Files *.pla|*.pla"
             Diag.ShowReadOnly = False
             Diag.CheckFileExists = True
-            If Diag.ShowDialog(Forms.FormParent) = DialogResult.OK Then
+            ' Shown on the main form's thread (the import runs on a worker thread).
+            If CType(Forms.FormParent.Invoke(New Func(Of DialogResult)(Function() Diag.ShowDialog(Forms.FormParent))), DialogResult) = DialogResult.OK Then
 
                 Dim TD As New TankData
                 Dim Real_Representation As New Real_Representation_tool
