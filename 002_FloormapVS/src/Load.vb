@@ -28,22 +28,27 @@ Public Class Load
     ''' LoadTestExample's wait loop.
     ''' </summary>
     Public Sub LoadTESTData()
-        CommonAtt.Success = LoadTKF(Path.GetDirectoryName(GetType(Load).Assembly.Location) & "\Demo\Demo.tkf")
-        If CommonAtt.Success Then
-            ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes
-            ' ChangeAnnular reads, as LoadProcess and LoadThread do after LoadTNKData; LoadTestExample
-            ' then draws it. Done on the form's thread, which pumps messages while it waits.
-            FormParent.Invoke(New MethodInvoker(
-                Sub()
-                    Dim Fill As New FillGraphicData
-                    Fill.FillControl(FormParent.PictureBox1, True, False, False)
-                    FormParent.setProfileText()
-                    FormParent.TextBox1.Text = TankData.Tank.Annular.NoOfPlates
-                    FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
-                    FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
-                    FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
-                End Sub))
-        End If
+        Try
+            CommonAtt.Success = LoadTKF(Path.GetDirectoryName(GetType(Load).Assembly.Location) & "\Demo\Demo.tkf")
+            If CommonAtt.Success Then
+                ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes
+                ' ChangeAnnular reads, as LoadProcess and LoadThread do after LoadTNKData; LoadTestExample
+                ' then draws it. Done on the form's thread, which pumps messages while it waits.
+                FormParent.Invoke(New MethodInvoker(
+                    Sub()
+                        Dim Fill As New FillGraphicData
+                        Fill.FillControl(FormParent.PictureBox1, True, False, False)
+                        FormParent.setProfileText()
+                        FormParent.TextBox1.Text = TankData.Tank.Annular.NoOfPlates
+                        FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
+                        FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
+                        FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
+                    End Sub))
+            End If
+        Catch ex As Exception
+            ' As in SaveTankFile: whatever fails, the wait loop is ended below.
+            Debug.WriteLine(ex.ToString())
+        End Try
         Form1.ProgVal = 100
         CommonAtt.ThreadExecuting = False
     End Sub
