@@ -613,10 +613,11 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Expands or collapses a menu group on a background thread. Returns True when the group is
-    ''' being expanded and False when it is being collapsed. The thread reads GroupBoxID and TempGB,
-    ''' so both are set before it starts. Each thread sets ScrollInProgress back to False when it
-    ''' finishes.
+    ''' Expands or collapses a menu group from a background thread, which hands the animation to the
+    ''' form's thread (controls moved and repainted from two threads at once crash the program under
+    ''' Mono). Returns True when the group is being expanded and False when it is being collapsed.
+    ''' The animation reads GroupBoxID and TempGB, so both are set before it starts. Each animation
+    ''' sets ScrollInProgress back to False when it finishes.
     ''' </summary>
     Private Function ScrollButton(button As Button, groupbox As GroupBox, ID As Int32, GBExpanded As Boolean) As Boolean
 
@@ -634,7 +635,7 @@ Partial Public Class Form1
             TempGB = groupbox
             If GBExpanded = False Then ' expand
                 groupbox.Visible = True
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Lowest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_SelectedButtonColour
@@ -647,7 +648,7 @@ Partial Public Class Form1
 
             Else            'compress
                 GB = New ThreadStart(AddressOf CompressThread)
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_ButtonColour
@@ -673,7 +674,7 @@ Partial Public Class Form1
             TempGB = groupbox
             If GBExpanded = False Then ' expand
                 groupbox.Visible = True
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_SelectedButtonColour
@@ -686,7 +687,7 @@ Partial Public Class Form1
 
             Else            'compress
                 GB = New ThreadStart(AddressOf CompressThread2)
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_ButtonColour
@@ -709,7 +710,7 @@ Partial Public Class Form1
             TempGB = groupbox
             If GBExpanded = False Then ' expand
                 groupbox.Visible = True
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_SelectedButtonColour
@@ -722,7 +723,7 @@ Partial Public Class Form1
 
             Else            'compress
                 GB = New ThreadStart(AddressOf CompressThread3)
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 button.BackColor = Common.CommonAtt.Colour_ButtonColour
@@ -746,7 +747,7 @@ Partial Public Class Form1
             TempGB = groupbox
             If GBExpanded = False Then ' expand
                 groupbox.Visible = True
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 ScrollStats = True
@@ -755,7 +756,7 @@ Partial Public Class Form1
 
             Else            'compress
                 GB = New ThreadStart(AddressOf CompressThreadStats)
-                Trd = New Thread(GB)
+                Trd = New Thread(Sub() Invoke(GB))
                 Trd.Priority = ThreadPriority.Highest
                 Trd.Start()
                 ScrollStats = False

@@ -377,7 +377,8 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Toggles panel 11, 12 or 13 by starting ExpandThread4 or CompressThread4 on a new thread.
+    ''' Toggles panel 11, 12 or 13 by starting ExpandThread4 or CompressThread4 from a new thread, which
+    ''' runs them on the form's thread (see ScrollButton).
     ''' </summary>
     Private Function ScrollComp _
         (button As Button, groupbox As GroupBox, ID As Integer, GBExpanded As Boolean) As Boolean
@@ -397,7 +398,7 @@ Partial Public Class Form1
             If GBExpanded = False Then
                 ' The box is made visible before the worker starts so that it can be seen growing.
                 groupbox.Visible = True
-                threadTimer = New Threading.Thread(AddressOf ExpandThread4)
+                threadTimer = New Threading.Thread(Sub() Invoke(New MethodInvoker(AddressOf ExpandThread4)))
                 threadTimer.Priority = Threading.ThreadPriority.Highest
                 ' The thread is not joined, so the colour changes below run while the box is still
                 ' growing, and the function returns before the animation ends.
@@ -409,7 +410,7 @@ Partial Public Class Form1
                 ScrollComp = True
                 groupbox.Refresh()
             Else
-                threadTimer = New Threading.Thread(AddressOf CompressThread4)
+                threadTimer = New Threading.Thread(Sub() Invoke(New MethodInvoker(AddressOf CompressThread4)))
                 threadTimer.Priority = Threading.ThreadPriority.Highest
                 threadTimer.Start()
                 button.BackColor = CommonAtt.Colour_ButtonColour
@@ -540,7 +541,7 @@ Partial Public Class Form1
             TempGB = groupbox
             If GBExpanded = False Then
                 groupbox.Visible = True
-                threadTimer = New Threading.Thread(AddressOf ExpandThread5)
+                threadTimer = New Threading.Thread(Sub() Invoke(New MethodInvoker(AddressOf ExpandThread5)))
                 threadTimer.Priority = Threading.ThreadPriority.Highest
                 threadTimer.Start()
                 button.BackColor = CommonAtt.Colour_SelectedButtonColour
@@ -550,7 +551,7 @@ Partial Public Class Form1
                 ScrollCompPlate = True
                 groupbox.Refresh()
             Else
-                threadTimer = New Threading.Thread(AddressOf CompressThread5)
+                threadTimer = New Threading.Thread(Sub() Invoke(New MethodInvoker(AddressOf CompressThread5)))
                 threadTimer.Priority = Threading.ThreadPriority.Highest
                 threadTimer.Start()
                 button.BackColor = CommonAtt.Colour_ButtonColour

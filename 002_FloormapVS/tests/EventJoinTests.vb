@@ -11,8 +11,10 @@ Public Class EventJoinTests
 
     Private Shared Function NewForm() As Form1
         Forms.FormParent = New Form1
-        ' Tab changes are raised once the tab control has its window.
+        ' Tab changes are raised once the tab control has its window, and work handed to the form's
+        ' thread (Invoke) runs once the form has its own.
         Dim Handle = Forms.FormParent.TabControl1.Handle
+        Dim FormHandle = Forms.FormParent.Handle
         Return Forms.FormParent
     End Function
 
