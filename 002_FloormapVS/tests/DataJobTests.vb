@@ -40,25 +40,14 @@ Public Class DataJobTests
     Private Shared Function Run(ByVal work As Action, ByVal FileName As String, ParamArray Replies() As String) As List(Of String)
         Return TestUi.Answering(
             Sub(f)
-                Dim all = Controls(f)
-                Dim named = Function(t As String) all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = t)
                 If f.GetType().Name = "DialogForm" Then
-                    all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
-                    Dim button = If(named("Open"), named("Save"))
-                    f.BeginInvoke(New Action(AddressOf button.PerformClick))
+                    TestUi.AnswerFileDialog(f, FileName)
                 Else
+                    Dim named = Function(t As String) TestUi.AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = t)
                     Dim reply = Replies.Select(named).FirstOrDefault(Function(b) b IsNot Nothing)
                     If reply Is Nothing Then f.BeginInvoke(New Action(AddressOf f.Close)) Else f.BeginInvoke(New Action(AddressOf reply.PerformClick))
                 End If
             End Sub, work)
-    End Function
-
-    Private Shared Function Controls(ByVal c As Control) As List(Of Control)
-        Dim all As New List(Of Control) From {c}
-        For Each child As Control In c.Controls
-            all.AddRange(Controls(child))
-        Next
-        Return all
     End Function
 
     Private Shared Function Bytes(ByVal value As Object) As Byte()

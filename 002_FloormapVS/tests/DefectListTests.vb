@@ -36,20 +36,15 @@ Public Class DefectListTests
         c.GetType().GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
     End Sub
 
-    Private Shared Function Find(Of T As Control)(ByVal c As Control) As IEnumerable(Of T)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(k) If(TypeOf k Is T, {CType(k, T)}, {}).Concat(Find(Of T)(k)))
-    End Function
-
     ''' <summary>
     ''' Answers message boxes with OK and the save dialog with FileName; Save is clicked once the
     ''' answering is over, so a message box over the dialog (Mono's about a missing last folder) is
     ''' closed first.
     ''' </summary>
     Private Shared Sub Answer(ByVal w As Form, ByVal FileName As String)
-        Dim Buttons = Find(Of Button)(w).ToList()
+        Dim Buttons = TestUi.AllControls(w).OfType(Of Button).ToList()
         If Buttons.Any(Function(b) b.Text = "Save") Then
-            Find(Of ComboBox)(w).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox)).Text = FileName
-            w.BeginInvoke(New Action(Sub() Buttons.First(Function(b) b.Text = "Save").PerformClick()))
+            TestUi.AnswerFileDialog(w, FileName)
         Else
             Buttons.First(Function(b) b.Text = "OK").PerformClick()
         End If

@@ -24,4 +24,25 @@ Public Module TestUi
         End Try
         Return seen
     End Function
+
+    ''' <summary>A control and all the controls inside it, at any depth.</summary>
+    Public Function AllControls(ByVal c As Control) As List(Of Control)
+        Dim all As New List(Of Control) From {c}
+        For Each child As Control In c.Controls
+            all.AddRange(AllControls(child))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>
+    ''' Answers Mono's file dialog: FileName goes into its file-name box, and its Open or Save button is
+    ''' clicked once the answering returns.
+    ''' </summary>
+    Public Sub AnswerFileDialog(ByVal w As Form, ByVal FileName As String)
+        Dim all = AllControls(w)
+        all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+        Dim named = Function(t As String) all.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = t)
+        Dim button = If(named("Open"), named("Save"))
+        w.BeginInvoke(New Action(AddressOf button.PerformClick))
+    End Sub
 End Module

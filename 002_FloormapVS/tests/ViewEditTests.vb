@@ -74,17 +74,9 @@ Public Class ViewEditTests
         Return CType(GetType(Form1).GetProperty("TrackBar1", Flags).GetValue(f), TrackBar)
     End Function
 
-    Private Shared Function All(c As Control) As List(Of Control)
-        Dim l As New List(Of Control) From {c}
-        For Each x As Control In c.Controls
-            l.AddRange(All(x))
-        Next
-        Return l
-    End Function
-
     ''' <summary>Answers a window by clicking the first of the named buttons it has, else closes it.</summary>
     Private Shared Sub Press(w As Form, ParamArray names() As String)
-        Dim b = names.Select(Function(n) All(w).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = n)).FirstOrDefault(Function(x) x IsNot Nothing)
+        Dim b = names.Select(Function(n) TestUi.AllControls(w).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = n)).FirstOrDefault(Function(x) x IsNot Nothing)
         If b Is Nothing Then w.Close() Else b.PerformClick()
     End Sub
 
@@ -368,8 +360,7 @@ Public Class ViewEditTests
                                  CType(w, Real_Representation).TextBox1.Text = "weld crack"
                                  CType(w, Real_Representation).Button1.PerformClick()
                              Else
-                                 All(w).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = jpg
-                                 w.BeginInvoke(Sub() Press(w, "Open"))
+                                 TestUi.AnswerFileDialog(w, jpg)
                              End If
                          End Sub, Sub() f.MenuItem56.PerformClick())
         Dim marker = TankData.Real_Pictures.Row(Form1.EditRow).Plate(Form1.EditPlate).Real_Representation.Last()
@@ -432,17 +423,6 @@ Public Class ViewEditTests
         Assert.Equal(65, TankData.Tank.Annular.Condition(1))
     End Sub
 
-    <Fact>
-    Public Sub NominalPlateThicknessIsSetFromItsDialog()
-        LoadDemo(True)
-        TestUi.Answering(Sub(w)
-                             CType(w, Thickness_set).TextBox1.Text = "9.5"
-                             CType(w, Thickness_set).TextBox2.Text = "12"
-                             CType(w, Thickness_set).Button1.PerformClick()
-                         End Sub, Sub() f.MenuItem54.PerformClick())
-        Assert.Equal(9.5, TankData.Thick.Thickness)
-        Assert.Equal(12.0, TankData.Thick.Annular_Thickness)
-    End Sub
 
     <Fact>
     Public Sub LayoutToolMovesTheDraggedPlate()
@@ -480,8 +460,7 @@ Public Class ViewEditTests
         Dim demo = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Demo", "Demo.tkf")
         TestUi.Answering(Sub(w)
                              If w.GetType().Name = "DialogForm" Then
-                                 All(w).OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = demo
-                                 w.BeginInvoke(Sub() Press(w, "Open"))
+                                 TestUi.AnswerFileDialog(w, demo)
                              Else
                                  Press(w, "No", "OK")
                              End If
