@@ -127,9 +127,7 @@ Partial Public Class GetNewData
         ' the user cancels. A cancel returns {""}.
         Common.CommonAtt.mm_of_defect_to_remove_count = 0
         Common.CommonAtt.fifteen_mm_of_defect_to_remove_count = 0
-        ' The import runs on a worker thread; its file dialog is shown on the main form's thread, since
-        ' windows used from two threads at once can crash the program under Mono.
-        If CType(FormParent.Invoke(New Func(Of DialogResult)(Function() Diag.ShowDialog(FormParent))), DialogResult) = DialogResult.OK Then
+        If ShowDialogOnFormThread(Diag) = DialogResult.OK Then
             Temp = Import3D(Diag.FileName, Additional)
         End If
         Return Temp
@@ -370,7 +368,7 @@ Partial Public Class GetNewData
             Diag.FileName = Common.CommonAtt.OverrideImport_DirectoryString
             Selection = DialogResult.OK
         Else
-            Selection = CType(FormParent.Invoke(New Func(Of DialogResult)(Function() Diag.ShowDialog(FormParent))), DialogResult)
+            Selection = ShowDialogOnFormThread(Diag)
         End If
         If Selection = DialogResult.OK Then
             Dim assembly As System.Reflection.Assembly
@@ -558,9 +556,7 @@ Partial Public Class GetNewData
         Diag.CheckFileExists = True
         Common.CommonAtt.mm_of_defect_to_remove_count = 0
         Common.CommonAtt.fifteen_mm_of_defect_to_remove_count = 0
-        ' The import runs on a worker thread; its file dialog is shown on the main form's thread, since
-        ' windows used from two threads at once can crash the program under Mono.
-        If CType(FormParent.Invoke(New Func(Of DialogResult)(Function() Diag.ShowDialog(FormParent))), DialogResult) = DialogResult.OK Then
+        If ShowDialogOnFormThread(Diag) = DialogResult.OK Then
 
             FormParent.TabControl1.SelectedTab = FormParent.TabControl1.TabPages.Item(0)
             FormParent.TabControl1.Select()

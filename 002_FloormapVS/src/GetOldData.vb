@@ -67,8 +67,7 @@ Module GetOldData
             Diag.Filter = "Plate Files *.pla|*.pla"
             Diag.ShowReadOnly = False
             Diag.CheckFileExists = True
-            ' Shown on the main form's thread (the import runs on a worker thread).
-            If CType(Forms.FormParent.Invoke(New Func(Of DialogResult)(Function() Diag.ShowDialog(Forms.FormParent))), DialogResult) = DialogResult.OK Then
+            If ShowDialogOnFormThread(Diag) = DialogResult.OK Then
 
                 Dim TD As New TankData
                 Dim Real_Representation As New Real_Representation_tool

@@ -132,9 +132,8 @@ Public Class Save
         FormParent.SaveFileDialog1.Filter = "Tank Files (*.tkf)|*.tkf"
         Debug.WriteLine("tankdata path " & FormParent.SaveFileDialog1.InitialDirectory)
 
-        ' SaveTank runs this on a worker thread; the dialogs are shown on the main form's thread,
-        ' since windows drawn from two threads at once can crash the program under Mono.
-        If CType(FormParent.Invoke(New Func(Of DialogResult)(Function() FormParent.SaveFileDialog1.ShowDialog(FormParent))), DialogResult) = DialogResult.Cancel Then
+        ' SaveTank runs this on a worker thread; the dialogs are shown on the main form's thread.
+        If ShowDialogOnFormThread(FormParent.SaveFileDialog1) = DialogResult.Cancel Then
             GC.Collect()
             FormParent.Cursor = Cursors.Default
             Exit Sub
