@@ -18,9 +18,6 @@ Public Class DataJobTests
         Common.CommonAtt.LoadFlag = False
         Forms.FormParent = New Form1
         Main = Forms.FormParent
-        ' Mono's file dialogs start in the folder they last showed, which may be gone.
-        Main.OpenFileDialog1.InitialDirectory = Folder
-        Main.SaveFileDialog1.InitialDirectory = Folder
         Main.Show()
     End Sub
 

@@ -20,7 +20,9 @@ Public Class PrintingTests
     ''' Waits for the PDF printer to finish a PDF written after since, and returns its page count.
     ''' </summary>
     Private Shared Function PrintedPages(since As DateTime) As Integer
-        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        ' CUPS-PDF writes into the printing user's home as /etc/passwd has it, whatever HOME says.
+        Dim home = File.ReadLines("/etc/passwd").Select(Function(l) l.Split(":"c)).First(Function(u) u(0) = Environment.UserName)(5)
+        Dim folder = Path.Combine(home, "PDF")
         For i = 1 To 150
             Threading.Thread.Sleep(200)
             If Not Directory.Exists(folder) Then Continue For
