@@ -37,9 +37,7 @@ Public Class DefectListTests
     End Sub
 
     ''' <summary>
-    ''' Answers message boxes with OK and the save dialog with FileName; Save is clicked once the
-    ''' answering is over, so a message box over the dialog (Mono's about a missing last folder) is
-    ''' closed first.
+    ''' Answers message boxes with OK and the save dialog with FileName.
     ''' </summary>
     Private Shared Sub Answer(ByVal w As Form, ByVal FileName As String)
         Dim Buttons = TestUi.AllControls(w).OfType(Of Button).ToList()
