@@ -11,7 +11,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' True when a load also draws the tank and fills the edit data (LoadTank); the tank
+    ''' True when a load also draws the tank and fills the edit data (LoadTank, the start wizard); the tank
     ''' comparison loads its second tank with it False.
     ''' </summary>
     Public Shared DrawWithLoad As Boolean
@@ -236,6 +236,9 @@ Partial Public Class Form1
 
                 If DrawWithLoad Then
                     Common.CommonAtt.LoadFlag = True
+                    ' The compass, its label and its slider show the loaded tank's north.
+                    Common.CommonAtt.NorthAngle = TankData.North.Angle
+                    TrackBar19.Value = Common.CommonAtt.NorthAngle
 
                     Try
                         Dim FillG As New FillGraphicData

@@ -303,6 +303,7 @@ Public Class Save
                 ''Save the display options
                 Try
                     myfsPart = New IO.FileStream(sPath & "\Direction.dat", IO.FileMode.Create, IO.FileAccess.ReadWrite)
+                    TankData.North.Angle = CommonAtt.NorthAngle
                     bfSave.Serialize(myfsPart, TankData.North)
                     myfsPart.Close()
                 Catch

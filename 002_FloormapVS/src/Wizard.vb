@@ -135,6 +135,7 @@ Public Class Wizard
         Try
             Me.Visible = False
             Try
+                Form1.DrawWithLoad = True ' draws the tank it loads, as LoadTank does
                 Flag = FormParent.LoadProcess(True) 'Call this method to load the tank into the program.
 
                 If Flag = True Then 'Re-enable the Main form.

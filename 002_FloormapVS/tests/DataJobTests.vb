@@ -1,8 +1,9 @@
 Imports System.Runtime.Serialization.Formatters.Binary
 
 ''' <summary>
-''' The data jobs from their menus: save, load, the demo tank shipped in Demo\, replacing one plate and
-''' creating a new tank. Each test starts a fresh Form1 and answers its windows with the files given.
+''' The data jobs from their menus: save, load (also from the start wizard), the demo tank shipped in Demo\,
+''' replacing one plate and creating a new tank. Each test starts a fresh Form1 and answers its windows with
+''' the files given.
 ''' </summary>
 Public Class DataJobTests
     Implements IDisposable
@@ -55,6 +56,18 @@ Public Class DataJobTests
         End Using
     End Function
 
+    ''' <summary>The Tank View shows a drawing across its middle.</summary>
+    Private Sub AssertTankDrawn()
+        Dim view As New Drawing.Bitmap(Main.PictureBox1.Image)
+        Assert.Contains(Enumerable.Range(0, view.Width), Function(x) view.GetPixel(x, view.Height \ 2).ToArgb() <> Drawing.Color.White.ToArgb())
+    End Sub
+
+    ''' <summary>Turns the north as TrackBar19's Scroll does.</summary>
+    Private Sub SetNorth(ByVal Angle As Integer)
+        Main.TrackBar19.Value = Angle
+        Main.ChangeNorthDirection()
+    End Sub
+
     Private Sub LoadDemo(Optional ByVal Full As Boolean = False)
         Start(Full)
         Run(Sub() Main.LoadTestExampleToolStripMenuItem.PerformClick(), "", "No")
@@ -73,8 +86,22 @@ Public Class DataJobTests
         Assert.Equal({2, 3, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
         Assert.Equal(8, TankData.Tank.Annular.NoOfPlates)
         Assert.NotEmpty(TankData.Tank.Row(1).Plates(0).DefectRectangles)
-        Dim view As New Drawing.Bitmap(Main.PictureBox1.Image)
-        Assert.Contains(Enumerable.Range(0, view.Width), Function(x) view.GetPixel(x, view.Height \ 2).ToArgb() <> Drawing.Color.White.ToArgb())
+        AssertTankDrawn()
+    End Sub
+
+    <Fact>
+    Public Sub StartWizardLoadsATankFileAndDrawsIt()
+        Form1.DrawWithLoad = False ' as the program starts
+        Start()
+        Application.DoEvents()
+        Dim wizard = Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is Main)
+
+        Run(Sub() wizard.Button1.PerformClick(), Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Demo", "Demo.tkf"))
+
+        Assert.Equal("Demo", TankData.Tank.TankID)
+        Assert.Contains("Company: Demo Company", Main.Label1.Text)
+        Assert.Equal("North Direction: 0 degrees", Main.Label140.Text)
+        AssertTankDrawn()
     End Sub
 
     <Fact>
@@ -111,19 +138,38 @@ Public Class DataJobTests
         LoadDemo()
         TankData.Tank.TankID = "Round trip"
         Common.CommonAtt.importThreshold = 35
+        SetNorth(291)
         Dim plates = TankData.Tank.Row.SelectMany(Function(r) r.Plates).Select(Function(p) Bytes(p)).ToList()
         Dim annulars = Bytes(TankData.Annular_tracks)
         Save(Path.Combine(Folder, "T1.tkf"), "OK")
         TankData.Tank = New DataStruct.Tank
         TankData.Annular_tracks = New DataStruct.Outer_Annulars_track_data
         Common.CommonAtt.importThreshold = 0
+        SetNorth(180)
 
         Run(Sub() Main.LoadTankToolStripMenuItem.PerformClick(), Path.Combine(Folder, "T1", "T1.tkf"), "No")
 
         Assert.Equal("Round trip", TankData.Tank.TankID)
         Assert.Equal(35, Common.CommonAtt.importThreshold)
+        Assert.Equal({291, 291}, {Common.CommonAtt.NorthAngle, Main.TrackBar19.Value})
+        Assert.Equal("North Direction: 111 degrees", Main.Label140.Text)
         Assert.Equal(plates, TankData.Tank.Row.SelectMany(Function(r) r.Plates).Select(Function(p) Bytes(p)).ToList())
         Assert.Equal(annulars, Bytes(TankData.Annular_tracks))
+    End Sub
+
+    <Fact>
+    Public Sub AnImportedTankIsSavedWithTheNorthItShows()
+        LoadDemo(Full:=True)
+        SetNorth(291) ' the import shows the new tank at 0 degrees
+        ImportFiles.WriteVsHeader(Folder, "T-VS")
+        ImportFiles.WriteVsPlate(Folder, 1, 1, 0)
+        Run(Sub() Main.FloormapVSDataToolStripMenuItem.PerformClick(), Path.Combine(Folder, "r1p1.fm2"), "Set", "No", "OK")
+        Save(Path.Combine(Folder, "T1.tkf"), "OK")
+
+        Run(Sub() Main.LoadTankToolStripMenuItem.PerformClick(), Path.Combine(Folder, "T1", "T1.tkf"), "No")
+
+        Assert.Equal("T-VS", TankData.Tank.TankID)
+        Assert.Equal("North Direction: 0 degrees", Main.Label140.Text)
     End Sub
 
     <Fact>
