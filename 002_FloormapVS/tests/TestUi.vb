@@ -4,15 +4,6 @@
 ''' sets what it needs and closes it; the windows' titles are returned for checks.
 ''' </summary>
 Public Module TestUi
-    ''' <summary>
-    ''' Mono's file dialog starts in the desktop folder when it has no InitialDirectory and the folder it
-    ''' remembers (~/.mono) is gone, and refuses Open or Save with a box while that folder does not exist,
-    ''' as ~/Desktop on a new machine: the tests' desktop is the temp folder, which always exists.
-    ''' </summary>
-    Sub New()
-        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Path.GetTempPath())
-    End Sub
-
     Public Function Answering(ByVal answer As Action(Of Form), ByVal work As Action) As List(Of String)
         Dim seen As New List(Of String)
         Dim done As New HashSet(Of Form)
