@@ -129,16 +129,18 @@ namespace TankConverter.Floormap
         }
 
         /// <summary>
-        /// Reflection clone over public fields only; pairs fields by position, relying on source
-        /// and clone being the same type.
+        /// Reflection clone over the instance fields, starting from a memberwise copy (which holds
+        /// the base class's private fields too); pairs fields by position, relying on source and
+        /// clone being the same type.
         /// </summary>
         public object Clone()
         {
-            object theClone = Activator.CreateInstance(this.GetType());
-            FieldInfo[] newFields = theClone.GetType().GetFields();
+            object theClone = this.MemberwiseClone();
+            const BindingFlags instanceFields = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
+            FieldInfo[] newFields = theClone.GetType().GetFields(instanceFields);
             int i = 0;
 
-            foreach (FieldInfo fi in this.GetType().GetFields())
+            foreach (FieldInfo fi in this.GetType().GetFields(instanceFields))
             {
                 // Clone fields that want to be cloned.
                 if (fi.FieldType.GetInterface("ICloneable", true) != null)
@@ -151,8 +153,8 @@ namespace TankConverter.Floormap
                 {
                     newFields[i].SetValue(theClone, fi.GetValue(this));
                 }
-                // Collections are first copied by reference, so the clone's list or dictionary is
-                // the same object as the source's, and the writes below touch both.
+                // A list or dictionary copied by reference gets its own copy of the items before
+                // the writes below, so they touch the clone's only.
                 if (fi.FieldType.GetInterface("IEnumerable", true) != null)
                 {
                     IEnumerable cloneableEnumerable = (IEnumerable)fi.GetValue(this);
@@ -161,10 +163,11 @@ namespace TankConverter.Floormap
                     bool b1 = fieldType.GetInterface("IList", true) != null;
                     bool b2 = fieldType.GetInterface("IDictionary", true) != null;
                     int j = 0;
+                    if ((b1 || b2) && newFields[i].GetValue(theClone) == cloneableEnumerable)
+                        newFields[i].SetValue(theClone, Activator.CreateInstance(fieldType, cloneableEnumerable));
                     if (b1)
                     {
-                        // Assumes the list already holds at least as many items as the source,
-                        // which holds here because it is the same instance.
+                        // The clone's list holds the same items as the source's by now.
                         IList list = (IList)newFields[i].GetValue(theClone);
                         foreach (object item in cloneableEnumerable)
                         {

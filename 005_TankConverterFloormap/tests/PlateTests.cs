@@ -98,14 +98,26 @@ namespace TankConverter.Floormap.Tests
         }
 
         [Fact]
-        public void CloneGivesANewObjectOfTheSameType()
+        public void CloneKeepsValuesAndTracksAndChangingItLeavesThePlate()
         {
             var plate = NewPlate();
+            plate.Scandate = new DateTime(2020, 5, 6);
+            for (var i = 0; i < 3; i++) plate.AddTrack(new Track { Length = 100 + i });
 
-            var clone = plate.Clone();
+            var clone = (StandardPlate)plate.Clone();
+            clone.Length = 5;
+            clone.UpdateTrack(new Track { ScanNumber = 2, Length = 999 });
+            clone.AddTrack(new Track());
 
-            Assert.IsType<StandardPlate>(clone);
-            Assert.NotSame(plate, clone);
+            Assert.Equal(new[] { 5, 800, 2, 7, 7, 4 },
+                new[] { clone.Length, clone.Width, clone.Row, clone.Number, clone.Column, clone.StartCorner });
+            Assert.Equal(new[] { 15f, 25f }, new[] { clone.DatumX, clone.DatumY });
+            Assert.Equal(plate.Scandate, clone.Scandate);
+            Assert.True(clone.IsLandscape && clone.RasterFlag);
+            Assert.Equal(new[] { 100, 999, 102, 0 }, clone.GetTracks().ConvertAll(t => t.Length));
+            Assert.Equal(4, clone.GetTrack(4).ScanNumber);
+            Assert.Equal(1200, plate.Length);
+            Assert.Equal(new[] { 100, 101, 102 }, plate.GetTracks().ConvertAll(t => t.Length));
         }
 
         [Fact]
