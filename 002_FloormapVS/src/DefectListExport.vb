@@ -280,11 +280,13 @@ Public Class DefectListExport
 
         DLES.ExportFormat = [Enum].Parse(GetType(Form1.ExportType), CStr(ComboBox_DataFormat.SelectedItem))
         If DLES.ExportFormat = Form1.ExportType.Excel Then
-            ' Checks that Excel is registered before any file or thread is started.
-            If Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
+            ' Checks that Excel can be created before any file or thread is started.
+            Try
+                CreateObject("Excel.Application").Quit()
+            Catch
                 MessageBox.Show("Microsoft Excel needs to be installed to export data to Excel format.", "Excel Unavailable", MessageBoxButtons.OK)
                 Exit Sub
-            End If
+            End Try
         End If
 
         SaveFileX = New SaveFileDialog

@@ -449,12 +449,14 @@ Partial Public Class Form1
 
                 Case ExportType.Excel
 
-                    ' Checked before the save dialog, so without a registered Excel the user is
+                    ' Checked before the save dialog, so where Excel can't be created the user is
                     ' never asked for a file name.
-                    If Type.GetTypeFromProgID("Excel.Application") Is Nothing Then
+                    Try
+                        CreateObject("Excel.Application").Quit()
+                    Catch
                         MessageBox.Show("Microsoft Excel needs to be installed to export data to Excel format.", "Excel Unavailable", MessageBoxButtons.OK)
                         Exit Sub
-                    End If
+                    End Try
 
                     SaveFileDialog1.Filter = "Excel Files *.xlsx|*.xlsx"
                     If SaveFileDialog1.ShowDialog(Forms.FormParent) = Windows.Forms.DialogResult.OK Then

@@ -4,8 +4,8 @@ Imports System.Reflection
 ''' <summary>
 ''' The discontinuity list on the demo tank, plate R2P1 (two blobs, the deeper one 65 %): blobs found
 ''' by the detector and drawn (Button68, Button69), listed (Button70) and exported for one plate (CSV,
-''' JSON) and for the whole tank (Options > Discontinuity List - Export All, merged into
-''' 1_All_Tank.csv).
+''' JSON, Excel) and for the whole tank (Options > Discontinuity List - Export All, merged into
+''' 1_All_Tank.csv, or in Excel). Excel is the stand-in, whose workbook saves comma-separated text.
 ''' </summary>
 Public Class DefectListTests
     Implements IDisposable
@@ -100,6 +100,14 @@ Public Class DefectListTests
     End Sub
 
     <Fact>
+    Public Sub ExportOnePlateWritesTheListToExcel()
+        TestUi.Answering(Nothing, Sub() Click(f.Button70))
+        Dim Xlsx = IO.Path.Combine(Dir, "r2p1.xlsx")
+        TestUi.Answering(Sub(w) Answer(w, Xlsx), Sub() Click(f.Button_Export_Excel))
+        Assert.Equal(ListRows(), IO.File.ReadAllLines(Xlsx).Skip(1).Select(Function(l) l & ","))
+    End Sub
+
+    <Fact>
     Public Sub ExportAllWritesAFilePerPlateAndMergesThem()
         Dim Folder = IO.Path.Combine(Dir, "all")
         TestUi.Answering(Sub(w)
@@ -120,5 +128,29 @@ Public Class DefectListTests
         Dim Merged = IO.File.ReadAllLines(IO.Path.Combine(Folder, "1_All_Tank.csv")).Skip(1).OrderBy(Function(l) l)
         Dim Parts = IO.Directory.GetFiles(Folder, "*.csv").Where(Function(p) IO.Path.GetFileName(p) <> "1_All_Tank.csv")
         Assert.Equal(Parts.SelectMany(Function(p) IO.File.ReadAllLines(p).Skip(1)).OrderBy(Function(l) l), Merged)
+    End Sub
+
+    <Fact>
+    Public Sub ExportAllInExcelWritesAFilePerPlate()
+        Dim Folder = IO.Path.Combine(Dir, "all")
+        Dim Escaped As Exception = Nothing
+        TestUi.Answering(Sub(w)
+                             Dim Dialog = TryCast(w, DefectListExport)
+                             If Dialog Is Nothing Then Answer(w, Folder) : Return
+                             Dialog.ComboBox_DataFormat.SelectedIndex = 1
+                             Dialog.BeginInvoke(New Action(Sub()
+                                                               Try
+                                                                   Dialog.Button_OK.PerformClick()
+                                                               Catch ex As Exception
+                                                                   Escaped = ex
+                                                                   Dialog.Close()
+                                                               End Try
+                                                           End Sub))
+                         End Sub, Sub() Click(f.DiscontinuityListExportAllToolStripMenuItem))
+
+        Assert.Null(Escaped)
+        Assert.Equal(7 + 8, IO.Directory.GetFiles(Folder, "*.xlsx").Length) ' the plates and the annulars
+        f.ShowList(True)
+        Assert.Equal(ListRows(), IO.File.ReadAllLines(IO.Path.Combine(Folder, "R2P1.xlsx")).Skip(1).Select(Function(l) l & ","))
     End Sub
 End Class

@@ -1,6 +1,7 @@
 // Stand-in for Microsoft.Office.Interop.Excel, the COM interop to Excel, which cannot run here.
 // Only the members FloormapVS calls: a workbook keeps the cells written to its active sheet, and
-// SaveAs writes them to the named file as comma-separated text, row 1 first.
+// SaveAs writes them to the named file as comma-separated text, row 1 first. Application carries
+// Excel's ProgId, which Visual Basic's CreateObject on Mono finds among the program's assemblies.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -10,6 +11,7 @@ using System.Text;
 
 namespace Microsoft.Office.Interop.Excel
 {
+    [System.Runtime.InteropServices.ProgId("Excel.Application")]
     public class Application
     {
         public Application()
