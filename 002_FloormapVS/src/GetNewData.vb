@@ -270,6 +270,7 @@ Partial Public Class GetNewData
         j = 0
         sfilename = ""
         allfiles2 = IO.Directory.GetFiles(DirectoryStringWithData, "*.FM3bot")
+        Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
         FloormapVS.Form1.UpperLabel = "Importing Floormap3D bottom surface data"
         ' j starts again at 0, so Temp and FileList are resized to the bottom file count. When
         ' bottom files exist, the returned list names only them.

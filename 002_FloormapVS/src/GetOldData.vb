@@ -115,11 +115,13 @@ Module GetOldData
                 FloormapVS.Form1.ShowProgress = True
                 ' Holds the chosen file's path only until the loop below replaces it with its
                 ' folder, which every later plate path is built from.
-                DirectoryString = Diag.FileName.ToLower
+                DirectoryString = Diag.FileName
                 Dim ArIndex As Integer = 0
+                Dim allfiles2() As String = System.IO.Directory.GetFiles(Path.GetDirectoryName(DirectoryString), "*.pla")
+                Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
                 ' Lower-casing lets FileSorter split names on a lower-case "p" whatever their case
                 ' on disk.
-                For Each File In System.IO.Directory.GetFiles(Path.GetDirectoryName(DirectoryString).ToLower, "*.pla")
+                For Each File In allfiles2
                     ArIndex += 1
                     ' Both arrays grow one ahead of the write, so they always end with one unused
                     ' slot. FileSorter's loop stops before it.
@@ -127,7 +129,7 @@ Module GetOldData
                     ReDim Preserve FileList(ArIndex)
                     fileStrings(ArIndex - 1) = Path.GetFileName(File).ToLower
                     FileList(ArIndex - 1) = Path.GetFileName(File).ToLower
-                    DirectoryString = Path.GetDirectoryName(File).ToLower
+                    DirectoryString = Path.GetDirectoryName(File)
                     FloormapVS.Form1.LowerLabel = (Path.GetFileName(File).ToLower.ToString)
                 Next
                 FloormapVS.Form1.LowerLabel = "All Plates in folder Loaded"

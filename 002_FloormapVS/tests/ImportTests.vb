@@ -8,7 +8,7 @@ Imports FM3 = MilaBex.FileFormats.FMTank
 ''' </summary>
 Friend Module ImportFiles
     Function NewFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "fmimport-" & Guid.NewGuid().ToString("N"))
+        Dim folder = Path.Combine(Path.GetTempPath(), "FmImport-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Return folder
     End Function
@@ -63,7 +63,7 @@ Friend Module ImportFiles
 
     ''' <summary>
     ''' A Floormap 3D inspection as XML, Inspections\&lt;name&gt;\&lt;name&gt;.fm3insp with its plate files:
-    ''' r1p1 clean, r1p2 with a top loss of 40, r2p2 with a bottom loss of 70; no r2p1.
+    ''' r1p1 and r2p1 clean, r1p2 with a top loss of 40, r2p2 with a bottom loss of 70.
     ''' </summary>
     Function Write3DInspection(root As String) As String
         Const name = "2024-05-01-Acme-T3D"
@@ -71,7 +71,7 @@ Friend Module ImportFiles
         Directory.CreateDirectory(folder)
         Save(New FM3.Tank With {.Company = "Acme", .Client = "Oilco", .Location = "Dock 4", .TankId = "T-3D", .InspectionDate = New Date(2024, 5, 1),
             .EquipmentSerial = "FM3-1", .Operator = "J Smith", .AnnularWidth = 700, .Diameter = 9000}, Path.Combine(folder, name & ".fm3insp"))
-        For Each p In {(1, 1, 0, 0), (1, 2, 40, 0), (2, 2, 0, 70)}
+        For Each p In {(1, 1, 0, 0), (1, 2, 40, 0), (2, 1, 0, 0), (2, 2, 0, 70)}
             Dim plate As New FM3.RectangularPlate With {.Row = p.Item1, .Number = p.Item2, .Length = 1000, .Width = 600}
             For t = 1 To 2
                 Dim floats As New List(Of Single)
@@ -251,12 +251,14 @@ Public Class ImportTests
     Public Sub Floormap2000DataImportsPlaFilesWithTheirNotScannedAreas()
         WritePla(folder, 1, 1, 0)
         WritePla(folder, 1, 2, 55)
+        WritePla(folder, 2, 1, 0)
         File.WriteAllLines(Path.Combine(folder, "r1p1.not"), {"track" & vbTab & "start" & vbTab & "end", "1" & vbTab & "0" & vbTab & "300"})
 
         Run(f.Floormap2000DataToolStripMenuItem, Path.Combine(folder, "r1p1.pla"))
 
         Assert.True(Common.CommonAtt.LoadFlag)
         Assert.Equal("T-2000", TankData.Tank.TankID)
+        Assert.Equal({2, 1}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
         Dim defect = Plate(1, 2).Track(1).DefectArr(1)
         Assert.Equal({55, 400, 6}, {defect.Loss, defect.Distance, defect.Channel})
         Assert.Equal(300, Plate(1, 1).Track(0).NotsArr(0).Ends)
@@ -317,12 +319,13 @@ Public Class ImportTests
 
     <Fact>
     Public Sub RecoverReadsTheLastConversionWithoutAskingForAFile()
-        Export3D("r1p1", "r1p2", "r2p2")
+        Export3D("r1p1", "r1p2", "r2p1", "r2p2")
 
         Dim seen = Run(f.RecoverImportedFloormap3DDataToolStripMenuItem, Nothing)
 
         Assert.DoesNotContain("Open", seen)
         Assert.Equal("T-3D", TankData.Tank.TankID)
+        Assert.Equal({2, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
         Assert.Equal(70, Plate(2, 2).Track(0).DefectArr(0).Loss)
     End Sub
 End Class
