@@ -560,6 +560,7 @@ Partial Public Class Form1
             End Try
             SetNorthIndicatorText()
             LoadFlag = True
+            DrawThumbnail()
             HideLogo()
 
             Application.DoEvents()

@@ -448,6 +448,8 @@ Partial Public Class Form1
 
 
     Private Sub MenuItem34_Click(sender As Object, e As EventArgs) Handles MenuItem34.Click, CreateNewTankToolStripMenuItem.Click
+        ' Mono's File drop-down holds the pointer until this returns; the generator's window needs it.
+        FileToolStripMenuItem.DropDown.Capture = False
         CreateNewTank()
     End Sub
 

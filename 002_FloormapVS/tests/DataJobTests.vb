@@ -234,26 +234,36 @@ Public Class DataJobTests
     End Sub
 
     ''' <summary>
-    ''' Runs Create New Tank from the test's folder, which holds TankFileGenerator\. The generator is a
-    ''' program of its own: its window gets Key from outside (Return creates, Escape cancels).
+    ''' Runs Create New Tank from the test's folder, which holds TankFileGenerator\, with the mouse as a user
+    ''' does: File, its first item, then in the generator (a program of its own) the button on its bottom row
+    ''' at X from its left ("48" Create, "WIDTH-174" Cancel). A window that ignored the click is killed after
+    ''' 3 s and the clicks end with code 1.
     ''' </summary>
-    Private Sub CreateNewTank(ByVal Key As String)
+    Private Sub CreateNewTank(ByVal X As String)
         Dim here = Environment.CurrentDirectory
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
-        Dim press = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ""Create a new tank"" windowfocus --sync key " & Key) With {.UseShellExecute = False})
+        Main.Location = Drawing.Point.Empty
+        Dim file = Main.FileToolStripMenuItem.Bounds
+        Dim at = Main.MenuStrip1.PointToScreen(New Drawing.Point(file.X + 10, file.Bottom + 12))
+        Dim clicks = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove " & at.X & " " & at.Y - file.Height & " click 1 sleep 1 mousemove " & at.X & " " & at.Y & " click 1 && eval $(xdotool search --sync --name 'Create a new tank' getwindowgeometry --shell) && xdotool mousemove --window $WINDOW $((" & X & ")) $((HEIGHT-23)) click 1 sleep 3 && ! xdotool search --name 'Create a new tank' windowkill""") With {.UseShellExecute = False})
         Try
-            Run(Sub() Main.CreateNewTankToolStripMenuItem.PerformClick(), "", "OK")
+            Run(Sub()
+                    While Not clicks.WaitForExit(20)
+                        Application.DoEvents()
+                    End While
+                End Sub, "", "OK")
         Finally
             Environment.CurrentDirectory = here
-            If Not press.HasExited Then press.Kill()
+            If Not clicks.HasExited Then clicks.Kill()
         End Try
+        Assert.Equal(0, clicks.ExitCode)
     End Sub
 
     <Fact>
     Public Sub CreateNewTankImportsTheTankTheGeneratorWrites()
         Start(Full:=True)
 
-        CreateNewTank("Return")
+        CreateNewTank("48")
 
         Assert.Equal("New tank", TankData.Tank.TankID)
         Assert.Equal({3, 3}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
@@ -263,7 +273,7 @@ Public Class DataJobTests
     Public Sub CreateNewTankImportsNothingWhenTheGeneratorIsCancelled()
         LoadDemo(Full:=True)
 
-        CreateNewTank("Escape")
+        CreateNewTank("WIDTH-174")
 
         Assert.Equal("Demo", TankData.Tank.TankID)
     End Sub

@@ -163,6 +163,8 @@ Public Class ViewEditTests
     <Fact>
     Public Sub ZoomBoxClickScrollsTheViewAndResetViewReturns()
         LoadDemo()
+        ' The load draws the demo's thumbnail, which the click redraws the view box from.
+        Assert.NotNull(f.PictureBox2.Image)
         Slide(TrackBar1(), 25)
         Raise(f.PictureBox2, "OnMouseUp", Mouse(20, 20))
         Assert.True(Common.CommonAtt.ScrollOffsetX > 0 AndAlso Common.CommonAtt.ScrollOffsetY > 0)
