@@ -237,7 +237,7 @@ Public Class DataJobTests
     ''' Runs Create New Tank from the test's folder, which holds TankFileGenerator\, with the mouse as a user
     ''' does: File, its first item, then in the generator (a program of its own) the button on its bottom row
     ''' at X from its left ("48" Create, "WIDTH-174" Cancel). A window that ignored the click is killed after
-    ''' 3 s and the clicks end with code 1.
+    ''' 3 s and the clicks end with code 1 (as when no window came within 30 s).
     ''' </summary>
     Private Sub CreateNewTank(ByVal X As String)
         Dim here = Environment.CurrentDirectory
@@ -245,7 +245,7 @@ Public Class DataJobTests
         Main.Location = Drawing.Point.Empty
         Dim file = Main.FileToolStripMenuItem.Bounds
         Dim at = Main.MenuStrip1.PointToScreen(New Drawing.Point(file.X + 10, file.Bottom + 12))
-        Dim clicks = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove " & at.X & " " & at.Y - file.Height & " click 1 sleep 1 mousemove " & at.X & " " & at.Y & " click 1 && eval $(xdotool search --sync --name 'Create a new tank' getwindowgeometry --shell) && xdotool mousemove --window $WINDOW $((" & X & ")) $((HEIGHT-23)) click 1 sleep 3 && ! xdotool search --name 'Create a new tank' windowkill""") With {.UseShellExecute = False})
+        Dim clicks = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove " & at.X & " " & at.Y - file.Height & " click 1 sleep 1 mousemove " & at.X & " " & at.Y & " click 1 && eval $(timeout 30 xdotool search --sync --name 'Create a new tank' getwindowgeometry --shell) && xdotool mousemove --window $WINDOW $((" & X & ")) $((HEIGHT-23)) click 1 sleep 3 && ! xdotool search --name 'Create a new tank' windowkill""") With {.UseShellExecute = False})
         Try
             Run(Sub()
                     While Not clicks.WaitForExit(20)
