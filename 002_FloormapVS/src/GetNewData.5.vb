@@ -655,7 +655,6 @@ Partial Public Class GetNewData
                         ' There is no filter mode here: the block value is always the highest
                         ' reading left after the isolated-defect check.
                         For InnerColumn As Integer = Defect_Ch10 To ColumnLoop + Defect_Ch10 - 1
-                            MaxTemp = CInt(TrackData(InnerColumn)(ChannelLoop))
                             Loop_y += 1
                             MaxTemp = Single_defect_check(TemporaryTDcount, Column_Readings, InnerColumn, ChannelLoop, fifteen_mm_defects_removed)
                             If MaxTemp > TemporaryMaxTemp Then

@@ -236,16 +236,16 @@ Public Class DataJobTests
     ''' <summary>
     ''' Runs Create New Tank from the test's folder, which holds TankFileGenerator\, with the mouse as a user
     ''' does: File, its first item, then in the generator (a program of its own) the button on its bottom row
-    ''' at X from its left ("48" Create, "WIDTH-174" Cancel). A window that ignored the click is killed after
+    ''' at X from its left ("48" Create, "WIDTH-174" Cancel), after the xdotool Keys typed over it. A window that ignored the click is killed after
     ''' 3 s and the clicks end with code 1 (as when no window came within 30 s).
     ''' </summary>
-    Private Sub CreateNewTank(ByVal X As String)
+    Private Sub CreateNewTank(ByVal X As String, Optional ByVal Keys As String = "")
         Dim here = Environment.CurrentDirectory
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Main.Location = Drawing.Point.Empty
         Dim file = Main.FileToolStripMenuItem.Bounds
         Dim at = Main.MenuStrip1.PointToScreen(New Drawing.Point(file.X + 10, file.Bottom + 12))
-        Dim clicks = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove " & at.X & " " & at.Y - file.Height & " click 1 sleep 1 mousemove " & at.X & " " & at.Y & " click 1 && eval $(timeout 30 xdotool search --sync --name 'Create a new tank' getwindowgeometry --shell) && xdotool mousemove --window $WINDOW $((" & X & ")) $((HEIGHT-23)) click 1 sleep 3 && ! xdotool search --name 'Create a new tank' windowkill""") With {.UseShellExecute = False})
+        Dim clicks = Process.Start(New ProcessStartInfo("sh", "-c ""xdotool mousemove " & at.X & " " & at.Y - file.Height & " click 1 sleep 1 mousemove " & at.X & " " & at.Y & " click 1 && eval $(timeout 30 xdotool search --sync --name 'Create a new tank' getwindowgeometry --shell) && xdotool mousemove --window $WINDOW $((" & X & ")) $((HEIGHT-23)) " & Keys & " click 1 sleep 3 && ! xdotool search --name 'Create a new tank' windowkill""") With {.UseShellExecute = False})
         Try
             Run(Sub()
                     While Not clicks.WaitForExit(20)
@@ -263,10 +263,13 @@ Public Class DataJobTests
     Public Sub CreateNewTankImportsTheTankTheGeneratorWrites()
         Start(Full:=True)
 
-        CreateNewTank("48")
+        ' Annular plates (the tenth field after the Tank ID): 8.
+        CreateNewTank("48", "key " & String.Join(" ", Enumerable.Repeat("Tab", 10)) & " End BackSpace 8")
 
         Assert.Equal("New tank", TankData.Tank.TankID)
         Assert.Equal({3, 3}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
+        ' Its annulars start from a corner the views draw: 2 (bottom left) or 3 (bottom right).
+        Assert.Contains(TankData.Annular_tracks.Annular(0).StartCorner, {2, 3})
     End Sub
 
     <Fact>

@@ -63,7 +63,8 @@ Friend Module ImportFiles
 
     ''' <summary>
     ''' A Floormap 3D inspection as XML, Inspections\&lt;name&gt;\&lt;name&gt;.fm3insp with its plate files:
-    ''' r1p1 and r2p1 clean, r1p2 with a top loss of 40, r2p2 with a bottom loss of 70.
+    ''' r1p1 and r2p1 clean, r1p2 with a top loss of 40, r2p2 with a bottom loss of 70; annular A1 with both,
+    ''' its reference left as it is.
     ''' </summary>
     Function Write3DInspection(root As String) As String
         Const name = "2024-05-01-Acme-T3D"
@@ -71,8 +72,9 @@ Friend Module ImportFiles
         Directory.CreateDirectory(folder)
         Save(New FM3.Tank With {.Company = "Acme", .Client = "Oilco", .Location = "Dock 4", .TankId = "T-3D", .InspectionDate = New Date(2024, 5, 1),
             .EquipmentSerial = "FM3-1", .Operator = "J Smith", .AnnularWidth = 700, .Diameter = 9000}, Path.Combine(folder, name & ".fm3insp"))
-        For Each p In {(1, 1, 0, 0), (1, 2, 40, 0), (2, 1, 0, 0), (2, 2, 0, 70)}
-            Dim plate As New FM3.RectangularPlate With {.Row = p.Item1, .Number = p.Item2, .Length = 1000, .Width = 600}
+        For Each p In {(1, 1, 0, 0), (1, 2, 40, 0), (2, 1, 0, 0), (2, 2, 0, 70), (0, 1, 40, 70)}
+            Dim plate As FM3.Plate = If(p.Item1 = 0, New FM3.AnnularPlate With {.Number = 1, .Length = 1000, .Width = 600, .Radius = 4500, .Height = 600},
+                New FM3.RectangularPlate With {.Row = p.Item1, .Number = p.Item2, .Length = 1000, .Width = 600})
             For t = 1 To 2
                 Dim floats As New List(Of Single)
                 For d = 0 To 1000 Step 10
@@ -84,9 +86,9 @@ Friend Module ImportFiles
                 plate.Tracks.Add(New FM3.Track With {.Number = t, .Start = New Drawing.Point(0, y), .Finish = New Drawing.Point(1000, y),
                     .Data = Convert.ToBase64String(floats.SelectMany(AddressOf BitConverter.GetBytes).ToArray())})
             Next
-            Dim plateName = "R" & p.Item1 & "-P" & p.Item2
+            Dim plateName = If(p.Item1 = 0, "A1", "R" & p.Item1 & "-P" & p.Item2)
             Directory.CreateDirectory(Path.Combine(folder, "Plates", plateName))
-            Save(plate, Path.Combine(folder, "Plates", plateName, plateName & ".fm3rectangular"))
+            Save(plate, Path.Combine(folder, "Plates", plateName, plateName & If(p.Item1 = 0, ".fm3annular", ".fm3rectangular")))
         Next
         Return Path.Combine(folder, name & ".fm3insp")
     End Function
@@ -290,7 +292,7 @@ Public Class ImportTests
 
     <Fact>
     Public Sub Floormap3DDataImportsBothSurfacesOfTheConvertedInspection()
-        Export3D("r1p1", "r1p2", "r2p2")
+        Export3D("r1p1", "r1p2", "r2p2", "A1")
 
         Dim seen = Run(f.Floormap3DDataToolStripMenuItem, converted.Inspection)
 
@@ -303,6 +305,10 @@ Public Class ImportTests
         Assert.Equal({70, 0}, {bottom.Loss, bottom.TopOrBottom})
         Assert.Equal("-=-NOT_AVAILABLE_PLATE-=-", Plate(2, 1).Operator)
         Assert.Contains("r2p1 not found", logs.Single())
+        ' The annular's tracks and its discontinuities of both surfaces are drawn on the Tank View.
+        Dim annular = GraphicsData.DrawData.Annular_data(0).TrackArr(0)
+        Assert.True(annular.Rect.Width > 0)
+        Assert.Equal({40, 70}, annular.TrackDefect.Where(Function(d) d.Rect.Width > 0).Select(Function(d) d.Loss).Distinct().OrderBy(Function(l) l))
     End Sub
 
     <Fact>

@@ -231,7 +231,7 @@ public class ExporterTests : IClassFixture<Inspection>
 
         Assert.Equal("NUMBER", Import.Word(lines, 0, 0).ToUpper());
         // Number, length, width, radius, height, theta, start corner, tracks.
-        Assert.Equal(new[] { "1", "3000", "750", "15000", "700", "22.5", "1", "2" }, Enumerable.Range(0, 8).Select(i => Import.Word(lines, i, 1)));
+        Assert.Equal(new[] { "1", "3000", "750", "15000", "700", "22.5", "2", "2" }, Enumerable.Range(0, 8).Select(i => Import.Word(lines, i, 1)));
         // Line 24 carries the data width and its offset.
         Assert.Equal(new[] { "250", "25" }, new[] { Import.Word(lines, 24, 2), Import.Word(lines, 24, 4) });
     }

@@ -128,14 +128,14 @@ namespace TankFileGenerator
             }
 
             // SplitData_annular_tracks and FillAnnularData: number 0, length 1 (along the shell), width 2, radius 3,
-            // height 4, theta 5 (the plate's start angle), start corner 6, tracks 7.
+            // height 4, theta 5 (the plate's start angle), start corner 6 (2: bottom left, as FloormapVS draws it), tracks 7.
             for (var n = 1; n <= Annulars; n++)
             {
                 var length = (int) Math.Round(Math.PI * Diameter / Annulars);
                 var lines = new List<string>
                 {
                     "Number:" + n, "Length:" + length, "Width:" + AnnularWidth, "Radius:" + Diameter / 2, "Height:" + AnnularWidth,
-                    "Theta:" + (360.0 * (n - 1) / Annulars).ToString(CultureInfo.InvariantCulture), "StartCorner:1",
+                    "Theta:" + (360.0 * (n - 1) / Annulars).ToString(CultureInfo.InvariantCulture), "StartCorner:2",
                     "Tracks:" + Tracks(AnnularWidth), "Surface:Both"
                 };
                 AddTracks(lines, length, AnnularWidth);

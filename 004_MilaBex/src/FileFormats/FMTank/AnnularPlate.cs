@@ -49,7 +49,8 @@ namespace MilaBex.FileFormats.FMTank
                 "Radius:" + Radius,
                 "Height:" + Height,
                 "Theta:" + Theta.ToString(CultureInfo.InvariantCulture),
-                "StartCorner:" + (int) Reference,
+                // FloormapVS draws an annular from its bottom left (2) or bottom right (3) corner.
+                "StartCorner:" + (Reference == PlateReference.TopRight || Reference == PlateReference.BottomRight ? 3 : 2),
                 "Tracks:" + (tracks + transverseTracks),
                 "Surface:" + surface
             };

@@ -15,7 +15,7 @@ namespace MilaBex.FileFormats.FMTank
     {
         /// <summary>
         /// The plate corner the scan distances are measured from. The numbers are the datum codes
-        /// the exported plate files carry (1 top left, 2 top right, 3 bottom right, 4 bottom left).
+        /// the exported rectangular plate files carry (1 top left, 2 top right, 3 bottom right, 4 bottom left).
         /// </summary>
         public enum PlateReference
         {
