@@ -296,6 +296,21 @@ Public Class ViewEditTests
     End Sub
 
     <Fact>
+    Public Sub ApplyDiscontinuityOnAnAnnularDrawsItOnThePlateAndTheRing()
+        OpenEditData()
+        f.RadioButton20.Checked = True
+        f.ComboBox9.SelectedIndex = 1
+        f.TextBox9.Text = "3000" : f.TextBox10.Text = "350" : f.TextBox8.Text = "60"
+        Click(f.Button29)
+        ' Drawn within its track on the annular's plate view, then on the ring of the Tank View.
+        Dim track = SinglePlateStruct.PlateCoor.Track.Single(Function(t) t.Defects IsNot Nothing AndAlso t.Defects.Any(Function(d) d.Loss = 60))
+        Dim drawn = track.Defects.Single(Function(d) d.Loss = 60).Rect
+        Assert.True(drawn.Width > 0 AndAlso track.Rect.Contains(drawn.X, drawn.Y))
+        f.TabControl1.SelectTab("Tank_View")
+        Assert.Contains(GraphicsData.DrawData.Annular_data(1).TrackArr.SelectMany(Function(t) t.TrackDefect), Function(d) d.Loss = 60 AndAlso d.Rect.Width > 0)
+    End Sub
+
+    <Fact>
     Public Sub EditDiscontinuityChangesTheLossOfTheOneUnderTheMouse()
         OpenEditData()
         Dim ep = SinglePlateStruct.EditPlate
