@@ -270,6 +270,8 @@ Public Class DataJobTests
         Assert.Equal({3, 3}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
         ' Its annulars start from a corner the views draw: 2 (bottom left) or 3 (bottom right).
         Assert.Contains(TankData.Annular_tracks.Annular(0).StartCorner, {2, 3})
+        ' Its tracks run the plate's length, so the views draw them.
+        Assert.Equal(TankData.Annular_tracks.Annular(0).platelength, TankData.Annular_tracks.Annular(0).Annular_track(0).Length)
     End Sub
 
     <Fact>

@@ -1,6 +1,6 @@
 // Stand-in for the tank layout and file writer of TankFileGenerator.exe, the separate program FloormapVS runs to
 // create a new tank. Writes, as FloormapVS's GetNewData reads them: a .ivs tank header, per plate r<row>p<plate>.fm2
-// and per annular plate A<n>.fma, each plate empty (tracks without readings, so no defects).
+// and per annular plate A<n>.fma, each plate empty (tracks of zero readings along the plate, so no defects).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -15,6 +15,11 @@ namespace TankFileGenerator
         /// Width in mm one VS2 track covers (FillTankData's track width); plates get one track per strip.
         /// </summary>
         public const int TrackPitch = 250;
+
+        /// <summary>
+        /// Distance in mm between a track's readings.
+        /// </summary>
+        public const int ReadingPitch = 10;
 
         /// <summary>
         /// Option name, label on the form and default value, in the order the form shows them.
@@ -151,21 +156,26 @@ namespace TankFileGenerator
         /// <summary>
         /// One block per track along the length, as GetTrackData reads it: "Current Track : n", 15 lines read by
         /// position (X1, Y1, X2, Y2 at 1 to 4, transverse and from-datum flags at 13 and 14, data width at 15, which
-        /// is also the plate header's line 29 and the annular header's line 24), no reading rows, the end line and
-        /// the marker.
+        /// is also the plate header's line 29 and the annular header's line 24), reading rows "distance 0 0 ch1..ch16"
+        /// of zero loss every ReadingPitch mm from 0 to the track's end (the last distance is its length; a step over
+        /// 15 mm would be a discontinuity), the end line and the marker.
         /// </summary>
         private static void AddTracks(List<string> lines, int length, int width)
         {
             for (var t = 0; t < Tracks(width); t++)
             {
                 var y = Math.Max(0, Math.Min(t * TrackPitch, width - TrackPitch));
+                var readings = (length + ReadingPitch - 1) / ReadingPitch + 1;
                 lines.AddRange(new[]
                 {
                     "Current Track : " + (t + 1), "X1 : 0", "Y1 : " + y, "X2 : " + length, "Y2 : " + y,
-                    "Surface : Both", "Readings : 0", "Sensors : 16", "StartDistance : 0", "EndDistance : " + length,
+                    "Surface : Both", "Readings : " + readings, "Sensors : 16", "StartDistance : 0", "EndDistance : " + length,
                     "ScanWidth : 250", "TrackWidth : 300", "Direction : Forward", "Transverse: False", "FromDatum: True",
-                    "DataWidth: W:250:O:25", "End Track : " + (t + 1), "************ TrackData ************"
+                    "DataWidth: W:250:O:25"
                 });
+                for (var r = 0; r < readings; r++)
+                    lines.Add(Math.Min(r * ReadingPitch, length) + " 0 0" + string.Concat(Enumerable.Repeat(" 000", 16)));
+                lines.AddRange(new[] { "End Track : " + (t + 1), "************ TrackData ************" });
             }
         }
     }
