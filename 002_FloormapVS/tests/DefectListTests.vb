@@ -107,19 +107,33 @@ Public Class DefectListTests
         Assert.Equal(ListRows(), IO.File.ReadAllLines(Xlsx).Skip(1).Select(Function(l) l & ","))
     End Sub
 
+    ''' <summary>
+    ''' Options > Discontinuity List - Export All into Folder in the dialog's Format (0 CSV, 1 Excel); returns
+    ''' the exception that escaped its OK, if any (the dialog is then closed).
+    ''' </summary>
+    Private Function ExportAll(ByVal Folder As String, ByVal Format As Integer, Optional ByVal SingleCsv As Boolean = False) As Exception
+        Dim Escaped As Exception = Nothing
+        TestUi.Answering(Sub(w)
+                             Dim Dialog = TryCast(w, DefectListExport)
+                             If Dialog Is Nothing Then Answer(w, Folder) : Return
+                             Dialog.ComboBox_DataFormat.SelectedIndex = Format
+                             If SingleCsv Then Dialog.CheckBox_ExportAllDefectsToSingleCSVFile.Checked = True
+                             Dialog.BeginInvoke(New Action(Sub()
+                                                               Try
+                                                                   Dialog.Button_OK.PerformClick()
+                                                               Catch ex As Exception
+                                                                   Escaped = ex
+                                                                   Dialog.Close()
+                                                               End Try
+                                                           End Sub))
+                         End Sub, Sub() Click(f.DiscontinuityListExportAllToolStripMenuItem))
+        Return Escaped
+    End Function
+
     <Fact>
     Public Sub ExportAllWritesAFilePerPlateAndMergesThem()
         Dim Folder = IO.Path.Combine(Dir, "all")
-        TestUi.Answering(Sub(w)
-                             Dim Dialog = TryCast(w, DefectListExport)
-                             If Dialog Is Nothing Then
-                                 Answer(w, Folder)
-                             Else
-                                 Dialog.ComboBox_DataFormat.SelectedIndex = 0
-                                 Dialog.CheckBox_ExportAllDefectsToSingleCSVFile.Checked = True
-                                 Dialog.BeginInvoke(New Action(Sub() Dialog.Button_OK.PerformClick()))
-                             End If
-                         End Sub, Sub() Click(f.DiscontinuityListExportAllToolStripMenuItem))
+        ExportAll(Folder, 0, SingleCsv:=True)
 
         Dim PlateFiles = {"R1P1", "R1P2", "R2P1", "R2P2", "R2P3", "R3P1", "R3P2"}.Select(Function(n) IO.Path.Combine(Folder, n & ".csv")).ToList()
         Assert.All(PlateFiles, Sub(p) Assert.True(IO.File.Exists(p), p))
@@ -133,22 +147,7 @@ Public Class DefectListTests
     <Fact>
     Public Sub ExportAllInExcelWritesAFilePerPlate()
         Dim Folder = IO.Path.Combine(Dir, "all")
-        Dim Escaped As Exception = Nothing
-        TestUi.Answering(Sub(w)
-                             Dim Dialog = TryCast(w, DefectListExport)
-                             If Dialog Is Nothing Then Answer(w, Folder) : Return
-                             Dialog.ComboBox_DataFormat.SelectedIndex = 1
-                             Dialog.BeginInvoke(New Action(Sub()
-                                                               Try
-                                                                   Dialog.Button_OK.PerformClick()
-                                                               Catch ex As Exception
-                                                                   Escaped = ex
-                                                                   Dialog.Close()
-                                                               End Try
-                                                           End Sub))
-                         End Sub, Sub() Click(f.DiscontinuityListExportAllToolStripMenuItem))
-
-        Assert.Null(Escaped)
+        Assert.Null(ExportAll(Folder, 1))
         Assert.Equal(7 + 8, IO.Directory.GetFiles(Folder, "*.xlsx").Length) ' the plates and the annulars
         f.ShowList(True)
         Assert.Equal(ListRows(), IO.File.ReadAllLines(IO.Path.Combine(Folder, "R2P1.xlsx")).Skip(1).Select(Function(l) l & ","))
