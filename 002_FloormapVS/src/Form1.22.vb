@@ -234,7 +234,7 @@ Partial Public Class Form1
                     NewMPI.StartPosition = FormStartPosition.CenterParent
                     NewMPI.TextBox1.Text = StartAng
                     NewMPI.TextBox2.Text = EndAng
-                    NewMPI.Label3.Text = NewMPI.CalculateDistance_String(m)
+                    NewMPI.Label3.Text = NewMPI.CalculateDistance_String(Math.Abs(m - StartAng))
                     NewMPI.ShowDialog(FormParent)
 
                     ' Order matters. A 12 px white ring over the preview area is drawn first, then

@@ -507,6 +507,7 @@ Partial Public Class Form1
             TrackBar1.Value = PlateZoomDefault
             ZoomFactor = PlateZoomDefault / 10
             NorthAngle = 180
+            TrackBar19.Value = NorthAngle
             Me.Cursor = Cursors.WaitCursor
             ThreadExecuting = True
             TabControl1.SelectTab("Tank_View")

@@ -31,7 +31,7 @@ Public Class Load
         Try
             CommonAtt.Success = LoadTKF(Path.GetDirectoryName(GetType(Load).Assembly.Location) & "\Demo\Demo.tkf")
             If CommonAtt.Success Then
-                ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes
+                ' Lays the plates out on the Tank View, shows the tank's profile and fills the annular boxes and slider
                 ' ChangeAnnular reads, as LoadProcess and LoadThread do after LoadTNKData; LoadTestExample
                 ' then draws it. Done on the form's thread, which pumps messages while it waits.
                 FormParent.Invoke(New MethodInvoker(
@@ -43,6 +43,7 @@ Public Class Load
                         FormParent.TextBox2.Text = FormParent.Measure_Display(TankData.Tank.Annular.Width)
                         FormParent.TextBox3.Text = FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter)
                         FormParent.RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
+                        FormParent.TrackBar6.Value = TankData.Tank.Annular.AngleOffset
                     End Sub))
             End If
         Catch ex As Exception

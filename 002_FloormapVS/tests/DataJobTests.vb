@@ -80,7 +80,15 @@ Public Class DataJobTests
     <Fact>
     Public Sub LoadDemoTankShowsTheDemoShippedBesideTheProgram()
         LoadDemo()
+        Dim angle = TankData.Tank.Annular.AngleOffset
+        Main.TrackBar6.Value = angle + 20
+        SetNorth(291)
 
+        Run(Sub() Main.LoadTestExampleToolStripMenuItem.PerformClick(), "", "No")
+
+        Assert.Equal({angle, angle}, {TankData.Tank.Annular.AngleOffset, Main.TrackBar6.Value})
+        Assert.Equal(180, Main.TrackBar19.Value)
+        Assert.Equal("North Direction: 0 degrees", Main.Label140.Text)
         Assert.True(Common.CommonAtt.Success)
         Assert.Equal("Demo", TankData.Tank.TankID)
         Assert.Equal({2, 3, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))

@@ -560,13 +560,16 @@ Public Class ViewEditTests
         Dim ox = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + Vacuum.CentreX - f.PictureBox11.Left
         Dim oy = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + Vacuum.CentreY - f.PictureBox11.Top
         Dim rad = TankData.Tank.Annular.InnerDiameter * Vacuum.Scale / 2 + 12
+        Dim shown As String = Nothing
         TestUi.Answering(Sub(w)
+                             shown = CType(w, MPIForm).Label3.Text
                              CType(w, MPIForm).TextBox3.Text = "MPI ok"
                              CType(w, MPIForm).Button1.PerformClick()
                          End Sub, Sub() Drag(f.PictureBox11, ox + rad, oy, ox, oy + rad))
         Dim mpi = TankData.Tank.Annular.MPI.Last()
         Assert.Equal({90.0, 180.0, 90.0}, {mpi.StartAngle, mpi.EndAngle, mpi.SweepAngle})
         Assert.Equal("MPI ok", mpi.Comment)
+        Assert.Equal(New MPIForm().CalculateDistance_String(90), shown)
     End Sub
 
     ' ---------------------------------------------------------------- Patch plates
