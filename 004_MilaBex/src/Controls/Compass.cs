@@ -47,6 +47,9 @@ namespace MilaBex.Controls
 				{
 					this._direction = 0;
 				}
+				base.Text = this._direction.ToString();
+				this.MakeBackground();
+				base.Invalidate();
 			}
 		}
 
@@ -113,9 +116,21 @@ namespace MilaBex.Controls
 		{
 			// The dial takes 90% of the shorter side, so 200×150 gives 135 px.
 			this.diameter = (int)(0.9 * (double)Math.Min(base.Size.Width, base.Size.Height));
+			if (base.Size.Width <= 0 || base.Size.Height <= 0)
+			{
+				return;
+			}
 			Bitmap result = new Bitmap(base.Size.Width, base.Size.Height);
-			this.DrawCompass(Graphics.FromImage(result), new Point(base.Size.Width / 2, base.Size.Height / 2), this.diameter);
+			using (Graphics g = Graphics.FromImage(result))
+			{
+				this.DrawCompass(g, new Point(base.Size.Width / 2, base.Size.Height / 2), this.diameter);
+			}
+			Image old = base.BackgroundImage;
 			base.BackgroundImage = result;
+			if (old != null)
+			{
+				old.Dispose();
+			}
 		}
 
 		protected override void OnMouseMove(MouseEventArgs e)
