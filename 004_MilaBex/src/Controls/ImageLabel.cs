@@ -9,7 +9,7 @@ namespace MilaBex.Controls {
     /// </summary>
     public class ImageLabel : Label {
         private StringFormat stringFormat = new StringFormat();
-        private int gap;
+        private int gap = 5;
         /// <summary>
         /// 文字とイメージの間隔
         /// </summary>
