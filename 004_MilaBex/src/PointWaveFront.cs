@@ -39,8 +39,8 @@ namespace MilaBex
 
             if (after.Count() > 0)
             {
-                // The right edge takes its L from the nearest point at or after it.
-                pointR.L = after.First().L;
+                // The right edge takes its R from the nearest point at or after it.
+                pointR.R = after.First().L;
             }
 
             points.Add(pointL);

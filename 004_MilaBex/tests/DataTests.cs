@@ -79,6 +79,7 @@ namespace MilaBex.Tests
             Assert.Equal(0, front.Min(0, 40));
             PointF[] path = front.GetPath(0, 40).PathPoints;
             Assert.Equal(new[] { 0f, 10f, 10f, 15f, 15f, 20f, 20f, 30f, 30f, 40f }, Array.ConvertAll(path, p => p.X));
+            Assert.Equal(new[] { 0f, 0f, 5f, 5f, 8f, 8f, 5f, 5f, 0f, 0f }, Array.ConvertAll(path, p => p.Y));
         }
 
         [Fact]
