@@ -56,7 +56,10 @@ namespace MilaBex.Tests
             var input = new double[80, 256];
             for (int y = 20; y < 40; y++)
                 for (int x = 128 + 20; x < 128 + 40; x++)
+                {
                     input[y, x] = 200;
+                    input[y, x + 64] = 50;   // in band 3, below the threshold of 72
+                }
             var data = new Dictionary<string, double[,]> { ["filtered"] = input };
 
             CalibratedThresholding().ApplyFilter(ref data, 4);
@@ -66,6 +69,7 @@ namespace MilaBex.Tests
             Assert.Equal(255, shapes[20, 128 + 20]);   // its corner
             Assert.Equal(0, shapes[70, 128 + 5]);      // far from it
             Assert.Equal(0, shapes[70, 192 + 30]);     // band 3 is blank
+            Assert.Equal(0, shapes[30, 192 + 30]);     // its dim square too
             Assert.Equal(200, input[30, 128 + 30]);    // the input is left alone
         }
 

@@ -111,9 +111,8 @@ namespace MilaBex.SignalProcessing
                 Bitmap grayImage = grayscaleFilter.Apply(image);
 
                 Threshold tfilter = new Threshold(thresholds[batch]);
-                // Apply returns a new bitmap that is discarded here, so grayImage itself is not
-                // thresholded.
-                tfilter.Apply(grayImage);
+                // Apply returns a new bitmap, which replaces grayImage for the later steps.
+                grayImage = tfilter.Apply(grayImage);
 
                 WatershedGrayscale watershedFilter = new WatershedGrayscale();
                 watershedFilter.NumberOfNeighbours = 4;
