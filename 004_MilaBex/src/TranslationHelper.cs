@@ -86,6 +86,8 @@ namespace MilaBex
                 }
                 catch (TimeoutException)
                 {
+                    _pipeClient.Dispose();
+                    _pipeClient = null;
                     MessageBox.Show("Translator timeout");
                     return;
                 }
@@ -193,11 +195,12 @@ namespace MilaBex
 
             // me.Location is tested against the form's screen bounds, then converted to client
             // coordinates for the child search.
-            if (Form.ActiveForm.Bounds.Contains(me.Location))
+            Form activeForm = Form.ActiveForm;
+            if (activeForm != null && activeForm.Bounds.Contains(me.Location))
             {
-                Point p = Form.ActiveForm.PointToClient(me.Location);
+                Point p = activeForm.PointToClient(me.Location);
 
-                Control target = GetControlAt(Form.ActiveForm, p);
+                Control target = GetControlAt(activeForm, p);
 
                 // now find the ID of this control and send to translator
                 string id = GetControlId(target);
