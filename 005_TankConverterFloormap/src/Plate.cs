@@ -160,12 +160,12 @@ namespace TankConverter.Floormap
                     IEnumerable cloneableEnumerable = (IEnumerable)fi.GetValue(this);
                     Type fieldType = newFields[i].FieldType;
 
-                    bool b1 = fieldType.GetInterface("IList", true) != null;
-                    bool b2 = fieldType.GetInterface("IDictionary", true) != null;
+                    bool isList = fieldType.GetInterface("IList", true) != null;
+                    bool isDictionary = fieldType.GetInterface("IDictionary", true) != null;
                     int j = 0;
-                    if ((b1 || b2) && newFields[i].GetValue(theClone) == cloneableEnumerable)
+                    if ((isList || isDictionary) && newFields[i].GetValue(theClone) == cloneableEnumerable)
                         newFields[i].SetValue(theClone, Activator.CreateInstance(fieldType, cloneableEnumerable));
-                    if (b1)
+                    if (isList)
                     {
                         // The clone's list holds the same items as the source's by now.
                         IList list = (IList)newFields[i].GetValue(theClone);
@@ -180,7 +180,7 @@ namespace TankConverter.Floormap
                         }
                     }
                     // Do the same as above for dictionaries.
-                    else if (b2)
+                    else if (isDictionary)
                     {
                         IDictionary dict = (IDictionary)newFields[i].GetValue(theClone);
                         j = 0;
