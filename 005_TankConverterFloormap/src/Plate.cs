@@ -73,11 +73,11 @@ namespace TankConverter.Floormap
         [XmlElement("DatumY")]
         public float DatumY { get; set; }
 
-        public Track GetTrack(int track)
+        public Track GetTrack(int trackNumber)
         {
             return PlateScans.Find(delegate (Track item)
             {
-                return item.ScanNumber == track;
+                return item.ScanNumber == trackNumber;
             });
         }
 
