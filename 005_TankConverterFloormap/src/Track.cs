@@ -196,13 +196,13 @@ namespace TankConverter.Floormap
             var rowCount = incomingScanData.Length / NumberOfSensors;
 
             DataArray = new float[rowCount, NumberOfSensors];
-            var l = 0;
+            var dataIndex = 0;
             for (var i = 0; i < rowCount; i++)
             {
                 for (var j = 0; j < NumberOfSensors; j++)
                 {
-                    DataArray[i, j] = incomingScanData[l];
-                    l++;
+                    DataArray[i, j] = incomingScanData[dataIndex];
+                    dataIndex++;
                 }
             }
         }
