@@ -30,11 +30,11 @@ namespace Floormap3DExporter
             try
             {
                 Application.EnableVisualStyles();
-                var mysw = new Stopwatch();
-                mysw.Restart();
+                var stopwatch = new Stopwatch();
+                stopwatch.Restart();
                 string output;
                 string input;
-                FileInfo tinputs;
+                FileInfo inputFile;
                 bool showStatus = true;
 
 
@@ -77,10 +77,10 @@ namespace Floormap3DExporter
                             return;
                         }
                         //load the tank.
-                        var tplate = new FileInfo(inPlate);
+                        var plateFile = new FileInfo(inPlate);
                         // A plate file is expected two folder levels below the inspection folder,
                         // and exactly one .fm3insp file must be there.
-                        var fileList = tplate.Directory.Parent.Parent.EnumerateFiles("*.fm3insp");
+                        var fileList = plateFile.Directory.Parent.Parent.EnumerateFiles("*.fm3insp");
                         if (fileList.Count() != 1)
                         {
                             MessageBox.Show("Error locating inspection", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -90,8 +90,8 @@ namespace Floormap3DExporter
                         Plate thePlate = null;
                         // The plate type comes from the file name ending. Any other ending leaves
                         // the plate null and nothing is exported.
-                        if (tplate.Name.ToLower().EndsWith("fm3annular")) thePlate = TankFileHelper.LoadPlate(inPlate, typeof(AnnularPlate), true);
-                        else if (tplate.Name.ToLower().EndsWith("fm3rectangular")) thePlate =
+                        if (plateFile.Name.ToLower().EndsWith("fm3annular")) thePlate = TankFileHelper.LoadPlate(inPlate, typeof(AnnularPlate), true);
+                        else if (plateFile.Name.ToLower().EndsWith("fm3rectangular")) thePlate =
                                  TankFileHelper.LoadPlate(inPlate, typeof(RectangularPlate), true);
                         if(thePlate!=null)
 
@@ -117,14 +117,14 @@ namespace Floormap3DExporter
 
                 if (!Directory.Exists(output)) Directory.CreateDirectory(output);
 
-                var tank1 = TankFileHelper.LoadEmptyTank(input, false);
+                var wholeTank = TankFileHelper.LoadEmptyTank(input, false);
 
-                tinputs = new FileInfo(input);
-                if (tinputs.Directory != null)
+                inputFile = new FileInfo(input);
+                if (inputFile.Directory != null)
                 {
                     // The inspections folder is the parent of the folder that holds the .fm3insp
                     // file.
-                    var inspectionsFolder = tinputs.Directory.Parent.FullName;
+                    var inspectionsFolder = inputFile.Directory.Parent.FullName;
 
                     // Four workers drain the shared convert queue while the export fills it.
                     Task[] convertTasks = new Task[4];
@@ -134,7 +134,7 @@ namespace Floormap3DExporter
                             () => TankFileHelper.ExportFileQueue2Queue());
                     }
 
-                    TankFileHelper.ExportToReporting( output,tank1, inspectionsFolder, showStatus );
+                    TankFileHelper.ExportToReporting( output,wholeTank, inspectionsFolder, showStatus );
                     TankFileHelper.ConvertFileQueue.CompleteAdding();
 
                     Task.WaitAll(convertTasks);
@@ -143,8 +143,8 @@ namespace Floormap3DExporter
                     TankFileHelper.StopStatusThread();
                 }
 
-                mysw.Stop();
-                Console.WriteLine("took {0}ms", mysw.ElapsedMilliseconds);
+                stopwatch.Stop();
+                Console.WriteLine("took {0}ms", stopwatch.ElapsedMilliseconds);
 
 
 
