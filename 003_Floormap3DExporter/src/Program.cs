@@ -112,8 +112,8 @@ namespace Floormap3DExporter
                         return;
                 }
 
-                Console.WriteLine("input : " + input.ToString());
-                Console.WriteLine("output : " + output.ToString());
+                Console.WriteLine("input : " + input);
+                Console.WriteLine("output : " + output);
 
                 if (!Directory.Exists(output)) Directory.CreateDirectory(output);
 
