@@ -137,12 +137,12 @@ namespace MilaBex.Controls
 		{
 			if (e.Button == MouseButtons.Left)
 			{
-				int num = e.Location.X - base.Size.Width / 2;
-				int num2 = e.Location.Y - base.Size.Height / 2;
+				int dx = e.Location.X - base.Size.Width / 2;
+				int dy = e.Location.Y - base.Size.Height / 2;
 				// Screen Y grows downwards, so the angle runs clockwise from the right. Adding 90
 				// puts up at 0, right at 90, below at 180 and left at 270.
-				double num3 = 180.0 * Math.Atan2((double)num2, (double)num) / 3.1415926535897931;
-				this.direction = ((int)num3 + 90) % 360;
+				double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / 3.1415926535897931;
+				this.direction = ((int)degrees + 90) % 360;
 				// C# % keeps the dividend's sign. Up-left gives -45, and adding 360 makes it 315.
 				if (this.direction < 0)
 				{
@@ -177,10 +177,10 @@ namespace MilaBex.Controls
 			}
 			this.diameter = Diameter;
 			this.myFont = new Font(FontFamily.GenericSansSerif, 0.15f * (float)Diameter, FontStyle.Regular);
-			SizeF sizeF = g.MeasureString(this.lblN.Text, this.myFont);
-			SizeF sizeF2 = g.MeasureString(this.lblS.Text, this.myFont);
-			SizeF sizeF3 = g.MeasureString(this.lblW.Text, this.myFont);
-			SizeF sizeF4 = g.MeasureString(this.lblE.Text, this.myFont);
+			SizeF sizeN = g.MeasureString(this.lblN.Text, this.myFont);
+			SizeF sizeS = g.MeasureString(this.lblS.Text, this.myFont);
+			SizeF sizeW = g.MeasureString(this.lblW.Text, this.myFont);
+			SizeF sizeE = g.MeasureString(this.lblE.Text, this.myFont);
 			g.TranslateTransform((float)Center.X, (float)Center.Y);
 			RectangleF rect = new RectangleF(new PointF(-0.5f * (float)Diameter, -0.5f * (float)Diameter), new SizeF((float)Diameter, (float)Diameter));
 			LinearGradientBrush brush = new LinearGradientBrush(new Point(0, -Diameter / 2), new Point(0, Diameter / 2), this.ForeColor, this.ForeColor);
@@ -194,12 +194,12 @@ namespace MilaBex.Controls
 			g.RotateTransform((float)(-(float)this.direction));
 			g.DrawLine(pen, 0f, 0f, 0f, -0.5f * (float)Diameter);
 			g.RotateTransform((float)this.direction);
-			Brush brush2 = Brushes.White;
-			float num = 0.35f;
-			g.DrawString(this.lblN.Text, this.myFont, brush2, new PointF(-sizeF.Width, -num * ((float)Diameter + sizeF.Height)));
-			g.DrawString(this.lblS.Text, this.myFont, brush2, new PointF(-sizeF2.Width, num * ((float)Diameter - sizeF2.Height)));
-			g.DrawString(this.lblW.Text, this.myFont, brush2, new PointF(-num * (sizeF3.Width + (float)Diameter), -num * sizeF3.Height));
-			g.DrawString(this.lblE.Text, this.myFont, brush2, new PointF(num * ((float)Diameter - sizeF4.Width), -num * sizeF4.Height));
+			Brush letterBrush = Brushes.White;
+			float labelScale = 0.35f;
+			g.DrawString(this.lblN.Text, this.myFont, letterBrush, new PointF(-sizeN.Width, -labelScale * ((float)Diameter + sizeN.Height)));
+			g.DrawString(this.lblS.Text, this.myFont, letterBrush, new PointF(-sizeS.Width, labelScale * ((float)Diameter - sizeS.Height)));
+			g.DrawString(this.lblW.Text, this.myFont, letterBrush, new PointF(-labelScale * (sizeW.Width + (float)Diameter), -labelScale * sizeW.Height));
+			g.DrawString(this.lblE.Text, this.myFont, letterBrush, new PointF(labelScale * ((float)Diameter - sizeE.Width), -labelScale * sizeE.Height));
 			g.FillPath(Brushes.DarkGray, this.GetNeedle());
 			g.FillPath(Brushes.LightGray, this.GetNeedleHalf());
 			// GetNeedle points along +Y. After turning 180°, the red half points at the N label.
@@ -207,15 +207,15 @@ namespace MilaBex.Controls
 			g.FillPath(Brushes.Red, this.GetNeedle());
 			g.FillPath(Brushes.LightPink, this.GetNeedleHalf());
 			g.Restore(gstate);
-			string text = this.direction.ToString();
-			sizeF2 = g.MeasureString(text, this.myFont);
-			RectangleF[] array = new RectangleF[1];
+			string readout = this.direction.ToString();
+			SizeF readoutSize = g.MeasureString(readout, this.myFont);
+			RectangleF[] readoutBox = new RectangleF[1];
 			// The readout box is half the diameter wide and a fifth high, centred on the dial.
-			array[0] = new RectangleF(-0.25f * (float)Diameter, -0.1f * (float)Diameter, 0.5f * (float)Diameter, 0.2f * (float)Diameter);
-			brush2 = new SolidBrush(this.BackColor);
-			g.FillRectangle(brush2, array[0]);
-			g.DrawRectangles(Pens.Black, array);
-			g.DrawString(text, this.myFont, Brushes.Black, -0.5f * sizeF2.Width, -0.5f * sizeF2.Height);
+			readoutBox[0] = new RectangleF(-0.25f * (float)Diameter, -0.1f * (float)Diameter, 0.5f * (float)Diameter, 0.2f * (float)Diameter);
+			Brush readoutBrush = new SolidBrush(this.BackColor);
+			g.FillRectangle(readoutBrush, readoutBox[0]);
+			g.DrawRectangles(Pens.Black, readoutBox);
+			g.DrawString(readout, this.myFont, Brushes.Black, -0.5f * readoutSize.Width, -0.5f * readoutSize.Height);
 			pen = new Pen(Color.Red, 2f);
 			Point[] points = new Point[3];
 			AdjustableArrowCap adjustableArrowCap = new AdjustableArrowCap(4f, 5f);
@@ -268,10 +268,10 @@ namespace MilaBex.Controls
 
 		private void SetDirectionFromLocation(Point location)
 		{
-			int num = location.X - base.Size.Width / 2;
-			int num2 = location.Y - base.Size.Height / 2;
-			double num3 = 180.0 * Math.Atan2((double)num2, (double)num) / 3.1415926535897931;
-			this.direction = ((int)num3 + 90) % 360;
+			int dx = location.X - base.Size.Width / 2;
+			int dy = location.Y - base.Size.Height / 2;
+			double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / 3.1415926535897931;
+			this.direction = ((int)degrees + 90) % 360;
 			if (this.direction < 0)
 			{
 				this.direction += 360;
