@@ -27,12 +27,12 @@ namespace MilaBex.Controls
 			var size = new System.Drawing.Size(base.ClientSize.Width, base.ClientSize.Height);
 			TextFormatFlags flags = TextFormatFlags.Default;
 			size = TextRenderer.MeasureText(this.Text, base.Font, size, flags);
-			var num = 3;
-			var w = base.Width - base.ClientSize.Width;
-			var i = size.Width + w + num;
+			var padding = 3;
+			var border = base.Width - base.ClientSize.Width;
+			var width = size.Width + border + padding;
 			// Width is the text width plus the border plus 3 px of padding. An 80 px text with a 2
 			// px border gives 85.
-			base.Width = i;
+			base.Width = width;
 			var brush = new SolidBrush(base.ForeColor);
 			e.Graphics.DrawString(this.Text, base.Font, brush, 0f, 0f);
 		}

@@ -24,15 +24,15 @@ namespace MilaBex.Controls
 				return;
 			}
 			Graphics graphics = base.CreateGraphics();
-			SizeF sizeF = graphics.MeasureString(base.Text, base.Font);
+			SizeF textSize = graphics.MeasureString(base.Text, base.Font);
 			graphics.Dispose();
 			// The current font is scaled by the tighter of the width and height ratios. A 200×30
 			// label with 100×20 text at 10 pt gives ratios 2 and 1.5, so 15 pt.
-			float num = (float)base.Width / sizeF.Width;
-			float num2 = (float)base.Height / sizeF.Height;
-			float num3 = (num <= num2) ? num : num2;
+			float widthRatio = (float)base.Width / textSize.Width;
+			float heightRatio = (float)base.Height / textSize.Height;
+			float scale = (widthRatio <= heightRatio) ? widthRatio : heightRatio;
 			Font font = base.Font;
-			base.Font = new Font(font.Name, font.SizeInPoints * num3, font.Style);
+			base.Font = new Font(font.Name, font.SizeInPoints * scale, font.Style);
 		}
 
 		protected override void Dispose(bool disposing)
