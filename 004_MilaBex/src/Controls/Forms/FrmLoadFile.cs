@@ -22,7 +22,7 @@ namespace MilaBex.Controls.Forms
         public string InitialDirectory = ".";
         public bool ShowFiles;
 
-        private bool OrderByDate = true;
+        private bool OrderByName = true;
 
         public FrmLoadFile()
         {
@@ -30,7 +30,7 @@ namespace MilaBex.Controls.Forms
 
             // With no window frame, OnPaint draws a black border around the client area instead.
             FormBorderStyle = FormBorderStyle.None;
-            OrderByDate = true;
+            OrderByName = true;
         }
 
         protected override void OnShown(EventArgs e)
@@ -60,7 +60,7 @@ namespace MilaBex.Controls.Forms
             var di = new DirectoryInfo(InitialDirectory);
             var infos = di.GetFileSystemInfos();
             // True sorts by name; false sorts by creation time, newest first.
-            var query = OrderByDate
+            var query = OrderByName
                 ? from fileInfo in infos orderby fileInfo.Name select fileInfo
                 : from fileInfo in infos orderby fileInfo.CreationTime descending select fileInfo;
 
@@ -132,12 +132,12 @@ namespace MilaBex.Controls.Forms
 
         private void BtnFileBrowser_Click(object sender, EventArgs e)
         {
-            var dlg1 = new OpenFileDialog();
-            dlg1.InitialDirectory = InitialDirectory;
-            dlg1.Filter = Filter;
-            if (dlg1.ShowDialog() == DialogResult.OK)
+            var dialog = new OpenFileDialog();
+            dialog.InitialDirectory = InitialDirectory;
+            dialog.Filter = Filter;
+            if (dialog.ShowDialog() == DialogResult.OK)
             {
-                FileName = dlg1.FileName;
+                FileName = dialog.FileName;
                 DialogResult = DialogResult.OK;
                 Close();
             }
@@ -146,7 +146,7 @@ namespace MilaBex.Controls.Forms
         private void cbOrder_CheckedChanged(object sender, EventArgs e)
         {
             // Each check change flips the order and rebuilds the list.
-            OrderByDate = !OrderByDate;
+            OrderByName = !OrderByName;
             DisplayFilesInFolder();
         }
 

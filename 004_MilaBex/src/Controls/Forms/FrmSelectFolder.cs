@@ -11,14 +11,14 @@ namespace MilaBex.Controls.Forms
         public string InitialDirectory = ".";
         public string PathName;
 
-        private bool OrderByDate = true;
+        private bool OrderByName = true;
 
         public FrmSelectFolder()
         {
             InitializeComponent();
 
             FormBorderStyle = FormBorderStyle.None;
-            OrderByDate = true;
+            OrderByName = true;
             // Shows the default "." until a listing refreshes the label.
             LblCurrentLocation.Text = InitialDirectory;
         }
@@ -58,7 +58,7 @@ namespace MilaBex.Controls.Forms
             var di = new DirectoryInfo(InitialDirectory);
             var infos = di.GetDirectories();
             // True sorts by name; false sorts by creation time, oldest first.
-            var query = OrderByDate
+            var query = OrderByName
                 ? from fileInfo in infos orderby fileInfo.Name select fileInfo
                 : from fileInfo in infos orderby fileInfo.CreationTime select fileInfo;
 
@@ -104,10 +104,10 @@ namespace MilaBex.Controls.Forms
                 return;
             }
 
-            var dlg1 = new FolderBrowserDialog();
-            if (dlg1.ShowDialog() == DialogResult.OK)
+            var dialog = new FolderBrowserDialog();
+            if (dialog.ShowDialog() == DialogResult.OK)
             {
-                PathName = dlg1.SelectedPath;
+                PathName = dialog.SelectedPath;
                 DialogResult = DialogResult.OK;
                 Close();
             }
@@ -115,7 +115,7 @@ namespace MilaBex.Controls.Forms
 
         private void cbOrder_CheckedChanged(object sender, EventArgs e)
         {
-            OrderByDate = !OrderByDate;
+            OrderByName = !OrderByName;
             DisplayDirectoriesInFolder();
         }
 
