@@ -91,15 +91,15 @@ namespace MilaBex
         /// </summary>
         public static string Fraction(double source)
         {
-            // Holds the value in TargetType despite the name. The split by 12 treats it as inches.
-            double mm = UnitConverter.ConvertTo(source);
+            // Holds the value in TargetType. The split by 12 treats it as inches.
+            double converted = UnitConverter.ConvertTo(source);
 
-            int ft = (int)(mm / 12);
-            int inch = (int)(mm - (ft * 12));
-            double fraction = mm - (12 * ft) - inch;
+            int ft = (int)(converted / 12);
+            int inch = (int)(converted - (ft * 12));
+            double fraction = converted - (12 * ft) - inch;
 
             int numer = 0;
-            int nn;
+            int candidate;
             double mistake;
             double prevMistake = 100;
             // Ties keep the smaller denominator. Only whether numer is non-zero is used:
@@ -107,11 +107,11 @@ namespace MilaBex
             // inches.
             foreach (int d in _denom)
             {
-                nn = (int)Math.Round(fraction * d);
-                mistake = Math.Abs(fraction - ((double)nn / d));
+                candidate = (int)Math.Round(fraction * d);
+                mistake = Math.Abs(fraction - ((double)candidate / d));
                 if (prevMistake > mistake)
                 {
-                    numer = nn;
+                    numer = candidate;
                     prevMistake = mistake;
                 }
             }

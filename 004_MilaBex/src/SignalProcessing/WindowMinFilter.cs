@@ -39,7 +39,7 @@ namespace MilaBex.SignalProcessing
                 // batches is a bitmask: bit b selects band b, e.g. 5 selects bands 0 and 2.
                 if (((_workOnBatches >> b) & 1) != 0)
                 {
-                    int t = b * batchLength;
+                    int bandStart = b * batchLength;
                     for (int i = 0; i < sourceData.GetLength(0); i++)
                     {
                         int j;
@@ -47,20 +47,20 @@ namespace MilaBex.SignalProcessing
                         for (j = 0; j < batchLength; j++)
                         {
                             windowMin = double.MaxValue;
-                            int max;
+                            int column;
                             for (int r = 0; r < _windowLength; r++)
                             {
-                                max = r + j;
+                                column = r + j;
                                 // The window is cut at column 64 of the band, which assumes
                                 // 64-column bands; the last value's window holds only itself.
-                                if (max >= 64) break;
+                                if (column >= 64) break;
 
-                                windowMin = Math.Min(windowMin, sourceData[i, max + t]);
+                                windowMin = Math.Min(windowMin, sourceData[i, column + bandStart]);
                             }
 
                             // With windowLength 0 the window is empty and double.MaxValue is
                             // stored.
-                            dest[i, j + t] = windowMin;
+                            dest[i, j + bandStart] = windowMin;
                         }
                     }
                 }
