@@ -64,13 +64,13 @@ namespace MilaBex
         /// </summary>
         public float Max(float left, float right)
         {
-            var list = points
+            var inside = points
                 .Where(pt => pt.Pos > left && pt.Pos < right)
                 .Select(pt => Math.Max(pt.L, pt.R));
 
-            if (list.Count() > 0)
+            if (inside.Count() > 0)
             {
-                return list.Max();
+                return inside.Max();
             }
 
             var prevs = points
@@ -94,19 +94,19 @@ namespace MilaBex
             points.Sort();
 
             GraphicsPath path = new GraphicsPath();
-            var pt1 = new List<PointF>();
+            var pathPoints = new List<PointF>();
 
             // Needs at least one point, or points[0] throws. The path runs flat from left to the
             // first L and from the last R to right.
-            pt1.Add(new PointF(left, points[0].L));
+            pathPoints.Add(new PointF(left, points[0].L));
             foreach (var p in points)
             {
-                pt1.Add(new PointF(p.Pos, p.L));
-                pt1.Add(new PointF(p.Pos, p.R));
+                pathPoints.Add(new PointF(p.Pos, p.L));
+                pathPoints.Add(new PointF(p.Pos, p.R));
             }
-            pt1.Add(new PointF(right, points[points.Count - 1].R));
+            pathPoints.Add(new PointF(right, points[points.Count - 1].R));
 
-            path.AddLines(pt1.ToArray());
+            path.AddLines(pathPoints.ToArray());
 
             return path;
         }
