@@ -141,7 +141,7 @@ namespace MilaBex.Controls
 				int dy = e.Location.Y - base.Size.Height / 2;
 				// Screen Y grows downwards, so the angle runs clockwise from the right. Adding 90
 				// puts up at 0, right at 90, below at 180 and left at 270.
-				double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / 3.1415926535897931;
+				double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / Math.PI;
 				this.direction = ((int)degrees + 90) % 360;
 				// C# % keeps the dividend's sign. Up-left gives -45, and adding 360 makes it 315.
 				if (this.direction < 0)
@@ -270,7 +270,7 @@ namespace MilaBex.Controls
 		{
 			int dx = location.X - base.Size.Width / 2;
 			int dy = location.Y - base.Size.Height / 2;
-			double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / 3.1415926535897931;
+			double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / Math.PI;
 			this.direction = ((int)degrees + 90) % 360;
 			if (this.direction < 0)
 			{
