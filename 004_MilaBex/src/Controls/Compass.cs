@@ -115,7 +115,7 @@ namespace MilaBex.Controls
 		private void MakeBackground()
 		{
 			// The dial takes 90% of the shorter side, so 200×150 gives 135 px.
-			this.diameter = (int)(0.9 * (double)Math.Min(base.Size.Width, base.Size.Height));
+			this.diameter = (int)(0.9 * Math.Min(base.Size.Width, base.Size.Height));
 			if (base.Size.Width <= 0 || base.Size.Height <= 0)
 			{
 				return;
@@ -141,7 +141,7 @@ namespace MilaBex.Controls
 				int dy = e.Location.Y - base.Size.Height / 2;
 				// Screen Y grows downwards, so the angle runs clockwise from the right. Adding 90
 				// puts up at 0, right at 90, below at 180 and left at 270.
-				double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / Math.PI;
+				double degrees = 180.0 * Math.Atan2(dy, dx) / Math.PI;
 				this.direction = ((int)degrees + 90) % 360;
 				// C# % keeps the dividend's sign. Up-left gives -45, and adding 360 makes it 315.
 				if (this.direction < 0)
@@ -176,30 +176,30 @@ namespace MilaBex.Controls
 				return;
 			}
 			this.diameter = Diameter;
-			this.myFont = new Font(FontFamily.GenericSansSerif, 0.15f * (float)Diameter, FontStyle.Regular);
+			this.myFont = new Font(FontFamily.GenericSansSerif, 0.15f * Diameter, FontStyle.Regular);
 			SizeF sizeN = g.MeasureString(this.lblN.Text, this.myFont);
 			SizeF sizeS = g.MeasureString(this.lblS.Text, this.myFont);
 			SizeF sizeW = g.MeasureString(this.lblW.Text, this.myFont);
 			SizeF sizeE = g.MeasureString(this.lblE.Text, this.myFont);
-			g.TranslateTransform((float)Center.X, (float)Center.Y);
-			RectangleF rect = new RectangleF(new PointF(-0.5f * (float)Diameter, -0.5f * (float)Diameter), new SizeF((float)Diameter, (float)Diameter));
+			g.TranslateTransform(Center.X, Center.Y);
+			RectangleF rect = new RectangleF(new PointF(-0.5f * Diameter, -0.5f * Diameter), new SizeF(Diameter, Diameter));
 			LinearGradientBrush brush = new LinearGradientBrush(new Point(0, -Diameter / 2), new Point(0, Diameter / 2), this.ForeColor, this.ForeColor);
 			g.FillEllipse(brush, rect);
 			GraphicsState gstate = g.Save();
 			// The rotation is undone only for the dotted line. That line always points straight up
 			// while the letters and needle turn with the direction.
-			g.RotateTransform((float)this.direction);
+			g.RotateTransform(this.direction);
 			Pen pen = new Pen(Color.Black, 2f);
 			pen.DashStyle = DashStyle.Dot;
-			g.RotateTransform((float)(-(float)this.direction));
-			g.DrawLine(pen, 0f, 0f, 0f, -0.5f * (float)Diameter);
-			g.RotateTransform((float)this.direction);
+			g.RotateTransform(-(float)this.direction);
+			g.DrawLine(pen, 0f, 0f, 0f, -0.5f * Diameter);
+			g.RotateTransform(this.direction);
 			Brush letterBrush = Brushes.White;
 			float labelScale = 0.35f;
-			g.DrawString(this.lblN.Text, this.myFont, letterBrush, new PointF(-sizeN.Width, -labelScale * ((float)Diameter + sizeN.Height)));
-			g.DrawString(this.lblS.Text, this.myFont, letterBrush, new PointF(-sizeS.Width, labelScale * ((float)Diameter - sizeS.Height)));
-			g.DrawString(this.lblW.Text, this.myFont, letterBrush, new PointF(-labelScale * (sizeW.Width + (float)Diameter), -labelScale * sizeW.Height));
-			g.DrawString(this.lblE.Text, this.myFont, letterBrush, new PointF(labelScale * ((float)Diameter - sizeE.Width), -labelScale * sizeE.Height));
+			g.DrawString(this.lblN.Text, this.myFont, letterBrush, new PointF(-sizeN.Width, -labelScale * (Diameter + sizeN.Height)));
+			g.DrawString(this.lblS.Text, this.myFont, letterBrush, new PointF(-sizeS.Width, labelScale * (Diameter - sizeS.Height)));
+			g.DrawString(this.lblW.Text, this.myFont, letterBrush, new PointF(-labelScale * (sizeW.Width + Diameter), -labelScale * sizeW.Height));
+			g.DrawString(this.lblE.Text, this.myFont, letterBrush, new PointF(labelScale * (Diameter - sizeE.Width), -labelScale * sizeE.Height));
 			g.FillPath(Brushes.DarkGray, this.GetNeedle());
 			g.FillPath(Brushes.LightGray, this.GetNeedleHalf());
 			// GetNeedle points along +Y. After turning 180°, the red half points at the N label.
@@ -211,7 +211,7 @@ namespace MilaBex.Controls
 			SizeF readoutSize = g.MeasureString(readout, this.myFont);
 			RectangleF[] readoutBox = new RectangleF[1];
 			// The readout box is half the diameter wide and a fifth high, centred on the dial.
-			readoutBox[0] = new RectangleF(-0.25f * (float)Diameter, -0.1f * (float)Diameter, 0.5f * (float)Diameter, 0.2f * (float)Diameter);
+			readoutBox[0] = new RectangleF(-0.25f * Diameter, -0.1f * Diameter, 0.5f * Diameter, 0.2f * Diameter);
 			Brush readoutBrush = new SolidBrush(this.BackColor);
 			g.FillRectangle(readoutBrush, readoutBox[0]);
 			g.DrawRectangles(Pens.Black, readoutBox);
@@ -230,7 +230,7 @@ namespace MilaBex.Controls
 			g.DrawLines(pen, points);
 			this.myFont = new Font(FontFamily.GenericSansSerif, 8f, FontStyle.Regular);
 			g.ResetTransform();
-			g.DrawString("TD", this.myFont, Brushes.Red, new PointF(10f, (float)(this.Height - 20)));
+			g.DrawString("TD", this.myFont, Brushes.Red, new PointF(10f, this.Height - 20));
 		}
 
 		private GraphicsPath GetNeedleHalf()
@@ -239,8 +239,8 @@ namespace MilaBex.Controls
 			GraphicsPath graphicsPath = new GraphicsPath();
 			PointF[] pts = new PointF[]
 			{
-				new PointF(0f, (float)this.diameter / 2f),
-				new PointF((float)this.diameter / 10f, 0f),
+				new PointF(0f, this.diameter / 2f),
+				new PointF(this.diameter / 10f, 0f),
 				new PointF(0f, 0f)
 			};
 			graphicsPath.StartFigure();
@@ -256,8 +256,8 @@ namespace MilaBex.Controls
 			// diameter wide across the centre.
 			PointF[] pts = new PointF[]
 			{
-				new PointF(0f, (float)this.diameter / 2f),
-				new PointF((float)this.diameter / 10f, 0f),
+				new PointF(0f, this.diameter / 2f),
+				new PointF(this.diameter / 10f, 0f),
 				new PointF(-(float)this.diameter / 10f, 0f)
 			};
 			graphicsPath.StartFigure();
@@ -270,7 +270,7 @@ namespace MilaBex.Controls
 		{
 			int dx = location.X - base.Size.Width / 2;
 			int dy = location.Y - base.Size.Height / 2;
-			double degrees = 180.0 * Math.Atan2((double)dy, (double)dx) / Math.PI;
+			double degrees = 180.0 * Math.Atan2(dy, dx) / Math.PI;
 			this.direction = ((int)degrees + 90) % 360;
 			if (this.direction < 0)
 			{

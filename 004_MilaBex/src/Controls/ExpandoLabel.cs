@@ -28,8 +28,8 @@ namespace MilaBex.Controls
 			graphics.Dispose();
 			// The current font is scaled by the tighter of the width and height ratios. A 200×30
 			// label with 100×20 text at 10 pt gives ratios 2 and 1.5, so 15 pt.
-			float widthRatio = (float)base.Width / textSize.Width;
-			float heightRatio = (float)base.Height / textSize.Height;
+			float widthRatio = base.Width / textSize.Width;
+			float heightRatio = base.Height / textSize.Height;
 			float scale = (widthRatio <= heightRatio) ? widthRatio : heightRatio;
 			Font font = base.Font;
 			base.Font = new Font(font.Name, font.SizeInPoints * scale, font.Style);

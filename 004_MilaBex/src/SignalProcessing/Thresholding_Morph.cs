@@ -77,7 +77,7 @@ namespace MilaBex.SignalProcessing
 
                 // If neither peak is in range, min stays int.MaxValue and the double-to-int cast
                 // of the scaled value is unspecified.
-                thresholds[i] = (int)((double)min * _ThresholdAdjust[i]);
+                thresholds[i] = (int)(min * _ThresholdAdjust[i]);
             }
 
             // The cloned array is the one read for every band, so the stored input is never
