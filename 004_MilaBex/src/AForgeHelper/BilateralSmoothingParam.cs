@@ -35,7 +35,7 @@ namespace MilaBex.AForgeHelper
         /// </summary>
         public BilateralSmoothing GetFilter()
         {
-            BilateralSmoothing smoothing = new BilateralSmoothing
+            return new BilateralSmoothing
             {
                 ColorFactor = ColorFactor,
                 ColorPower = ColorPower,
@@ -45,7 +45,6 @@ namespace MilaBex.AForgeHelper
                 SpatialFactor = SpatialFactor,
                 SpatialPower = SpatialPower
             };
-            return smoothing;
         }
         
         public double ColorFactor { get; set; }

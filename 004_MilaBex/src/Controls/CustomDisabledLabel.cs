@@ -29,10 +29,9 @@ namespace MilaBex.Controls
 			size = TextRenderer.MeasureText(this.Text, base.Font, size, flags);
 			var padding = 3;
 			var border = base.Width - base.ClientSize.Width;
-			var width = size.Width + border + padding;
 			// Width is the text width plus the border plus 3 px of padding. An 80 px text with a 2
 			// px border gives 85.
-			base.Width = width;
+			base.Width = size.Width + border + padding;
 			var brush = new SolidBrush(base.ForeColor);
 			e.Graphics.DrawString(this.Text, base.Font, brush, 0f, 0f);
 		}
