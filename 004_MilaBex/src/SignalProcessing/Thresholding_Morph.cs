@@ -102,8 +102,8 @@ namespace MilaBex.SignalProcessing
 
                 // Flips both axes. The same filter is applied again to the result before writing
                 // back, which restores the original orientation.
-                Mirror filter = new Mirror(true, true);
-                filter.ApplyInPlace(image);
+                Mirror mirror = new Mirror(true, true);
+                mirror.ApplyInPlace(image);
 
                 // create grayscale filter (BT709)
                 Grayscale grayscaleFilter = new Grayscale(0.2125, 0.7154, 0.0721);
@@ -158,17 +158,17 @@ namespace MilaBex.SignalProcessing
 
                 if (batch == 1)
                 {
-                    filter.ApplyInPlace(Filled);
+                    mirror.ApplyInPlace(Filled);
                     ImageToData(Filled, ref data, 1);
                 }
                 else if (batch == 2)
                 {
-                    filter.ApplyInPlace(Filled);
+                    mirror.ApplyInPlace(Filled);
                     ImageToData(Filled, ref data, 2);
                 }
                 else if (batch == 3)
                 {
-                    filter.ApplyInPlace(Filled);
+                    mirror.ApplyInPlace(Filled);
                     ImageToData(Filled, ref data, 3);
                 }
             }
