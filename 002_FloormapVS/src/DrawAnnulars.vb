@@ -391,8 +391,8 @@ Public Class DrawAnnulars
         Dim TankRadius As Integer = CInt(TankData.Tank.Annular.InnerDiameter) / 2
         Dim TankWidth As Integer = CInt(TankData.Tank.Annular.Width)
         Dim Plate As Integer = ((TankRadius - TankWidth) * Math.Sin(defangle))
-        Sc = ctrl.Width / (Plate * 2) * CDbl(Scale)
-        If TankWidth / 2 > ctrl.Height Then Sc = ctrl.Height / TankData.Tank.Annular.Width * CDbl(Scale)
+        Sc = ctrl.Width / (Plate * 2) * Scale
+        If TankWidth / 2 > ctrl.Height Then Sc = ctrl.Height / TankData.Tank.Annular.Width * Scale
         AnnularStruct.AnnPlate.PlateViewScale = Sc
     End Sub
 
@@ -1313,7 +1313,7 @@ skipnext:
         Try
             If TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly Is Nothing = True Then Exit Sub
             Dim a As New AnnularStruct
-            Dim polynumofpoints As Integer = CInt(TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly.Length) - 1
+            Dim polynumofpoints As Integer = TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly.Length - 1
             Dim i, j, loss As Integer
             Dim drcol As New ColourClass
 
@@ -1329,7 +1329,7 @@ skipnext:
                 ' Edges join points 0 through Length − 2. The last stored point is not used, and
                 ' CloseFigure joins back to the first point. CheckPolygon builds its paths the
                 ' same way.
-                For j = 0 To (CInt(TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly(i).Poly.Length) - 1) - 2
+                For j = 0 To (TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly(i).Poly.Length - 1) - 2
 
 
                     Dim scale As Double = 0
@@ -1405,7 +1405,7 @@ nc:
         Try
             If TankData.Tank.Annular.r(AnnularNumber).Poly Is Nothing Then Return 0
             Dim a As New AnnularStruct
-            Dim polynumofpoints As Integer = CInt(TankData.Tank.Annular.r(AnnularNumber).Poly.Length) - 1
+            Dim polynumofpoints As Integer = TankData.Tank.Annular.r(AnnularNumber).Poly.Length - 1
             Dim j As Integer
 
             Dim p, p2 As Point
@@ -1413,7 +1413,7 @@ nc:
             ' one on top where polygons overlap.
             For i = polynumofpoints To 1 Step -1
                 Dim pth As New Drawing2D.GraphicsPath
-                For j = 0 To (CInt(TankData.Tank.Annular.r(AnnularNumber).Poly(i).Poly.Length) - 1) - 2
+                For j = 0 To (TankData.Tank.Annular.r(AnnularNumber).Poly(i).Poly.Length - 1) - 2
 
                     p.X = (TankData.Tank.Annular.r(AnnularNumber).Poly(i).Poly(j).X * Scale) + Origin.X
                     p.Y = Origin.Y - (TankData.Tank.Annular.r(AnnularNumber).Poly(i).Poly(j).Y * Scale)

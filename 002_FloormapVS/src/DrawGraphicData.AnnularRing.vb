@@ -532,8 +532,8 @@ Partial Public Class DrawGraphicData
                                 For picture = 0 To NoOfPics - 1
 
 
-                                    Dim x_scaled As Integer = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(i).Real_Representation(picture).X * CDbl(CommonAtt.Scale))
-                                    Dim y_scaled As Integer = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(i).Real_Representation(picture).Y * CDbl(CommonAtt.Scale))
+                                    Dim x_scaled As Integer = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(i).Real_Representation(picture).X * CommonAtt.Scale)
+                                    Dim y_scaled As Integer = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(i).Real_Representation(picture).Y * CommonAtt.Scale)
                                     ' Each marker is a 20 x 20 circle centred on the scaled
                                     ' position. Y is subtracted because picture Y points up.
                                     ca_rectf.X = sx - w + x_scaled

@@ -95,7 +95,7 @@ Partial Public Class DrawGraphicData
                         path.CloseFigure()
 
 
-                        loss = CInt(TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Loss)
+                        loss = TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Loss
 
 
                         ' A maximum of 100 draws every outline whatever its loss; with min 20 and
@@ -454,10 +454,10 @@ Partial Public Class DrawGraphicData
 
             ' Picture Box settings The bottom left is (Region.Top,Region.Left)
 
-            Dim x_origin As Double = CType(((XAnnularOffset * Scale) + RegionCoordinates.Coor.CentreX) - picturebox.Left + ScrollOffsetX, Double)
+            Dim x_origin As Double = ((XAnnularOffset * Scale) + RegionCoordinates.Coor.CentreX) - picturebox.Left + ScrollOffsetX
             ' Tank centre in control pixels: annular offset times Scale, plus the region centre,
             ' minus the control's position, plus the scroll offset.
-            Dim y_origin As Double = CType(((YAnnularOffset * Scale) + RegionCoordinates.Coor.CentreY) - picturebox.Top + ScrollOffsetY, Double)
+            Dim y_origin As Double = ((YAnnularOffset * Scale) + RegionCoordinates.Coor.CentreY) - picturebox.Top + ScrollOffsetY
 
             InnerDiameter = TankData.Tank.Annular.InnerDiameter
 

@@ -109,7 +109,7 @@ Partial Public Class DrawGraphicData
             SideBorder = 20
             ' The dial is rotated by NorthAngle - 180 degrees, so a NorthAngle of 180 leaves N
             ' pointing straight up.
-            minus90degrees = CInt(NorthAngle - 180)
+            minus90degrees = NorthAngle - 180
             Dim rect2 As Rectangle = New Rectangle(0, 0, 0, 0)
 
             Dim rect1 As New Rectangle
@@ -549,12 +549,12 @@ Partial Public Class DrawGraphicData
         Dim pn As New Pen(Color.Red, 12)
 
         pn.EndCap = LineCap.ArrowAnchor
-        g.DrawLine(pn, 20, CInt(BackBuffer.Height - 14), 20, CInt(BackBuffer.Height - 106))
+        g.DrawLine(pn, 20, BackBuffer.Height - 14, 20, BackBuffer.Height - 106)
         pn.Dispose()
 
         Dim pn2 As New Pen(Color.Red, 12)
         pn2.EndCap = LineCap.ArrowAnchor
-        g.DrawLine(pn2, 20, CInt(BackBuffer.Height - 20), 20 + 95, CInt(BackBuffer.Height - 20))
+        g.DrawLine(pn2, 20, BackBuffer.Height - 20, 20 + 95, BackBuffer.Height - 20)
 
         pn2.Dispose()
 
@@ -570,12 +570,12 @@ Partial Public Class DrawGraphicData
         Dim pn As New Pen(Color.Red, 12)
 
         pn.EndCap = LineCap.ArrowAnchor
-        g.DrawLine(pn, 20, CInt(BackBuffer.Height - 34), 20, CInt(BackBuffer.Height - 126))
+        g.DrawLine(pn, 20, BackBuffer.Height - 34, 20, BackBuffer.Height - 126)
         pn.Dispose()
 
         Dim pn2 As New Pen(Color.Red, 12)
         pn2.EndCap = LineCap.ArrowAnchor
-        g.DrawLine(pn2, 20, CInt(BackBuffer.Height - 40), 20 + 95, CInt(BackBuffer.Height - 40))
+        g.DrawLine(pn2, 20, BackBuffer.Height - 40, 20 + 95, BackBuffer.Height - 40)
 
         pn2.Dispose()
 

@@ -519,8 +519,8 @@ DrawDefectPolygons:
 
         ' ToUpper throws on a Nothing TankDatum or PlateOrientation here; ZoomOutlineSinglePlate
         ' wraps the same steps in Try.
-        SinglePlateStruct.PlateCoor.PlateRef = CStr(TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToUpper)
-        SinglePlateStruct.PlateCoor.PlateOrient = CStr(TankData.Tank.Row(Row).Plates(Plate).PlateOrientation.ToUpper)
+        SinglePlateStruct.PlateCoor.PlateRef = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToUpper
+        SinglePlateStruct.PlateCoor.PlateOrient = TankData.Tank.Row(Row).Plates(Plate).PlateOrientation.ToUpper
 
         ' Vacs is reset to a single element before the coordinates are refilled.
         ReDim SinglePlateStruct.PlateCoor.Vacs(0)
@@ -562,8 +562,8 @@ DrawDefectPolygons:
         SinglePlateStruct.PlateCoor.PlateLen = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateLength
 
         ' If TankDatum is Nothing, PlateRef keeps its previous value.
-        Try : SinglePlateStruct.PlateCoor.PlateRef = CStr(TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToUpper) : Catch ex As Exception : End Try
-        Try : SinglePlateStruct.PlateCoor.PlateOrient = CStr(TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation.ToUpper) : Catch ex As Exception : End Try
+        Try : SinglePlateStruct.PlateCoor.PlateRef = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToUpper : Catch ex As Exception : End Try
+        Try : SinglePlateStruct.PlateCoor.PlateOrient = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation.ToUpper : Catch ex As Exception : End Try
 
         FillPlateCoordinates(Ctrl)
     End Sub

@@ -105,7 +105,7 @@ Partial Public Class DrawPlate
                                         ' 100.
                                         Nts_Len = CInt(Track_Len * SinglePlateStruct.EditPlate.Scale)
                                         Nts_Cnt = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).Length * SinglePlateStruct.EditPlate.Scale)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix + Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix + Nts_Len
                                         ' Nothing else in this method sets the track's Rect.Y on a
                                         ' horizontal plate. The hatch rectangles below copy Rect.Y
                                         ' as it stands after this call, so the call has to stay
@@ -115,7 +115,7 @@ Partial Public Class DrawPlate
                                         ' taken off the drawn width. A gap as long as the track
                                         ' gives zero width, and a longer one gives a negative
                                         ' width.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                         ' The cross-track size is TrackWidth unrounded. Along the
                                         ' track, X and Width are whole pixels, but the hatch
                                         ' rectangles use unrounded CSng values, so their ends can
@@ -185,11 +185,11 @@ Partial Public Class DrawPlate
                                             ' Right_Pix 800, Nts_Cnt 600 and Nts_Len 100 give X
                                             ' 200 and width 500. The track ends at 700, leaving
                                             ' the 100-pixel leading gap against the right edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Right_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Right_Pix - Nts_Cnt
                                             OverlapPlateBottom(Row, Plate, SinglePlateStruct.EditPlate, Trk, Top_Pix, Bottom_Pix, TrackWidth, Scale, False)
                                             ' An odd track keeps the same width as an even one;
                                             ' only its anchor moves to the other edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -221,9 +221,9 @@ Partial Public Class DrawPlate
 
                                             ' An even track uses the same layout as the fixed BL
                                             ' case, anchored on the left edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix + Nts_Len
                                             OverlapPlateBottom(Row, Plate, SinglePlateStruct.EditPlate, Trk, Top_Pix, Bottom_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -292,13 +292,13 @@ Partial Public Class DrawPlate
                                         Nts_Len = CInt(Track_Len * SinglePlateStruct.EditPlate.Scale)
                                         Nts_Cnt = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).Length * SinglePlateStruct.EditPlate.Scale)
 
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                         ' Left_Pix is the plate's right edge here, so the track
                                         ' extends leftwards. Example: Left_Pix 900, Nts_Cnt 600
                                         ' and Nts_Len 100 give X 300 and width 500. The track ends
                                         ' at 800, with the gap against the right edge.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix - Nts_Cnt)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix - Nts_Cnt
                                         ' Top_Pix and Bottom_Pix are swapped locals in this case,
                                         ' so OverlapPlateBottom still receives PlateDimens.Top
                                         ' then PlateDimens.Bottom. That is the same pair, in the
@@ -351,9 +351,9 @@ Partial Public Class DrawPlate
                                             ' Right_Pix is the plate's left edge here. Example:
                                             ' Right_Pix 100 and Nts_Len 100 give X 200, with the
                                             ' leading gap against the left edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Right_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Right_Pix + Nts_Len
                                             OverlapPlateBottom(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -378,9 +378,9 @@ Partial Public Class DrawPlate
                                         Else 'Mod + 1
                                             ' An even track uses the same layout as the fixed BR
                                             ' case, anchored on the right edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix - Nts_Cnt
                                             OverlapPlateBottom(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -437,14 +437,14 @@ Partial Public Class DrawPlate
                                         ' No other case re-reads the edges inside its loop.
                                         Left_Pix = CInt(SinglePlateStruct.EditPlate.PlateDimens.Left)
                                         Top_Pix = CInt(SinglePlateStruct.EditPlate.PlateDimens.Bottom)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix + Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix + Nts_Len
                                         ' Bottom_Pix and Top_Pix are swapped locals, so
                                         ' OverlapPlateTop receives PlateDimens.Top then
                                         ' PlateDimens.Bottom, the same pair as the bottom-datum
                                         ' calls. The track's Rect.Y comes only from this call, so
                                         ' it must stay before the hatch loop.
                                         OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                         'Draw Hatching'**************************
                                         Try
@@ -485,9 +485,9 @@ Partial Public Class DrawPlate
                                         If Math.IEEERemainder(Convert.ToDouble(Trk), 2) <> 0 Then
                                             ' An odd track is anchored on the right edge, exactly
                                             ' as in the BL raster case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Right_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Right_Pix - Nts_Cnt
                                             OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -514,9 +514,9 @@ Partial Public Class DrawPlate
 
                                             ' An even track is anchored on the left edge, as in
                                             ' the fixed TL case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix + Nts_Len
                                             OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -572,9 +572,9 @@ Partial Public Class DrawPlate
 
                                         ' Anchored on the right edge, growing leftwards as in the
                                         ' fixed BR case. OverlapPlateTop places the row.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix - Nts_Cnt)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix - Nts_Cnt
                                         OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                         'Draw Hatching'**************************
                                         Try
@@ -618,9 +618,9 @@ Partial Public Class DrawPlate
                                         If Math.IEEERemainder(Convert.ToDouble(Trk), 2) <> 0 Then
                                             ' The odd track starts at the left edge, which is
                                             ' Right_Pix here, pushed in by the leading gap.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Right_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Right_Pix + Nts_Len
                                             OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -646,9 +646,9 @@ Partial Public Class DrawPlate
 
                                             ' An even track uses the same layout as the fixed TR
                                             ' case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = CInt(Left_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.X = Left_Pix - Nts_Cnt
                                             OverlapPlateTop(Row, Plate, SinglePlateStruct.EditPlate, Trk, Bottom_Pix, Top_Pix, TrackWidth, Scale, False)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = Nts_Cnt - Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
@@ -726,12 +726,12 @@ Partial Public Class DrawPlate
                                         ' Right_Pix (the bottom) 700, Nts_Cnt 600 and Nts_Len 100
                                         ' give Y 100 and height 500. The track ends at 600, with
                                         ' the leading gap against the bottom.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Right_Pix - Nts_Cnt)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Right_Pix - Nts_Cnt
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
                                         ' Height runs along the track here. A leading gap longer
                                         ' than the track gives a negative height, just as it gives
                                         ' a negative width on horizontal plates.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'*********************************************************************************
                                         Try
                                             Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -781,9 +781,9 @@ Partial Public Class DrawPlate
                                             ' Left_Pix is the plate's top edge here. Example:
                                             ' Left_Pix 50 and Nts_Len 100 give Y 150, with the
                                             ' leading gap against the top.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Left_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Left_Pix + Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'**************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -812,9 +812,9 @@ Partial Public Class DrawPlate
                                             OverlapPlateLeft(Row, Plate, SinglePlateStruct.EditPlate, Trk, Top_Pix, Bottom_Pix, TrackWidth, Scale, False)
                                             ' An even track uses the same layout as the fixed
                                             ' case, growing upward from the bottom edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Right_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Right_Pix - Nts_Cnt
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'**************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -877,9 +877,9 @@ Partial Public Class DrawPlate
                                         ' OverlapPlateRight receives PlateDimens.Left then .Right,
                                         ' like every vertical Overlap call. The track then grows
                                         ' upward from Top_Pix, the bottom edge.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix - Nts_Cnt)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix - Nts_Cnt
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
                                             Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -927,9 +927,9 @@ Partial Public Class DrawPlate
                                             ' Bottom_Pix is the plate's top edge here, so this odd
                                             ' track runs downward from it, pushed in by the
                                             ' leading gap.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Bottom_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Bottom_Pix + Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*****************************************************************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -956,9 +956,9 @@ Partial Public Class DrawPlate
                                             OverlapPlateRight(Row, Plate, SinglePlateStruct.EditPlate, Trk, Right_Pix, Left_Pix, TrackWidth, Scale, False)
                                             ' An even track uses the same layout as the fixed BR
                                             ' case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix - Nts_Cnt
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'******************************************************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1015,9 +1015,9 @@ Partial Public Class DrawPlate
                                         OverlapPlateLeft(Row, Plate, SinglePlateStruct.EditPlate, Trk, Left_Pix, Right_Pix, TrackWidth, Scale, False)
                                         ' Example: Top_Pix 50, Nts_Len 100 and Nts_Cnt 600 give Y
                                         ' 150 and height 500, so the track ends at 650.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix + Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix + Nts_Len
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
                                             Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1063,9 +1063,9 @@ Partial Public Class DrawPlate
                                             OverlapPlateLeft(Row, Plate, SinglePlateStruct.EditPlate, Trk, Left_Pix, Right_Pix, TrackWidth, Scale, False)
                                             ' An odd track grows upward from the bottom edge.
                                             ' Example: Bottom_Pix 700 and Nts_Cnt 600 give Y 100.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Bottom_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Bottom_Pix - Nts_Cnt
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*********************************************************************************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1093,9 +1093,9 @@ Partial Public Class DrawPlate
                                             OverlapPlateLeft(Row, Plate, SinglePlateStruct.EditPlate, Trk, Left_Pix, Right_Pix, TrackWidth, Scale, False)
                                             ' An even track uses the same layout as the fixed TL
                                             ' case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix + Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*********************************************************************************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1158,9 +1158,9 @@ Partial Public Class DrawPlate
                                         ' OverlapPlateRight has placed the column using
                                         ' PlateDimens.Left and .Right, and the track now runs down
                                         ' from the top edge.
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix + Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix + Nts_Len
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                        SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
                                             Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1201,9 +1201,9 @@ Partial Public Class DrawPlate
                                             Nt_Pls = CInt(Right_Pix - (Trk + 1) * TrackWidth)
                                             OverlapPlateRight(Row, Plate, SinglePlateStruct.EditPlate, Trk, Left_Pix, Right_Pix, TrackWidth, Scale, False)
                                             ' An odd track grows upward from the bottom edge.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Bottom_Pix - Nts_Cnt)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Bottom_Pix - Nts_Cnt
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*****************************************************************************
                                             Try
                                                 Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
@@ -1231,9 +1231,9 @@ Partial Public Class DrawPlate
                                             OverlapPlateRight(Row, Plate, SinglePlateStruct.EditPlate, Trk, Left_Pix, Right_Pix, TrackWidth, Scale, False)
                                             ' An even track uses the same layout as the fixed TR
                                             ' case.
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = CInt(Top_Pix + Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Y = Top_Pix + Nts_Len
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Width = CSng(TrackWidth)
-                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CInt(Nts_Cnt - Nts_Len)
+                                            SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'******************************************************************
 
                                             Try

@@ -159,7 +159,7 @@ Partial Public Class DrawPlate
                         ' AND THE FOR LOOP DOES NOT RUN.
                         NoTLengthS = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengthS))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengthS)
                         Dim Length As Integer = NoTLengthS
 
                         For i = 0 To Length
@@ -188,7 +188,7 @@ Partial Public Class DrawPlate
                         Dim NoTLengthS As Integer
                         NoTLengthS = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengthS))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengthS)
                         Dim Length As Integer = NoTLengthS
 
                         For i = 0 To Length
@@ -221,7 +221,7 @@ Partial Public Class DrawPlate
                         NoTLengthS = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
 
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengthS))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengthS)
                         Dim Length As Integer = NoTLengthS
 
                         For i = 0 To Length
@@ -242,7 +242,7 @@ Partial Public Class DrawPlate
                         NoTLengthS = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
 
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengthS))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengthS)
                         Dim Length As Integer = NoTLengthS
 
                         For i = 0 To Length
@@ -269,7 +269,7 @@ Partial Public Class DrawPlate
                         NoTLengths = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
 
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengths))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengths)
                         Dim i As Integer
                         Dim Length As Integer = NoTLengths
                         For i = 0 To Length
@@ -319,7 +319,7 @@ Partial Public Class DrawPlate
                         NoTLengths = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
 
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengths))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengths)
                         Dim i As Integer
                         Dim Length As Integer = NoTLengths
                         For i = 0 To Length
@@ -338,7 +338,7 @@ Partial Public Class DrawPlate
                         NoTLengths = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
 
                         'LOOP THROUGH NOTS
-                        ReDim PlateCoor.Trans(CounterT).Nots(CInt(NoTLengths))
+                        ReDim PlateCoor.Trans(CounterT).Nots(NoTLengths)
                         Dim i As Integer
                         Dim Length As Integer = NoTLengths
                         For i = 0 To Length

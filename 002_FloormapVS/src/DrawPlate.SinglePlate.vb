@@ -207,12 +207,12 @@ Partial Public Class DrawPlate
         Row -= 1
         Plate -= 1
         Dim Scale As Double
-        Dim ScaleLen As Double = CDbl(Ctrl.Width / Ctrl.Height)
-        Dim ScaleWidth As Double = CDbl(TankData.Tank.Row(Row).Plates(Plate).PlateLength / TankData.Tank.Row(Row).Plates(Plate).PlateWidth)
+        Dim ScaleLen As Double = Ctrl.Width / Ctrl.Height
+        Dim ScaleWidth As Double = TankData.Tank.Row(Row).Plates(Plate).PlateLength / TankData.Tank.Row(Row).Plates(Plate).PlateWidth
         ' ScaleLen and ScaleWidth are pixels per unit along each side. For example, a control 800
         ' wide with a plate length of 2000 gives 0.4.
-        ScaleLen = CDbl(Ctrl.Width / TankData.Tank.Row(Row).Plates(Plate).PlateLength)
-        ScaleWidth = CDbl(Ctrl.Height / TankData.Tank.Row(Row).Plates(Plate).PlateWidth)
+        ScaleLen = Ctrl.Width / TankData.Tank.Row(Row).Plates(Plate).PlateLength
+        ScaleWidth = Ctrl.Height / TankData.Tank.Row(Row).Plates(Plate).PlateWidth
         ' The first matching tier sets the scale. For example, a height of 600 and a plate width
         ' of 1000 give 0.6, which is above 0.58, so Scale is 0.44.
         If ScaleLen > 0.58 Or ScaleWidth > 0.58 Then

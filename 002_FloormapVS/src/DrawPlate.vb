@@ -202,11 +202,11 @@ Partial Public Class DrawPlate
             Try
                 ' If the conversion or ToUpper throws, the previous plate's value stays in
                 ' PlateRef; the same holds for PlateOrient below.
-                SinglePlateStruct.EditPlate.PlateRef = CStr(TankData.Tank.Row(Row).Plates(Plate).TankDatum).ToUpper
+                SinglePlateStruct.EditPlate.PlateRef = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToUpper
             Catch
             End Try
             Try
-                SinglePlateStruct.EditPlate.PlateOrient = CStr(TankData.Tank.Row(Row).Plates(Plate).PlateOrientation).ToUpper
+                SinglePlateStruct.EditPlate.PlateOrient = TankData.Tank.Row(Row).Plates(Plate).PlateOrientation.ToUpper
             Catch
             End Try
             'End Bug Fix 7429, 31/05/2018
@@ -328,7 +328,7 @@ Partial Public Class DrawPlate
     ''' <param name="Scale"></param>
     Private Sub SetEditPlateScaleHor(ByVal ctrl As Control, ByVal PlateLength As Integer, ByVal SPS As SinglePlateStruct, ByVal Scale As Double)
         'Set starting scaling of plate in edit screen
-        Dim EditScale = CType(ctrl.Width / PlateLength, Double) * Scale
+        Dim EditScale = (ctrl.Width / PlateLength) * Scale
         ' Horizontal plates lay their length along the control width. For example, width 800,
         ' length 4000 and Scale 0.95 give 0.19. "/" yields a Double, so PlateLength 0 gives
         ' Infinity rather than an exception.
@@ -337,7 +337,7 @@ Partial Public Class DrawPlate
 
     Private Sub SetEditPlateScaleVert(ByVal ctrl As Control, ByVal PlateLength As Integer, ByVal SPS As SinglePlateStruct, ByVal Scale As Double)
         'Set starting scaling of plate in edit screen
-        Dim EditScale = CType(ctrl.Height / PlateLength, Double) * Scale
+        Dim EditScale = (ctrl.Height / PlateLength) * Scale
         ' Vertical plates lay their length along the control height instead.
         SinglePlateStruct.EditPlate.Scale = EditScale
     End Sub

@@ -39,7 +39,7 @@ Partial Public Class FillGraphicData
             ' The correction applies only when the plate offset is positive and MachineUsed is
             ' nonzero. Otherwise WidthOffset stays one band. And does not short-circuit, so both
             ' sides are always evaluated.
-            If (CBool(TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0.0F) And CommonAtt.MachineUsed <> 0) Then
+            If ((TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0.0F) And CommonAtt.MachineUsed <> 0) Then
                 ' The offset in mm divided by DefectWidthinMM_3D gives a fraction of a band. For
                 ' example, 1.5 mm over 3 mm is 0.5, so a 6 px band leaves WidthOffset = 6 - 3 = 3
                 ' px.
@@ -175,7 +175,7 @@ Partial Public Class FillGraphicData
 
             ' Here the offset starts at zero and can only become negative. For example, 1.5 mm
             ' over 3 mm with a 6 px band gives TotalHeightOffset = -3.
-            If (CBool(TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0.0F) And CommonAtt.MachineUsed <> 0) Then
+            If ((TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset > 0.0F) And CommonAtt.MachineUsed <> 0) Then
                 Dim OffsetDegree As Double = TankData.Tank.Row(Row).Plates(Plate).FloormapDataWidthOffset / Common.CommonAtt.DefectWidthinMM_3D
                 TotalHeightOffset = TotalHeightOffset - (OffsetDegree * DefectWidth)
             End If

@@ -1077,7 +1077,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub SetMaxAndMin()
 
-        Common.CommonAtt.ZoomFactor = CDbl(TrackBar1.Value / 10)
+        Common.CommonAtt.ZoomFactor = TrackBar1.Value / 10
 
         Dim ox As Integer = Common.CommonAtt.HScroll.Value
         Dim oy As Integer = Common.CommonAtt.VScroll.Value
@@ -1088,15 +1088,15 @@ Partial Public Class Form1
         Dim HMax As Integer = Common.CommonAtt.HScroll.Maximum
         Dim HMin As Integer = Common.CommonAtt.HScroll.Minimum
 
-        Dim oldZoom As Double = CDbl(TrackBar1.Value / 10)
+        Dim oldZoom As Double = TrackBar1.Value / 10
         Dim aScaleH As Double
         ' Scale is in pixels per tank unit. For example, a width of 800, a TotalMaxLength of 40000
         ' and a zoom of 2 give 800 / 40000 * 2 = 0.04.
-        aScaleH = CDbl(PictureBox1.Width / (Common.CommonAtt.TotalMaxLength) * oldZoom)
+        aScaleH = PictureBox1.Width / (Common.CommonAtt.TotalMaxLength) * oldZoom
         Common.CommonAtt.Scale = aScaleH
 
         Dim aScaleV As Double
-        aScaleV = CDbl(PictureBox1.Height / (Common.CommonAtt.TotalMaxLength) * oldZoom)
+        aScaleV = PictureBox1.Height / (Common.CommonAtt.TotalMaxLength) * oldZoom
 
         Dim ScrollRangeX As Double = HMax - HMin
         Dim ScrollPercentageX As Double

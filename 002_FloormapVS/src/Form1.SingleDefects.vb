@@ -259,8 +259,8 @@ Partial Public Class Form1
             Try
                 ' On an invalid value, the previous good width and height are restored and nothing
                 ' is added.
-                tempPolyWidth = CDbl(Width_of_Single_Discontinuity_For_Annular)
-                tempPolyHeight = CDbl(Height_of_Single_Discontinuity_For_Annular)
+                tempPolyWidth = Width_of_Single_Discontinuity_For_Annular
+                tempPolyHeight = Height_of_Single_Discontinuity_For_Annular
 
             Catch ex As Exception
                 Width_of_Single_Discontinuity_For_Annular = Prev_Width_of_Single_Discontinuity_For_Annular
@@ -575,7 +575,7 @@ Partial Public Class Form1
     Private Sub TrackBar20_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrackBar20.Scroll
         Dim plateDrawer As New DrawPlate()
         ' The track bar works in tenths, so a value of 15 gives scale 1.5.
-        Dim Val As Double = CDbl(TrackBar20.Value / 10)
+        Dim Val As Double = TrackBar20.Value / 10
         EditPlateScale = Val
         StatusBar1.Panels(0).Text = CStr(Val)
         plateDrawer.DrawEditPlate(EditRow, EditPlate, PictureBox10, Val, False)

@@ -229,8 +229,8 @@ Partial Public Class Form1
                         Dim tempRow As Int32
                         Dim tempPlate As Int32
                         Try
-                            tempRow = CInt(ComboBox1.SelectedIndex)
-                            tempPlate = CInt(ComboBox2.SelectedIndex)
+                            tempRow = ComboBox1.SelectedIndex
+                            tempPlate = ComboBox2.SelectedIndex
 
                         Catch ex As Exception
                             tempRow = 0

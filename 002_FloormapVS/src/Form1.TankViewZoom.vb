@@ -859,7 +859,7 @@ Partial Public Class Form1
                         PrevPercentageY = PercentageY
                         PrevMouseScrollPos = e
 
-                        MVMP.DrawMovePath(PictureBox1, e.X - CInt(PreviousHScrollBarValue), e.Y - CInt(PreviousVScrollBarValue))
+                        MVMP.DrawMovePath(PictureBox1, e.X - PreviousHScrollBarValue, e.Y - PreviousVScrollBarValue)
 
                         GC.Collect()
 

@@ -40,7 +40,7 @@ Partial Public Class Form1
         Dim z As Integer = 1
         Dim qty As Integer
         ' qty is the last valid index of Vacs, not the count. With 4 marks, qty = 3.
-        qty = CType(SinglePlateStruct.PlateCoor.Vacs.Length, System.Int32) - z
+        qty = SinglePlateStruct.PlateCoor.Vacs.Length - z
         For i As Integer = DeleteLoop To qty
             ' On the final pass (i = qty), i + 1 is past the end of the array. The empty Catch
             ' absorbs that IndexOutOfRangeException, so nothing is copied on that pass.

@@ -363,7 +363,7 @@ Partial Public Class GetNewData
 
                             End If
                         End If
-                        Bleedoff = CInt(TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(0).Start)
+                        Bleedoff = TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(0).Start
                         For ChannelLoop = 3 To 18
                             MaxTemp = 0
                             Loop_y = 0
@@ -533,7 +533,7 @@ Partial Public Class GetNewData
                 Case Common.MachineType.FM3D
                     openingTrack = Common.CommonAtt.TrackWidth3D
                     If TankData.Annular_tracks.Annular(Plate).FloormapDataWidth <> 300 Then
-                        openingTrack = CInt(TankData.Annular_tracks.Annular(Plate).FloormapDataWidth)
+                        openingTrack = TankData.Annular_tracks.Annular(Plate).FloormapDataWidth
                     End If
                 Case Else
                     openingTrack = 250

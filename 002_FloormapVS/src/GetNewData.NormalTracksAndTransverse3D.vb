@@ -136,8 +136,8 @@ Partial Public Class GetNewData
                                     'Return length is null as not nots yet
                                 End Try
                                 ReDim Preserve TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1)
-                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = Convert.ToInt32(GetTrackDataValue(CType((DeepLength + DeepScount_3), Integer), 0))
-                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = Convert.ToInt32(GetTrackDataValue(CType((DeepLength + DeepScount_3 - 1), Integer), 0))
+                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3, 0))
+                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3 - 1, 0))
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).TrackNumber = (TrackNo + 1)
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber
                             End If
@@ -145,7 +145,7 @@ Partial Public Class GetNewData
 
                         'Reset
                         blankReadings = 0
-                        CurrentDefectArraypos = CType(TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(0).Start, Integer) - LastDist
+                        CurrentDefectArraypos = TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(0).Start - LastDist
 
                         ' Columns 3 to 18 are 16 channels, each judged separately and stored as
                         ' Channel 1 to 16 (i2 - 2). One block can therefore give up to 16 defects
@@ -307,8 +307,8 @@ Partial Public Class GetNewData
                             ' stored from 280 to 300, so Start stays below Ends.
                             If CType(TrackData(DeepLength + DeepScount_3 - 1)(0), Double) > CType(TrackData((DeepLength + DeepScount_3))(0), Double) + 15 Then
                                 Try
-                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = CType(Convert.ToInt32(GetTrackDataValue(CType((DeepLength + DeepScount_3), Integer), 0)) - LastDist, Integer)
-                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = CType(Convert.ToInt32(GetTrackDataValue(CType((DeepLength + DeepScount_3 - 1), Integer), 0)) - LastDist, Integer)
+                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = CType(Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3, 0)) - LastDist, Integer)
+                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = CType(Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3 - 1, 0)) - LastDist, Integer)
                                     TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).TrackNumber = (TrackNo + 1)
                                     TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber
                                 Catch ex As Exception

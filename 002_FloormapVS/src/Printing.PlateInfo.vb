@@ -477,7 +477,7 @@ Partial Public Class Printing
 
         ' The separator runs from the right edge of the symbols table across the panel width,
         ' between the inspection settings and the tank details.
-        g.DrawLine(Pens.Black, CInt(SymbolRect.Right), CInt(NoteRect.Y + BoldSmallFont.Height), NoteRect.Width + CInt(SymbolRect.Right), CInt(NoteRect.Y + BoldSmallFont.Height))
+        g.DrawLine(Pens.Black, SymbolRect.Right, CInt(NoteRect.Y + BoldSmallFont.Height), NoteRect.Width + SymbolRect.Right, CInt(NoteRect.Y + BoldSmallFont.Height))
         NoteRect.Y = NoteRect.Y + BoldSmallFont.Height
         NoteRect.X = X1
         g.DrawString("Tank:", BoldSmallFont, Brushes.Black, NoteRect)

@@ -329,7 +329,7 @@ Public Class Save
                     bfSave.Serialize(myfsPart, CommonAtt.NumberOfChannelsToConsume)
                     ' A fixed 10 here, and SurfaceType.Both at the end, are always written in
                     ' these slots, whatever the current settings are.
-                    bfSave.Serialize(myfsPart, CInt(10))
+                    bfSave.Serialize(myfsPart, 10)
                     bfSave.Serialize(myfsPart, CommonAtt.SideOffset)
                     bfSave.Serialize(myfsPart, CommonAtt.DefectWidthinMM)
                     bfSave.Serialize(myfsPart, CommonAtt.DefectLengthinMM_3D) 'New

@@ -598,7 +598,7 @@ Public Class Statistics
                 sf2.Alignment = StringAlignment.Center
                 Dim brushx = New SolidBrush(Color.Blue)
                 Dim RectX As New RectangleF()
-                RectX.Y = CInt(kHi + 10)
+                RectX.Y = kHi + 10
                 RectX.X = 0
                 RectX.Width = ctrl.Width
                 RectX.Height = ctrl.Height - kHi

@@ -231,7 +231,7 @@ Public Class UTProveUP
                             ShapeMatrix.Reset()
 
 
-                            ShapeMatrix.Translate(CSng(SinglePlateStruct.PlateCoor.PlateDimens.Right - SinglePlateStruct.PlateCoor.PlateDimens.X), 0)
+                            ShapeMatrix.Translate(SinglePlateStruct.PlateCoor.PlateDimens.Right - SinglePlateStruct.PlateCoor.PlateDimens.X, 0)
                             Dim CP As New PointF
                             CP = New PointF
                             CP.X = SinglePlateStruct.PlateCoor.PlateDimens.Right
@@ -386,7 +386,7 @@ Public Class UTProveUP
                     ShapeMatrix.Reset()
 
 
-                    Dim RotaionX As Single = Annular_tracks.Annular(AnnularNumber).Theta - CInt(AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft)
+                    Dim RotaionX As Single = Annular_tracks.Annular(AnnularNumber).Theta - (AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft)
 
                     Dim EndPoint = CSng(((AnnularStruct.AnnPlate.innerRight - AnnularStruct.AnnPlate.innerLeft) * Scale) / 2)
                     Dim SCen_NOT_USED As New Point(AnnularBL.X + EndPoint, AnnularBL.Y - EndPoint)
@@ -718,8 +718,8 @@ Public Class UTProveUP
         Dim PointTZ As New PointF(CSng((x + rad / 5)), CSng(y + rad / 5))
 
         Dim PointRTArc As New RectangleF(PointTR_TopRight.X - rad, CSng(y), CSng(rad * 2), CSng(rad * 2))
-        Dim PointRBArc As New RectangleF(PointTR_TopRight.X - rad, CSng(PointRB.Y - rad), CSng(rad * 2), CSng(rad * 2))
-        Dim PointLBArc As New RectangleF(CSng(PointLB.X), CSng(PointLB.Y - rad), CSng(rad * 2), CSng(rad * 2))
+        Dim PointRBArc As New RectangleF(PointTR_TopRight.X - rad, PointRB.Y - rad, CSng(rad * 2), CSng(rad * 2))
+        Dim PointLBArc As New RectangleF(PointLB.X, PointLB.Y - rad, CSng(rad * 2), CSng(rad * 2))
         Dim PointLTArc As New RectangleF(CSng(x), CSng(y), CSng(rad * 2), CSng(rad * 2))
 
         buildPath.AddLine(PointTL_TopLeft, PointTR_TopRight)
@@ -1103,7 +1103,7 @@ FinishedProcess:
         ' centre; for a square it is 45.
         Opposite = GetAngle((PatchWidth / 2), CentreX, CentreY, Radius)
 
-        SinTheta = Sin(CDbl((RotationAngle - Opposite) * PI / 180))
+        SinTheta = Sin((RotationAngle - Opposite) * PI / 180)
         SinDeg = Radius * SinTheta
         AdjSq = Radius ^ 2 - SinDeg ^ 2
 

@@ -311,11 +311,11 @@ Public Class Vacuum
         side = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Side
         StrFrmt.Alignment = StringAlignment.Near
 
-        Dim Lengt As Integer = CInt(TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1)
+        Dim Lengt As Integer = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1
         ' An Integer compared with Nothing tests for 0, so an entry with no X extent is measured
         ' on Y. CInt rounds first, so an X difference under 0.5 also falls through to Y.
         If Lengt = Nothing Then
-            Lengt = CInt(TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1)
+            Lengt = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1
         End If
         ' Nothing is drawn when the measured length is zero or negative.
         If Lengt > 0 Then

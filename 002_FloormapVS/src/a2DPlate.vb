@@ -157,28 +157,28 @@ Public Class a2DPlate
         Try
             ' A value outside the bar's range throws. The Catch then clamps both the bar and the
             ' stored offset to the nearest bound.
-            CommonAtt.VScrollPlate.Value = -CInt(SinglePlateStruct.PlateCoor.VertScroll)
+            CommonAtt.VScrollPlate.Value = -SinglePlateStruct.PlateCoor.VertScroll
         Catch ex As Exception
             ' These clamps rely on the symmetric range that Zoom sets (Minimum = -Maximum), so
             ' -Maximum and -Minimum are valid bar values.
-            If CInt(SinglePlateStruct.PlateCoor.VertScroll) > CommonAtt.VScrollPlate.Maximum Then
+            If SinglePlateStruct.PlateCoor.VertScroll > CommonAtt.VScrollPlate.Maximum Then
                 CommonAtt.VScrollPlate.Value = -(CommonAtt.VScrollPlate.Maximum)
                 SinglePlateStruct.PlateCoor.VertScroll = CommonAtt.VScrollPlate.Maximum
             End If
-            If CInt(SinglePlateStruct.PlateCoor.VertScroll) < CommonAtt.VScrollPlate.Minimum Then
+            If SinglePlateStruct.PlateCoor.VertScroll < CommonAtt.VScrollPlate.Minimum Then
                 CommonAtt.VScrollPlate.Value = -CommonAtt.VScrollPlate.Minimum
                 SinglePlateStruct.PlateCoor.VertScroll = CommonAtt.VScrollPlate.Minimum
             End If
         End Try
 
         Try
-            CommonAtt.HScrollPlate.Value = -CInt(SinglePlateStruct.PlateCoor.HorScroll)
+            CommonAtt.HScrollPlate.Value = -SinglePlateStruct.PlateCoor.HorScroll
         Catch ex As Exception
-            If CInt(SinglePlateStruct.PlateCoor.HorScroll) > CommonAtt.HScrollPlate.Maximum Then
+            If SinglePlateStruct.PlateCoor.HorScroll > CommonAtt.HScrollPlate.Maximum Then
                 CommonAtt.HScrollPlate.Value = -(CommonAtt.HScrollPlate.Maximum)
                 SinglePlateStruct.PlateCoor.HorScroll = CommonAtt.HScrollPlate.Maximum
             End If
-            If CInt(SinglePlateStruct.PlateCoor.HorScroll) < CommonAtt.HScrollPlate.Minimum Then
+            If SinglePlateStruct.PlateCoor.HorScroll < CommonAtt.HScrollPlate.Minimum Then
                 CommonAtt.HScrollPlate.Value = -CommonAtt.HScrollPlate.Minimum
                 SinglePlateStruct.PlateCoor.HorScroll = CommonAtt.HScrollPlate.Minimum
             End If
