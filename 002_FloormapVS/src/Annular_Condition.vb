@@ -41,7 +41,7 @@ Public Class Annular_Condition
         ComboBox1.Items.Clear()
 
         For i = 0 To No_Of_Annulars - 1
-            ComboBox1.Items.Add(Convert.ToInt32(i + 1))
+            ComboBox1.Items.Add(i + 1)
         Next
 
     End Sub

@@ -533,7 +533,7 @@ Public Class DefectListExport
         Dim tank As New TankData
 
         For i As Integer = 0 To TankData.Tank.Row.Length - 1
-            ComboBox1.Items.Add(Convert.ToInt32(i + 1))
+            ComboBox1.Items.Add(i + 1)
         Next
 
         ' Assumes the tank has at least one row. Items(0) throws on an empty list.
@@ -547,7 +547,7 @@ Public Class DefectListExport
             Dim NumberOfAnnularTracks As Integer = TankData.Annular_tracks.Annular.Length
             If NumberOfAnnularTracks > 0 Then
                 For I As Integer = 0 To NumberOfAnnularTracks - 1
-                    ComboBox3.Items.Add(Convert.ToInt32(I + 1))
+                    ComboBox3.Items.Add(I + 1)
                 Next
                 ComboBox3.Text = ComboBox3.Items(0)
             End If
@@ -564,7 +564,7 @@ Public Class DefectListExport
         Dim tank As New TankData
         ComboBox2.Items.Clear()
         For i As Integer = 0 To TankData.Tank.Row(Row - 1).Plates.Length - 1
-            ComboBox2.Items.Add(Convert.ToInt32(i + 1))
+            ComboBox2.Items.Add(i + 1)
         Next
 
         ComboBox2.Text = ComboBox2.Items(0)

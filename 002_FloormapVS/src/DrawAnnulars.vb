@@ -1187,14 +1187,14 @@ skipnext:
             vlimit = (bottom.Y - Top.Y) / ViewScale
             Dim ll As Integer
             For ll = 0 To vlimit Step smallStep
-                g.DrawLine(Pens.Black, Convert.ToSingle(Top.X), Convert.ToSingle(bottom.Y - ((smallStep * i) * ViewScale)), Convert.ToSingle(Top.X - (lim * 0.4)), Convert.ToSingle(bottom.Y - ((smallStep * i) * ViewScale)))
+                g.DrawLine(Pens.Black, Top.X, Convert.ToSingle(bottom.Y - ((smallStep * i) * ViewScale)), Convert.ToSingle(Top.X - (lim * 0.4)), Convert.ToSingle(bottom.Y - ((smallStep * i) * ViewScale)))
                 i = i + 1
             Next
             Dim j As Integer = 0
             Dim lll As Integer
             For lll = 0 To vlimit Step largeStep
                 g.DrawString(Forms.FormParent.Measure_Display((j * largeStep)) & units, font1, Brushes.Black, Convert.ToInt32(Top.X - 30), bottom.Y - ((j * largeStep * ViewScale)) - font1.Height)
-                g.DrawLine(Pens.Black, Convert.ToSingle(Top.X), Convert.ToSingle(bottom.Y - ((j * largeStep) * ViewScale)), Convert.ToSingle(Top.X - lim), Convert.ToSingle(bottom.Y - ((j * largeStep) * ViewScale)))
+                g.DrawLine(Pens.Black, Top.X, Convert.ToSingle(bottom.Y - ((j * largeStep) * ViewScale)), Top.X - lim, Convert.ToSingle(bottom.Y - ((j * largeStep) * ViewScale)))
                 j = j + 1
             Next
         Catch ex As Exception
@@ -1233,7 +1233,7 @@ skipnext:
                 farLeft.Y = farLeft.Y + height
                 farRight.Y = farRight.Y + height
                 g.DrawString("0" & units, font1, Brushes.Black, farLeft.X, farLeft.Y + lim)
-                g.DrawLine(Pens.Black, Convert.ToSingle(farLeft.X), Convert.ToSingle(farLeft.Y + (lim * 0.2)), Convert.ToSingle(farRight.X), Convert.ToSingle(farRight.Y + (lim * 0.2)))
+                g.DrawLine(Pens.Black, farLeft.X, Convert.ToSingle(farLeft.Y + (lim * 0.2)), farRight.X, Convert.ToSingle(farRight.Y + (lim * 0.2)))
                 Dim total As Double = (farRight.X - farLeft.X) / ViewScale
                 Dim x As Double
                 Dim sl As Integer
@@ -1261,7 +1261,7 @@ skipnext:
                 farLeft.Y = farLeft.Y + height
                 farRight.Y = farRight.Y + height
                 g.DrawString("0" & units, font1, Brushes.Black, farRight.X, farRight.Y + lim)
-                g.DrawLine(Pens.Black, Convert.ToSingle(farLeft.X), Convert.ToSingle(farLeft.Y + (lim * 0.2)), Convert.ToSingle(farRight.X), Convert.ToSingle(farRight.Y + (lim * 0.2)))
+                g.DrawLine(Pens.Black, farLeft.X, Convert.ToSingle(farLeft.Y + (lim * 0.2)), farRight.X, Convert.ToSingle(farRight.Y + (lim * 0.2)))
                 Dim total As Double = (farRight.X - farLeft.X) / ViewScale
                 Dim x As Double
                 Dim sl As Integer

@@ -339,10 +339,10 @@ Partial Public Class DrawGraphicData
         Else
             rect.Y = rect.Y - ((rect.Height / 2) - 0.5)
         End If
-        Dim intRectX As Integer = Convert.ToInt32(rect.X)
-        Dim intRectY As Integer = Convert.ToInt32(rect.Y)
-        Dim intRectWidth As Integer = Convert.ToInt32(rect.Width)
-        Dim intRectHeight As Integer = Convert.ToInt32(rect.Height)
+        Dim intRectX As Integer = rect.X
+        Dim intRectY As Integer = rect.Y
+        Dim intRectWidth As Integer = rect.Width
+        Dim intRectHeight As Integer = rect.Height
         If rect.Width And rect.Height >= 1 Then
             Try
                 Dim transForm As New System.Drawing.Drawing2D.Matrix
@@ -455,10 +455,10 @@ Partial Public Class DrawGraphicData
         Else
             rect.Y = rect.Y - ((rect.Height / 2) - 0.5)
         End If
-        Dim intRectX As Integer = Convert.ToInt32(rect.X)
-        Dim intRectY As Integer = Convert.ToInt32(rect.Y)
-        Dim intRectWidth As Integer = Convert.ToInt32(rect.Width)
-        Dim intRectHeight As Integer = Convert.ToInt32(rect.Height)
+        Dim intRectX As Integer = rect.X
+        Dim intRectY As Integer = rect.Y
+        Dim intRectWidth As Integer = rect.Width
+        Dim intRectHeight As Integer = rect.Height
 
         Dim transForm As New System.Drawing.Drawing2D.Matrix
         transForm.Reset()
@@ -549,7 +549,7 @@ Partial Public Class DrawGraphicData
     Public Function LinePath(ByRef gr As System.Drawing.Drawing2D.GraphicsPath, ByRef ctrl As Control, ByRef Shape As Shape, ByRef Filled As Boolean) As System.Drawing.Drawing2D.GraphicsPath
         ' This sets the width of the shared TrackPen field, which keeps that width after return.
         ' Convert.ToInt32 rounds half values to even.
-        TrackPen.Width = Convert.ToInt32(Shape.LineWidth) + 5
+        TrackPen.Width = Shape.LineWidth + 5
         Dim p11 As Point : p11.X = Shape.StartPointX : p11.Y = Shape.StartPointY
         Dim p22 As Point : p22.X = Shape.EndPointX : p22.Y = Shape.EndPointY
         ' The line is appended without resetting the path.

@@ -122,10 +122,10 @@ Partial Public Class DrawGraphicData
         Else
             r.Y = r.Y - ((r.Height / 2) - 0.5)
         End If
-        Dim Left As Integer = Convert.ToInt32(r.X)
-        Dim Top As Integer = Convert.ToInt32(r.Y)
-        Dim Width As Integer = Convert.ToInt32(r.Width)
-        Dim Height As Integer = Convert.ToInt32(r.Height)
+        Dim Left As Integer = r.X
+        Dim Top As Integer = r.Y
+        Dim Width As Integer = r.Width
+        Dim Height As Integer = r.Height
 
 
         Dim trans As New System.Drawing.Drawing2D.Matrix
@@ -425,10 +425,10 @@ Partial Public Class DrawGraphicData
         Else
             r.Y = CInt(r.Y - ((r.Height / 2) - 0.5))
         End If
-        Dim Left As Integer = Convert.ToInt32(r.X)
-        Dim Top As Integer = Convert.ToInt32(r.Y)
-        Dim Width As Integer = Convert.ToInt32(r.Width)
-        Dim Height As Integer = Convert.ToInt32(r.Height)
+        Dim Left As Integer = r.X
+        Dim Top As Integer = r.Y
+        Dim Width As Integer = r.Width
+        Dim Height As Integer = r.Height
 
         If r.Width And r.Height >= 1 Then
             Try

@@ -51,7 +51,7 @@ Partial Public Class DrawPlate
                 For i As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step smallStep
                     ' smallStep * x equals i, so with smallStep 5, Scale 2 and Top 50 the third
                     ' tick (x = 2) lands at 5 * 2 * 2 + 50 = 70.
-                    g.DrawLine(p, rect.Left + Convert.ToInt32((rect.Width \ 4) * 3), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
+                    g.DrawLine(p, rect.Left + ((rect.Width \ 4) * 3), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + rect.Width, Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
                     x += 1
                 Next
                 For j As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step largeStep
@@ -59,39 +59,39 @@ Partial Public Class DrawPlate
                     ' text ends at the line it names.
                     g.DrawString(FormParent.Measure_Display(j, 0) & units, f, Brushes.Black, rect.Left - 10, Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top) - f.Height)
                     ' Major ticks span the right half of rect, twice the length of the minor ones.
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width \ 2), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
+                    g.DrawLine(p, rect.Left + (rect.Width \ 2), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + rect.Width, Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
                 Next
             Case Is = "TR"
                 g.DrawLine(p, rect.Left, PlateCoor.PlateDimens.Top, rect.Left + rect.Width, PlateCoor.PlateDimens.Top)
                 For i As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step smallStep
-                    g.DrawLine(p, rect.Left + Convert.ToInt32((rect.Width \ 4) * 3), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
+                    g.DrawLine(p, rect.Left + ((rect.Width \ 4) * 3), Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + rect.Width, Convert.ToInt32(smallStep * x * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
                     x += 1
                 Next
                 For j As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step largeStep
                     g.DrawString(FormParent.Measure_Display(j, 0) & units, f, Brushes.Black, rect.Left - 10, Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top) - f.Height)
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width \ 2), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
+                    g.DrawLine(p, rect.Left + (rect.Width \ 2), Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top), rect.Left + rect.Width, Convert.ToInt32(j * PlateCoor.Scale + PlateCoor.PlateDimens.Top))
                 Next
             ' Bottom datums mirror the top case: positions are subtracted from Bottom, so zero is
             ' at the plate's lower edge.
             Case Is = "BL"
                 g.DrawLine(p, rect.Left, PlateCoor.PlateDimens.Bottom, rect.Left + rect.Width, PlateCoor.PlateDimens.Bottom)
                 For i As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step smallStep
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 4 * 3), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale))
+                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 4 * 3), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale), rect.Left + rect.Width, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale))
                     x += 1
                 Next
                 For j As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step largeStep
                     g.DrawString(FormParent.Measure_Display(j, 0) & units, f, Brushes.Black, rect.Left - 10, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale - f.Height))
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 2), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale))
+                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 2), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale), rect.Left + rect.Width, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale))
                 Next
             Case Is = "BR"
                 g.DrawLine(p, rect.Left, PlateCoor.PlateDimens.Bottom, rect.Left + rect.Width, PlateCoor.PlateDimens.Bottom)
                 For i As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step smallStep
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 4 * 3), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale))
+                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 4 * 3), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale), rect.Left + rect.Width, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - smallStep * x * PlateCoor.Scale))
                     x += 1
                 Next
                 For j As Integer = 0 To PlateCoor.PlateDimens.Height / PlateCoor.Scale Step largeStep
                     g.DrawString(FormParent.Measure_Display(j, 0) & units, f, Brushes.Black, rect.Left - 10, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale - f.Height))
-                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 2), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale), rect.Left + Convert.ToInt32(rect.Width), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale))
+                    g.DrawLine(p, rect.Left + Convert.ToInt32(rect.Width / 2), Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale), rect.Left + rect.Width, Convert.ToInt32(PlateCoor.PlateDimens.Bottom - j * PlateCoor.Scale))
                 Next
         End Select
         ' Clears any transform the caller set on g, so later drawing on the same Graphics starts
@@ -121,12 +121,12 @@ Partial Public Class DrawPlate
                 g.DrawLine(p, PlateCoor.PlateDimens.Left, rect.Top + 0, PlateCoor.PlateDimens.Left, rect.Top + rect.Height)
                 For j As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step smallStep
                     x = Convert.ToSingle(smallStep * i * PlateCoor.Scale + PlateCoor.PlateDimens.Left)
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + rect.Height)
                     i += 1
                 Next
                 For k As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step largeStep
                     x = Convert.ToSingle((k * PlateCoor.Scale + PlateCoor.PlateDimens.Left))
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + rect.Height)
                     g.DrawString(FormParent.Measure_Display(k, 0) & units, f, Brushes.Black, x, rect.Top + (rect.Height * 0.25))
                 Next
             Case Is = "BR"
@@ -136,12 +136,12 @@ Partial Public Class DrawPlate
                     ' With Right 600, smallStep 10 and Scale 2, the second tick (i = 1) is at 600
                     ' - 10 * 1 * 2 = 580.
                     x = Convert.ToSingle(PlateCoor.PlateDimens.Right - smallStep * i * PlateCoor.Scale)
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + rect.Height)
                     i += 1
                 Next
                 For k As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step largeStep
                     x = Convert.ToSingle((PlateCoor.PlateDimens.Right - k * PlateCoor.Scale))
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + rect.Height)
                     g.DrawString(FormParent.Measure_Display(k, 0) & units, f, Brushes.Black, x, rect.Top + (rect.Height * 0.25))
                 Next
             Case Is = "TR"
@@ -149,12 +149,12 @@ Partial Public Class DrawPlate
                 g.DrawLine(p, PlateCoor.PlateDimens.Right, rect.Top, PlateCoor.PlateDimens.Right, rect.Top + rect.Height)
                 For j As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step smallStep
                     x = Convert.ToSingle(PlateCoor.PlateDimens.Right - smallStep * i * PlateCoor.Scale)
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + rect.Height)
                     i += 1
                 Next
                 For k As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step largeStep
                     x = Convert.ToSingle((PlateCoor.PlateDimens.Right - k * PlateCoor.Scale))
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + rect.Height)
                     g.DrawString(FormParent.Measure_Display(k, 0) & units, f, Brushes.Black, x, rect.Top + (rect.Height * 0.25))
                 Next
             Case Is = "TL"
@@ -162,12 +162,12 @@ Partial Public Class DrawPlate
                 g.DrawLine(p, PlateCoor.PlateDimens.Left, rect.Top, PlateCoor.PlateDimens.Left, rect.Top + rect.Height)
                 For j As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step smallStep
                     x = Convert.ToSingle(smallStep * i * PlateCoor.Scale + PlateCoor.PlateDimens.Left)
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 4 * 3), x, rect.Top + rect.Height)
                     i += 1
                 Next
                 For k As Integer = 0 To PlateCoor.PlateDimens.Width / PlateCoor.Scale Step largeStep
                     x = Convert.ToSingle((k * PlateCoor.Scale + PlateCoor.PlateDimens.Left))
-                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + Convert.ToInt32(rect.Height))
+                    g.DrawLine(p, x, rect.Top + Convert.ToInt32(rect.Height / 2), x, rect.Top + rect.Height)
                     g.DrawString(FormParent.Measure_Display(k, 0) & units, f, Brushes.Black, x, rect.Top + (rect.Height * 0.25))
                 Next
         End Select

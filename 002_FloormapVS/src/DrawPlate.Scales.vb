@@ -47,7 +47,7 @@ Partial Public Class DrawPlate
                     ' Small ticks fill the bottom quarter of the ruler, and large ticks below fill
                     ' the bottom half. Labels start at a quarter of the height, so they sit above
                     ' the tick ends.
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
@@ -101,7 +101,7 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = PlateCoor.PlateDimens.Right - smallStep * Counter * PlateCoor.Scale
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
@@ -124,7 +124,7 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = smallStep * Counter * PlateCoor.Scale + PlateCoor.PlateDimens.Left
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
@@ -199,7 +199,7 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = smallStep * Counter * PlateCoor.Scale + PlateCoor.PlateDimens.Left
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
@@ -207,7 +207,7 @@ Partial Public Class DrawPlate
                 ' fall at 305, 610 and so on rather than at multiples of 304.8.
                 For k = 0 To lengthCount Step Round(largeStep)
                     x = (k * PlateCoor.Scale) + PlateCoor.PlateDimens.Left
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Pic.Height)
                     scaleBMPG.DrawString(FormParent.Measure_Display(k) & units, scaleTextF, Brushes.Black, x, Pic.Height * 0.25)
 
                 Next
@@ -223,14 +223,14 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = PlateCoor.PlateDimens.Right - smallStep * Counter * PlateCoor.Scale
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
 
                 For k = 0 To lengthCount Step Round(largeStep)
                     x = PlateCoor.PlateDimens.Right - k * PlateCoor.Scale
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Pic.Height)
                     scaleBMPG.DrawString(FormParent.Measure_Display(k) & units, scaleTextF, Brushes.Black, x, Pic.Height * 0.25)
 
                 Next
@@ -246,14 +246,14 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = PlateCoor.PlateDimens.Right - smallStep * Counter * PlateCoor.Scale
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
 
                 For k = 0 To lengthCount Step Round(largeStep)
                     x = PlateCoor.PlateDimens.Right - k * PlateCoor.Scale
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Pic.Height)
                     scaleBMPG.DrawString(FormParent.Measure_Display(k) & units, scaleTextF, Brushes.Black, x, Pic.Height * 0.25)
 
                 Next
@@ -269,7 +269,7 @@ Partial Public Class DrawPlate
                 'draw small ticks.
                 For j = 0 To lengthCount Step Round(smallStep)
                     x = smallStep * Counter * PlateCoor.Scale + PlateCoor.PlateDimens.Left
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 4 * 3), x, Pic.Height)
 
                     Counter += 1
                 Next
@@ -277,7 +277,7 @@ Partial Public Class DrawPlate
 
                 For k = 0 To lengthCount Step Round(largeStep)
                     x = k * PlateCoor.Scale + PlateCoor.PlateDimens.Left
-                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Convert.ToInt32(Pic.Height))
+                    scaleBMPG.DrawLine(Pens.Black, x, Convert.ToInt32(Pic.Height / 2), x, Pic.Height)
                     scaleBMPG.DrawString(FormParent.Measure_Display(k) & units, scaleTextF, Brushes.Black, x, Pic.Height * 0.25)
 
                 Next

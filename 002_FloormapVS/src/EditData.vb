@@ -638,7 +638,7 @@ CheckTrackVertical:
         If NoAnn = 0 Then Exit Sub
 
         For i = 0 To NoAnn - 1
-            FormParent.ComboBox9.Items.Add(Convert.ToInt32(i + 1))
+            FormParent.ComboBox9.Items.Add(i + 1)
         Next
         If FormParent.ComboBox9.SelectedIndex > 0 Then
             Try
@@ -691,7 +691,7 @@ CheckTrackVertical:
         FormParent.Panel55.Visible = False
         FormParent.ComboBox7.Items.Clear()
         For i = 0 To TankData.Tank.Row.Length - 1
-            FormParent.ComboBox7.Items.Add(Convert.ToInt32(i + 1))
+            FormParent.ComboBox7.Items.Add(i + 1)
         Next
         If FormParent.ComboBox7.SelectedIndex > 0 Then
             FormParent.ComboBox7.Text = FormParent.ComboBox7.Text + 1
@@ -717,7 +717,7 @@ CheckTrackVertical:
         End Try
         FormParent.ComboBox15.Items.Clear()
         For i = 0 To FormParent.TotalNumberOfPlates - 1
-            FormParent.ComboBox15.Items.Add(Convert.ToInt32(i + 1))
+            FormParent.ComboBox15.Items.Add(i + 1)
         Next
         ' An index past the new list falls back to the first plate, while -1 (nothing selected) is
         ' kept.
@@ -762,7 +762,7 @@ CheckTrackVertical:
             Form1.EditRow = 0
         End If
         For i = 0 To TankData.Tank.Row(Form1.EditRow).Plates.Length - 1
-            FormParent.ComboBox6.Items.Add(Convert.ToInt32(i + 1))
+            FormParent.ComboBox6.Items.Add(i + 1)
         Next
         ' Refilling ComboBox6 above clears its selection (SelectedIndex -1), so this path sets
         ' EditPlate to 0, the first plate of the row.

@@ -105,7 +105,7 @@ Partial Public Class FillGraphicData
                                     ' Only losses of 20 or more get a rectangle. The same
                                     ' threshold is written out in every branch below, so any
                                     ' change must be made in all of them.
-                                    If Loss >= Convert.ToInt32(20) Then
+                                    If Loss >= 20 Then
                                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Loss = Loss
                                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Channel = Channel
                                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).DefectID = DefectID

@@ -266,7 +266,7 @@ Partial Public Class Form1
                     pathHitTest = New Drawing2D.GraphicsPath
                     Dim Str As String = ""
                     If Tank.shapes.Shapes(i) IsNot Nothing Then
-                        Str = Convert.ToString(Tank.shapes.Shapes(i).Type).ToLower()
+                        Str = Tank.shapes.Shapes(i).Type.ToLower()
                         Select Case Str
                             Case "line"
                                 pathHitTest = DrawObj.LinePath(pathHitTest, PictureBox17, Tank.shapes.Shapes(i), CheckBox11.Checked)

@@ -33,7 +33,7 @@ Partial Public Class Form1
             ' The type is lower-cased before matching because shapes are stored as "Line",
             ' "Square", "circle", "text" and "manway". Text and manway fall through to Case Else
             ' and leave the path empty.
-            Dim sType As String = Convert.ToString((TankData.Tank.shapes.Shapes(X + 1).Type)).ToLower
+            Dim sType As String = TankData.Tank.shapes.Shapes(X + 1).Type.ToLower
             Dim gr As New System.Drawing.Drawing2D.GraphicsPath
             PictureBox17.CreateGraphics()
             Select Case sType

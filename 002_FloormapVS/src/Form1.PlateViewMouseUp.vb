@@ -604,7 +604,7 @@ Partial Public Class Form1
                 ' it.
                 If AnnularCount > 1 Then
                     For i = 0 To AnnularCount - 2
-                        ComboBox13.Items.Add(Convert.ToInt32(i + 1))
+                        ComboBox13.Items.Add(i + 1)
                     Next
                     If ResetText Then
                         ComboBox13.Text = ComboBox13.Items(0)
@@ -621,7 +621,7 @@ Partial Public Class Form1
                 ComboBox13.Items.Clear()
                 If AnnularCount > 1 Then
                     For i = 0 To AnnularCount - 2
-                        ComboBox13.Items.Add(Convert.ToInt32(i + 1))
+                        ComboBox13.Items.Add(i + 1)
                     Next
                     If ResetText Then
                         ComboBox13.Text = ComboBox13.Items(0)

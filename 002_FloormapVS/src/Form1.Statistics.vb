@@ -84,8 +84,8 @@ Partial Public Class Form1
                         'This is the new Plate by Plate mode
                         Dim PlateSel As Integer
                         Try
-                            RowSel = Convert.ToInt32(ComboBox1.SelectedIndex)
-                            PlateSel = Convert.ToInt32(ComboBox2.SelectedIndex)
+                            RowSel = ComboBox1.SelectedIndex
+                            PlateSel = ComboBox2.SelectedIndex
                         Catch ex As Exception
                             RowSel = 0
                             PlateSel = 0
@@ -97,7 +97,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ' If drawing fails, the first plate of the selected row is shown instead and the combo
             ' box text is reset to match.
-            RowSel = Convert.ToInt32(ComboBox1.SelectedIndex)
+            RowSel = ComboBox1.SelectedIndex
             ComboBox2.Text = "1"
             Plate.ShowPlate(PictureBox8, RowSel, 0)
         End Try
@@ -119,8 +119,8 @@ Partial Public Class Form1
                     If RadioButton8.Checked Then
                         'This is the new Plate by Plate mode
                         Try
-                            RowSel = Convert.ToInt32(ComboBox1.SelectedIndex)
-                            PlateSel = Convert.ToInt32(ComboBox2.SelectedIndex)
+                            RowSel = ComboBox1.SelectedIndex
+                            PlateSel = ComboBox2.SelectedIndex
                         Catch ex As Exception
                             RowSel = 0
                             PlateSel = 0

@@ -316,7 +316,7 @@ Partial Public Class Form1
                 Dim g As Graphics = PictureBox11.CreateGraphics()
                 g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.None
                 mt = VacRect.CalcAngle(e.X, e.Y, CentreX, CentreY, InnerRect)
-                MouseAngle = Convert.ToDouble(mt)
+                MouseAngle = mt
 
                 ' CalcAngle values are turned into GDI+ arc angles, which run clockwise from 3
                 ' o'clock, by subtracting 90 and wrapping: 0 becomes 270 (12 o'clock), 180 becomes

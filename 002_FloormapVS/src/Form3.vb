@@ -54,7 +54,7 @@ Public Class Form3
         Dim row As Integer = 0
         For row = 0 To TankData.Tank.Row.Length - 1
             ' The combo shows 1-based numbers. Every reader subtracts 1 to get the array index.
-            ComboBox1.Items.Add(Convert.ToInt32(row + 1))
+            ComboBox1.Items.Add(row + 1)
         Next
         ' StartFlag is still False here, so setting Text does not fire the plate refill or slider
         ' reset in the handlers.
@@ -71,7 +71,7 @@ Public Class Form3
             ' If Annular is Nothing or empty, an exception is thrown. The Catch leaves the combo
             ' empty, so a single-annular apply later fails to parse and exits early.
             For track = 0 To TankData.Annular_tracks.Annular.Length - 1
-                ComboBox3.Items.Add(Convert.ToInt32(track + 1))
+                ComboBox3.Items.Add(track + 1)
             Next
             ComboBox3.Text = CStr(ComboBox3.Items.Item(0))
         Catch ex As Exception
@@ -87,7 +87,7 @@ Public Class Form3
         ComboBox2.Items.Clear()
         ' Row is 1-based, as shown in ComboBox1.
         For plate = 0 To TankData.Tank.Row(Row - 1).Plates.Length - 1
-            ComboBox2.Items.Add(Convert.ToInt32(plate + 1))
+            ComboBox2.Items.Add(plate + 1)
         Next
         ComboBox2.Text = CStr(ComboBox2.Items.Item(0))
     End Sub

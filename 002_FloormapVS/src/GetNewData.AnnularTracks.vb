@@ -149,7 +149,7 @@ Partial Public Class GetNewData
                     ' A return of 0 means no block starts at this row. The start moves one row on,
                     ' DefectTrack is read from the row after the new start, and
                     ' PreviousNots_external counts the rows passed this way.
-                    ColumnLoop = GetDeepDefectLength(Defect_Ch10, Convert.ToInt32(DefectTrack))
+                    ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                     If ColumnLoop = 0 Then
                         ' Together with Next, this moves Column two rows for each skipped row
                         ' while Defect_Ch10 moves one. Column is brought back in step after each
@@ -303,7 +303,7 @@ Partial Public Class GetNewData
                                 ' No_defects_in_track is raised first, so defects fill DefectArr
                                 ' from index 0 with no gaps.
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Loss = MaxTemp
-                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = Convert.ToInt32(DefectTrack)
+                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = DefectTrack
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Channel = ChannelLoop - 2
 
                                 Stats(MaxTemp, LastYear, Plate, TrackNo, False)
@@ -331,7 +331,7 @@ Partial Public Class GetNewData
                 ReDim TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(Common.CommonAtt.no_defects_in_plate_temp)
 
                 For Column = Defect_Ch10 To maxtrack
-                    ColumnLoop = GetDeepDefectLength(Defect_Ch10, Convert.ToInt32(DefectTrack))
+                    ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                     If ColumnLoop = 0 Then
                         Column += 1
                         Defect_Ch10 += 1
@@ -443,7 +443,7 @@ Partial Public Class GetNewData
                                 GoBackNumber = Defect_Ch10 - (ColumnLoop + Defect_Ch10 - 1)
                                 NoOfChannels = 0
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Loss = MaxTemp
-                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = Convert.ToInt32(DefectTrack)
+                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = DefectTrack
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Channel = ChannelLoop - 2
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Type = MachineName
 
@@ -602,7 +602,7 @@ Partial Public Class GetNewData
             No_defects_in_track = maxdefectarray
 
             For Column = Defect_Ch10 To maxtrack
-                ColumnLoop = GetDeepDefectLength(Defect_Ch10, Convert.ToInt32(DefectTrack))
+                ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                 If ColumnLoop = 0 Then
                     Column += 1
                     Defect_Ch10 += 1
@@ -679,7 +679,7 @@ Partial Public Class GetNewData
                             NoOfChannels = 0
                             GoBackNumber = 0
                             TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Loss = TemporaryMaxTemp
-                            TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = Convert.ToInt32(DefectTrack)
+                            TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Distance = DefectTrack
                             TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Channel = CInt((ChannelLoop - Common.CommonAtt.ChannelStart_3D) / Common.CommonAtt.NumberOfChannelsToConsume)
                             TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(No_defects_in_track - 1).Type = MachineName
                             ' Top is stored as 100 and any other surface as 0.

@@ -207,7 +207,7 @@ Partial Public Class GetNewData
 
                         TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(p - 1).Loss = Sum
                         ' The defect takes the distance of the block's first reading row.
-                        TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(p - 1).Distance = Convert.ToInt32(NextJ)
+                        TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(p - 1).Distance = NextJ
                         ' All columns of a group map to one channel. With ChannelStart_3D = 3 and
                         ' 2 columns per group, j2 = 7 gives channel 2.
                         TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(p - 1).Channel = CInt((j2 - Common.CommonAtt.ChannelStart_3D) / Common.CommonAtt.NumberOfChannelsToConsume)

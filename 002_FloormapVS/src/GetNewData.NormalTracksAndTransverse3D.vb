@@ -106,7 +106,7 @@ Partial Public Class GetNewData
                     ' The DeepLength rows starting at DeepScount_3 form one block, reported at the
                     ' first row's distance (DefDistance). Zero means no block starts here, so the
                     ' scan moves on one row and counts it in blankReadings.
-                    DeepLength = GetDeepDefectLength(DeepScount_3, Convert.ToInt32(DefDistance))
+                    DeepLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     If DeepLength = 0 Then
                         i += 1
                         DeepScount_3 += 1
@@ -249,7 +249,7 @@ Partial Public Class GetNewData
                                 ' Distance is the block's first-row distance. Entries past
                                 ' NO_of_defects keep default values.
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Loss = MinLoss
-                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Distance = Convert.ToInt32(DefDistance)
+                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Distance = DefDistance
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Channel = i2 - 2
                                 Stats(MinLoss, row, Plate, TrackNo, False)
                             End If
@@ -281,7 +281,7 @@ Partial Public Class GetNewData
                 'Array Loop
                 For i = 16 To ArrayLength Step 1
 
-                    DeepLength = GetDeepDefectLength(DeepScount_3, Convert.ToInt32(DefDistance))
+                    DeepLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     If DeepLength = 0 Then
                         i += 1
                         DeepScount_3 += 1
@@ -393,7 +393,7 @@ Partial Public Class GetNewData
                                 MinCount = 0
 
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Loss = MinLoss
-                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Distance = Convert.ToInt32(DefDistance)
+                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Distance = DefDistance
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Channel = i2 - 2
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(NO_of_defects - 1).Type = MachineName
                                 Stats(MinLoss, row, Plate, TrackNo, False)
@@ -542,7 +542,7 @@ Partial Public Class GetNewData
                 ' The Step only moves i. Blocks are advanced through DeepScount_3 by DefectLength,
                 ' and a zero DefectLength does not advance DeepScount_3.
                 For i = 16 To TrackDataLen Step Common.CommonAtt.NumberOfReadingsPerDefectBlock_3D
-                    DefectLength = GetDeepDefectLength(DeepScount_3, Convert.ToInt32(DefDistance))
+                    DefectLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     ' Gaps are recorded only for bottom-surface scans.
                     If surface = Common.SurfaceType.Bottom Then
                         If DefectLength + DeepScount_3 < TrackData.Length Then
@@ -642,7 +642,7 @@ Partial Public Class GetNewData
                                 ScanDistance = 0
                                 TankData.Tank.Row(row).Plates(Plate).Transverse(TransNo).DefectArr(defect - 1).Loss = MinDepth
                                 'Column loss
-                                TankData.Tank.Row(row).Plates(Plate).Transverse(TransNo).DefectArr(defect - 1).Distance = Convert.ToInt32(DefDistance) + counter
+                                TankData.Tank.Row(row).Plates(Plate).Transverse(TransNo).DefectArr(defect - 1).Distance = DefDistance + counter
                                 'Dist
                                 TankData.Tank.Row(row).Plates(Plate).Transverse(TransNo).DefectArr(defect - 1).Channel = CType((CType(i2, Double) - Common.CommonAtt.ChannelStart_3D) / Common.CommonAtt.NumberOfChannelsToConsume, Integer)
                                 TankData.Tank.Row(row).Plates(Plate).Transverse(TransNo).DefectArr(defect - 1).Type = MachineName

@@ -132,7 +132,7 @@ Partial Public Class GetNewData
             ' index 2.
             For Each plate In AvailableAnnularData
                 Try
-                    newplate = Convert.ToInt32(plate)
+                    newplate = plate
 
                     ' Any surface value other than Top or Bottom uses the two-surface file format.
                     Select Case surface
@@ -157,13 +157,13 @@ Partial Public Class GetNewData
                         If SplitData_annular_tracks() = True Then
                             Select Case surface
                                 Case Common.SurfaceType.Both
-                                    FillAnnularData(Convert.ToInt32(plate) - 1, 0, additional)
+                                    FillAnnularData(plate - 1, 0, additional)
                                 Case Common.SurfaceType.Top
-                                    FillAnnularData3D(Convert.ToInt32(plate) - 1, 0, additional, Common.SurfaceType.Top)
+                                    FillAnnularData3D(plate - 1, 0, additional, Common.SurfaceType.Top)
                                 Case Common.SurfaceType.Bottom
-                                    FillAnnularData3D(Convert.ToInt32(plate) - 1, 0, additional, Common.SurfaceType.Bottom)
+                                    FillAnnularData3D(plate - 1, 0, additional, Common.SurfaceType.Bottom)
                                 Case Else
-                                    FillAnnularData(Convert.ToInt32(plate) - 1, 0, additional)
+                                    FillAnnularData(plate - 1, 0, additional)
                             End Select
 
                         Else
@@ -205,8 +205,8 @@ Partial Public Class GetNewData
             For i = 0 To plate - 1
 
                 Try
-                    rowIndex = Convert.ToInt32(j)
-                    newplate = Convert.ToInt32(i)
+                    rowIndex = j
+                    newplate = i
 
                     Select Case surface
                         Case Common.SurfaceType.Both
@@ -230,8 +230,8 @@ Partial Public Class GetNewData
 
                         If SplitData() = True Then
 
-                            rowIndex = Convert.ToInt32(j)
-                            newplate = Convert.ToInt32(i)
+                            rowIndex = j
+                            newplate = i
                             If additional = True Then
                                 Select Case surface
                                     Case Common.SurfaceType.Top
@@ -250,7 +250,7 @@ Partial Public Class GetNewData
                                             End If
 
                                             If TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_TopSurface = False Then
-                                                FillTankData(Convert.ToInt32(j), Convert.ToInt32(i), readOnlyMode, 0, additional, surface, appendDefects_3D)
+                                                FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
                                                 TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_TopSurface = True
                                             End If
                                         End If
@@ -259,7 +259,7 @@ Partial Public Class GetNewData
                                     Case Common.SurfaceType.Bottom
 
                                         If TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_BottomSurface = False Then
-                                            FillTankData(Convert.ToInt32(j), Convert.ToInt32(i), readOnlyMode, 0, additional, surface, appendDefects_3D)
+                                            FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
                                             TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_BottomSurface = True
                                         End If
 
@@ -268,11 +268,11 @@ Partial Public Class GetNewData
                                         ' Plates that already hold data are left untouched when
                                         ' appending.
                                         If CheckPlateIfPlateHasAlreadyBeenLoaded(rowIndex, newplate) = False Then
-                                            FillTankData(Convert.ToInt32(j), Convert.ToInt32(i), readOnlyMode, 0, additional, surface, appendDefects_3D)
+                                            FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
                                         End If
                                 End Select
                             Else
-                                FillTankData(Convert.ToInt32(j), Convert.ToInt32(i), readOnlyMode, 0, additional, surface, appendDefects_3D)
+                                FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
                             End If
                             Select Case surface
                                 Case Common.SurfaceType.Both

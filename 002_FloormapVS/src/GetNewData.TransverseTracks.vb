@@ -114,7 +114,7 @@ Partial Public Class GetNewData
         ' DefTrackNumber: i is reset below, and the loop ends at the length check.
         For i = 16 To TrackDataLength
 
-            DefDepth = GetDeepDefectLength(DefTrackNumber, Convert.ToInt32(DefectArc))
+            DefDepth = GetDeepDefectLength(DefTrackNumber, DefectArc)
 
             ' A notch is recorded only when a row follows the series. Going forward, the series
             ' ends at 400 and the next starts at 430, so 415 < 430 and a notch from 400 to 430 is
@@ -260,7 +260,7 @@ START_DEF:
                 y = 0
                 TankData.Tank.Row(RowNo).Plates(Plate).Transverse(TransNo).DefectArr(DefectCounter - 1).Loss = _Defect_Sum_Of_This_Series
                 ' Distance is the position of the first row of the current series.
-                TankData.Tank.Row(RowNo).Plates(Plate).Transverse(TransNo).DefectArr(DefectCounter - 1).Distance = Convert.ToInt32(DefectArc) + DefTransArr
+                TankData.Tank.Row(RowNo).Plates(Plate).Transverse(TransNo).DefectArr(DefectCounter - 1).Distance = DefectArc + DefTransArr
                 TankData.Tank.Row(RowNo).Plates(Plate).Transverse(TransNo).DefectArr(DefectCounter - 1).Channel = a - 2
                 TankData.Tank.Row(RowNo).Plates(Plate).Transverse(TransNo).DefectArr(DefectCounter - 1).Type = MachineName
 

@@ -251,7 +251,7 @@ Partial Public Class Printing
             rect1.Y = rect1.Y + tf
             ' The rule under the headings runs across the full page width, not just inside the
             ' margins.
-            g.DrawLine(System.Drawing.Pens.Black, 0, rect1.Top, Convert.ToInt32(setup.Bounds.Width), rect1.Top)
+            g.DrawLine(System.Drawing.Pens.Black, 0, rect1.Top, setup.Bounds.Width, rect1.Top)
 
             Dim CoursesFor As Integer = TankData.Tank.Row.Length - 1
             Dim PatchPlate As New Patch

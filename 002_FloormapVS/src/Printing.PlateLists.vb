@@ -205,7 +205,7 @@ Partial Public Class Printing
             TextArea.Width = TextArea.X
             g.DrawString("Severity", HeadingFont, PrintFont_Color, TextArea)
             TextArea.Y = TextArea.Y + row_spacing
-            g.DrawLine(Pens.Black, 0, TextArea.Top, Convert.ToInt32(e.PageSettings.Bounds.Width), TextArea.Top)
+            g.DrawLine(Pens.Black, 0, TextArea.Top, e.PageSettings.Bounds.Width, TextArea.Top)
 
             Dim minDefectPercent As Integer = 100
             Dim MaxDefectPercent As Integer = 0
@@ -531,7 +531,7 @@ Partial Public Class Printing
             g.DrawString("Severity", HeadingFont, PrintFont_Color, TextArea)
             TextArea.Y = TextArea.Y + row_spacing
             ' This rule under the headings spans the full page width, starting at x = 0.
-            g.DrawLine(Pens.Black, 0, TextArea.Top, Convert.ToInt32(e.PageSettings.Bounds.Width), TextArea.Top)
+            g.DrawLine(Pens.Black, 0, TextArea.Top, e.PageSettings.Bounds.Width, TextArea.Top)
 
             Dim minDefectPercent As Integer = 100
             Dim MaxDefectPercent As Integer = 0

@@ -221,7 +221,7 @@ Partial Public Class Printing
             ' The first row starts below the header block plus one line. The rule is drawn across
             ' the full page width from x = 0.
             DetailBoxRec.Y = DetailBoxRec.Y + (DetailBoxRec.Height + FontCharactersHeight)
-            g.DrawLine(Pens.Black, 0, DetailBoxRec.Top, Convert.ToInt32(e.PageSettings.Bounds.Width), DetailBoxRec.Top)
+            g.DrawLine(Pens.Black, 0, DetailBoxRec.Top, e.PageSettings.Bounds.Width, DetailBoxRec.Top)
 
             ' Last index, not a count.
             Dim TotalNoOfRows As Integer = TankData.Tank.Row.Length - 1

@@ -74,7 +74,7 @@ Public Class Statistics
             End Try
             .ComboBox14.Items.Clear()
             For i = 0 To .TotalNumberOfPlates - 1
-                .ComboBox14.Items.Add(Convert.ToInt32(i + 1))
+                .ComboBox14.Items.Add(i + 1)
             Next
             ' Setting -1 is accepted and clears the selection. An index beyond the new item count
             ' is not inside a Try. Items(0) also expects at least one plate.
@@ -106,7 +106,7 @@ Public Class Statistics
             .ComboBox1.Items.Clear()
 
             For intCnt = 0 To Tank.Row.Length - 1
-                .ComboBox1.Items.Add(Convert.ToInt32(intCnt + 1))
+                .ComboBox1.Items.Add(intCnt + 1)
             Next
 
             .ComboBox1.SelectedIndex = index
@@ -138,7 +138,7 @@ Public Class Statistics
 
             End Try
             For intCnt = 0 To Tank.Annular.r.Length - 2
-                .ComboBox12.Items.Add(Convert.ToInt32(intCnt + 1))
+                .ComboBox12.Items.Add(intCnt + 1)
             Next
             ' Expects at least one entry, because Items(0) is read outside a Try.
             .ComboBox12.Text = .ComboBox12.Items(0)
@@ -159,7 +159,7 @@ Public Class Statistics
             End Try
             .ComboBox2.Items.Clear()
             For intCnt = 0 To Tank.Row(Row).Plates.Length - 1
-                .ComboBox2.Items.Add(Convert.ToInt32(intCnt + 1))
+                .ComboBox2.Items.Add(intCnt + 1)
             Next
             .ComboBox2.Text = .ComboBox2.Items(0)
             Try
