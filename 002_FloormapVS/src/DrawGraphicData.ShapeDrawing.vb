@@ -548,7 +548,6 @@ Partial Public Class DrawGraphicData
 
     Public Function LinePath(ByRef gr As System.Drawing.Drawing2D.GraphicsPath, ByRef ctrl As Control, ByRef Shape As Shape, ByRef Filled As Boolean) As System.Drawing.Drawing2D.GraphicsPath
         ' This sets the width of the shared TrackPen field, which keeps that width after return.
-        ' Convert.ToInt32 rounds half values to even.
         TrackPen.Width = Shape.LineWidth + 5
         Dim p11 As Point : p11.X = Shape.StartPointX : p11.Y = Shape.StartPointY
         Dim p22 As Point : p22.X = Shape.EndPointX : p22.Y = Shape.EndPointY

@@ -200,7 +200,7 @@ Partial Public Class DrawPlate
 
             'Begin Bug Fix 7429, 31/05/2018
             Try
-                ' If the conversion or ToUpper throws, the previous plate's value stays in
+                ' If ToUpper throws, the previous plate's value stays in
                 ' PlateRef; the same holds for PlateOrient below.
                 SinglePlateStruct.EditPlate.PlateRef = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToUpper
             Catch

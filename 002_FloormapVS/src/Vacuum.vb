@@ -313,7 +313,7 @@ Public Class Vacuum
 
         Dim Lengt As Integer = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1
         ' An Integer compared with Nothing tests for 0, so an entry with no X extent is measured
-        ' on Y. CInt rounds first, so an X difference under 0.5 also falls through to Y.
+        ' on Y.
         If Lengt = Nothing Then
             Lengt = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 - TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1
         End If
