@@ -198,7 +198,6 @@ Partial Public Class DrawPlate
             SinglePlateStruct.EditPlate.PlateWidth = CInt(TankData.Tank.Row(Row).Plates(Plate).PlateWidth)
             SinglePlateStruct.EditPlate.PlateLen = CInt(TankData.Tank.Row(Row).Plates(Plate).PlateLength)
 
-            'Begin Bug Fix 7429, 31/05/2018
             Try
                 ' If ToUpper throws, the previous plate's value stays in
                 ' PlateRef; the same holds for PlateOrient below.
@@ -209,7 +208,6 @@ Partial Public Class DrawPlate
                 SinglePlateStruct.EditPlate.PlateOrient = TankData.Tank.Row(Row).Plates(Plate).PlateOrientation.ToUpper
             Catch
             End Try
-            'End Bug Fix 7429, 31/05/2018
 
 
             FillEditPlateCoordinates(Ctrl)

@@ -170,8 +170,8 @@ Partial Public Class Printing
             g.DrawString(100, HeadingFont, PrintFont_Color, ColorLegendText)
 
 
-            PrintPreview = True '#5
-            RunPatchListOnce = True '#5
+            PrintPreview = True
+            RunPatchListOnce = True
 
             Dim Summary_data_rectangle As New RectangleF
             Summary_data_rectangle.X = marginX
@@ -256,7 +256,7 @@ Partial Public Class Printing
                         TextArea.X = TextArea.X + (column_sspacing * MaxDefect_Width)
                         TextArea.Width = TextArea.X
 
-                        If (MaxDefectPercent > 100) Then '#29 '#32
+                        If (MaxDefectPercent > 100) Then
                             g.DrawString(100, PrintFont, PrintFont_Color, TextArea)
                         ElseIf (minDefectPercent = 0) And (MaxDefectPercent = 0) Then
                             g.DrawString(NoDefectString, PrintFont, PrintFont_Color, TextArea)
@@ -283,7 +283,7 @@ Partial Public Class Printing
 
                             ' for printing header on next page '05 Sep 11
                             TextArea.Y = TextArea.Bottom - (HeadingFont.Height * 4) - 2
-                            PlateListMorePages = True '#10
+                            PlateListMorePages = True
                             Exit Sub
                         End If
 
@@ -332,8 +332,8 @@ Partial Public Class Printing
                 AllInfo = False
                 PlateListMorePages = False
                 TotalNoOfPatches = 0
-                RunPatchListOnce = False '#14
-                PrintPreview = False '#14
+                RunPatchListOnce = False
+                PrintPreview = False
                 CommonAtt.PatchCount = 0
                 CommonAtt.PlateCount = 0
                 CommonAtt.RowCount = 0
@@ -474,8 +474,8 @@ Partial Public Class Printing
 
             ' These are set only after the logo has been handled, so the prompt above appears on
             ' the first page of a run and not on the pages after it.
-            PrintPreview = True '#5
-            RunPatchListOnce = True '#5
+            PrintPreview = True
+            RunPatchListOnce = True
 
             Dim Summary_data_rectangle As New RectangleF
             Summary_data_rectangle.X = marginX
@@ -590,7 +590,7 @@ Partial Public Class Printing
                     TextArea.Width = TextArea.X
                     ' Maxima above 100 are printed as 100, but the severity colour below is still
                     ' taken from the uncapped value.
-                    If (MaxDefectPercent > 100) Then '#29 '#32
+                    If (MaxDefectPercent > 100) Then
                         g.DrawString(100, PrintFont, PrintFont_Color, TextArea)
                     ElseIf (minDefectPercent = 0) And (MaxDefectPercent = 0) Then
                         g.DrawString(NoDefectString, PrintFont, PrintFont_Color, TextArea)
@@ -622,7 +622,7 @@ Partial Public Class Printing
 
                         ' for printing header on next page '05 Sep 11
                         TextArea.Y = TextArea.Bottom - (HeadingFont.Height * 4) - 2
-                        PlateListMorePages = True '#10
+                        PlateListMorePages = True
                         Exit Sub
                     End If
                 Next
@@ -669,8 +669,8 @@ Partial Public Class Printing
             AllInfo = False
             PlateListMorePages = False
             TotalNoOfPatches = 0
-            RunPatchListOnce = False '#14
-            PrintPreview = False '#14
+            RunPatchListOnce = False
+            PrintPreview = False
             CommonAtt.PatchCount = 0
             CommonAtt.PlateCount = 0
             CommonAtt.RowCount = 0
