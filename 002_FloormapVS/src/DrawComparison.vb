@@ -259,8 +259,6 @@ Public Class DrawComparison
     ''' </summary>
     Private Sub PriPlateDrawing(ByVal gr As Graphics)
 
-        Dim gooot = New GraphicsData
-
         Try
             'Draw rectangles...
 
@@ -443,8 +441,6 @@ Public Class DrawComparison
     ''' Outlines the secondary plates only, with no fill.
     ''' </summary>
     Private Sub SECPlateDrawing(ByVal gr As Graphics)
-
-        Dim gooot = New GraphicsData
 
         Try
             'Draw rectangles...
