@@ -400,23 +400,22 @@ Public Class EditDataStats
     Public Sub AdjustDefectsInSelectedArea(Area As Rectangle, AdjustmentType As OperationInSelectedArea)
         If Common.CommonAtt.DrawAnnularPlate Then
             Dim Row = Common.CommonAtt.AnnularIndex
-            Dim iIs As Integer
             Dim LoopStart As Integer
             Dim LoopEnd As Integer
-            Dim LoopPace As Integer
+            Dim LoopStep As Integer
             ' This sets the walk direction over the tracks. With PlateToFront False the loop runs
             ' from the last track down to 0 with step -1, and with True it runs from 0 up with
             ' step 1. Example with 4 tracks: 3,2,1,0 versus 0,1,2,3.
             If Common.CommonAtt.PlateToFront = False Then
-                iIs = SinglePlateStruct.PlateCoor.Track.Length - 1
-                LoopStart = 0
-                LoopEnd = -1
-            Else
-                iIs = 0
                 LoopStart = SinglePlateStruct.PlateCoor.Track.Length - 1
-                LoopEnd = 1
+                LoopEnd = 0
+                LoopStep = -1
+            Else
+                LoopStart = 0
+                LoopEnd = SinglePlateStruct.PlateCoor.Track.Length - 1
+                LoopStep = 1
             End If
-            For i = iIs To LoopStart Step LoopEnd
+            For i = LoopStart To LoopEnd Step LoopStep
                 Dim iInner As Integer
                 Try
                     ' A track with no defect array has nothing to adjust.
@@ -517,20 +516,19 @@ Public Class EditDataStats
                 Next
             End If
 ' The GoTo above lands here when the plate has no transverse array.
-track:      Dim Iis As Integer
-            Dim LoopStart As Integer
+track:      Dim LoopStart As Integer
             Dim LoopEnd As Integer
-            Dim LoopPace As Integer
+            Dim LoopStep As Integer
             If Common.CommonAtt.PlateToFront = False Then
-                Iis = SinglePlateStruct.EditPlate.Track.Length - 1
-                LoopStart = 0
-                LoopEnd = -1
-            Else
-                Iis = 0
                 LoopStart = SinglePlateStruct.EditPlate.Track.Length - 1
-                LoopEnd = 1
+                LoopEnd = 0
+                LoopStep = -1
+            Else
+                LoopStart = 0
+                LoopEnd = SinglePlateStruct.EditPlate.Track.Length - 1
+                LoopStep = 1
             End If
-            For i_track = Iis To LoopStart Step LoopEnd
+            For i_track = LoopStart To LoopEnd Step LoopStep
                 Dim iInner As Integer
                 Try
                     If SinglePlateStruct.EditPlate.Track(i_track).Defects Is Nothing Then 'If Info of that track = Nothing (null) then
