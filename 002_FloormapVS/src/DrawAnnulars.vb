@@ -739,7 +739,7 @@ Public Class DrawAnnulars
         Dim Nots_to_Ends As Integer
         Dim Nots_Starts As Integer
         Dim Nots_len As Integer
-        Dim NumDefectsInTheTrroo As Integer
+        Dim NumDefectsInTheTrack As Integer
         Dim T, AnnularTrackLoop, NotsLoop, DefectsLoop As Integer
         Dim DefLength, DefWidth As Double
 
@@ -855,9 +855,9 @@ Public Class DrawAnnulars
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Nots(NotsLoop).Rect.X = ((RightPoint.X) - (((Nots_to_Ends) * AnnularScaled)))
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Nots(NotsLoop).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackCount).Rect.Y
                             Next NotsLoop
-                            NumDefectsInTheTrroo = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr.Length - 1
-                            ReDim SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(NumDefectsInTheTrroo)
-                            For DefectsLoop = 0 To NumDefectsInTheTrroo
+                            NumDefectsInTheTrack = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr.Length - 1
+                            ReDim SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(NumDefectsInTheTrack)
+                            For DefectsLoop = 0 To NumDefectsInTheTrack
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(DefectsLoop).Loss = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr(DefectsLoop).Loss
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(DefectsLoop).Channel = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr(DefectsLoop).Channel
                                 ' The defect distance plus DefectWidthinMM is measured leftward
@@ -908,9 +908,9 @@ Public Class DrawAnnulars
                             End If
 
                             If TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr Is Nothing Then ReDim TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr(0)
-                            NumDefectsInTheTrroo = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr.Length - 1
-                            ReDim SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(NumDefectsInTheTrroo)
-                            For DefectsLoop = 0 To NumDefectsInTheTrroo
+                            NumDefectsInTheTrack = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr.Length - 1
+                            ReDim SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(NumDefectsInTheTrack)
+                            For DefectsLoop = 0 To NumDefectsInTheTrack
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(DefectsLoop).Loss = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr(DefectsLoop).Loss
                                 SinglePlateStruct.PlateCoor.Track(TrackCount).Defects(DefectsLoop).Channel = TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).DefectArr(DefectsLoop).Channel
                                 ' Defects likewise land at LeftPoint.X + Distance × scale,
@@ -936,7 +936,7 @@ Public Class DrawAnnulars
         'Lets fill the Nots with data
         Dim TrackCount As Integer
         Dim NumOfNotsInTheTrack As Integer
-        Dim NumDefectsInTheTrroo As Integer
+        Dim NumDefectsInTheTrack As Integer
         Dim T, AnnularTrackLoop, NotsLoop, DefectsLoop As Integer
 
 
@@ -1019,7 +1019,7 @@ Public Class DrawAnnulars
         'Lets fill the Nots with data
         Dim TrackCount As Integer
         Dim NumOfNotsInTheTrack As Integer
-        Dim NumDefectsInTheTrroo As Integer
+        Dim NumDefectsInTheTrack As Integer
         Dim T, AnnularTrackLoop, NotsLoop, DefectsLoop As Integer
 
 

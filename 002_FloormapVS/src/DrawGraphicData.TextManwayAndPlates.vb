@@ -310,14 +310,14 @@ Partial Public Class DrawGraphicData
         Else
             ri.Y = ri.Y - ((ri.Height / 2) - 0.5)
         End If
-        Dim trau As New System.Drawing.RectangleF
+        Dim barRect As New System.Drawing.RectangleF
         ' The bar runs a quarter of the width past each side, is an eighth of the width tall and
         ' sits directly on top. For example, width 40 gives a bar at ri.X-10, width 60, height 5.
         Dim rTmp As Single = ri.Width / 4
-        trau.X = Convert.ToInt32(ri.X - rTmp)
-        trau.Y = ri.Y - (rTmp / 2)
-        trau.Width = ri.Width + (rTmp * 2)
-        trau.Height = rTmp / 2
+        barRect.X = Convert.ToInt32(ri.X - rTmp)
+        barRect.Y = ri.Y - (rTmp / 2)
+        barRect.Width = ri.Width + (rTmp * 2)
+        barRect.Height = rTmp / 2
 
         ' The matrix prepends by default, so points are rotated first and then moved to the shape
         ' position.
@@ -338,10 +338,10 @@ Partial Public Class DrawGraphicData
 
                 ' The larger of the bar width and the scaled clear width is restored, so a rotated
                 ' manway leaves no remains.
-                If trau.Width > (nClearWidth * scale) Then
-                    ShapeReloadBackLayer(gr, trau, trau.Width, newshape)
+                If barRect.Width > (nClearWidth * scale) Then
+                    ShapeReloadBackLayer(gr, barRect, barRect.Width, newshape)
                 Else
-                    ShapeReloadBackLayer(gr, trau, (nClearWidth * scale), newshape)
+                    ShapeReloadBackLayer(gr, barRect, (nClearWidth * scale), newshape)
                 End If
 
 
@@ -358,7 +358,7 @@ Partial Public Class DrawGraphicData
 
         If ri.Height And ri.Width >= 1 Then
             Dim GP As New GraphicsPath
-            GP.AddRectangle(trau)
+            GP.AddRectangle(barRect)
             GP.AddRectangle(ri)
             GP.Transform(trans)
 

@@ -94,7 +94,7 @@ Partial Public Class DrawGraphicData
         Dim SideBorder As Integer
         Dim fontsize As Integer
         Dim r As Integer
-        Dim minus90degrees As Integer
+        Dim dialRotation As Integer
 
         Dim FontSizeNorth As Integer = 10
         If Not ShowNorth Then Exit Sub
@@ -109,7 +109,7 @@ Partial Public Class DrawGraphicData
             SideBorder = 20
             ' The dial is rotated by NorthAngle - 180 degrees, so a NorthAngle of 180 leaves N
             ' pointing straight up.
-            minus90degrees = NorthAngle - 180
+            dialRotation = NorthAngle - 180
             Dim rect2 As Rectangle = New Rectangle(0, 0, 0, 0)
 
             Dim rect1 As New Rectangle
@@ -189,7 +189,7 @@ Partial Public Class DrawGraphicData
             ' The origin moves to the dial centre before rotating, so the rotation turns the dial
             ' in place rather than about the bitmap corner.
             g.TranslateTransform(rect1.X, rect1.Y) ' Place at Center
-            g.RotateTransform(minus90degrees)
+            g.RotateTransform(dialRotation)
             g.SmoothingMode = SmoothingMode.HighSpeed
 
 
@@ -233,7 +233,7 @@ Partial Public Class DrawGraphicData
 
             ' Rotated again so the cross lines, the red north arrow and the N/S/E/W letters turn
             ' together with the gradient fill.
-            g.RotateTransform(minus90degrees)
+            g.RotateTransform(dialRotation)
 
             g.DrawPath(Pens.Black, gpVerticalLine)
             g.DrawPath(Pens.Black, gpHorizontalLine)

@@ -59,10 +59,10 @@ Public Class Real_Representation_tool
                     ' and no marker is added.
                     Dim RealImage As New Bitmap(Drawing.Image.FromFile(F_name_temp))
                     Dim w = RealImage.Width
-                    Dim hhh = RealImage.Height
+                    Dim imageHeight = RealImage.Height
 
                     ' For a 1200 x 800 image, pw is 1.5 and the form is widened by that factor.
-                    Dim pw = w / hhh
+                    Dim pw = w / imageHeight
 
                     Dim RR As New Real_Representation
                     RR.Width = RR.Width * pw
