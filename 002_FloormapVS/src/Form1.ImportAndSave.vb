@@ -567,8 +567,7 @@ Partial Public Class Form1
 
 
     ''' <summary>
-    ''' Worker thread. Progress runs 40, 60, GB30Height, 100, so GB30Height must also fall within
-    ''' the progress bar's range.
+    ''' Worker thread. Progress runs 40, 60, 80, 100.
     ''' </summary>
     Private Sub Import2000()
         Common.CommonAtt.ThreadExecuting = True
@@ -612,7 +611,7 @@ Partial Public Class Form1
 
 
             LowerLabel = "Rendering to screen"
-            ProgVal = GB30Height
+            ProgVal = 80
 
             Me.Cursor = Cursors.WaitCursor
             ' LoadFlag is set before DrawTank. The handlers in this file redraw only while
@@ -662,7 +661,7 @@ Partial Public Class Form1
 
 
             LowerLabel = "Rendering to screen"
-            ProgVal = GB30Height
+            ProgVal = 80
 
             Me.Cursor = Cursors.WaitCursor
             Common.CommonAtt.LoadFlag = True
@@ -706,7 +705,7 @@ Partial Public Class Form1
             f.FillControl(PictureBox1, True, False, False)
 
             LowerLabel = "Rendering to screen"
-            ProgVal = GB30Height
+            ProgVal = 80
 
             Me.Cursor = Cursors.WaitCursor
 
@@ -746,7 +745,7 @@ Partial Public Class Form1
             f.FillControl(PictureBox1, True, False, False)
 
             LowerLabel = "Rendering to screen"
-            ProgVal = GB30Height
+            ProgVal = 80
 
             Me.Cursor = Cursors.WaitCursor
 
@@ -801,7 +800,7 @@ Partial Public Class Form1
 
 
             LowerLabel = "Rendering to screen"
-            ProgVal = GB30Height
+            ProgVal = 80
 
             Me.Cursor = Cursors.WaitCursor
             Common.CommonAtt.LoadFlag = True

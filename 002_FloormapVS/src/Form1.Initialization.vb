@@ -693,7 +693,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub Apply3DSettings(ImportResolution As Common.ImportResolution)
 
-        Common.CommonAtt.TrackWidth3D = GB18Height
+        Common.CommonAtt.TrackWidth3D = Common.CommonAtt.TrackWidth_3D
 
         ' Note that the channel count does not rise with resolution: 15x15 uses 5 channels while
         ' 20x20 uses 4.
@@ -725,7 +725,7 @@ Partial Public Class Form1
         Common.CommonAtt.DefectWidthinMM_3D = 4.6875 * Common.CommonAtt.NumberOfChannelsToConsume
         Common.CommonAtt.SideOffset = 10
         Common.CommonAtt.defect_offset = 0
-        Common.CommonAtt.TrackWidth3D = GB18Height
+        Common.CommonAtt.TrackWidth3D = Common.CommonAtt.TrackWidth_3D
         Common.CommonAtt.CaptureInterval_3D = 2
         ' This is half the 3D defect width. For example, 2 channels give 9.375 / 2 = 4.6875.
         Common.CommonAtt.defect_offset_3D = Common.CommonAtt.DefectWidthinMM_3D / 2

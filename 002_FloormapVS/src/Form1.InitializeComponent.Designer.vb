@@ -945,7 +945,7 @@ Partial Class Form1
         '
         Me.Button4.BackColor = System.Drawing.Color.RoyalBlue
         Me.Button4.ForeColor = System.Drawing.Color.White
-        Me.Button4.Location = New System.Drawing.Point(0, GB3Height)
+        Me.Button4.Location = New System.Drawing.Point(0, 168)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(232, 24)
         Me.Button4.TabIndex = 7
@@ -1045,7 +1045,7 @@ Partial Class Form1
         'TrackBar13
         '
         Me.TrackBar13.LargeChange = 100
-        Me.TrackBar13.Location = New System.Drawing.Point(GB30Height, 24)
+        Me.TrackBar13.Location = New System.Drawing.Point(80, 24)
         Me.TrackBar13.Maximum = 5000
         Me.TrackBar13.Minimum = -5000
         Me.TrackBar13.Name = "TrackBar13"
@@ -1059,7 +1059,7 @@ Partial Class Form1
         'Label105
         '
         Me.Label105.AutoSize = True
-        Me.Label105.Location = New System.Drawing.Point(GB12Height, 48)
+        Me.Label105.Location = New System.Drawing.Point(168, 48)
         Me.Label105.Name = "Label105"
         Me.Label105.Size = New System.Drawing.Size(23, 13)
         Me.Label105.TabIndex = 18
@@ -1106,7 +1106,7 @@ Partial Class Form1
         '
         'TextBox5
         '
-        Me.TextBox5.Location = New System.Drawing.Point(GB30Height, 208)
+        Me.TextBox5.Location = New System.Drawing.Point(80, 208)
         Me.TextBox5.Name = "TextBox5"
         Me.TextBox5.Size = New System.Drawing.Size(40, 20)
         Me.TextBox5.TabIndex = 13
@@ -1160,7 +1160,7 @@ Partial Class Form1
         Me.Label121.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Label121.Location = New System.Drawing.Point(56, 144)
         Me.Label121.Name = "Label121"
-        Me.Label121.Size = New System.Drawing.Size(GB30Height, 24)
+        Me.Label121.Size = New System.Drawing.Size(80, 24)
         Me.Label121.TabIndex = 20
         Me.Label121.Text = "Reset angle to "
         Me.Label121.TextAlign = System.Drawing.ContentAlignment.MiddleLeft

@@ -6,7 +6,7 @@ Partial Public Class Form1
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponentPart2()
         Dim DataGridViewCellStyle12 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle13 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
-        Label26.Location = New System.Drawing.Point(0, GB14Height)
+        Label26.Location = New System.Drawing.Point(0, 96)
         Label26.Name = "Label26"
         Label26.Size = New System.Drawing.Size(112, 23)
         Label26.TabIndex = 4
@@ -29,7 +29,7 @@ Partial Public Class Form1
         TextBox33.TabIndex = 9
         TextBox33.Text = "1"
         TextBox33.Visible = False
-        Label28.Location = New System.Drawing.Point(0, GB30Height)
+        Label28.Location = New System.Drawing.Point(0, 80)
         Label28.Name = "Label28"
         Label28.Size = New System.Drawing.Size(120, 32)
         Label28.TabIndex = 8
@@ -39,7 +39,7 @@ Partial Public Class Form1
         Label27.Size = New System.Drawing.Size(112, 32)
         Label27.TabIndex = 6
         Label27.Text = "Annular Width (mm)"
-        TextBox3.Location = New System.Drawing.Point(136, GB30Height)
+        TextBox3.Location = New System.Drawing.Point(136, 80)
         TextBox3.Name = "TextBox3"
         TextBox3.Size = New System.Drawing.Size(64, 20)
         TextBox3.TabIndex = 7
@@ -103,7 +103,7 @@ Partial Public Class Form1
         CheckBox18.FlatStyle = System.Windows.Forms.FlatStyle.System
         CheckBox18.Location = New System.Drawing.Point(8, 149)
         CheckBox18.Name = "CheckBox18"
-        CheckBox18.Size = New System.Drawing.Size(GB12Height, 16)
+        CheckBox18.Size = New System.Drawing.Size(168, 16)
         CheckBox18.TabIndex = 18
         CheckBox18.Text = "Show Image Markers"
         Panel22.Controls.Add(RadioButton38)
@@ -121,13 +121,13 @@ Partial Public Class Form1
         RadioButton38.TabIndex = 5
         RadioButton38.Text = "Custom"
         RadioButton33.FlatStyle = System.Windows.Forms.FlatStyle.System
-        RadioButton33.Location = New System.Drawing.Point(GB30Height, 16)
+        RadioButton33.Location = New System.Drawing.Point(80, 16)
         RadioButton33.Name = "RadioButton33"
         RadioButton33.Size = New System.Drawing.Size(104, 24)
         RadioButton33.TabIndex = 4
         RadioButton33.Text = "Raster Numbers"
         RadioButton2.FlatStyle = System.Windows.Forms.FlatStyle.System
-        RadioButton2.Location = New System.Drawing.Point(GB30Height, -3)
+        RadioButton2.Location = New System.Drawing.Point(80, -3)
         RadioButton2.Name = "RadioButton2"
         RadioButton2.Size = New System.Drawing.Size(104, 24)
         RadioButton2.TabIndex = 3
@@ -143,7 +143,7 @@ Partial Public Class Form1
         CheckBox25.Checked = True
         CheckBox25.CheckState = System.Windows.Forms.CheckState.Checked
         CheckBox25.FlatStyle = System.Windows.Forms.FlatStyle.System
-        CheckBox25.Location = New System.Drawing.Point(8, GB30Height)
+        CheckBox25.Location = New System.Drawing.Point(8, 80)
         CheckBox25.Name = "CheckBox25"
         CheckBox25.Size = New System.Drawing.Size(144, 16)
         CheckBox25.TabIndex = 19
@@ -193,7 +193,7 @@ Partial Public Class Form1
         CheckBox12.FlatStyle = System.Windows.Forms.FlatStyle.System
         CheckBox12.Location = New System.Drawing.Point(8, 32)
         CheckBox12.Name = "CheckBox12"
-        CheckBox12.Size = New System.Drawing.Size(GB15Height, 16)
+        CheckBox12.Size = New System.Drawing.Size(152, 16)
         CheckBox12.TabIndex = 13
         CheckBox12.Text = "Transparent Tracks"
         CheckBox7.Checked = True
@@ -201,7 +201,7 @@ Partial Public Class Form1
         CheckBox7.FlatStyle = System.Windows.Forms.FlatStyle.System
         CheckBox7.Location = New System.Drawing.Point(8, 48)
         CheckBox7.Name = "CheckBox7"
-        CheckBox7.Size = New System.Drawing.Size(GB15Height, 16)
+        CheckBox7.Size = New System.Drawing.Size(152, 16)
         CheckBox7.TabIndex = 7
         CheckBox7.Text = "Show Plate Reference"
         Panel19.Controls.Add(Label183)
@@ -214,13 +214,13 @@ Partial Public Class Form1
         Panel19.Size = New System.Drawing.Size(200, 98)
         Panel19.TabIndex = 6
         Label183.AutoSize = True
-        Label183.Location = New System.Drawing.Point(125, GB30Height)
+        Label183.Location = New System.Drawing.Point(125, 80)
         Label183.Name = "Label183"
         Label183.Size = New System.Drawing.Size(58, 13)
         Label183.TabIndex = 4
         Label183.Text = "Setting: 10"
         TrackBar23.Enabled = False
-        TrackBar23.Location = New System.Drawing.Point(GB14Height, 51)
+        TrackBar23.Location = New System.Drawing.Point(96, 51)
         TrackBar23.Maximum = 20
         TrackBar23.Minimum = 5
         TrackBar23.Name = "TrackBar23"
@@ -335,7 +335,7 @@ Partial Public Class Form1
         GroupBox3.Controls.Add(Label18)
         GroupBox3.Location = New System.Drawing.Point(8, 255)
         GroupBox3.Name = "GroupBox3"
-        GroupBox3.Size = New System.Drawing.Size(216, GB15Height)
+        GroupBox3.Size = New System.Drawing.Size(216, 152)
         GroupBox3.TabIndex = 9
         GroupBox3.TabStop = False
         Label153.Location = New System.Drawing.Point(8, 16)
@@ -393,7 +393,7 @@ Partial Public Class Form1
         Plate_View.ToolTipText = "View discontinuity of a single plate"
         Panel_DefectList.Controls.Add(TableLayoutPanel_ExportDefectList)
         Panel_DefectList.Controls.Add(DataGridView1)
-        Panel_DefectList.Location = New System.Drawing.Point(278, GB3Height)
+        Panel_DefectList.Location = New System.Drawing.Point(278, 168)
         Panel_DefectList.Name = "Panel_DefectList"
         Panel_DefectList.Size = New System.Drawing.Size(460, 346)
         Panel_DefectList.TabIndex = 15
@@ -560,7 +560,7 @@ Partial Public Class Form1
         Button6.UseVisualStyleBackColor = False
         Button5.BackColor = System.Drawing.Color.RoyalBlue
         Button5.ForeColor = System.Drawing.Color.White
-        Button5.Location = New System.Drawing.Point(0, GB14Height)
+        Button5.Location = New System.Drawing.Point(0, 96)
         Button5.Name = "Button5"
         Button5.Size = New System.Drawing.Size(232, 24)
         Button5.TabIndex = 7
@@ -693,7 +693,7 @@ Partial Public Class Form1
         Button40.TabIndex = 9
         Button40.Text = "Add Patch Plate"
         Label147.Enabled = False
-        Label147.Location = New System.Drawing.Point(7, GB3Height)
+        Label147.Location = New System.Drawing.Point(7, 168)
         Label147.Name = "Label147"
         Label147.Size = New System.Drawing.Size(176, 16)
         Label147.TabIndex = 3
@@ -709,7 +709,7 @@ Partial Public Class Form1
         TrackBar21.TickFrequency = 1000
         TrackBar21.Value = 1
         Panel45.Controls.Add(GroupBox21)
-        Panel45.Location = New System.Drawing.Point(47, GB15Height)
+        Panel45.Location = New System.Drawing.Point(47, 152)
         Panel45.Name = "Panel45"
         Panel45.Size = New System.Drawing.Size(160, 10)
         Panel45.TabIndex = 49
@@ -751,7 +751,7 @@ Partial Public Class Form1
         RadioButton27.FlatStyle = System.Windows.Forms.FlatStyle.System
         RadioButton27.Location = New System.Drawing.Point(190, 110)
         RadioButton27.Name = "RadioButton27"
-        RadioButton27.Size = New System.Drawing.Size(GB14Height, 16)
+        RadioButton27.Size = New System.Drawing.Size(96, 16)
         RadioButton27.TabIndex = 51
         RadioButton27.Text = "Restrict Width"
         RadioButton27.Visible = False
@@ -782,7 +782,7 @@ Partial Public Class Form1
         Label122.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label122.Location = New System.Drawing.Point(9, 99)
         Label122.Name = "Label122"
-        Label122.Size = New System.Drawing.Size(GB14Height, 24)
+        Label122.Size = New System.Drawing.Size(96, 24)
         Label122.TabIndex = 1
         Label122.Text = "Manway Diameter"
         Label122.TextAlign = System.Drawing.ContentAlignment.BottomLeft
@@ -848,12 +848,12 @@ Partial Public Class Form1
         GroupBox7.Controls.Add(TrackBar9)
         GroupBox7.Controls.Add(CheckBox5)
         GroupBox7.Controls.Add(Panel20)
-        GroupBox7.Location = New System.Drawing.Point(8, GB9Height)
+        GroupBox7.Location = New System.Drawing.Point(8, 296)
         GroupBox7.Name = "GroupBox7"
         GroupBox7.Size = New System.Drawing.Size(216, 232)
         GroupBox7.TabIndex = 4
         GroupBox7.TabStop = False
-        TrackBar17.Location = New System.Drawing.Point(GB12Height, 24)
+        TrackBar17.Location = New System.Drawing.Point(168, 24)
         TrackBar17.Maximum = 100
         TrackBar17.Minimum = 1
         TrackBar17.Name = "TrackBar17"
@@ -867,7 +867,7 @@ Partial Public Class Form1
         TrackBar11.Maximum = 100
         TrackBar11.Minimum = 1
         TrackBar11.Name = "TrackBar11"
-        TrackBar11.Size = New System.Drawing.Size(GB30Height, 45)
+        TrackBar11.Size = New System.Drawing.Size(80, 45)
         TrackBar11.TabIndex = 5
         TrackBar11.TickFrequency = 10
         TrackBar11.Value = 2
@@ -875,12 +875,12 @@ Partial Public Class Form1
         TrackBar10.Maximum = 100
         TrackBar10.Minimum = 1
         TrackBar10.Name = "TrackBar10"
-        TrackBar10.Size = New System.Drawing.Size(GB30Height, 45)
+        TrackBar10.Size = New System.Drawing.Size(80, 45)
         TrackBar10.TabIndex = 4
         TrackBar10.TickFrequency = 10
         TrackBar10.Value = 2
         Button24.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Button24.Location = New System.Drawing.Point(GB30Height, 144)
+        Button24.Location = New System.Drawing.Point(80, 144)
         Button24.Name = "Button24"
         Button24.Size = New System.Drawing.Size(75, 23)
         Button24.TabIndex = 3
@@ -903,7 +903,7 @@ Partial Public Class Form1
         CheckBox5.Text = "Rotate"
         Panel20.Location = New System.Drawing.Point(8, 16)
         Panel20.Name = "Panel20"
-        Panel20.Size = New System.Drawing.Size(104, GB14Height)
+        Panel20.Size = New System.Drawing.Size(104, 96)
         Panel20.TabIndex = 0
         GroupBox6.BackColor = System.Drawing.Color.Lavender
         GroupBox6.Controls.Add(Label154)
@@ -929,7 +929,7 @@ Partial Public Class Form1
         TrackBar7.TabIndex = 6
         TrackBar7.TickFrequency = 5
         TrackBar7.Value = 100
-        Label43.Location = New System.Drawing.Point(24, GB14Height)
+        Label43.Location = New System.Drawing.Point(24, 96)
         Label43.Name = "Label43"
         Label43.Size = New System.Drawing.Size(184, 23)
         Label43.TabIndex = 7
@@ -997,7 +997,7 @@ Partial Public Class Form1
         Label170.TabIndex = 71
         Label182.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label182.ForeColor = System.Drawing.SystemColors.Highlight
-        Label182.Location = New System.Drawing.Point(92, GB30Height)
+        Label182.Location = New System.Drawing.Point(92, 80)
         Label182.Name = "Label182"
         Label182.Size = New System.Drawing.Size(88, 16)
         Label182.TabIndex = 73
@@ -1027,14 +1027,14 @@ Partial Public Class Form1
         Label164.Size = New System.Drawing.Size(72, 16)
         Label164.TabIndex = 57
         Label165.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Label165.Location = New System.Drawing.Point(GB14Height, 32)
+        Label165.Location = New System.Drawing.Point(96, 32)
         Label165.Name = "Label165"
         Label165.Size = New System.Drawing.Size(88, 16)
         Label165.TabIndex = 61
         Label165.Text = "Label165"
         Label165.Visible = False
         Label166.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Label166.Location = New System.Drawing.Point(GB14Height, 48)
+        Label166.Location = New System.Drawing.Point(96, 48)
         Label166.Name = "Label166"
         Label166.Size = New System.Drawing.Size(88, 16)
         Label166.TabIndex = 60
@@ -1042,7 +1042,7 @@ Partial Public Class Form1
         Label166.Visible = False
         Label167.Location = New System.Drawing.Point(8, 48)
         Label167.Name = "Label167"
-        Label167.Size = New System.Drawing.Size(GB14Height, 16)
+        Label167.Size = New System.Drawing.Size(96, 16)
         Label167.TabIndex = 59
         Label167.Text = "Y Distance (mm)"
         Label167.Visible = False
@@ -1054,7 +1054,7 @@ Partial Public Class Form1
         Label168.Visible = False
         Label169.Location = New System.Drawing.Point(8, 16)
         Label169.Name = "Label169"
-        Label169.Size = New System.Drawing.Size(GB14Height, 16)
+        Label169.Size = New System.Drawing.Size(96, 16)
         Label169.TabIndex = 56
         Label169.Text = "Max Discontinuity"
         Label171.AutoEllipsis = True
@@ -1063,21 +1063,21 @@ Partial Public Class Form1
         Label171.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label171.Location = New System.Drawing.Point(99, 142)
         Label171.Name = "Label171"
-        Label171.Size = New System.Drawing.Size(GB14Height, 18)
+        Label171.Size = New System.Drawing.Size(96, 18)
         Label171.TabIndex = 70
         Label172.Location = New System.Drawing.Point(6, 161)
         Label172.Name = "Label172"
-        Label172.Size = New System.Drawing.Size(GB30Height, 24)
+        Label172.Size = New System.Drawing.Size(80, 24)
         Label172.TabIndex = 69
         Label172.Text = "Equipment Serial"
         Label173.Location = New System.Drawing.Point(6, 143)
         Label173.Name = "Label173"
-        Label173.Size = New System.Drawing.Size(GB30Height, 16)
+        Label173.Size = New System.Drawing.Size(80, 16)
         Label173.TabIndex = 68
         Label173.Text = "Operator"
         Label157.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label157.ForeColor = System.Drawing.SystemColors.Highlight
-        Label157.Location = New System.Drawing.Point(92, GB14Height)
+        Label157.Location = New System.Drawing.Point(92, 96)
         Label157.Name = "Label157"
         Label157.Size = New System.Drawing.Size(88, 16)
         Label157.TabIndex = 51
@@ -1085,12 +1085,12 @@ Partial Public Class Form1
         Label158.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label158.Location = New System.Drawing.Point(8, 97)
         Label158.Name = "Label158"
-        Label158.Size = New System.Drawing.Size(GB30Height, 16)
+        Label158.Size = New System.Drawing.Size(80, 16)
         Label158.TabIndex = 50
         Label158.Text = "% Loss"
         Label155.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label155.ForeColor = System.Drawing.SystemColors.Highlight
-        Label155.Location = New System.Drawing.Point(GB14Height, 66)
+        Label155.Location = New System.Drawing.Point(96, 66)
         Label155.Name = "Label155"
         Label155.Size = New System.Drawing.Size(88, 16)
         Label155.TabIndex = 49
@@ -1098,18 +1098,18 @@ Partial Public Class Form1
         Label156.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label156.Location = New System.Drawing.Point(8, 66)
         Label156.Name = "Label156"
-        Label156.Size = New System.Drawing.Size(GB30Height, 16)
+        Label156.Size = New System.Drawing.Size(80, 16)
         Label156.TabIndex = 48
         Label156.Text = "Track"
         Label118.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label118.ForeColor = System.Drawing.SystemColors.Highlight
-        Label118.Location = New System.Drawing.Point(GB14Height, 49)
+        Label118.Location = New System.Drawing.Point(96, 49)
         Label118.Name = "Label118"
         Label118.Size = New System.Drawing.Size(88, 16)
         Label118.TabIndex = 47
         Label117.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label117.ForeColor = System.Drawing.SystemColors.Highlight
-        Label117.Location = New System.Drawing.Point(GB14Height, 32)
+        Label117.Location = New System.Drawing.Point(96, 32)
         Label117.Name = "Label117"
         Label117.Size = New System.Drawing.Size(88, 16)
         Label117.TabIndex = 46
@@ -1117,14 +1117,14 @@ Partial Public Class Form1
         Label115.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label115.Location = New System.Drawing.Point(8, 49)
         Label115.Name = "Label115"
-        Label115.Size = New System.Drawing.Size(GB30Height, 16)
+        Label115.Size = New System.Drawing.Size(80, 16)
         Label115.TabIndex = 45
         Label115.Text = "Y Distance (mm)"
         Label116.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label116.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label116.Location = New System.Drawing.Point(8, 32)
         Label116.Name = "Label116"
-        Label116.Size = New System.Drawing.Size(GB30Height, 16)
+        Label116.Size = New System.Drawing.Size(80, 16)
         Label116.TabIndex = 44
         Label116.Text = "X Distance (mm)"
         Label114.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -50,7 +50,7 @@ Partial Public Class Form1
         'Label137
         '
         Label137.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Label137.Location = New System.Drawing.Point(GB14Height, 32)
+        Label137.Location = New System.Drawing.Point(96, 32)
         Label137.Name = "Label137"
         Label137.Size = New System.Drawing.Size(88, 16)
         Label137.TabIndex = 61
@@ -60,7 +60,7 @@ Partial Public Class Form1
         'Label138
         '
         Label138.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Label138.Location = New System.Drawing.Point(GB14Height, 48)
+        Label138.Location = New System.Drawing.Point(96, 48)
         Label138.Name = "Label138"
         Label138.Size = New System.Drawing.Size(88, 16)
         Label138.TabIndex = 60
@@ -71,7 +71,7 @@ Partial Public Class Form1
         '
         Label136.Location = New System.Drawing.Point(8, 48)
         Label136.Name = "Label136"
-        Label136.Size = New System.Drawing.Size(GB14Height, 16)
+        Label136.Size = New System.Drawing.Size(96, 16)
         Label136.TabIndex = 59
         Label136.Text = "Y Distance (mm)"
         Label136.Visible = False
@@ -89,7 +89,7 @@ Partial Public Class Form1
         '
         Label133.Location = New System.Drawing.Point(7, 19)
         Label133.Name = "Label133"
-        Label133.Size = New System.Drawing.Size(GB14Height, 16)
+        Label133.Size = New System.Drawing.Size(96, 16)
         Label133.TabIndex = 56
         Label133.Text = "Max Discontinuity"
 
@@ -101,7 +101,7 @@ Partial Public Class Form1
         CheckBox17.FlatStyle = System.Windows.Forms.FlatStyle.System
         CheckBox17.Location = New System.Drawing.Point(8, 187)
         CheckBox17.Name = "CheckBox17"
-        CheckBox17.Size = New System.Drawing.Size(GB12Height, 16)
+        CheckBox17.Size = New System.Drawing.Size(168, 16)
         CheckBox17.TabIndex = 58
         CheckBox17.Text = "Show Image Markers"
         '
@@ -130,7 +130,7 @@ Partial Public Class Form1
         '
         Label160.Location = New System.Drawing.Point(5, 158)
         Label160.Name = "Label160"
-        Label160.Size = New System.Drawing.Size(GB30Height, 24)
+        Label160.Size = New System.Drawing.Size(80, 24)
         Label160.TabIndex = 64
         Label160.Text = "Equipment Serial"
         '
@@ -138,7 +138,7 @@ Partial Public Class Form1
         '
         Label159.Location = New System.Drawing.Point(5, 137)
         Label159.Name = "Label159"
-        Label159.Size = New System.Drawing.Size(GB30Height, 16)
+        Label159.Size = New System.Drawing.Size(80, 16)
         Label159.TabIndex = 63
         Label159.Text = "Operator"
         '
@@ -146,9 +146,9 @@ Partial Public Class Form1
         '
         Label149.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label149.ForeColor = System.Drawing.SystemColors.Highlight
-        Label149.Location = New System.Drawing.Point(GB14Height, 112)
+        Label149.Location = New System.Drawing.Point(96, 112)
         Label149.Name = "Label149"
-        Label149.Size = New System.Drawing.Size(GB14Height, 32)
+        Label149.Size = New System.Drawing.Size(96, 32)
         Label149.TabIndex = 62
         Label149.Visible = False
         '
@@ -166,9 +166,9 @@ Partial Public Class Form1
         Label41.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label41.ForeColor = System.Drawing.SystemColors.Highlight
         Label41.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label41.Location = New System.Drawing.Point(GB14Height, GB14Height)
+        Label41.Location = New System.Drawing.Point(96, 96)
         Label41.Name = "Label41"
-        Label41.Size = New System.Drawing.Size(GB14Height, 16)
+        Label41.Size = New System.Drawing.Size(96, 16)
         Label41.TabIndex = 55
         '
         'Label31
@@ -197,7 +197,7 @@ Partial Public Class Form1
         Label29.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label29.Location = New System.Drawing.Point(8, 48)
         Label29.Name = "Label29"
-        Label29.Size = New System.Drawing.Size(GB30Height, 16)
+        Label29.Size = New System.Drawing.Size(80, 16)
         Label29.TabIndex = 43
         Label29.Text = "Y Distance (mm)"
         '
@@ -206,7 +206,7 @@ Partial Public Class Form1
         Label39.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label39.ForeColor = System.Drawing.SystemColors.Highlight
         Label39.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label39.Location = New System.Drawing.Point(GB14Height, 64)
+        Label39.Location = New System.Drawing.Point(96, 64)
         Label39.Name = "Label39"
         Label39.Size = New System.Drawing.Size(100, 16)
         Label39.TabIndex = 53
@@ -217,7 +217,7 @@ Partial Public Class Form1
         Label36.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Label36.Location = New System.Drawing.Point(8, 32)
         Label36.Name = "Label36"
-        Label36.Size = New System.Drawing.Size(GB30Height, 16)
+        Label36.Size = New System.Drawing.Size(80, 16)
         Label36.TabIndex = 42
         Label36.Text = "X Distance (mm)"
         '
@@ -226,7 +226,7 @@ Partial Public Class Form1
         Label38.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label38.ForeColor = System.Drawing.SystemColors.Highlight
         Label38.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label38.Location = New System.Drawing.Point(GB14Height, 48)
+        Label38.Location = New System.Drawing.Point(96, 48)
         Label38.Name = "Label38"
         Label38.Size = New System.Drawing.Size(104, 16)
         Label38.TabIndex = 52
@@ -236,7 +236,7 @@ Partial Public Class Form1
         Label37.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label37.ForeColor = System.Drawing.SystemColors.Highlight
         Label37.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label37.Location = New System.Drawing.Point(GB14Height, 32)
+        Label37.Location = New System.Drawing.Point(96, 32)
         Label37.Name = "Label37"
         Label37.Size = New System.Drawing.Size(100, 16)
         Label37.TabIndex = 51
@@ -246,7 +246,7 @@ Partial Public Class Form1
         Label42.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label42.ForeColor = System.Drawing.SystemColors.Highlight
         Label42.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label42.Location = New System.Drawing.Point(GB14Height, GB30Height)
+        Label42.Location = New System.Drawing.Point(96, 80)
         Label42.Name = "Label42"
         Label42.Size = New System.Drawing.Size(104, 16)
         Label42.TabIndex = 50
@@ -255,7 +255,7 @@ Partial Public Class Form1
         '
         Label40.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label40.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label40.Location = New System.Drawing.Point(8, GB30Height)
+        Label40.Location = New System.Drawing.Point(8, 80)
         Label40.Name = "Label40"
         Label40.Size = New System.Drawing.Size(48, 16)
         Label40.TabIndex = 54
@@ -275,7 +275,7 @@ Partial Public Class Form1
         '
         Label33.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label33.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label33.Location = New System.Drawing.Point(8, GB14Height)
+        Label33.Location = New System.Drawing.Point(8, 96)
         Label33.Name = "Label33"
         Label33.Size = New System.Drawing.Size(72, 24)
         Label33.TabIndex = 47
@@ -285,7 +285,7 @@ Partial Public Class Form1
         '
         Label32.FlatStyle = System.Windows.Forms.FlatStyle.System
         Label32.ImeMode = System.Windows.Forms.ImeMode.NoControl
-        Label32.Location = New System.Drawing.Point(GB14Height, 8)
+        Label32.Location = New System.Drawing.Point(96, 8)
         Label32.Name = "Label32"
         Label32.Size = New System.Drawing.Size(30, 16)
         Label32.TabIndex = 46
@@ -320,7 +320,7 @@ Partial Public Class Form1
         '
         'PictureBox6
         '
-        PictureBox6.Location = New System.Drawing.Point(11, GB14Height)
+        PictureBox6.Location = New System.Drawing.Point(11, 96)
         PictureBox6.Name = "PictureBox6"
         PictureBox6.Size = New System.Drawing.Size(194, 158)
         PictureBox6.TabIndex = 3
@@ -401,7 +401,7 @@ Partial Public Class Form1
         VerScaleBox.BackColor = System.Drawing.Color.White
         VerScaleBox.Location = New System.Drawing.Point(680, 208)
         VerScaleBox.Name = "VerScaleBox"
-        VerScaleBox.Size = New System.Drawing.Size(24, GB4Height)
+        VerScaleBox.Size = New System.Drawing.Size(24, 304)
         VerScaleBox.TabIndex = 6
         VerScaleBox.TabStop = False
         '
@@ -425,7 +425,7 @@ Partial Public Class Form1
         DataGrid2.HeaderForeColor = System.Drawing.SystemColors.ControlText
         DataGrid2.Location = New System.Drawing.Point(232, 0)
         DataGrid2.Name = "DataGrid2"
-        DataGrid2.Size = New System.Drawing.Size(GB12Height, 120)
+        DataGrid2.Size = New System.Drawing.Size(168, 120)
         DataGrid2.TabIndex = 13
         DataGrid2.Visible = False
         '
@@ -550,7 +550,7 @@ Partial Public Class Form1
         Panel27.Enabled = False
         Panel27.Location = New System.Drawing.Point(8, 85)
         Panel27.Name = "Panel27"
-        Panel27.Size = New System.Drawing.Size(171, GB14Height)
+        Panel27.Size = New System.Drawing.Size(171, 96)
         Panel27.TabIndex = 1
         '
         'Panel53
@@ -614,7 +614,7 @@ Partial Public Class Form1
         'CheckBox9
         '
         CheckBox9.FlatStyle = System.Windows.Forms.FlatStyle.System
-        CheckBox9.Location = New System.Drawing.Point(16, GB12Height)
+        CheckBox9.Location = New System.Drawing.Point(16, 168)
         CheckBox9.Name = "CheckBox9"
         CheckBox9.Size = New System.Drawing.Size(104, 24)
         CheckBox9.TabIndex = 4
@@ -635,13 +635,13 @@ Partial Public Class Form1
         Panel29.Enabled = False
         Panel29.Location = New System.Drawing.Point(133, 16)
         Panel29.Name = "Panel29"
-        Panel29.Size = New System.Drawing.Size(GB15Height, 192)
+        Panel29.Size = New System.Drawing.Size(152, 192)
         Panel29.TabIndex = 2
         Panel29.Visible = False
         '
         'RadioButton16
         '
-        RadioButton16.Location = New System.Drawing.Point(24, GB12Height)
+        RadioButton16.Location = New System.Drawing.Point(24, 168)
         RadioButton16.Name = "RadioButton16"
         RadioButton16.Size = New System.Drawing.Size(136, 24)
         RadioButton16.TabIndex = 7
@@ -665,7 +665,7 @@ Partial Public Class Form1
         '
         'RadioButton13
         '
-        RadioButton13.Location = New System.Drawing.Point(24, GB14Height)
+        RadioButton13.Location = New System.Drawing.Point(24, 96)
         RadioButton13.Name = "RadioButton13"
         RadioButton13.Size = New System.Drawing.Size(136, 24)
         RadioButton13.TabIndex = 4
@@ -716,7 +716,7 @@ Partial Public Class Form1
         DataGrid1.PreferredColumnWidth = 70
         DataGrid1.ReadOnly = True
         DataGrid1.RowHeadersVisible = False
-        DataGrid1.Size = New System.Drawing.Size(GB2Height, 504)
+        DataGrid1.Size = New System.Drawing.Size(272, 504)
         DataGrid1.TabIndex = 4
         '
         'PictureBox8
@@ -746,7 +746,7 @@ Partial Public Class Form1
         '
         'LayoutPic
         '
-        LayoutPic.Location = New System.Drawing.Point(GB7Height, 0)
+        LayoutPic.Location = New System.Drawing.Point(240, 0)
         LayoutPic.Name = "LayoutPic"
         LayoutPic.Size = New System.Drawing.Size(424, 264)
         LayoutPic.TabIndex = 7
@@ -868,7 +868,7 @@ Partial Public Class Form1
         CheckBox19.FlatStyle = System.Windows.Forms.FlatStyle.System
         CheckBox19.Location = New System.Drawing.Point(8, 8)
         CheckBox19.Name = "CheckBox19"
-        CheckBox19.Size = New System.Drawing.Size(GB15Height, 24)
+        CheckBox19.Size = New System.Drawing.Size(152, 24)
         CheckBox19.TabIndex = 55
         CheckBox19.Text = "Snap to object"
         '
@@ -877,15 +877,15 @@ Partial Public Class Form1
         Panel49.BackColor = System.Drawing.Color.GhostWhite
         Panel49.Location = New System.Drawing.Point(-4, 128)
         Panel49.Name = "Panel49"
-        Panel49.Size = New System.Drawing.Size(GB7Height, 1)
+        Panel49.Size = New System.Drawing.Size(240, 1)
         Panel49.TabIndex = 52
         '
         'Panel48
         '
         Panel48.BackColor = System.Drawing.Color.GhostWhite
-        Panel48.Location = New System.Drawing.Point(-4, GB30Height)
+        Panel48.Location = New System.Drawing.Point(-4, 80)
         Panel48.Name = "Panel48"
-        Panel48.Size = New System.Drawing.Size(GB7Height, 1)
+        Panel48.Size = New System.Drawing.Size(240, 1)
         Panel48.TabIndex = 51
         '
         'Button45
@@ -931,13 +931,13 @@ Partial Public Class Form1
         '
         Label131.Location = New System.Drawing.Point(16, 368)
         Label131.Name = "Label131"
-        Label131.Size = New System.Drawing.Size(216, GB30Height)
+        Label131.Size = New System.Drawing.Size(216, 80)
         Label131.TabIndex = 5
         Label131.Visible = False
         '
         'Label130
         '
-        Label130.Location = New System.Drawing.Point(8, GB2Height)
+        Label130.Location = New System.Drawing.Point(8, 272)
         Label130.Name = "Label130"
         Label130.Size = New System.Drawing.Size(216, 216)
         Label130.TabIndex = 4
@@ -1013,7 +1013,7 @@ Partial Public Class Form1
         CheckBox24.ForeColor = System.Drawing.SystemColors.ControlText
         CheckBox24.Location = New System.Drawing.Point(6, 28)
         CheckBox24.Name = "CheckBox24"
-        CheckBox24.Size = New System.Drawing.Size(GB15Height, 16)
+        CheckBox24.Size = New System.Drawing.Size(152, 16)
         CheckBox24.TabIndex = 55
         CheckBox24.Text = "Customise plate numbering"
         CheckBox24.UseVisualStyleBackColor = False
@@ -1034,7 +1034,7 @@ Partial Public Class Form1
         CheckBox15.ForeColor = System.Drawing.SystemColors.ControlText
         CheckBox15.Location = New System.Drawing.Point(6, 8)
         CheckBox15.Name = "CheckBox15"
-        CheckBox15.Size = New System.Drawing.Size(GB15Height, 16)
+        CheckBox15.Size = New System.Drawing.Size(152, 16)
         CheckBox15.TabIndex = 53
         CheckBox15.Text = "Show Centre Axis"
         CheckBox15.UseVisualStyleBackColor = False
@@ -1043,7 +1043,7 @@ Partial Public Class Form1
         '
         Button49.BackColor = System.Drawing.Color.RoyalBlue
         Button49.ForeColor = System.Drawing.Color.White
-        Button49.Location = New System.Drawing.Point(0, GB19Height)
+        Button49.Location = New System.Drawing.Point(0, 400)
         Button49.Name = "Button49"
         Button49.Size = New System.Drawing.Size(232, 24)
         Button49.TabIndex = 9
@@ -1075,9 +1075,9 @@ Partial Public Class Form1
         'Can add controls to GroupBox28
         GroupBox28.Controls.Add(Panel38)
         GroupBox28.FlatStyle = System.Windows.Forms.FlatStyle.System
-        GroupBox28.Location = New System.Drawing.Point(8, GB15Height)
+        GroupBox28.Location = New System.Drawing.Point(8, 152)
         GroupBox28.Name = "GroupBox28"
-        GroupBox28.Size = New System.Drawing.Size(216, GB30Height)
+        GroupBox28.Size = New System.Drawing.Size(216, 80)
         GroupBox28.TabIndex = 9
         GroupBox28.TabStop = False
         '
@@ -1267,7 +1267,7 @@ Partial Public Class Form1
         TrackBar20.Maximum = 40
         TrackBar20.Minimum = 4
         TrackBar20.Name = "TrackBar20"
-        TrackBar20.Size = New System.Drawing.Size(GB14Height, 30)
+        TrackBar20.Size = New System.Drawing.Size(96, 30)
         TrackBar20.TabIndex = 9
         TrackBar20.TickFrequency = 2
         TrackBar20.Value = 6
@@ -1313,9 +1313,9 @@ Partial Public Class Form1
         'Button55
         '
         Button55.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Button55.Location = New System.Drawing.Point(32, GB30Height)
+        Button55.Location = New System.Drawing.Point(32, 80)
         Button55.Name = "Button55"
-        Button55.Size = New System.Drawing.Size(GB15Height, 24)
+        Button55.Size = New System.Drawing.Size(152, 24)
         Button55.TabIndex = 45
         Button55.Text = "Replace plate (with raw data)"
         '
@@ -1332,7 +1332,7 @@ Partial Public Class Form1
         '
         Button8.BackColor = System.Drawing.Color.RoyalBlue
         Button8.ForeColor = System.Drawing.Color.White
-        Button8.Location = New System.Drawing.Point(0, GB2Height)
+        Button8.Location = New System.Drawing.Point(0, 272)
         Button8.Name = "Button8"
         Button8.Size = New System.Drawing.Size(232, 23)
         Button8.TabIndex = 10
@@ -1343,7 +1343,7 @@ Partial Public Class Form1
         '
         Button9.BackColor = System.Drawing.Color.RoyalBlue
         Button9.ForeColor = System.Drawing.Color.White
-        Button9.Location = New System.Drawing.Point(0, GB4Height)
+        Button9.Location = New System.Drawing.Point(0, 304)
         Button9.Name = "Button9"
         Button9.Size = New System.Drawing.Size(232, 24)
         Button9.TabIndex = 7
@@ -1374,7 +1374,7 @@ Partial Public Class Form1
         'TextBox14
         '
         TextBox14.Enabled = False
-        TextBox14.Location = New System.Drawing.Point(GB15Height, 456)
+        TextBox14.Location = New System.Drawing.Point(152, 456)
         TextBox14.Name = "TextBox14"
         TextBox14.Size = New System.Drawing.Size(72, 20)
         TextBox14.TabIndex = 38
@@ -1383,7 +1383,7 @@ Partial Public Class Form1
         'TextBox16
         '
         TextBox16.Enabled = False
-        TextBox16.Location = New System.Drawing.Point(GB15Height, 504)
+        TextBox16.Location = New System.Drawing.Point(152, 504)
         TextBox16.Name = "TextBox16"
         TextBox16.Size = New System.Drawing.Size(72, 20)
         TextBox16.TabIndex = 40
@@ -1392,7 +1392,7 @@ Partial Public Class Form1
         'TextBox15
         '
         TextBox15.Enabled = False
-        TextBox15.Location = New System.Drawing.Point(GB15Height, 480)
+        TextBox15.Location = New System.Drawing.Point(152, 480)
         TextBox15.Name = "TextBox15"
         TextBox15.Size = New System.Drawing.Size(72, 20)
         TextBox15.TabIndex = 39

@@ -30,7 +30,7 @@ Partial Public Class Form1
         Me.GroupBox8.Controls.Add(Me.ComboBox5)
         Me.GroupBox8.Controls.Add(Me.Label56)
         Me.GroupBox8.Controls.Add(Me.Panel63)
-        Me.GroupBox8.Location = New System.Drawing.Point(8, GB4Height)
+        Me.GroupBox8.Location = New System.Drawing.Point(8, 304)
         Me.GroupBox8.Name = "GroupBox8"
         Me.GroupBox8.Size = New System.Drawing.Size(216, 176)
         Me.GroupBox8.TabIndex = 9
@@ -121,7 +121,7 @@ Partial Public Class Form1
         Me.Button48.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button48.Location = New System.Drawing.Point(56, 136)
         Me.Button48.Name = "Button48"
-        Me.Button48.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Button48.Size = New System.Drawing.Size(96, 24)
         Me.Button48.TabIndex = 1
         Me.Button48.Text = "Apply comment"
         Me.TextBox30.Location = New System.Drawing.Point(8, 38)
@@ -223,7 +223,7 @@ Partial Public Class Form1
         Me.Button57.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button57.Location = New System.Drawing.Point(104, 40)
         Me.Button57.Name = "Button57"
-        Me.Button57.Size = New System.Drawing.Size(GB30Height, 32)
+        Me.Button57.Size = New System.Drawing.Size(80, 32)
         Me.Button57.TabIndex = 1
         Me.Button57.Text = "Cancel"
         Me.Button57.UseVisualStyleBackColor = False
@@ -249,7 +249,7 @@ Partial Public Class Form1
         Me.Button60.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button60.Location = New System.Drawing.Point(10, 3)
         Me.Button60.Name = "Button60"
-        Me.Button60.Size = New System.Drawing.Size(GB30Height, 66)
+        Me.Button60.Size = New System.Drawing.Size(80, 66)
         Me.Button60.TabIndex = 8
         Me.Button60.Text = "Begin Corrosion Area"
         Me.Button60.UseVisualStyleBackColor = False
@@ -266,7 +266,7 @@ Partial Public Class Form1
         Me.Label142.Text = "X"
         Me.Label142.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         Me.Button51.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.Button51.Location = New System.Drawing.Point(GB14Height, 56)
+        Me.Button51.Location = New System.Drawing.Point(96, 56)
         Me.Button51.Name = "Button51"
         Me.Button51.Size = New System.Drawing.Size(88, 32)
         Me.Button51.TabIndex = 5
@@ -280,7 +280,7 @@ Partial Public Class Form1
         Me.Button52.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button52.Location = New System.Drawing.Point(16, 104)
         Me.Button52.Name = "Button52"
-        Me.Button52.Size = New System.Drawing.Size(GB12Height, 24)
+        Me.Button52.Size = New System.Drawing.Size(168, 24)
         Me.Button52.TabIndex = 6
         Me.Button52.Text = "Close Area"
         Me.Label143.Location = New System.Drawing.Point(107, 27)
@@ -302,7 +302,7 @@ Partial Public Class Form1
         Me.CheckBox16.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.CheckBox16.Location = New System.Drawing.Point(16, 16)
         Me.CheckBox16.Name = "CheckBox16"
-        Me.CheckBox16.Size = New System.Drawing.Size(GB12Height, 16)
+        Me.CheckBox16.Size = New System.Drawing.Size(168, 16)
         Me.CheckBox16.TabIndex = 1
         Me.CheckBox16.Text = "Show Image Markers"
         Me.Button63.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -314,7 +314,7 @@ Partial Public Class Form1
         Me.Label111.BackColor = System.Drawing.Color.AntiqueWhite
         Me.Label111.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label111.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.Label111.Location = New System.Drawing.Point(328, GB19Height)
+        Me.Label111.Location = New System.Drawing.Point(328, 400)
         Me.Label111.Name = "Label111"
         Me.Label111.Size = New System.Drawing.Size(100, 23)
         Me.Label111.TabIndex = 6
@@ -356,7 +356,7 @@ Partial Public Class Form1
         Me.Panel7.Controls.Add(Me.Button20)
         Me.Panel7.Location = New System.Drawing.Point(0, 0)
         Me.Panel7.Name = "Panel7"
-        Me.Panel7.Size = New System.Drawing.Size(232, GB30Height)
+        Me.Panel7.Size = New System.Drawing.Size(232, 80)
         Me.Panel7.TabIndex = 6
         Me.Button20.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button20.Location = New System.Drawing.Point(16, 16)
@@ -367,7 +367,7 @@ Partial Public Class Form1
         Me.Button11.BackColor = System.Drawing.Color.RoyalBlue
         Me.Button11.Enabled = False
         Me.Button11.ForeColor = System.Drawing.Color.White
-        Me.Button11.Location = New System.Drawing.Point(0, GB30Height)
+        Me.Button11.Location = New System.Drawing.Point(0, 80)
         Me.Button11.Name = "Button11"
         Me.Button11.Size = New System.Drawing.Size(232, 23)
         Me.Button11.TabIndex = 10
@@ -394,7 +394,7 @@ Partial Public Class Form1
         Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label4.Location = New System.Drawing.Point(0, 0)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(232, GB30Height)
+        Me.Label4.Size = New System.Drawing.Size(232, 80)
         Me.Label4.TabIndex = 2
         Me.GroupBox11.BackColor = System.Drawing.Color.Lavender
         Me.GroupBox11.Controls.Add(Me.Label70)
@@ -473,7 +473,7 @@ Partial Public Class Form1
         Me.Button22.Text = "Identify Differences"
         Me.Button22.Visible = False
         Me.Label21.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.Label21.Location = New System.Drawing.Point(9, GB30Height)
+        Me.Label21.Location = New System.Drawing.Point(9, 80)
         Me.Label21.Name = "Label21"
         Me.Label21.Size = New System.Drawing.Size(191, 23)
         Me.Label21.TabIndex = 15
@@ -527,7 +527,7 @@ Partial Public Class Form1
         Me.GroupBox13.Controls.Add(Me.Label68)
         Me.GroupBox13.Controls.Add(Me.Label69)
         Me.GroupBox13.Controls.Add(Me.PictureBox13)
-        Me.GroupBox13.Location = New System.Drawing.Point(8, GB15Height)
+        Me.GroupBox13.Location = New System.Drawing.Point(8, 152)
         Me.GroupBox13.Name = "GroupBox13"
         Me.GroupBox13.Size = New System.Drawing.Size(216, 432)
         Me.GroupBox13.TabIndex = 4
@@ -537,7 +537,7 @@ Partial Public Class Form1
         Me.PictureBox12.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox12.Location = New System.Drawing.Point(16, 56)
         Me.PictureBox12.Name = "PictureBox12"
-        Me.PictureBox12.Size = New System.Drawing.Size(184, GB15Height)
+        Me.PictureBox12.Size = New System.Drawing.Size(184, 152)
         Me.PictureBox12.TabIndex = 10
         Me.PictureBox12.TabStop = False
         Me.Label68.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -558,7 +558,7 @@ Partial Public Class Form1
         Me.PictureBox13.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.PictureBox13.Location = New System.Drawing.Point(16, 264)
         Me.PictureBox13.Name = "PictureBox13"
-        Me.PictureBox13.Size = New System.Drawing.Size(184, GB15Height)
+        Me.PictureBox13.Size = New System.Drawing.Size(184, 152)
         Me.PictureBox13.TabIndex = 11
         Me.PictureBox13.TabStop = False
         Me.Plate_Comparison.BackColor = System.Drawing.Color.MediumPurple
@@ -607,7 +607,7 @@ Partial Public Class Form1
         Me.Button16.BackColor = System.Drawing.Color.RoyalBlue
         Me.Button16.Enabled = False
         Me.Button16.ForeColor = System.Drawing.Color.White
-        Me.Button16.Location = New System.Drawing.Point(0, GB15Height)
+        Me.Button16.Location = New System.Drawing.Point(0, 152)
         Me.Button16.Name = "Button16"
         Me.Button16.Size = New System.Drawing.Size(232, 24)
         Me.Button16.TabIndex = 5
@@ -615,13 +615,13 @@ Partial Public Class Form1
         Me.Button16.UseVisualStyleBackColor = False
         Me.PictureBox5.Location = New System.Drawing.Point(0, 0)
         Me.PictureBox5.Name = "PictureBox5"
-        Me.PictureBox5.Size = New System.Drawing.Size(232, GB30Height)
+        Me.PictureBox5.Size = New System.Drawing.Size(232, 80)
         Me.PictureBox5.TabIndex = 11
         Me.PictureBox5.TabStop = False
         Me.Label5.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label5.Location = New System.Drawing.Point(0, 0)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(232, GB30Height)
+        Me.Label5.Size = New System.Drawing.Size(232, 80)
         Me.Label5.TabIndex = 2
         Me.GroupBox14.BackColor = System.Drawing.Color.Lavender
         Me.GroupBox14.Controls.Add(Me.Label71)
@@ -685,13 +685,13 @@ Partial Public Class Form1
         Me.Label90.TabIndex = 18
         Me.Label90.Text = "Loss:"
         Me.Label91.AutoSize = True
-        Me.Label91.Location = New System.Drawing.Point(8, GB14Height)
+        Me.Label91.Location = New System.Drawing.Point(8, 96)
         Me.Label91.Name = "Label91"
         Me.Label91.Size = New System.Drawing.Size(38, 13)
         Me.Label91.TabIndex = 17
         Me.Label91.Text = "Track:"
         Me.Label92.AutoSize = True
-        Me.Label92.Location = New System.Drawing.Point(8, GB30Height)
+        Me.Label92.Location = New System.Drawing.Point(8, 80)
         Me.Label92.Name = "Label92"
         Me.Label92.Size = New System.Drawing.Size(17, 13)
         Me.Label92.TabIndex = 16
@@ -713,7 +713,7 @@ Partial Public Class Form1
         Me.Label76.Size = New System.Drawing.Size(0, 13)
         Me.Label76.TabIndex = 4
         Me.Label73.AutoSize = True
-        Me.Label73.Location = New System.Drawing.Point(64, GB30Height)
+        Me.Label73.Location = New System.Drawing.Point(64, 80)
         Me.Label73.Name = "Label73"
         Me.Label73.Size = New System.Drawing.Size(0, 13)
         Me.Label73.TabIndex = 1
@@ -723,7 +723,7 @@ Partial Public Class Form1
         Me.Label75.Size = New System.Drawing.Size(0, 13)
         Me.Label75.TabIndex = 3
         Me.Label74.AutoSize = True
-        Me.Label74.Location = New System.Drawing.Point(64, GB14Height)
+        Me.Label74.Location = New System.Drawing.Point(64, 96)
         Me.Label74.Name = "Label74"
         Me.Label74.Size = New System.Drawing.Size(0, 13)
         Me.Label74.TabIndex = 2
@@ -809,13 +809,13 @@ Partial Public Class Form1
         Me.Label87.TabIndex = 13
         Me.Label87.Text = "Loss:"
         Me.Label86.AutoSize = True
-        Me.Label86.Location = New System.Drawing.Point(8, GB14Height)
+        Me.Label86.Location = New System.Drawing.Point(8, 96)
         Me.Label86.Name = "Label86"
         Me.Label86.Size = New System.Drawing.Size(38, 13)
         Me.Label86.TabIndex = 12
         Me.Label86.Text = "Track:"
         Me.Label85.AutoSize = True
-        Me.Label85.Location = New System.Drawing.Point(8, GB30Height)
+        Me.Label85.Location = New System.Drawing.Point(8, 80)
         Me.Label85.Name = "Label85"
         Me.Label85.Size = New System.Drawing.Size(17, 13)
         Me.Label85.TabIndex = 11
@@ -832,12 +832,12 @@ Partial Public Class Form1
         Me.Label77.Size = New System.Drawing.Size(0, 13)
         Me.Label77.TabIndex = 5
         Me.Label78.AutoSize = True
-        Me.Label78.Location = New System.Drawing.Point(72, GB30Height)
+        Me.Label78.Location = New System.Drawing.Point(72, 80)
         Me.Label78.Name = "Label78"
         Me.Label78.Size = New System.Drawing.Size(0, 13)
         Me.Label78.TabIndex = 9
         Me.Label79.AutoSize = True
-        Me.Label79.Location = New System.Drawing.Point(72, GB14Height)
+        Me.Label79.Location = New System.Drawing.Point(72, 96)
         Me.Label79.Name = "Label79"
         Me.Label79.Size = New System.Drawing.Size(0, 13)
         Me.Label79.TabIndex = 6
@@ -853,7 +853,7 @@ Partial Public Class Form1
         Me.Label83.TabIndex = 7
         Me.TrackBar24.LargeChange = 10
         Me.TrackBar24.Location = New System.Drawing.Point(87, 208)
-        Me.TrackBar24.Maximum = GB18Height
+        Me.TrackBar24.Maximum = 300
         Me.TrackBar24.Minimum = 5
         Me.TrackBar24.Name = "TrackBar24"
         Me.TrackBar24.Size = New System.Drawing.Size(125, 45)
@@ -874,7 +874,7 @@ Partial Public Class Form1
         Me.HScrollBar3.BackColor = System.Drawing.Color.CornflowerBlue
         Me.HScrollBar3.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.HScrollBar3.ForeColor = System.Drawing.Color.White
-        Me.HScrollBar3.Location = New System.Drawing.Point(8, GB4Height)
+        Me.HScrollBar3.Location = New System.Drawing.Point(8, 304)
         Me.HScrollBar3.Minimum = -100
         Me.HScrollBar3.Name = "HScrollBar3"
         Me.HScrollBar3.Size = New System.Drawing.Size(128, 17)
@@ -887,12 +887,12 @@ Partial Public Class Form1
         Me.PictureBox15.ForeColor = System.Drawing.Color.White
         Me.PictureBox15.Location = New System.Drawing.Point(232, 8)
         Me.PictureBox15.Name = "PictureBox15"
-        Me.PictureBox15.Size = New System.Drawing.Size(496, GB2Height)
+        Me.PictureBox15.Size = New System.Drawing.Size(496, 272)
         Me.PictureBox15.TabIndex = 1
         Me.PictureBox15.TabStop = False
         Me.PictureBox16.BackColor = System.Drawing.Color.White
         Me.PictureBox16.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.PictureBox16.Location = New System.Drawing.Point(232, GB9Height)
+        Me.PictureBox16.Location = New System.Drawing.Point(232, 296)
         Me.PictureBox16.Name = "PictureBox16"
         Me.PictureBox16.Size = New System.Drawing.Size(496, 224)
         Me.PictureBox16.TabIndex = 0
@@ -910,7 +910,7 @@ Partial Public Class Form1
         Me.PictureBox17.BackColor = System.Drawing.Color.White
         Me.PictureBox17.Location = New System.Drawing.Point(232, 0)
         Me.PictureBox17.Name = "PictureBox17"
-        Me.PictureBox17.Size = New System.Drawing.Size(GB15Height, 176)
+        Me.PictureBox17.Size = New System.Drawing.Size(152, 176)
         Me.PictureBox17.TabIndex = 5
         Me.PictureBox17.TabStop = False
         Me.Panel6.BackColor = System.Drawing.Color.MediumPurple
@@ -974,12 +974,12 @@ Partial Public Class Form1
         Me.GroupBox19.TabStop = False
         Me.Label99.Location = New System.Drawing.Point(16, 24)
         Me.Label99.Name = "Label99"
-        Me.Label99.Size = New System.Drawing.Size(184, GB14Height)
+        Me.Label99.Size = New System.Drawing.Size(184, 96)
         Me.Label99.TabIndex = 2
         Me.Label99.Text = "Label99"
         Me.Label96.Location = New System.Drawing.Point(8, 120)
         Me.Label96.Name = "Label96"
-        Me.Label96.Size = New System.Drawing.Size(192, GB30Height)
+        Me.Label96.Size = New System.Drawing.Size(192, 80)
         Me.Label96.TabIndex = 1
         Me.Label96.Text = "Label96"
         Me.Label95.Location = New System.Drawing.Point(8, 112)
@@ -1004,16 +1004,16 @@ Partial Public Class Form1
         Me.GroupBox18.Controls.Add(Me.Panel30)
         Me.GroupBox18.Location = New System.Drawing.Point(8, 422)
         Me.GroupBox18.Name = "GroupBox18"
-        Me.GroupBox18.Size = New System.Drawing.Size(216, GB9Height)
+        Me.GroupBox18.Size = New System.Drawing.Size(216, 296)
         Me.GroupBox18.TabIndex = 8
         Me.GroupBox18.TabStop = False
         Me.Panel31.BackColor = System.Drawing.Color.White
         Me.Panel31.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel31.Location = New System.Drawing.Point(104, 160)
         Me.Panel31.Name = "Panel31"
-        Me.Panel31.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Panel31.Size = New System.Drawing.Size(96, 24)
         Me.Panel31.TabIndex = 5
-        Me.Label102.Location = New System.Drawing.Point(16, GB14Height)
+        Me.Label102.Location = New System.Drawing.Point(16, 96)
         Me.Label102.Name = "Label102"
         Me.Label102.Size = New System.Drawing.Size(56, 23)
         Me.Label102.TabIndex = 14
@@ -1038,19 +1038,19 @@ Partial Public Class Form1
         Me.Label97.Text = "Length"
         Me.TextBox18.Location = New System.Drawing.Point(88, 40)
         Me.TextBox18.Name = "TextBox18"
-        Me.TextBox18.Size = New System.Drawing.Size(GB14Height, 20)
+        Me.TextBox18.Size = New System.Drawing.Size(96, 20)
         Me.TextBox18.TabIndex = 1
         Me.TextBox18.Text = "1000"
         Me.TextBox17.Location = New System.Drawing.Point(88, 8)
         Me.TextBox17.Name = "TextBox17"
-        Me.TextBox17.Size = New System.Drawing.Size(GB14Height, 20)
+        Me.TextBox17.Size = New System.Drawing.Size(96, 20)
         Me.TextBox17.TabIndex = 0
         Me.TextBox17.Text = "1000"
         Me.Panel33.BackColor = System.Drawing.Color.Black
         Me.Panel33.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel33.Location = New System.Drawing.Point(104, 256)
         Me.Panel33.Name = "Panel33"
-        Me.Panel33.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Panel33.Size = New System.Drawing.Size(96, 24)
         Me.Panel33.TabIndex = 18
         Me.Label104.Location = New System.Drawing.Point(16, 256)
         Me.Label104.Name = "Label104"
@@ -1069,14 +1069,14 @@ Partial Public Class Form1
         Me.TextBox20.Size = New System.Drawing.Size(88, 20)
         Me.TextBox20.TabIndex = 15
         Me.TextBox20.Text = "10"
-        Me.TextBox19.Location = New System.Drawing.Point(104, GB14Height)
+        Me.TextBox19.Location = New System.Drawing.Point(104, 96)
         Me.TextBox19.Name = "TextBox19"
-        Me.TextBox19.Size = New System.Drawing.Size(GB14Height, 20)
+        Me.TextBox19.Size = New System.Drawing.Size(96, 20)
         Me.TextBox19.TabIndex = 13
         Me.TextBox19.Text = "100"
         Me.DomainUpDown1.Location = New System.Drawing.Point(104, 128)
         Me.DomainUpDown1.Name = "DomainUpDown1"
-        Me.DomainUpDown1.Size = New System.Drawing.Size(GB14Height, 20)
+        Me.DomainUpDown1.Size = New System.Drawing.Size(96, 20)
         Me.DomainUpDown1.TabIndex = 4
         Me.Label101.Location = New System.Drawing.Point(16, 128)
         Me.Label101.Name = "Label101"
@@ -1086,14 +1086,14 @@ Partial Public Class Form1
         Me.CheckBox11.CheckAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.CheckBox11.Location = New System.Drawing.Point(16, 160)
         Me.CheckBox11.Name = "CheckBox11"
-        Me.CheckBox11.Size = New System.Drawing.Size(GB30Height, 24)
+        Me.CheckBox11.Size = New System.Drawing.Size(80, 24)
         Me.CheckBox11.TabIndex = 9
         Me.CheckBox11.Text = "Fill Colour"
         Me.Panel32.BackColor = System.Drawing.Color.Black
         Me.Panel32.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel32.Location = New System.Drawing.Point(104, 192)
         Me.Panel32.Name = "Panel32"
-        Me.Panel32.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Panel32.Size = New System.Drawing.Size(96, 24)
         Me.Panel32.TabIndex = 7
         Me.Label100.Location = New System.Drawing.Point(16, 192)
         Me.Label100.Name = "Label100"
@@ -1112,7 +1112,7 @@ Partial Public Class Form1
         Me.GroupBox17.Controls.Add(Me.Button35)
         Me.GroupBox17.Controls.Add(Me.Button33)
         Me.GroupBox17.Controls.Add(Me.Button32)
-        Me.GroupBox17.Location = New System.Drawing.Point(8, GB12Height)
+        Me.GroupBox17.Location = New System.Drawing.Point(8, 168)
         Me.GroupBox17.Name = "GroupBox17"
         Me.GroupBox17.Size = New System.Drawing.Size(216, 232)
         Me.GroupBox17.TabIndex = 9
@@ -1160,25 +1160,25 @@ Partial Public Class Form1
         Me.Button37.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button37.Location = New System.Drawing.Point(112, 56)
         Me.Button37.Name = "Button37"
-        Me.Button37.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Button37.Size = New System.Drawing.Size(96, 24)
         Me.Button37.TabIndex = 8
         Me.Button37.Text = "Manway"
         Me.Button35.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button35.Location = New System.Drawing.Point(8, 56)
         Me.Button35.Name = "Button35"
-        Me.Button35.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Button35.Size = New System.Drawing.Size(96, 24)
         Me.Button35.TabIndex = 6
         Me.Button35.Text = "Circle"
         Me.Button33.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button33.Location = New System.Drawing.Point(112, 24)
         Me.Button33.Name = "Button33"
-        Me.Button33.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Button33.Size = New System.Drawing.Size(96, 24)
         Me.Button33.TabIndex = 4
         Me.Button33.Text = "Square"
         Me.Button32.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.Button32.Location = New System.Drawing.Point(8, 24)
         Me.Button32.Name = "Button32"
-        Me.Button32.Size = New System.Drawing.Size(GB14Height, 24)
+        Me.Button32.Size = New System.Drawing.Size(96, 24)
         Me.Button32.TabIndex = 3
         Me.Button32.Text = "Line"
         Me.CheckBox22.ForeColor = System.Drawing.Color.White

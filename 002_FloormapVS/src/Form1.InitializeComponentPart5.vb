@@ -44,7 +44,7 @@ Partial Public Class Form1
         Me.VacInfoLabel.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.VacInfoLabel.Location = New System.Drawing.Point(-168, 16)
         Me.VacInfoLabel.Name = "VacInfoLabel"
-        Me.VacInfoLabel.Size = New System.Drawing.Size(GB12Height, 48)
+        Me.VacInfoLabel.Size = New System.Drawing.Size(168, 48)
         Me.VacInfoLabel.TabIndex = 6
         Me.VacInfoLabel.Text = "Label68"
         '
@@ -138,7 +138,7 @@ Partial Public Class Form1
         Me.Panel61.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel61.Location = New System.Drawing.Point(3, 173)
         Me.Panel61.Name = "Panel61"
-        Me.Panel61.Size = New System.Drawing.Size(GB30Height, 81)
+        Me.Panel61.Size = New System.Drawing.Size(80, 81)
         Me.Panel61.TabIndex = 3
         '
         'Panel62
@@ -169,7 +169,7 @@ Partial Public Class Form1
         Me.Panel57.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel57.Location = New System.Drawing.Point(3, 88)
         Me.Panel57.Name = "Panel57"
-        Me.Panel57.Size = New System.Drawing.Size(GB30Height, 79)
+        Me.Panel57.Size = New System.Drawing.Size(80, 79)
         Me.Panel57.TabIndex = 2
         '
         'Panel60
@@ -200,7 +200,7 @@ Partial Public Class Form1
         Me.Panel58.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel58.Location = New System.Drawing.Point(3, 3)
         Me.Panel58.Name = "Panel58"
-        Me.Panel58.Size = New System.Drawing.Size(GB30Height, 79)
+        Me.Panel58.Size = New System.Drawing.Size(80, 79)
         Me.Panel58.TabIndex = 1
         '
         'Panel59
@@ -279,7 +279,7 @@ Partial Public Class Form1
         Me.Panel15.BackColor = System.Drawing.Color.Red
         Me.Panel15.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel15.ForeColor = System.Drawing.Color.Gray
-        Me.Panel15.Location = New System.Drawing.Point(56, GB12Height)
+        Me.Panel15.Location = New System.Drawing.Point(56, 168)
         Me.Panel15.Name = "Panel15"
         Me.Panel15.Size = New System.Drawing.Size(32, 24)
         Me.Panel15.TabIndex = 3
@@ -289,7 +289,7 @@ Partial Public Class Form1
         Me.Panel12.BackColor = System.Drawing.Color.Aqua
         Me.Panel12.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel12.ForeColor = System.Drawing.Color.Gray
-        Me.Panel12.Location = New System.Drawing.Point(56, GB14Height)
+        Me.Panel12.Location = New System.Drawing.Point(56, 96)
         Me.Panel12.Name = "Panel12"
         Me.Panel12.Size = New System.Drawing.Size(32, 24)
         Me.Panel12.TabIndex = 2
@@ -365,7 +365,7 @@ Partial Public Class Form1
         'Label16
         '
         Me.Label16.ForeColor = System.Drawing.Color.White
-        Me.Label16.Location = New System.Drawing.Point(8, GB7Height)
+        Me.Label16.Location = New System.Drawing.Point(8, 240)
         Me.Label16.Name = "Label16"
         Me.Label16.Size = New System.Drawing.Size(32, 16)
         Me.Label16.TabIndex = 17
@@ -386,7 +386,7 @@ Partial Public Class Form1
         Me.Panel17.BackColor = System.Drawing.Color.White
         Me.Panel17.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel17.ForeColor = System.Drawing.Color.Gray
-        Me.Panel17.Location = New System.Drawing.Point(56, GB7Height)
+        Me.Panel17.Location = New System.Drawing.Point(56, 240)
         Me.Panel17.Name = "Panel17"
         Me.Panel17.Size = New System.Drawing.Size(32, 24)
         Me.Panel17.TabIndex = 15
@@ -405,7 +405,7 @@ Partial Public Class Form1
         '
         Me.Label14.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label14.ForeColor = System.Drawing.Color.White
-        Me.Label14.Location = New System.Drawing.Point(8, GB15Height)
+        Me.Label14.Location = New System.Drawing.Point(8, 152)
         Me.Label14.Name = "Label14"
         Me.Label14.Size = New System.Drawing.Size(56, 48)
         Me.Label14.TabIndex = 13
@@ -435,7 +435,7 @@ Partial Public Class Form1
         '
         Me.Label11.Font = New System.Drawing.Font("Microsoft Sans Serif", 6.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label11.ForeColor = System.Drawing.Color.White
-        Me.Label11.Location = New System.Drawing.Point(8, GB30Height)
+        Me.Label11.Location = New System.Drawing.Point(8, 80)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(56, 40)
         Me.Label11.TabIndex = 10
@@ -1252,7 +1252,7 @@ Partial Public Class Form1
         'ToolStripSeparator4
         '
         Me.ToolStripSeparator4.Name = "ToolStripSeparator4"
-        Me.ToolStripSeparator4.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator4.Size = New System.Drawing.Size(168, 6)
         '
         'ImportToolStripMenuItem
         '
@@ -1324,7 +1324,7 @@ Partial Public Class Form1
         'ToolStripSeparator9
         '
         Me.ToolStripSeparator9.Name = "ToolStripSeparator9"
-        Me.ToolStripSeparator9.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator9.Size = New System.Drawing.Size(168, 6)
         '
         'LoadTankToolStripMenuItem
         '
@@ -1341,7 +1341,7 @@ Partial Public Class Form1
         'ToolStripSeparator5
         '
         Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
-        Me.ToolStripSeparator5.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator5.Size = New System.Drawing.Size(168, 6)
         '
         'SaveToolStripMenuItem
         '
@@ -1352,7 +1352,7 @@ Partial Public Class Form1
         'ToolStripSeparator2
         '
         Me.ToolStripSeparator2.Name = "ToolStripSeparator2"
-        Me.ToolStripSeparator2.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator2.Size = New System.Drawing.Size(168, 6)
         '
         'OpenWizardToolStripMenuItem
         '
@@ -1363,7 +1363,7 @@ Partial Public Class Form1
         'ToolStripSeparator3
         '
         Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
-        Me.ToolStripSeparator3.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator3.Size = New System.Drawing.Size(168, 6)
         '
         'PrintReportToolStripMenuItem
         '
@@ -1381,7 +1381,7 @@ Partial Public Class Form1
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
-        Me.ToolStripSeparator1.Size = New System.Drawing.Size(GB12Height, 6)
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(168, 6)
         '
         'ExitToolStripMenuItem
         '

@@ -366,7 +366,7 @@ Partial Public Class Form1
             LowerLabel = "Rendering to screen"
 
 
-            ProgVal = GB30Height
+            ProgVal = 80
 
             TextBox1.Text = TankData.Tank.Annular.NoOfPlates
             TextBox2.Text = Measure_Display(TankData.Tank.Annular.Width)

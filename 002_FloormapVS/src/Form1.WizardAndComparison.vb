@@ -156,22 +156,14 @@ Partial Public Class Form1
     Dim GB26Expanded As Boolean
     Dim GB30Expanded As Boolean
     ''' <summary>
-    ''' Layout values of the designer code (sizes and positions of the menu panels and their
-    ''' controls). GB30Height also marks the 80 % step of the load and import progress bars, and
-    ''' GB18Height is the 300 mm Floormap 3D track width and the comparison square's maximum.
+    ''' The heights that the designer code gives GroupBox2, 4, 9, 12, 14 and 16.
     ''' </summary>
     Const GB2Height As Integer = 272
-    Const GB3Height As Integer = 168
     Const GB4Height As Integer = 304
-    Const GB7Height As Integer = 240
     Const GB9Height As Integer = 296
     Const GB12Height As Integer = 168
     Const GB14Height As Integer = 96
-    Const GB15Height As Integer = 152
     Const GB16Height As Integer = 260
-    Const GB18Height As Integer = 300
-    Const GB19Height As Integer = 400
-    Const GB30Height As Integer = 80
     Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
