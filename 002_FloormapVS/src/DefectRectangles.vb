@@ -711,7 +711,7 @@ Public Class DefectRectangles
             Dim PatchRect As Rectangle
             Dim Matrix As New Drawing2D.Matrix
             Dim GraphicsData As New GraphicsData
-            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             Dim MyPen As New Pen(BorderColour, BorderWidth)
             'First, let's color the defect rectangles
             If DrawOnlySelected = False Then
@@ -849,7 +849,7 @@ Public Class DefectRectangles
             Dim TotalDefects As Integer = TankData.Annular_tracks.Annular(AnnularNumber).DefectRectangles.Length - 1
             Dim PatchRect As Rectangle
             Dim SinglePlateCoor As New SinglePlateStruct
-            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
 
             'First, let's color the defect rectangles
             If DrawOnlySelected = False Then
@@ -915,7 +915,7 @@ Public Class DefectRectangles
             Dim PatchRect As Rectangle
             Dim SinglePlateCoor As New SinglePlateStruct
             Dim bru As New SolidBrush(Color.Aqua)
-            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim UnValidatedBrush As New Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             Dim myPen As New Pen(BorderColour, BorderWidth)
 
             'First, let's color the defect rectangles

@@ -1293,7 +1293,7 @@ skipnext:
     Private Sub DrawPlateRef(g As Graphics)
         Dim pa As New SinglePlateStruct
         Dim pen1 As Pen = New Pen(Color.Black, 2)
-        Dim reflefBrush As New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.DarkUpwardDiagonal, CommonAtt.RefColour, Color.White)
+        Dim reflefBrush As New System.Drawing.Drawing2D.HatchBrush(CommonAtt.RefHatchStyle, CommonAtt.RefColour, Color.White)
         Dim rect1 As New Rectangle
         Dim reflef As Integer = 20
         rect1.Width = 40

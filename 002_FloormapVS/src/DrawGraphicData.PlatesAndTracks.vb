@@ -66,7 +66,7 @@ Partial Public Class DrawGraphicData
     ''' </summary>
     Sub DrawTankPlateRefrence(g As Graphics, Row As Integer, Plate As Integer)
         'Draws the Start Corner Rectangle
-        Dim sdb As New System.Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.DarkUpwardDiagonal, CommonAtt.RefColour, Color.White)
+        Dim sdb As New System.Drawing.Drawing2D.HatchBrush(CommonAtt.RefHatchStyle, CommonAtt.RefColour, Color.White)
         Dim GraphPLData As New GraphicsData
         ' Row and Plate are zero-based and are not range-checked here. An index outside either
         ' array throws to the caller.
@@ -117,7 +117,7 @@ Partial Public Class DrawGraphicData
     ''' </summary>
     Sub DrawTankAnnularRefrence(g As Graphics, gp As Drawing2D.GraphicsPath, X As Integer, Y As Integer, Mat As Drawing2D.Matrix, AngleDeg As Double, Plate As Integer)
         'Draws the Start Corner Rectangle
-        Dim sdb As New System.Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.DarkUpwardDiagonal, CommonAtt.RefColour, Color.White)
+        Dim sdb As New System.Drawing.Drawing2D.HatchBrush(CommonAtt.RefHatchStyle, CommonAtt.RefColour, Color.White)
         Dim GraphPLData As New GraphicsData
         Dim r As New System.Drawing.Rectangle  ' Reference Rectangle
         r = New Rectangle

@@ -438,7 +438,7 @@ DrawDefectPolygons:
         Dim PlateRect As RectangleF = SinglePlateStruct.EditPlate.PlateDimens
 
         Dim P As New Pen(Color.Black, 2)
-        Dim bSurface As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+        Dim bSurface As New Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
 
         Dim Rect As New Rectangle
         Dim Shift As Integer = 10

@@ -251,7 +251,7 @@ Partial Public Class DrawPlate
             Dim Ref As String = CoordsForPlate.PlateRef
             Dim PlateDimens As RectangleF = CoordsForPlate.PlateDimens
             Dim PlatePen As Pen = New Pen(Color.Black, 2)
-            Dim PaintBrush As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim PaintBrush As New System.Drawing.Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             Dim Rectangle As Rectangle
             Rectangle = New Rectangle
             ' The offset is half the 40-pixel size, so the circle is centred on the corner. The
@@ -301,7 +301,7 @@ Partial Public Class DrawPlate
         Dim Ref As String = CoordsForPlate.PlateRef
         Dim PlateDimens As RectangleF = CoordsForPlate.PlateDimens
         Dim PlatePen As Pen = New Pen(Color.Black, 2)
-        Dim PaintBrush As New System.Drawing.Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+        Dim PaintBrush As New System.Drawing.Drawing2D.HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
         Dim Rectangle As Rectangle
         Rectangle = New Rectangle
         ' The offset is half the size, so the circle stays centred on the corner and scales with

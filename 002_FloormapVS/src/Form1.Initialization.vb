@@ -250,7 +250,7 @@ Partial Public Class Form1
 
         Common.CommonAtt.UnitTxt = " mm"
 
-        Common.CommonAtt.dp = 0
+        Common.CommonAtt.dp = Common.CommonAtt.dp_mm
 
         Common.CommonAtt.ToInches = False
 
@@ -677,12 +677,12 @@ Partial Public Class Form1
 
         ' The VS2 import uses fixed 15 mm defect blocks and one channel.
         Common.CommonAtt.MachineUsed = Common.MachineType.VS2
-        Common.CommonAtt.DefectWidthinMM = 15
-        Common.CommonAtt.SideOffset = 25
+        Common.CommonAtt.DefectWidthinMM = Common.CommonAtt.DefectWidthinMM_VS2i
+        Common.CommonAtt.SideOffset = Common.CommonAtt.SideOffset_VS2i
         ' This centres the defect by using half of the 15 mm defect width.
         Common.CommonAtt.defect_offset = Common.CommonAtt.DefectWidthinMM / 2
         Common.CommonAtt.NumberOfChannelsToConsume = 1
-        Common.CommonAtt.TrackWidth3D = 250
+        Common.CommonAtt.TrackWidth3D = Common.CommonAtt.TrackWidth
         Common.CommonAtt.DefectWidthinMM_3D = 1
 
     End Sub
@@ -722,8 +722,8 @@ Partial Public Class Form1
         End Select
 
         ' Examples: 1 channel gives 4.6875, 2 give 9.375, 4 give 18.75, and 5 give 23.4375.
-        Common.CommonAtt.DefectWidthinMM_3D = 4.6875 * Common.CommonAtt.NumberOfChannelsToConsume
-        Common.CommonAtt.SideOffset = 10
+        Common.CommonAtt.DefectWidthinMM_3D = Common.CommonAtt.DefectWidthinMM_3D_Physical * Common.CommonAtt.NumberOfChannelsToConsume
+        Common.CommonAtt.SideOffset = Common.CommonAtt.SideOffset_3D
         Common.CommonAtt.defect_offset = 0
         Common.CommonAtt.TrackWidth3D = Common.CommonAtt.TrackWidth_3D
         Common.CommonAtt.CaptureInterval_3D = 2

@@ -23,7 +23,7 @@ Partial Public Class Form1
         Common.CommonAtt.UnitTxt = "mm"
         ' Millimetres are shown as whole numbers and inches to three places. For example, 100 mm
         ' shows as 3.937 in, and switching back gives 3.937 × 25.4 = 99.9998, which rounds to 100.
-        Common.CommonAtt.dp = 0
+        Common.CommonAtt.dp = Common.CommonAtt.dp_mm
         Common.CommonAtt.ToInches = False
         MillimetersToolStripMenuItem.Checked = True
         ImperialToolStripMenuItem.Checked = False
@@ -66,7 +66,7 @@ Partial Public Class Form1
         Me.Cursor = Cursors.WaitCursor
         Common.CommonAtt.CurrentUnits = Common.Unit.Imperial
         Common.CommonAtt.UnitTxt = "in"
-        Common.CommonAtt.dp = 3
+        Common.CommonAtt.dp = Common.CommonAtt.dp_inch
         Common.CommonAtt.ToInches = True
         MillimetersToolStripMenuItem.Checked = False
         ImperialToolStripMenuItem.Checked = True

@@ -203,7 +203,7 @@ Public Class Patch
             End If
             Dim DrawData_1 = New GraphicsData
 
-            Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             Dim myPen4 As New Pen(PatchBorderColour, BorderWidth)
             If Common.CommonAtt.MeasurePatchPlateCentre Then
                 myPen4.Color = PatchBorderColourCentre
@@ -298,7 +298,7 @@ Public Class Patch
 
             Dim myBrushb4 As New SolidBrush(Color.Aqua)
 
-            Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             If Common.CommonAtt.MeasurePatchPlateCentre Then
                 myBrushb4.Color = PatchFillColourCentre
             Else
@@ -438,7 +438,7 @@ Public Class Patch
 
             Dim myBrushb4 As New SolidBrush(Color.Aqua)
 
-            Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             If Common.CommonAtt.MeasurePatchPlateCentre Then
                 myBrushb4.Color = PatchFillColourCentre
             Else
@@ -564,7 +564,7 @@ Public Class Patch
 
             Dim myBrushb4 As New SolidBrush(Color.Aqua)
 
-            Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
 
             If Common.CommonAtt.MeasurePatchPlateCentre Then
                 myBrushb4.Color = PatchFillColourCentre
@@ -864,7 +864,7 @@ endPath:
         Dim PlateRectB As Rectangle
         Dim myBrushb4 As New SolidBrush(Color.Aqua)
 
-        Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+        Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
         If Common.CommonAtt.MeasurePatchPlateCentre Then
             myBrushb4.Color = PatchFillColourCentre
         Else
@@ -937,7 +937,7 @@ endPath:
 
             Dim myBrushb4 As New SolidBrush(Color.Aqua)
 
-            Dim HatchBrushb4 As New HatchBrush(HatchStyle.DarkUpwardDiagonal, Common.CommonAtt.RefColour, Color.White)
+            Dim HatchBrushb4 As New HatchBrush(Common.CommonAtt.RefHatchStyle, Common.CommonAtt.RefColour, Color.White)
             If Common.CommonAtt.MeasurePatchPlateCentre Then
                 myBrushb4.Color = PatchFillColourCentre
             Else

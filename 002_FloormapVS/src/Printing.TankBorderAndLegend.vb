@@ -526,7 +526,7 @@ Partial Public Class Printing
                     ' The width is set equal to the height so the reference symbol draws as a
                     ' circle rather than an ellipse.
                     Symbolsrect.Width = Symbolsrect.Height
-                    Dim RefBrush As New HatchBrush(HatchStyle.DarkUpwardDiagonal, CommonAtt.RefColour, Color.White)
+                    Dim RefBrush As New HatchBrush(CommonAtt.RefHatchStyle, CommonAtt.RefColour, Color.White)
                     g.FillEllipse(RefBrush, Symbolsrect)
                     g.DrawEllipse(Pens.Black, Symbolsrect)
                     Atext = "Plate Reference"

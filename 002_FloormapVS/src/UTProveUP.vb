@@ -204,7 +204,7 @@ Public Class UTProveUP
                 Dim ShpGD As New GraphicsData
 
 
-                Dim hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, RefColour, Color.White)
+                Dim hb As New Drawing2D.HatchBrush(RefHatchStyle, RefColour, Color.White)
 
                 Dim ShapePen As New Pen(BorderColour, BorderWidth)
 
@@ -339,7 +339,7 @@ Public Class UTProveUP
 
 
             Dim SB As New SolidBrush(Color.Aqua)
-            Dim hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, RefColour, Color.White)
+            Dim hb As New Drawing2D.HatchBrush(RefHatchStyle, RefColour, Color.White)
 
             Dim ShapePen As New Pen(BorderColour, BorderWidth)
 
@@ -478,7 +478,7 @@ Public Class UTProveUP
 
 
                 Dim SB As New SolidBrush(Color.Aqua)
-                Dim hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, RefColour, Color.White)
+                Dim hb As New Drawing2D.HatchBrush(RefHatchStyle, RefColour, Color.White)
 
                 Dim ShapePen As New Pen(BorderColour, BorderWidth)
 
@@ -615,7 +615,7 @@ Public Class UTProveUP
 
 
                 Dim SB As New SolidBrush(Color.Aqua)
-                Dim hb As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DarkUpwardDiagonal, RefColour, Color.White)
+                Dim hb As New Drawing2D.HatchBrush(RefHatchStyle, RefColour, Color.White)
 
                 Dim ShapePen As New Pen(BorderColour, BorderWidth)
                 For Index = 1 To LP
