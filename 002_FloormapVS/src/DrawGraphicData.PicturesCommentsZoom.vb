@@ -76,7 +76,7 @@ return_statement:
     Sub Draw_pic_ref_thumbnail(ByVal row As Integer, ByVal plate As Integer, ByVal pin_index As Integer, ByVal annular As Integer, ByVal IsAnnular As Boolean, ByVal Marker_graphics_path As Drawing2D.GraphicsPath)
 
         ' Picture files are read from the Temp_SIMS folder under the user profile.
-        Dim str As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS")
+        Dim str As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR)
         If IsAnnular = True Then
             str = str & "\" & TankData.Real_Pictures.Ring(Common.CommonAtt.annular_ring_number).Annular(annular).Real_Representation(pin_index).picture_filename
         Else
@@ -593,7 +593,7 @@ Endh:
                                 gr.FillRectangle(PC, GraphicsData.DrawData.Row(p).PlateArr(r).PlateRect)
                                 ' Plates marked with this operator value get a hatch laid over
                                 ' their fill colour.
-                                If TankData.Tank.Row(p).Plates(r).[Operator] = "-=-NOT_AVAILABLE_PLATE-=-" Then
+                                If TankData.Tank.Row(p).Plates(r).[Operator] = Common.CommonAtt.NotAvailableString Then
                                     gr.FillRectangle(bExist, GraphicsData.DrawData.Row(p).PlateArr(r).PlateRect)
                                 End If
                             End If

@@ -32,7 +32,7 @@ Partial Public Class DrawGraphicData
                                         ' A plate whose Operator holds this marker text is not
                                         ' available. It gets the hatched fill instead of the solid
                                         ' one.
-                                        If (Tankdata.Tank.Row(i).Plates(j).Operator = "-=-NOT_AVAILABLE_PLATE-=-") Then
+                                        If (Tankdata.Tank.Row(i).Plates(j).Operator = Common.CommonAtt.NotAvailableString) Then
                                             gr.FillRectangle(bExist, GraphicsData.DrawData.Row(i).PlateArr(j).PlateRect)
                                         Else
                                             gr.FillRectangle(b, GraphicsData.DrawData.Row(i).PlateArr(j).PlateRect)
@@ -43,7 +43,7 @@ Partial Public Class DrawGraphicData
                                 ' In custom text mode the matching plate is filled even when
                                 ' HighlightSelected is False.
                                 If p = i And s = j Then
-                                    If (Tankdata.Tank.Row(i).Plates(j).Operator = "-=-NOT_AVAILABLE_PLATE-=-") Then
+                                    If (Tankdata.Tank.Row(i).Plates(j).Operator = Common.CommonAtt.NotAvailableString) Then
                                         gr.FillRectangle(bExist_CustomText, GraphicsData.DrawData.Row(i).PlateArr(j).PlateRect)
                                     Else
                                         gr.FillRectangle(b_CustomText, GraphicsData.DrawData.Row(i).PlateArr(j).PlateRect)

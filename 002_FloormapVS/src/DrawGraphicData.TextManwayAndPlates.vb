@@ -709,7 +709,7 @@ Partial Public Class DrawGraphicData
                         Dim pen1 As Pen = New Pen(Color.Black, 2)
                         For i = 0 To GraphicsData.DrawData.Row(j).PlateArr.Length - 1
                             Try
-                                If TankData.Tank.Row(j).Plates(i).Operator = "-=-NOT_AVAILABLE_PLATE-=-" Then
+                                If TankData.Tank.Row(j).Plates(i).Operator = Common.CommonAtt.NotAvailableString Then
                                     gr.FillRectangle(bExist, GraphicsData.DrawData.Row(j).PlateArr(i).PlateRect)
                                 Else
                                     gr.FillRectangle(b, GraphicsData.DrawData.Row(j).PlateArr(i).PlateRect)

@@ -27,7 +27,7 @@ Partial Public Class DrawPlate
             If TankData.NotComments.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).Comment = "" Then
                 ' With no plate comment, the NOT_AVAILABLE marker in Operator selects the bExist
                 ' hatch. Any other operator gets the plain Nb fill.
-                If TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).Operator = "-=-NOT_AVAILABLE_PLATE-=-" Then
+                If TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).Operator = Common.CommonAtt.NotAvailableString Then
                     g.FillRectangle(bExist, SinglePlateStruct.EditPlate.PlateDimens)
                 Else
                     g.FillRectangle(Nb, SinglePlateStruct.EditPlate.PlateDimens)

@@ -47,7 +47,7 @@ Partial Public Class DrawPlate
 
                         ' Only a plate with an empty comment is checked for the operator marker. A
                         ' marked plate gets the hatched bExist fill instead of Nb.
-                        If TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).Operator = "-=-NOT_AVAILABLE_PLATE-=-" Then 'black box for non existher plates
+                        If TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).Operator = Common.CommonAtt.NotAvailableString Then 'black box for non existher plates
 
                             gPlate.FillRectangle(bExist, SinglePlateStruct.PlateCoor.PlateDimens)
 

@@ -523,7 +523,7 @@ Partial Public Class Form1
         If Common.CommonAtt.VacRow > 0 AndAlso Common.CommonAtt.VacPlate > 0 AndAlso Common.CommonAtt.ShowVacPlate = False Then
             Try
                 ' Plates marked with this operator string are ignored and open no view.
-                If TankData.Tank.Row(Common.CommonAtt.VacRow - 1).Plates(Common.CommonAtt.VacPlate - 1).Operator = "-=-NOT_AVAILABLE_PLATE-=-" Then
+                If TankData.Tank.Row(Common.CommonAtt.VacRow - 1).Plates(Common.CommonAtt.VacPlate - 1).Operator = Common.CommonAtt.NotAvailableString Then
                 Else
                     Common.CommonAtt.CurrentVacRow = Common.CommonAtt.VacRow
                     Common.CommonAtt.CurrectVacPlate = Common.CommonAtt.VacPlate

@@ -251,7 +251,7 @@ Partial Public Class Form1
                     Dim ext As String = Path.GetExtension(filename).ToLower
                     ' Reference files are looked up by name in Temp_SIMS under the user's profile
                     ' folder.
-                    Dim tempfolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS") 'temporary directory in users directory
+                    Dim tempfolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR) 'temporary directory in users directory
                     Dim source As String = Path.Combine(tempfolder, filename) 'find the file within tmp directroy
                     If ext = ".pdf" Then
                         'documents type
@@ -401,7 +401,7 @@ Partial Public Class Form1
 
                 If i >= 0 Then
                     Dim ext As String = Path.GetExtension(filename).ToLower
-                    Dim tempfolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS") 'temporary directory in users directory
+                    Dim tempfolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR) 'temporary directory in users directory
                     Dim source As String = Path.Combine(tempfolder, filename) 'find the file within tmp directroy
                     If ext = ".pdf" Then
                         'documents type

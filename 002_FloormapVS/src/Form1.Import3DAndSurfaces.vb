@@ -619,7 +619,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub Start3DAcquisitionConversion(ByVal fm3inspFile As String, ByVal tempOutputFolder As String, ByVal ImportType As Common.ImportType)
 
-        Dim SpecificPath = "\Floormap3DExporter"
+        Dim SpecificPath = Common.CommonAtt.ImporterDir
         Dim AppDirectory As String = (System.Windows.Forms.Application.StartupPath)
 
         Dim Floormap3DPath = AppDirectory & SpecificPath & "\Floormap3DExporter.exe"

@@ -237,7 +237,7 @@ Partial Public Class GetNewData
 
                         ' These marker values identify a placeholder plate. The orientation set
                         ' here replaces the one copied above.
-                        TankData.Tank.Row(NonExistingPlates(i).RowIndex).Plates(NonExistingPlates(i).PlateIndex).Operator = "-=-NOT_AVAILABLE_PLATE-=-"
+                        TankData.Tank.Row(NonExistingPlates(i).RowIndex).Plates(NonExistingPlates(i).PlateIndex).Operator = Common.CommonAtt.NotAvailableString
                         TankData.Tank.Row(NonExistingPlates(i).RowIndex).Plates(NonExistingPlates(i).PlateIndex).TankDatum = "TL"
                         TankData.Tank.Row(NonExistingPlates(i).RowIndex).Plates(NonExistingPlates(i).PlateIndex).ScanMethod = "Fixed"
                         TankData.Tank.Row(NonExistingPlates(i).RowIndex).Plates(NonExistingPlates(i).PlateIndex).PlateOrientation = "H"

@@ -79,7 +79,7 @@ Partial Public Class GetNewData
         TankData.Tank.Row(Row).Plates(Plate).ID = Convert.ToInt32((Row + 1) & (Plate + 1))
         TankData.Tank.Row(Row).Plates(Plate).Row = GetRow()
         TankData.Tank.Row(Row).Plates(Plate).PlateNumber = GetPlate()
-        TankData.Tank.Row(Row).Plates(Plate).Operator = GetOperator() & " -*=*- " & EquipmentSerial()
+        TankData.Tank.Row(Row).Plates(Plate).Operator = GetOperator() & Common.CommonAtt.SplitString & EquipmentSerial()
         ' With an empty operator name the result starts with the separator, because only spaces
         ' are trimmed.
         TankData.Tank.Row(Row).Plates(Plate).Operator = TankData.Tank.Row(Row).Plates(Plate).Operator.Trim(" "c)

@@ -301,7 +301,7 @@ Partial Public Class GetNewData
         TankData.Tank.EquipmentSerial = EquipmentSerial()
         TankData.Tank.InspDate = GetDate()
         ' Operator holds both the operator name and the equipment serial, joined by " -*=*- ".
-        TankData.Tank.Operator = GetOperator() & " -*=*- " & EquipmentSerial()
+        TankData.Tank.Operator = GetOperator() & Common.CommonAtt.SplitString & EquipmentSerial()
 
 
         'support for annular scans

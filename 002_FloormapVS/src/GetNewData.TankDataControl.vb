@@ -409,7 +409,7 @@ endorz:
                 Return False
             End If
             ' The unavailable-plate marker counts as not loaded, so real data can replace it.
-            If TankData.Tank.Row(Row).Plates(Plate).Operator = "-=-NOT_AVAILABLE_PLATE-=-" Then
+            If TankData.Tank.Row(Row).Plates(Plate).Operator = Common.CommonAtt.NotAvailableString Then
                 Return False
             End If
 

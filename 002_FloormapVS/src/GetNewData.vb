@@ -106,10 +106,10 @@ Partial Public Class GetNewData
                     FillTankData(RowIndex, PlateIndex, 0, -1, False, Common.SurfaceType.Both, False)
                     ' Operator and equipment serial are kept in one field, joined by the " -*=*- "
                     ' separator.
-                    TankData.Tank.Row(RowIndex).Plates(PlateIndex).Operator = GetOperator() + " -*=*- " + EquipmentSerial()
+                    TankData.Tank.Row(RowIndex).Plates(PlateIndex).Operator = GetOperator() + Common.CommonAtt.SplitString + EquipmentSerial()
                 End If
             Catch ex As Exception
-                TankData.Tank.Row(RowIndex).Plates(PlateIndex).Operator = "-=-NOT_AVAILABLE_PLATE-=-"
+                TankData.Tank.Row(RowIndex).Plates(PlateIndex).Operator = Common.CommonAtt.NotAvailableString
             End Try
 
         End If

@@ -33,7 +33,7 @@ Public Class Real_Representation_tool
         Temp_dir_create()   '<<<<<<<<<<<<<<<<<<  create temp dir  >>>>>>>>>>>>>>>>>>>>>>
         ' The temp copy is keyed by file name only. File.Copy does not overwrite, so if a
         ' same-named file is already there, that copy is kept and the error is ignored.
-        Dim F_name_temp$ = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS", file_name)
+        Dim F_name_temp$ = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR, file_name)
         Try
             IO.File.Copy(F_name, F_name_temp) ' copy the original file to temp dir
         Catch ex As Exception
@@ -218,7 +218,7 @@ Public Class Real_Representation_tool
 
     Sub Temp_dir_create()
         Try
-            Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS")
+            Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR)
             If IO.Directory.Exists(temp_dir) Then
                 Exit Sub
             End If
@@ -234,7 +234,7 @@ Public Class Real_Representation_tool
     ''' </summary>
     Sub Temp_dir_remove()
 
-        Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS")
+        Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR)
 
         Try
             IO.Directory.Delete(temp_dir, True)
@@ -270,7 +270,7 @@ Public Class Real_Representation_tool
     End Sub
     Sub Temp_dir_copy_all_to(to_dir As String)
 
-        Dim source_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS")
+        Dim source_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR)
         ' This sits outside the Try, so a missing temp folder throws to the caller.
         Dim files = IO.Directory.GetFiles(source_dir)
         Dim f_name$
@@ -300,7 +300,7 @@ Public Class Real_Representation_tool
 
     Sub Temp_dir_copy_all_from(source_dir As String)
 
-        Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Temp_SIMS")
+        Dim temp_dir = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), Common.CommonAtt.Temp_DIR)
 
 
         Try
