@@ -1907,8 +1907,7 @@ Public Class DefectRectangles
     ''' Returns asin(opposite / radius) in degrees, e.g. 3 over 5 gives 36.87.
     ''' </summary>
     Private Function GetAngle(ByVal opposite As Double, ByVal CenX As Double, ByVal CenY As Double, ByVal radius As Double) As Double
-        Dim Angle As Double = Math.Asin(opposite / radius) * (180 / Math.PI)
-        Return Angle
+        Return Math.Asin(opposite / radius) * (180 / Math.PI)
     End Function
 
 

@@ -135,8 +135,7 @@ Partial Public Class GetNewData
     End Function
 
     Function SelectFM3File(ByVal Filename As String, ByVal Additional As Boolean) As Array
-        Dim Temp As Array = Import3D(Filename, Additional)
-        Return Temp
+        Return Import3D(Filename, Additional)
     End Function
 
     Function Import3D(ByVal Filename As String, ByVal Additional As Boolean) As Array

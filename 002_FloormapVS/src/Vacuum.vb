@@ -673,8 +673,7 @@ Public Class Vacuum
             Try
                 loopend = TankD.Tank.Annular.MPI.Length - 1
             Catch
-                Dim result As Boolean = False
-                Return result
+                Return False
             End Try
 
             Dim I As Integer
@@ -748,8 +747,7 @@ Public Class Vacuum
             Dim g As Graphics = ctrl.CreateGraphics()
             Dim gp As New System.Drawing.Drawing2D.GraphicsPath
             gp.AddEllipse(RectF)
-            Dim result As Boolean = gp.IsVisible(e.X, e.Y)
-            Return result
+            Return gp.IsVisible(e.X, e.Y)
 
         End If
     End Function
@@ -1142,8 +1140,7 @@ Public Class Vacuum
     Public Function DistanceToVacValues(ByVal distance As Double) As Double
         Dim VacD As New SinglePlateStruct
 
-        Dim Value As Double = SinglePlateStruct.PlateCoor.Scale * distance
-        Return Value
+        Return SinglePlateStruct.PlateCoor.Scale * distance
     End Function
 #Region "Draw VacRect When Mouse Down"
     ''' <summary>
