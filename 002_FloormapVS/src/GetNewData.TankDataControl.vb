@@ -249,18 +249,18 @@ Partial Public Class GetNewData
                                                 ReDim Preserve TankData.Tank.Row(rowIndex).Plates(newplate)
                                             End If
 
-                                            If TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_TopSurface = False Then
+                                            If TankData.Tank.Row(j).Plates(i).Loaded_TopSurface = False Then
                                                 FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
-                                                TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_TopSurface = True
+                                                TankData.Tank.Row(j).Plates(i).Loaded_TopSurface = True
                                             End If
                                         End If
                                     ' Unlike Top, no slot is grown here. An out-of-range index
                                     ' lands in the per-plate Catch, and that plate is skipped.
                                     Case Common.SurfaceType.Bottom
 
-                                        If TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_BottomSurface = False Then
+                                        If TankData.Tank.Row(j).Plates(i).Loaded_BottomSurface = False Then
                                             FillTankData(j, i, readOnlyMode, 0, additional, surface, appendDefects_3D)
-                                            TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_BottomSurface = True
+                                            TankData.Tank.Row(j).Plates(i).Loaded_BottomSurface = True
                                         End If
 
                                     Case Else
@@ -279,10 +279,10 @@ Partial Public Class GetNewData
                                     FileName = ppath & "\r" & rowIndex + 1 & "p" & newplate + 1 & ".plf"
                                 Case Common.SurfaceType.Top
                                     FileName = ppath & "\r" & rowIndex + 1 & "p" & newplate + 1 & ".3DTop"
-                                    TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_TopSurface = True
+                                    TankData.Tank.Row(j).Plates(i).Loaded_TopSurface = True
                                 Case Common.SurfaceType.Bottom
                                     FileName = ppath & "\r" & rowIndex + 1 & "p" & newplate + 1 & ".3DBot"
-                                    TankData.Tank.Row(Convert.ToInt32(j)).Plates(Convert.ToInt32(i)).Loaded_BottomSurface = True
+                                    TankData.Tank.Row(j).Plates(i).Loaded_BottomSurface = True
                                 Case Else
                                     FileName = ppath & "\r" & rowIndex + 1 & "p" & newplate + 1 & ".plf"
                             End Select
