@@ -22,6 +22,8 @@ Public Class Appruances
 
         Dim gGu = New Bitmap(Ctrl.Width, Ctrl.Height)
         gr = Graphics.FromImage(gGu)
+        gr.Dispose()
+        gGu.Dispose()
 
         Dim fill As New FillGraphicData
         ' Ctrl is filled first so RegionCoordinates.Coor holds its geometry when it is copied
