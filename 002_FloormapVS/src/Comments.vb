@@ -10,10 +10,10 @@ Public Class Comments
             Return __numberOfComments
         End Get
         Set(value As Integer)
-            ' This stores value - 1, so the getter returns the last index. Setting 3 gives
-            ' Comment(0 to 2) and reads back 2. Preserve keeps existing entries.
-            __numberOfComments = value - 1
-            ReDim Preserve Comment(__numberOfComments)
+            ' This stores the count and sizes the array to it. Setting 3 gives
+            ' Comment(0 to 2) and reads back 3. Preserve keeps existing entries.
+            __numberOfComments = value
+            ReDim Preserve Comment(__numberOfComments - 1)
         End Set
     End Property
 
