@@ -16,17 +16,17 @@ Public Class CompareTank
     Private CompareScale As Integer = 1
 
     Public Function LoadSecTank(ByVal PB As System.Windows.Forms.PictureBox, ByVal PRIThumb As System.Windows.Forms.PictureBox, ByVal SECThumb As System.Windows.Forms.PictureBox) As Boolean
+        ' The scroll offsets and zoom factor are kept at their full value, so they are restored
+        ' exactly.
+        Dim tempX As Double = CommonAtt.ScrollOffsetX
+        Dim tempY As Double = CommonAtt.ScrollOffsetY
+        Dim TempZoom = CommonAtt.ZoomFactor
+        Dim Swapped As Boolean = False
         Try
             Dim GD As New GraphicsData
             Dim DC As New DrawComparison
             Dim FG As New FillGraphicData
 
-            ' CInt rounds to the nearest integer with halves going to even (for example, 2.5
-            ' becomes 2). Fractional scroll offsets and zoom factors are therefore not restored
-            ' exactly.
-            Dim tempX As Integer = CInt(CommonAtt.ScrollOffsetX)
-            Dim tempY As Integer = CInt(CommonAtt.ScrollOffsetY)
-            Dim TempZoom As Integer = CInt(CommonAtt.ZoomFactor)
 
             CommonAtt.ScrollOffsetX = 0.0
             CommonAtt.ScrollOffsetY = 0.0
@@ -46,6 +46,7 @@ Public Class CompareTank
             'restore
 
             GraphicsData.DrawDataTemp = GraphicsData.DrawData
+            Swapped = True
             ' Emptied so the secondary load starts from blank draw data. The current draw data is
             ' kept in DrawDataTemp.
             GraphicsData.DrawData = New DrawStruct.Tank
@@ -62,8 +63,8 @@ Public Class CompareTank
             FormParent.Update()
 
 
-            LoadSecTank = FormParent.LoadProcess(False)
-            If LoadSecTank Then
+            Dim Loaded As Boolean = FormParent.LoadProcess(False)
+            If Loaded Then
                 TankData.SecTank = TankData.Tank
                 FG.FillControl(FormParent.PictureBox14, True, False, False)
                 GraphicsData.ComparasonTankSEC = GraphicsData.DrawData
@@ -119,12 +120,25 @@ Public Class CompareTank
             PB.Cursor = Cursors.Default
             FormParent.RedrawComparisonTank()
 
-            ' Reaching this line returns True even when LoadProcess returned False. The load
-            ' result only decides whether the comparison above is set up.
-            LoadSecTank = True
+            ' The function returns the result of LoadProcess.
+            LoadSecTank = Loaded
         Catch ex As Exception
-            ' On an exception, TankData and GraphicsData are left as they were at that point. The
+            ' On an exception, the saved tank, draw data, zoom and scroll values are put back. The
             ' function returns the last value assigned to LoadSecTank.
+            If Swapped Then
+                TankData.North = TankData.TEMP_North
+                TankData.Thick = TankData.TEMP_Thick
+                TankData.Tank = TankData.TEMP_Tank
+                TankData.VacTank = TankData.TEMP_VacTank
+                TankData.EditTank = TankData.TEMP_EditTank
+                TankData.LayoutTank = TankData.TEMP_LayoutTank
+                TankData.Annular_tracks = TankData.TEMP_Annular_tracks
+                GraphicsData.DrawData = GraphicsData.DrawDataTemp
+                Form1.DrawWithLoad = True
+            End If
+            CommonAtt.ScrollOffsetX = tempX
+            CommonAtt.ScrollOffsetY = tempY
+            CommonAtt.ZoomFactor = TempZoom
             MsgBox(ex.ToString)
             PB.Cursor = Cursors.Default
             GC.Collect()
@@ -157,6 +171,8 @@ Public Class CompareTank
         mainFigure.DrawImage(CommonAtt.SECcompBMP, 0, 0)
 
         SECThumb.BackgroundImage = Image44.GetThumbnailImage(SECThumb.Width, SECThumb.Height, myCallback, IntPtr.Zero)
+        mainFigure.Dispose()
+        Image44.Dispose()
 
     End Sub
 
@@ -176,9 +192,9 @@ Public Class CompareTank
         If CommonAtt.ComparisonLoaded Then
             Dim GD As New GraphicsData
             Dim DC As New DrawComparison
-            Dim tempX As Integer = CInt(CommonAtt.ScrollOffsetX)
-            Dim tempY As Integer = CInt(CommonAtt.ScrollOffsetY)
-            Dim TempZoom As Integer = CInt(CommonAtt.ZoomFactor)
+            Dim tempX As Double = CommonAtt.ScrollOffsetX
+            Dim tempY As Double = CommonAtt.ScrollOffsetY
+            Dim TempZoom = CommonAtt.ZoomFactor
 
             CommonAtt.ScrollOffsetX = 0.0
             CommonAtt.ScrollOffsetY = 0.0
@@ -273,6 +289,10 @@ Public Class CompareTank
         g.DrawImage(CommonAtt.SECcompBMP, srcRect, 0.0F, 0.0F, CommonAtt.SECcompBMP.Width, CommonAtt.SECcompBMP.Height, GraphicsUnit.Pixel, imgAtt)
 
         grfxs.DrawImage(bmp, 0, 0)
+        g.Dispose()
+        grfxs.Dispose()
+        imgAtt.Dispose()
+        bmp.Dispose()
         bmp = Nothing
 
     End Sub
