@@ -116,6 +116,8 @@ Public Class DrawAnnulars
         g.DrawImage(CommonAttributes.HorScaleBMP, TempRect, TempRect, GraphicsUnit.Pixel)
         g.DrawLine(Pens.Blue, MouseX, 0, MouseX, Pic.Height)
         CommonAttributes.PrevHScalePos = MouseX
+        g.Dispose()
+        font1.Dispose()
         Pic.Update()
     End Sub
 
@@ -231,6 +233,8 @@ Public Class DrawAnnulars
                 Pic.Update()
                 CommonAttributes.HScaleIsDrawn = True
         End Select
+        g.Dispose()
+        Annbmp.Dispose()
     End Sub
 
     ''' <summary>
@@ -251,6 +255,8 @@ Public Class DrawAnnulars
         g.DrawImage(CommonAttributes.VertScaleBMP, TempRect, TempRect, GraphicsUnit.Pixel)
         g.DrawLine(Pens.Blue, 0, MouseY, Pic.Width, MouseY)
         CommonAttributes.PrevVScalePos = MouseY
+        g.Dispose()
+        font1.Dispose()
         Pic.Update()
     End Sub
 
@@ -288,6 +294,7 @@ Public Class DrawAnnulars
         CommonAttributes.VScaleIsDrawn = True
         Pic.Update()
         ' The cache holds a clone, so the working bitmap can be disposed here.
+        g.Dispose()
         Annbmp.Dispose()
     End Sub
     Sub OLDGetRadiusAngleCoor(ByVal ctrl As Control, e As MouseEventArgs)
@@ -328,15 +335,15 @@ Public Class DrawAnnulars
 
     ''' <summary>
     ''' Converts a mouse position into radius (mm) and angle (degrees) from the tank centre. The
-    ''' centre here is placed from the control width, not its height.
+    ''' centre is placed as in the normal annular view, including its pan offsets.
     ''' </summary>
     Sub GetRadiusAngleCoor(ByVal ctrl As Control, e As MouseEventArgs)
         Dim A As New AnnularStruct
         Dim TankLength As Integer = TankData.Tank.Annular.InnerDiameter * AnnularStruct.AnnPlate.PlateViewScale
         Dim TankWidth As Integer = TankData.Tank.Annular.Width * AnnularStruct.AnnPlate.PlateViewScale
         Dim TankRadius As Integer = TankLength / 2
-        Dim TankOriginX As Double = ctrl.Width / 2
-        Dim TankOriginY As Double = ctrl.Width / 3 + TankRadius
+        Dim TankOriginX As Double = ctrl.Width / 2 + CommonAtt.AnnularViewX
+        Dim TankOriginY As Double = ctrl.Height / 3 + TankRadius + CommonAtt.AnnularViewY - (TankData.Tank.Annular.Width * AnnularStruct.AnnPlate.PlateViewScale) / 3
 
         CommonAtt.AnnMouseX = e.X - TankOriginX
         CommonAtt.AnnMouseY = e.Y - TankOriginY
@@ -628,6 +635,7 @@ Public Class DrawAnnulars
         If TankData.Annular_tracks.Annular.Length > 0 Then FillAnnularTrackCoordinates(LeftPoint, RightPoint, TopPoint, BottomPoint, AnnularNumber)
         If FillDataOnly = True Then Return Nothing
 
+        If BMPAnnular IsNot Nothing Then BMPAnnular.Dispose()
         BMPAnnular = New Bitmap(ctrl.Width, ctrl.Height)
         Dim g As Graphics = Graphics.FromImage(BMPAnnular)
         g.Clear(Color.White)
@@ -722,6 +730,8 @@ Public Class DrawAnnulars
         CommonAtt.VertStart = CY
         CommonAtt.VertEnd = AnnRecti.Y
 
+        g.Dispose()
+        gpa.Dispose()
         ' The caller gets a copy. BMPAnnular stays in the field until the next draw replaces it.
         Return BMPAnnular.Clone
 
@@ -744,9 +754,9 @@ Public Class DrawAnnulars
         Dim DefLength, DefWidth As Double
 
 
-        ' Nothing is filled unless the track data holds more than two annulars. The rectangles
-        ' from the previous fill then stay in place.
-        If TankData.Annular_tracks.Annular.Length > 2 Then
+        ' Nothing is filled when the track data holds no annulars. The rectangles from the
+        ' previous fill then stay in place.
+        If TankData.Annular_tracks.Annular.Length > 0 Then
             'Fill Plate Track Data
 
             Try
@@ -842,6 +852,7 @@ Public Class DrawAnnulars
                             ' X = RightPoint.X − 400 and the right edge is RightPoint.X − 40.
                             SinglePlateStruct.PlateCoor.Track(TrackCount).Rect.X = ((RightPoint.X) - SinglePlateStruct.PlateCoor.Track(TrackCount).Rect.Width - tLen)
 
+                            If TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).NotsArr Is Nothing Then ReDim TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).NotsArr(0)
                             NumOfNotsInTheTrack = (TankData.Annular_tracks.Annular(AnnularNumber).Annular_track(TrackCount).NotsArr.Length - 1)
                             ReDim SinglePlateStruct.PlateCoor.Track(TrackCount).Nots(NumOfNotsInTheTrack)
                             ' Unscanned areas start at index 1. Their X is mirrored from the right
@@ -1140,8 +1151,8 @@ Public Class DrawAnnulars
                     Case Common.SurfaceType.Top
                         If AllDefectsInThePlate(DefectsLoop).PercentageTopSurface = 0 Then GoTo skipnext
                 End Select
-                ' A MaxLossThreshold of 100 lets every loss through, whatever the minimum.
-                If (CommonAtt.MinLossThreshold <= DefectMaxLossIndex And CommonAtt.MaxLossThreshold >= DefectMaxLossIndex) Or CommonAtt.MaxLossThreshold = 100 Then
+                ' A MaxLossThreshold of 100 removes the upper limit, while the minimum still applies.
+                If CommonAtt.MinLossThreshold <= DefectMaxLossIndex And (CommonAtt.MaxLossThreshold >= DefectMaxLossIndex Or CommonAtt.MaxLossThreshold = 100) Then
                     fillbrush.Color = drawCol.GetSurfaceIdentityColour(DefectMaxLossIndex, CInt(AllDefectsInThePlate(DefectsLoop).PercentageTopSurface), Colours)
                     r = AllDefectsInThePlate(DefectsLoop).Rect
                     ' Bloated defects are drawn as a fixed-size circle centred on the top-left
@@ -1357,7 +1368,7 @@ skipnext:
                 pth.AddString(i.ToString & ", (" & TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly(i).Loss.ToString & " %)", FontFamily.GenericSansSerif, 0, 10, p, StringFormat.GenericDefault)
                 g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 loss = TankData.Tank.Annular.r(CommonAtt.AnnularIndex).Poly(i).Loss
-                If (CommonAtt.MinLossThreshold <= loss And CommonAtt.MaxLossThreshold >= loss) Or CommonAtt.MaxLossThreshold = 100 Then
+                If CommonAtt.MinLossThreshold <= loss And (CommonAtt.MaxLossThreshold >= loss Or CommonAtt.MaxLossThreshold = 100) Then
                     Select Case CommonAtt.CurrentSurface_3D
                         Case Common.SurfaceType.Both
                             fll = SelectColour(loss)
@@ -1513,6 +1524,8 @@ nc:
             Dim PlateDefectBMP As New Bitmap(ctrl.Width, ctrl.Height)
             Dim g As Graphics = Graphics.FromImage(PlateDefectBMP)
             g.Clear(Color.White)
+            g.Dispose()
+            PlateDefectBMP.Dispose()
 
             Dim defangle As Double = (360 / TankData.Tank.Annular.NoOfPlates) / 2 * (Math.PI / 180)
             Dim DefectRadianAngle As Double = -defangle
