@@ -27,8 +27,11 @@ Public Class DrawComparison
         ' In max-defect mode the image comes from CompareMaxTrack, and the ordinary drawing and
         ' the ComparasonTankPRI update are skipped.
         If Common.CommonAtt.CompMaxDefecs Then
-            Common.CommonAtt.PRIcompBMP = CType(CompareMaxTrack(ctrl).Clone, Bitmap)
+            Dim maxBmp As Bitmap = CompareMaxTrack(ctrl)
+            Common.CommonAtt.PRIcompBMP = CType(maxBmp.Clone, Bitmap)
+            maxBmp.Dispose()
             ctrl.Image = Common.CommonAtt.PRIcompBMP
+            ctrl.Cursor = Cursors.Default
             Exit Sub
         End If
 
@@ -67,8 +70,12 @@ Public Class DrawComparison
                 ctrl.Image = Common.CommonAtt.PRIcompBMP
             End If
 
+            gr.Dispose()
+            grm.Dispose()
+            bmp.Dispose()
             bmp2.Dispose()
         End If
+        ctrl.Cursor = Cursors.Default
 
     End Sub
 
@@ -202,7 +209,7 @@ Public Class DrawComparison
                         ' If TransDefect cannot be read, the count is 0 and no defect is drawn for
                         ' this transverse.
                         Try
-                            DefectCount = GraphicsData.ComparasonTankPRI.Row(row).PlateArr(Plate).TransArr(TransNo).TransDefect.Length - 1
+                            DefectCount = GraphicsData.ComparasonTankPRI.Row(row).PlateArr(Plate).TransArr(TransNo).TransDefect.Length
                         Catch
                             DefectCount = 0
                         End Try
@@ -313,12 +320,15 @@ Public Class DrawComparison
 
         ctrl.Cursor = Cursors.WaitCursor
         Dim Testing = ctrl.CreateGraphics
+        Testing.Dispose()
 
         If Common.CommonAtt.CompMaxDefecs Then
             ' If max-defect drawing fails, the method falls through to the ordinary drawing below
             ' instead of exiting.
             Try
-                Common.CommonAtt.SECcompBMP = CType(CompareMaxTrack(ctrl).Clone, Bitmap)
+                Dim maxBmp As Bitmap = CompareMaxTrack(ctrl)
+                Common.CommonAtt.SECcompBMP = CType(maxBmp.Clone, Bitmap)
+                maxBmp.Dispose()
                 ctrl.Image = Common.CommonAtt.SECcompBMP
                 Exit Sub
             Catch ex As Exception
@@ -352,6 +362,7 @@ Public Class DrawComparison
                 ctrl.Image = Common.CommonAtt.SECcompBMP
             End If
 
+            GraphSEC.Dispose()
             SecbmpData.Dispose()
             ctrl.Cursor = Cursors.Default
         End If
@@ -391,7 +402,7 @@ Public Class DrawComparison
                         Dim DefectCount As Integer
 
                         Try
-                            DefectCount = GraphicsData.ComparasonTankSEC.Row(row).PlateArr(Plate).TransArr(TransNo).TransDefect.Length - 1
+                            DefectCount = GraphicsData.ComparasonTankSEC.Row(row).PlateArr(Plate).TransArr(TransNo).TransDefect.Length
                         Catch
                             DefectCount = 0
                         End Try
@@ -633,7 +644,9 @@ Public Class DrawComparison
             Next
         Next
 
-        Return CType(FinalBmp.Clone, Bitmap)
+        Dim Result As Bitmap = CType(FinalBmp.Clone, Bitmap)
+        FinalBmp.Dispose()
+        Return Result
 
     End Function
 
@@ -658,11 +671,13 @@ Public Class DrawComparison
         Dim dg As New DrawGraphicData
 
         Dim ctrlgr = Ctrl.CreateGraphics
+        ctrlgr.Dispose()
 
         If Common.CommonAtt.LoadFlag = True Then
             Dim FinalGr As Graphics = Graphics.FromImage(FinalBmp)
             Dim bmp2 As New Bitmap(Ctrl.Width, Ctrl.Height)
-            Dim tmpGr As Graphics = Graphics.FromImage(New Bitmap(Ctrl.Width, Ctrl.Height))
+            Dim tmpBmp As New Bitmap(Ctrl.Width, Ctrl.Height)
+            Dim tmpGr As Graphics = Graphics.FromImage(tmpBmp)
             Dim HollowOnGraphics As Graphics = Graphics.FromImage(bmp2)
 
 
@@ -709,6 +724,12 @@ Public Class DrawComparison
 
             ' A clone of bmp2 is returned, and the caller clones it again before storing it.
             CompareMaxTrack = CType(bmp2.Clone, Bitmap)
+            HollowOnGraphics.Dispose()
+            tmpGr.Dispose()
+            FinalGr.Dispose()
+            tmpBmp.Dispose()
+            bmp2.Dispose()
+            FinalBmp.Dispose()
         End If
     End Function
 
