@@ -64,12 +64,11 @@ Partial Public Class DrawGraphicData
                     Colour = New Color
 
                     Dim IC As New ColourClass()
-                    Dim myBrush As New SolidBrush(Color.Black)
-                    Dim PenL As New Pen(Color.Black)
+                    Using myBrush As New SolidBrush(Color.Black), PenL As New Pen(Color.Black)
 
                     ' Outlines start at index 1; entry 0 of Poly is never drawn.
                     For k = 1 To TrackLen 'OK
-                        Dim path As New GraphicsPath()
+                        Using path As New GraphicsPath()
 
                         ' Segments join point n to n+1 for n up to Length-3, so the last stored
                         ' point is not used and CloseFigure joins point Length-2 back to point 0;
@@ -133,10 +132,10 @@ Partial Public Class DrawGraphicData
                             gr.DrawPath(PenL, path)
                         End If
 
-                        path.Dispose()
+                        End Using
                     Next
 
-                    myBrush.Dispose()
+                    End Using
 
                 Catch ex As Exception
                     '    Calling for a draw of tank will redraw tank but will clear the polygon object.
@@ -207,6 +206,9 @@ Partial Public Class DrawGraphicData
                 ' All three buffers are reallocated together whenever the control size changes, so
                 ' they always share its size; at the same size they are reused.
                 If (windowSize_Width <> ctrl.Width) Or (windowSize_Height <> ctrl.Height) Then
+                    If Canvas IsNot Nothing Then Canvas.Dispose()
+                    If BackBuffer IsNot Nothing Then BackBuffer.Dispose()
+                    If App IsNot Nothing Then App.Dispose()
                     Canvas = New Bitmap(ctrl.Width, ctrl.Height)
                     BackBuffer = New Bitmap(ctrl.Width, ctrl.Height)
                     App = New Bitmap(ctrl.Width, ctrl.Height)
@@ -232,6 +234,7 @@ Partial Public Class DrawGraphicData
                 ' The back buffer is never cleared itself; copying the white Canvas onto it at 244
                 ' is what wipes the previous frame.
                 grC.Clear(Color.White)
+                grC.Dispose()
 
                 grApp = Graphics.FromImage(App)
                 grApp.Clear(Color.White)
@@ -399,21 +402,26 @@ Partial Public Class DrawGraphicData
                 DrawTankDatum_Offset(gr, BackBuffer)
 
                 'This is for crosshair's original size purposes.
+                If FSBMP IsNot Nothing Then FSBMP.Dispose()
                 FSBMP = CType(BackBuffer.Clone, Bitmap)
                 ' FSBMP and BMP are separate copies; only BMP, which becomes the control image,
                 ' gets the north marker, and the drag preview clones BMP.
+                ' The old copy is disposed only if this control shows it: full screen draws into its
+                ' own control while the main view keeps showing the old copy.
+                Dim oldBMP As Image = If(ctrl.Image Is BMP, BMP, Nothing)
                 BMP = CType(BackBuffer.Clone, Bitmap)
 
                 ctrl.Image = BMP
+                If oldBMP IsNot Nothing Then oldBMP.Dispose()
                 ctrl.Invalidate()
                 ctrl.Cursor = Cursors.Default
 
                 Try
-                    Dim gCanvas As Graphics = Graphics.FromImage(ctrl.Image)
+                    Using gCanvas As Graphics = Graphics.FromImage(ctrl.Image)
 
                     DrawNorth(gCanvas, ctrl)
 
-                    gCanvas = Nothing
+                    End Using
                 Catch ex As Exception
 
                 End Try
@@ -427,9 +435,9 @@ Partial Public Class DrawGraphicData
             End Try
 
 
-            gr.Dispose()
-            PriG.Dispose()
-            grApp.Dispose()
+            If gr IsNot Nothing Then gr.Dispose()
+            If PriG IsNot Nothing Then PriG.Dispose()
+            If grApp IsNot Nothing Then grApp.Dispose()
             GC.Collect()
 
         End SyncLock
@@ -481,7 +489,7 @@ Partial Public Class DrawGraphicData
             Dim MPIPerimeter As Integer = TankData.Tank.Annular.MPI.Length - 1
             Dim j As Integer
 
-            Dim g1 As GraphicsPath = New GraphicsPath()
+            Using g1 As GraphicsPath = New GraphicsPath()
 
             Dim r1 As RectangleF
 
@@ -492,7 +500,7 @@ Partial Public Class DrawGraphicData
             r1.Width = diameter + 20   ' diameter in donut
             r1.Height = diameter + 20   ' diameter in donut
 
-            Dim Red As Pen = New Pen(Color.Red, 9)
+            Using Red As Pen = New Pen(Color.Red, 9)
 
             Dim startAngle As Double
             Dim endAngle As Double
@@ -524,6 +532,8 @@ Partial Public Class DrawGraphicData
 
                 g.DrawPath(Red, g1)
             Next
+            End Using
+            End Using
 
 
         Catch ex As Exception
@@ -570,11 +580,14 @@ Partial Public Class DrawGraphicData
 
                 ' Plate outlines are shifted by the drag offset and drawn over a copy of the last
                 ' finished map, so the preview costs only one path per frame.
+                If gp_DrawMovePath IsNot Nothing Then gp_DrawMovePath.Dispose()
                 gp_DrawMovePath = New GraphicsPath
 
 
                 PlatePath(gp_DrawMovePath, XOffset, YOffset, False, True)
 
+                If g_DrawMovePath IsNot Nothing Then g_DrawMovePath.Dispose()
+                If bmp_DrawMovePath IsNot Nothing Then bmp_DrawMovePath.Dispose()
                 If ShowMaxTrack Then
                     ' The copy matches the view currently shown, max-track or plate map.
                     bmp_DrawMovePath = CType(MAXTRACKBMP.Clone, Bitmap)
@@ -594,7 +607,9 @@ Partial Public Class DrawGraphicData
 
                 ' This paints straight onto the control without changing ctrl.Image, so the next
                 ' full redraw replaces the preview.
-                ctrl.CreateGraphics.DrawImage(bmp_DrawMovePath, 0, 0) 'MPI problem
+                Using gCtrl As Graphics = ctrl.CreateGraphics
+                    gCtrl.DrawImage(bmp_DrawMovePath, 0, 0) 'MPI problem
+                End Using
 
                 g_DrawMovePath.Flush()
 
@@ -661,8 +676,8 @@ Partial Public Class DrawGraphicData
                     Next
 
                 Catch ex As Exception
-                    ' A failing row stops every later row too, not just this one.
-                    Exit For
+                    ' A failing row is skipped; later rows still draw.
+                    Continue For
                 End Try
 
             Next
