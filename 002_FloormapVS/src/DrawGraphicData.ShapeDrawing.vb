@@ -45,6 +45,7 @@ Partial Public Class DrawGraphicData
             Try
                 Dim BmpNorth As Graphics = Graphics.FromImage(Bmp2)
                 DrawNorth(BmpNorth, ctrl)
+                BmpNorth.Dispose()
                 BmpNorth = Nothing
             Catch ex As Exception
 
@@ -66,6 +67,8 @@ Partial Public Class DrawGraphicData
             Common.CommonAtt.DefectCheck = CheckDef
             Common.CommonAtt.ScrollOffsetX = tempX
             Common.CommonAtt.ScrollOffsetY = tempY
+            BmpGr.Dispose() : Bmp2Gr.Dispose() : MaxPeripheryGraphicLayer.Dispose()
+            Bmp.Dispose() : Bmp2.Dispose() : MaxPeripheryLayer.Dispose()
 
         End SyncLock
 
@@ -109,6 +112,7 @@ Partial Public Class DrawGraphicData
             Catch ex As Exception
             End Try
         End If
+        ShapeGraph.Dispose()
     End Sub
 
     Public Sub DrawShapes(gr As Graphics, ctrl As PictureBox, newshape As Boolean, Print As Boolean)
@@ -153,12 +157,16 @@ Partial Public Class DrawGraphicData
             Next
             ' WhiteSmoke is the transparency key. Any shape pixel that is exactly WhiteSmoke is
             ' also dropped.
+            ShapeGraph.Dispose()
             ShapeBmp.MakeTransparent(Color.WhiteSmoke)
             gr.DrawImage(ShapeBmp, 0, 0)
             If Print = False Then
                 ' This always blits AppBMP, whatever Graphics was passed in as gr.
-                ctrl.CreateGraphics.DrawImage(Common.CommonAtt.AppBMP, 0, 0)
+                Using CtrlGraph As Graphics = ctrl.CreateGraphics
+                    CtrlGraph.DrawImage(Common.CommonAtt.AppBMP, 0, 0)
+                End Using
             End If
+            ShapeBmp.Dispose()
 
         End If
     End Sub
@@ -298,11 +306,13 @@ Partial Public Class DrawGraphicData
                     Dim LinePen As New Pen(LineColour)
                     gr.FillRectangle(FillBrush, rect)
                     gr.DrawRectangle(LinePen, rect.X, rect.Y, rect.Width, rect.Height)
+                    FillBrush.Dispose() : LinePen.Dispose()
                 Else
                     Dim FillBrush As New SolidBrush(Color:=Shape.FillColour)
                     Dim LineColour As System.Drawing.Color = Shape.LineColour
                     Dim LinePen As New Pen(LineColour)
                     gr.DrawRectangle(LinePen, rect.X, rect.Y, rect.Width, rect.Height)
+                    FillBrush.Dispose() : LinePen.Dispose()
                 End If
             Catch ex As Exception
 
@@ -311,6 +321,7 @@ Partial Public Class DrawGraphicData
         ' The transform is reset so later drawing on the same Graphics is not moved or rotated.
         transForm.Reset()
         gr.Transform = transForm
+        transForm.Dispose()
         ' Records what was just drawn so the next move can erase it.
         Common.CommonAtt.PreviousRect = rect : Common.CommonAtt.prevX = x : Common.CommonAtt.PrevY = y
     End Sub
@@ -420,11 +431,13 @@ Partial Public Class DrawGraphicData
                     Dim LinePen As New Pen(LineColour)
                     gr.FillEllipse(FillBrush, rect)
                     gr.DrawEllipse(LinePen, rect)
+                    FillBrush.Dispose() : LinePen.Dispose()
                 Else
                     Dim FillBrush As New SolidBrush(Color:=Shape.FillColour)
                     Dim LineColour As System.Drawing.Color = Shape.LineColour
                     Dim LinePen As New Pen(LineColour)
                     gr.DrawEllipse(LinePen, rect)
+                    FillBrush.Dispose() : LinePen.Dispose()
                 End If
 
 
@@ -434,6 +447,7 @@ Partial Public Class DrawGraphicData
         End If
         transForm.Reset()
         gr.Transform = transForm
+        transForm.Dispose()
         Common.CommonAtt.PreviousRect = rect : Common.CommonAtt.prevX = x : Common.CommonAtt.PrevY = y
     End Sub
 
@@ -542,6 +556,7 @@ Partial Public Class DrawGraphicData
             p22.X = Shape.EndPointX
             p22.Y = Shape.EndPointY
             gr.DrawLine(drawlinepen, p11, p22)
+            drawlinepen.Dispose()
         End If
     End Sub
 
