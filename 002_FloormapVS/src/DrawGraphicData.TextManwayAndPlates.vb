@@ -47,6 +47,7 @@ Partial Public Class DrawGraphicData
 
 
             gr.DrawString(sString, Shape.TextFont, sb, Shape.XCoor, Shape.YCoor)
+            sb.Dispose()
             FormParent.Label99.Text = "X: " & CStr(r.X) & vbCrLf & "Y: " & CStr(r.Y)
 
         Catch ex As Exception
@@ -87,6 +88,7 @@ Partial Public Class DrawGraphicData
             Catch ex As Exception
 
             End Try
+            pn.Dispose()
             TextPath = gr
             GC.Collect()
         Catch ex As Exception
@@ -151,9 +153,16 @@ Partial Public Class DrawGraphicData
             ' annulars leave no trail.
             tgr.DrawImage(WithoutAnnularsBMP, 0, 0)
             tgr.DrawImage(tbmp1, 0, 0)
+            tgr1.Dispose()
+            tbmp1.Dispose()
             tbmp1 = Nothing
-            ctrl.CreateGraphics.DrawImage(tbmp, 0, 0)
+            tgr.Dispose()
+            Using sgr As Graphics = ctrl.CreateGraphics
+                sgr.DrawImage(tbmp, 0, 0)
+            End Using
             ' A clone is kept because tbmp is disposed just below.
+            ' The old copy is kept while ctrl still shows it, as it does after a full redraw.
+            If BMP IsNot Nothing AndAlso BMP IsNot ctrl.Image Then BMP.Dispose()
             BMP = tbmp.Clone
             DefectCheck = True
             tbmp.Dispose()
@@ -379,7 +388,9 @@ Partial Public Class DrawGraphicData
                 Dim sb As New SolidBrush(shape.FillColour)
                 gr.FillPath(sb, GP)
                 gr.DrawPath(MW, GP)
+                sb.Dispose()
             End If
+            MW.Dispose()
             GP.Dispose()
         End If
         ' The Graphics transform is reset so that later drawing on gr is not rotated or offset.
@@ -387,6 +398,7 @@ Partial Public Class DrawGraphicData
         trans.Reset()
 
         gr.Transform = trans
+        trans.Dispose()
         ' The position is stored so the next call with HidePrevious can erase this one.
         PreviousRect = ri
         prevX = translateX
@@ -480,6 +492,7 @@ Partial Public Class DrawGraphicData
 
 
     Public Sub FilterDrawControl(ByVal ctrl As Control)
+        Dim oldCursor As System.Windows.Forms.Cursor = ctrl.Cursor
         ctrl.Cursor = Cursors.WaitCursor
         Dim fd As New FillGraphicData
         Dim g As New GraphicsData
@@ -489,16 +502,23 @@ Partial Public Class DrawGraphicData
             Dim tbmp As New Bitmap(ctrl.Width, ctrl.Height)
             Dim tgr As Graphics = Graphics.FromImage(tbmp)
             Dim tbmp2 As New Bitmap(ctrl.Width, ctrl.Height)
-            Dim tgr1 As Graphics = Graphics.FromImage(New Bitmap(ctrl.Width, ctrl.Height))
+            Dim tbmp1 As New Bitmap(ctrl.Width, ctrl.Height)
+            Dim tgr1 As Graphics = Graphics.FromImage(tbmp1)
             Dim tgr2 As Graphics = Graphics.FromImage(tbmp2)
             tgr1.Clear(Color.White)
             tgr2.DrawImage(tbmp, 0, 0)
             PlateDrawing(tgr2)
             DefectDrawing(tgr2, ctrl)
+            tgr2.Dispose()
+            tgr1.Dispose()
+            tbmp1.Dispose()
+            tgr.Dispose()
+            tbmp.Dispose()
             tbmp2.Dispose()
             GC.Collect()
 
         End If
+        ctrl.Cursor = oldCursor
 
     End Sub
 
