@@ -19,6 +19,7 @@ Partial Public Class DrawGraphicData
             For i = 0 To Tankdata.Tank.Row.Length() - 1
                 Try
                     Dim Pn As New Pen(Color.Black, 2)
+                    b.Dispose()
                     b = New SolidBrush(Color.Red)
                     For j = 0 To GraphicsData.LayoutTank.Row(i).PlateArr.Length - 1
                         ' A failure on one plate skips only that plate. A failure elsewhere in the
@@ -110,6 +111,7 @@ Partial Public Class DrawGraphicData
         r.Height = RS
         g.FillRectangle(sdb, r)
         g.DrawRectangle(Pens.Black, r)
+        sdb.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a hatched quarter-circle wedge marking an annular plate's start corner at (X, Y), then
@@ -153,6 +155,7 @@ Partial Public Class DrawGraphicData
         gp.Transform(Mat)
         g.FillPath(sdb, gp)
         g.DrawPath(Pens.Black, gp)
+        sdb.Dispose()
     End Sub
 
     ''' <summary>
@@ -269,6 +272,7 @@ Partial Public Class DrawGraphicData
         Dim CL As New ColourClass
 
         Dim gb As SolidBrush = New SolidBrush(Color.Gray)
+        gb.Dispose()
         TB.Color = CommonAtt.TrackColour
 
         Try
@@ -387,7 +391,7 @@ Partial Public Class DrawGraphicData
                     Try
                         num_of_transverse = Tankdata.Tank.Row(x).Plates(y).Transverse.Length() - 1
                     Catch ex As Exception
-                        Exit Sub
+                        Continue For
                     End Try
 
                     For z = 0 To num_of_transverse
