@@ -269,9 +269,9 @@ Partial Public Class DrawGraphicData
 
                 End With
 
-                Defect_Brush.Dispose()
-
             End If
+
+            Defect_Brush.Dispose()
 
         Catch ex As Exception
 
@@ -337,6 +337,7 @@ Partial Public Class DrawGraphicData
                 pn.DashStyle = Drawing2D.DashStyle.Dash
                 grAPP.FillEllipse(Brushes.Snow, AR)
                 grAPP.DrawEllipse(Pens.Black, AR)
+                pn.Dispose()
 
             End With
 
@@ -603,6 +604,13 @@ Partial Public Class DrawGraphicData
 
                         IRP.Y = CY - DefectArray(i).Rect.Y
                         IRP.X = CX - IRP.X
+
+                    Case Else
+
+                        IRP = DefectArray(i).Rect
+
+                        IRP.X = BX + DefectArray(i).Rect.X
+                        IRP.Y = BY - DefectArray(i).Rect.Y
 
                 End Select
 
