@@ -181,6 +181,8 @@ Partial Public Class DrawGraphicData
                                     ' and size come from NotRect.
                                     rectf.Y = BY - GraphicsData.DrawData.Annular_data(Plate).TrackArr(j).Rect.Y
                                 Case 3
+                                    ' For corner 3 NotRect.X holds the scaled start negated, so
+                                    ' adding it mirrors the zone about CX as the track is.
                                     rectf.X = CX + rectf.X - rectf.Width
                                     rectf.Y = CY - GraphicsData.DrawData.Annular_data(Plate).TrackArr(j).Rect.Y
                             End Select
@@ -231,6 +233,9 @@ Partial Public Class DrawGraphicData
                 End If
             End If
         Catch
+        Finally
+            tempBrush.Dispose()
+            p.Dispose()
         End Try
 
         gd = Nothing
@@ -556,6 +561,7 @@ Partial Public Class DrawGraphicData
                 mat.Reset()
 
                 mat.Reset()
+                gp.Dispose()
                 ' The next plate starts where this one ends.
                 AngularWidth += incr_angle
                 ArcPoint(i).X = CInt(StartPointX)
@@ -595,6 +601,16 @@ Partial Public Class DrawGraphicData
             ' This suppresses the arrow for one call only. It is reset only if nothing above
             ' threw.
             CommonAtt.PrintArrowIdentifier = False
+
+            p.Dispose()
+            bm.Dispose()
+            ct_b.Dispose()
+            StringPath.Dispose()
+            StringPath1.Dispose()
+            AnnularPath.Dispose()
+            ArrowPen.Dispose()
+            CenterLine.Dispose()
+            mat.Dispose()
 
         Catch ex As Exception
         End Try
@@ -713,6 +729,7 @@ Partial Public Class DrawGraphicData
             Next
 
             brush.Dispose()
+            pen.Dispose()
 
         Catch ex As Exception
         End Try
