@@ -83,7 +83,9 @@ return_statement:
             str = str & "\" & TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation(pin_index).picture_filename
         End If
 
-        Dim Th As New Bitmap(Image.FromFile(str))
+        Dim LoadedImage As Image = Image.FromFile(str)
+        Dim Th As New Bitmap(LoadedImage)
+        LoadedImage.Dispose()
         Dim orifinalpicwidth As Integer = Th.Width
         Dim orifinalpicheight As Integer = Th.Height
         Dim ratio As Double = orifinalpicwidth / orifinalpicheight
@@ -95,7 +97,9 @@ return_statement:
 
         Forms.FormParent.PictureBox18.Visible = True
         Forms.FormParent.PictureBox18.SizeMode = PictureBoxSizeMode.StretchImage
+        Dim OldImage As Image = Forms.FormParent.PictureBox18.Image
         Forms.FormParent.PictureBox18.Image = Th
+        If OldImage IsNot Nothing Then OldImage.Dispose()
 
         ' Places the thumbnail's top-left corner at the last mouse position inside PictureBox1.
         Forms.FormParent.PictureBox18.Left = Forms.FormParent.PictureBox1.Left + Common.CommonAtt.Pic1Mouse.X
@@ -112,6 +116,9 @@ return_statement:
         Dim f As Font
         f = New Font("Arial", 16, FontStyle.Bold)
         MeasureString = g.MeasureString(S, f)
+        f.Dispose()
+        g.Dispose()
+        tempImage.Dispose()
     End Function
     ''' <summary>
     ''' Ring 1 reads the inner annular and higher rings read Outer_Annulars. For any other ring
@@ -344,7 +351,9 @@ return_statement:
             Else
                 CGR.DrawString(TankData.Tank.Comments(CLoop).Text, TankData.Tank.Comments(CLoop).Font, Brushes.Black, CRect)
             End If
+            tempFont.Dispose()
         Next
+        CGR.Dispose()
     End Sub
 
     Private Sub CommentDrawing2(ByVal CBMP As Bitmap, ByVal ctrl As Control)
@@ -512,11 +521,15 @@ Endh:
         CBMPGraphic.Clear(Color.White)
 
         ZoomBoxPlateDrawing(CBMPGraphic, False)
+        CBMPGraphic.Dispose()
 
-        ' The control shows a clone, so BMP_ZoomBox can be redrawn on the next call.
+        ' The control shows a clone, so BMP_ZoomBox can be redrawn on the next call. The clone
+        ' this control showed before is released, not THUMBBMP, which another window may show.
+        Dim OldThumb As Image = ctrl.Image
         Common.CommonAtt.THUMBBMP = CType(BMP_ZoomBox.Clone, Bitmap)
 
         ctrl.Image = Common.CommonAtt.THUMBBMP
+        If OldThumb IsNot Nothing Then OldThumb.Dispose()
 
         ' FillControl runs last for PictureBox1, after the thumbnail has been drawn from the
         ' zoom-box layout.
@@ -565,9 +578,15 @@ Endh:
             End If
 
             g2.DrawImage(BMPIAndO, 0, 0)
+            grBMPIAndO.Dispose()
+            grAnnular.Dispose()
+            g1.Dispose()
+            BMPAnnular.Dispose()
+            bmp_shot.Dispose()
             BMPIAndO.Dispose()
             ctrl.Update()
         End If
+        g2.Dispose()
     End Sub
 
     Private Sub ZoomBoxPlateDrawing(gr As Graphics, Hollow As Boolean)
@@ -626,12 +645,12 @@ Endh:
         'Draw the desired clip of the screen on this bitmap
         Dim bmp_screen As New Bitmap(Ctrl.Width, Ctrl.Height)
         Dim clipped_image As Bitmap = bmp_screen
+        'SAVE THE X AND Y OFFSET
+        Dim X As Integer = Common.CommonAtt.ScrollOffsetX
+        Dim Y As Integer = Common.CommonAtt.ScrollOffsetY
         Try
-            'SAVE THE X AND Y OFFSET
-            Dim X As Integer = Common.CommonAtt.ScrollOffsetX
-            Dim Y As Integer = Common.CommonAtt.ScrollOffsetY
             ' Offsets are zeroed so the printed layout is unscrolled. The saved values are put
-            ' back after the clone.
+            ' back when the function ends.
             Common.CommonAtt.ScrollOffsetX = 0
             Common.CommonAtt.ScrollOffsetY = 0
 
@@ -641,6 +660,7 @@ Endh:
             Dim CF As New ColourClass
 
             Dim g2 As Graphics = Ctrl.CreateGraphics
+            g2.Dispose()
             'When Select form load is completed then draw image
             If Common.CommonAtt.LoadFlag = False Then
 
@@ -706,12 +726,18 @@ Endh:
             DrawTankDatum(Grnull, bmp_screen)
 
             clipped_image = CType(bmp_screen.Clone(), Bitmap)
-
-            Common.CommonAtt.ScrollOffsetX = X
-            Common.CommonAtt.ScrollOffsetY = Y
+            gr.Dispose()
+            grAnnularInner.Dispose()
+            Grnull.Dispose()
+            BMPAnnularInner.Dispose()
 
         Catch ex As Exception
 
+        Finally
+            Common.CommonAtt.ScrollOffsetX = X
+            Common.CommonAtt.ScrollOffsetY = Y
+            bmp_shot.Dispose()
+            If clipped_image IsNot bmp_screen Then bmp_screen.Dispose()
         End Try
 
         ' On an exception before the clone, bmp_screen is returned as far as it was drawn.
@@ -733,9 +759,10 @@ Endh:
         Dim CF As New ColourClass
 
         Dim g2 As Graphics = Ctrl.CreateGraphics
+        g2.Dispose()
         'When Select form load is completed then draw image
         If Common.CommonAtt.LoadFlag = False Then
-
+            g1.Dispose()
             Return bmp_shot
         End If
         Dim BMPIAndO As Bitmap
@@ -777,6 +804,12 @@ Endh:
         PlateDrawingHollow(grBMPIAndO, True, Common.CommonAtt.DrawTankPlateReference)
 
         clipped_image = CType(BMPIAndO.Clone, Bitmap)
+        g1.Dispose()
+        grAnnularInner.Dispose()
+        grBMPIAndO.Dispose()
+        BMPIAndO.Dispose()
+        BMPAnnularInner.Dispose()
+        bmp_shot.Dispose()
 
         Return clipped_image
 
