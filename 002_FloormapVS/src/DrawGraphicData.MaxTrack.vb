@@ -66,6 +66,7 @@ Partial Public Class DrawGraphicData
                 DrawCoordinateText(tempimg1)
             End If
             Common.CommonAtt.MAXTRACKBMP = CType(tempimg.Clone(), Bitmap)
+            tempimg1.Dispose()
             tempimg.Dispose()
 
             ' Ctrl.Image is the same object as MAXTRACKBMP, so the north marker drawn next also
@@ -73,7 +74,13 @@ Partial Public Class DrawGraphicData
             Ctrl.Image = Common.CommonAtt.MAXTRACKBMP
             Dim gn As Graphics = Graphics.FromImage(Ctrl.Image)
             Call DrawNorth(gn, Ctrl)
+            gn.Dispose()
+            gra.Dispose()
+            img.Dispose()
+            gXOR.Dispose()
+            WpBMP.Dispose()
         End If
+        gr.Dispose()
     End Sub
     ''' <summary>
     ''' Fills every visible track and every transverse strip with the colour of its worst defect
@@ -326,6 +333,8 @@ Partial Public Class DrawGraphicData
             Next
         Next
 
+        SB.Dispose()
+        Pen.Dispose()
     End Sub
 
     Public Sub DrawControlVAC(ctrl As PictureBox, CheckBox1 As Boolean)
@@ -367,12 +376,19 @@ Partial Public Class DrawGraphicData
             Try
                 Dim gz As Graphics = Graphics.FromImage(gImage)
                 Call DrawNorth(gz, ctrl)
+                gz.Dispose()
                 gz = Nothing
             Catch ex As Exception
 
             End Try
             ' The result is only stored in VACBMP; the control's image is not changed here.
             Common.CommonAtt.VACBMP = CType(gImage.Clone(), Bitmap)
+            z.Dispose()
+            g.Dispose()
+            gB.Dispose()
+            gagImage.Dispose()
+            newBit.Dispose()
+            gImage.Dispose()
 
         End SyncLock
     End Sub
@@ -400,6 +416,11 @@ Partial Public Class DrawGraphicData
             Common.CommonAtt.LAYOUTBMP = CType(gImage.Clone(), Bitmap)
             ctrl.Image = Common.CommonAtt.LAYOUTBMP 'Graphical updated
 
+            g.Dispose()
+            z.Dispose()
+            gC.Dispose()
+            gagImage.Dispose()
+            gB.Dispose()
             gImage.Dispose() 'Dispose of newly generated gImage
             System.GC.Collect()
         End SyncLock
