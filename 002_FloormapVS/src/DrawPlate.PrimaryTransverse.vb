@@ -57,7 +57,7 @@ Partial Public Class DrawPlate
 
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.X = (Left + SinglePlateStruct.PriPlate.DefectWidth * (Channel - 1))
                     ' Here Distance is measured down from the top edge.
-                    Dim Y As Integer = (Top + DisP + SinglePlateStruct.PriPlate.DefectLength)
+                    Dim Y As Integer = (Top + DisP)
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Y = Y
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Width = SinglePlateStruct.PriPlate.DefectWidth
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Height = SinglePlateStruct.PriPlate.DefectLength
@@ -94,10 +94,10 @@ Partial Public Class DrawPlate
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Loss = Loss
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Channel = Channel
 
-                    ' In this branch channel 16 lands at Right, channel 15 at Right minus one
-                    ' defect width, and so on down to channel 1 at Right minus 15 widths.
-                    SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.X = (Right - SinglePlateStruct.PriPlate.DefectWidth * (16 - Channel))
-                    Dim Y As Double = (Top + DisP + SinglePlateStruct.PriPlate.DefectLength)
+                    ' As in the other right-side branch, channel 1 sits flush against the right
+                    ' edge and higher channels step left.
+                    SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.X = (Right - SinglePlateStruct.PriPlate.DefectWidth * (Channel))
+                    Dim Y As Double = (Top + DisP)
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Y = Y
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Width = SinglePlateStruct.PriPlate.DefectWidth
                     SinglePlateStruct.PriPlate.Trans(Trans).Defects(Defect).Rect.Height = SinglePlateStruct.PriPlate.DefectLength
