@@ -21,7 +21,7 @@ Partial Public Class DrawPlate
 
         Dim PlateOrientation As String = TankData.SecTank.Row(Row).Plates(Plate).PlateOrientation
         Dim PlateDatum As String = TankData.SecTank.Row(Row).Plates(Plate).TankDatum.ToString
-        PlateDatum.ToUpper()
+        PlateDatum = PlateDatum.ToUpper()
         Dim ScanMethod As String = TankData.SecTank.Row(Row).Plates(Plate).ScanMethod.ToString
         ScanMethod.ToUpper()
 
@@ -264,9 +264,9 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(A).DefectArr(P).Loss
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Channel = Ch
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Rect.X = (PLeft + PixDis) - SinglePlateStruct.PriPlate.DefectLength
-                                ' Here the channel offset is DefectWidth * Ch, so channel 1 starts
-                                ' one DefectWidth below the top edge.
-                                Y = (PTop + SinglePlateStruct.PriPlate.DefectWidth * Ch)
+                                ' Here the channel offset is DefectWidth * (Ch - 1), so channel 1
+                                ' sits on the top edge.
+                                Y = (PTop + SinglePlateStruct.PriPlate.DefectWidth * (Ch - 1))
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Rect.Y = Y
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Rect.Width = SinglePlateStruct.PriPlate.DefectLength
                                 SinglePlateStruct.PriPlate.Track(A).Defects(P).Rect.Height = SinglePlateStruct.PriPlate.DefectWidth

@@ -32,7 +32,7 @@ Partial Public Class DrawPlate
         ' already placed keep their rectangles, and FillTransDefects is not reached.
         Try
             Dim TankDatum As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString()
-            TankDatum.ToUpper()
+            TankDatum = TankDatum.ToUpper()
             Dim ScanCond As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString()
             ScanCond.ToUpper()
             Dim Orientation As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation
