@@ -19,7 +19,9 @@ Partial Public Class DrawPlate
         ' The thumbnail is scaled to the box's exact width and height, so the aspect ratio of the
         ' control the bitmap came from is not kept.
         myThumbnail = myBitmap.GetThumbnailImage(Forms.FormParent.PictureBox6.Width, Forms.FormParent.PictureBox6.Height, callb, IntPtr.Zero)
+        Dim oldThumbnail As Image = Forms.FormParent.PictureBox6.BackgroundImage
         Forms.FormParent.PictureBox6.BackgroundImage = myThumbnail
+        If oldThumbnail IsNot Nothing AndAlso oldThumbnail IsNot myThumbnail Then oldThumbnail.Dispose()
         Forms.FormParent.PictureBox6.Enabled = True
     End Sub
     Public Sub SmallTankDrawControl(ctrl As Control)
@@ -36,9 +38,12 @@ Partial Public Class DrawPlate
         ' red fill hides the tracks on the current plate.
         SmallTankTrackDrawing(True, grTemp, ctrl)
         SmallTankPlateDrawing(grTemp)
+        grTemp.Dispose()
 
+        Dim oldBm As Bitmap = Common.CommonAtt.SMALLTANKBMP
         Common.CommonAtt.SMALLTANKBMP = bm
         DrawSmallTankPic()
+        If oldBm IsNot Nothing AndAlso oldBm IsNot bm Then oldBm.Dispose()
     End Sub
     Private Sub SmallTankTrackDrawing(checkbox1 As Boolean, gr As Graphics, ctrl As Control)
         Dim L As Integer
@@ -128,6 +133,7 @@ Partial Public Class DrawPlate
                         If S = Common.CommonAtt.CurrRow - 1 AndAlso P = Common.CommonAtt.CurrPlate - 1 Then
                             Dim PaintBrush As New SolidBrush(Color.Red)
                             gr.FillRectangle(PaintBrush, GraphicsData.DrawDataSmallTank.Row(S).PlateArr(P).PlateRect)
+                            PaintBrush.Dispose()
                         End If
                         arr(0) = GraphicsData.DrawDataSmallTank.Row(S).PlateArr(P).PlateRect
                         gr.DrawRectangles(PlatePen, arr)
@@ -226,8 +232,8 @@ Partial Public Class DrawPlate
         ' Unlike SetScaleHor, the result here is rounded to 4 decimal places.
         Dim newScale As Double = (ctrl.Height / (PlateLength)) * Scale
 
-        If (newScale * TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateLength) > ctrl.Width Then
-            newScale = (ctrl.Width / (TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateLength)) * Scale
+        If (newScale * TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateWidth) > ctrl.Width Then
+            newScale = (ctrl.Width / (TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateWidth)) * Scale
         End If
         SinglePlateStruct.PlateCoor.Scale = Math.Round(newScale, 4)
     End Sub
@@ -286,6 +292,8 @@ Partial Public Class DrawPlate
                     g.DrawEllipse(PlatePen, Rectangle)
                     g.FillEllipse(PaintBrush, Rectangle)
             End Select
+            PlatePen.Dispose()
+            PaintBrush.Dispose()
         Catch ex As Exception
         End Try
 
@@ -349,6 +357,8 @@ Partial Public Class DrawPlate
                 g.DrawEllipse(PlatePen, Rectangle)
                 g.FillEllipse(PaintBrush, Rectangle)
         End Select
+        PlatePen.Dispose()
+        PaintBrush.Dispose()
 
     End Sub
 End Class
