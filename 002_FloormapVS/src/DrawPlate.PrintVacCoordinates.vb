@@ -10,10 +10,9 @@ Partial Public Class DrawPlate
     ''' </summary>
     Public Sub PrintCoorVac(ByVal Row As Integer, ByVal Plate As Integer, ByVal isPrinting As Integer)
 
-        ' Every exception is swallowed, for example an out-of-range Row or Plate, or a Vacuum
-        ' that is Nothing. A failure before the ReDim leaves the old Vacs in place. A failure
-        ' inside the loop leaves earlier entries filled and the rest as the ReDim created
-        ' them.
+        ' Every exception is caught, for example an out-of-range Row or Plate, or a Vacuum
+        ' that is Nothing (a plate without vacuum boxes, met on every redraw). Vacs is then
+        ' left empty, so no old or partly filled rectangles remain.
         Try
             ' This exit comes before the ReDim, so Vacs keeps whatever an earlier call left in
             ' it.
@@ -329,6 +328,7 @@ Partial Public Class DrawPlate
                 Next
             End With
         Catch
+            ReDim SinglePlateStruct.PlateCoor.Vacs(-1)
         End Try
     End Sub
 End Class
