@@ -149,7 +149,7 @@ Partial Public Class DrawPlate
                 CurrentRow = RowIndex
                 CurrentPlate = PlateIndex
                 ' One brush is reused, with its colour set for each defect.
-                Dim SB As New System.Drawing.SolidBrush(Color.Red)
+                Using SB As New System.Drawing.SolidBrush(Color.Red)
                 Dim ChannelCounter As Integer
                 Dim LossCounter As Integer
                 Dim LossRed As Integer
@@ -279,6 +279,7 @@ Partial Public Class DrawPlate
 
                     End If
                 Next
+                End Using
             End If
         Catch
 
@@ -400,6 +401,7 @@ Partial Public Class DrawPlate
             End Try
 
         End If
+        NoDefectRect.Dispose()
 
     End Sub
 
