@@ -19,7 +19,7 @@ Partial Public Class DrawPlate
             If BackBufferDrawPlate Is Nothing Then
                 BackBufferDrawPlate = New Bitmap(Ctrl.Width, Ctrl.Height)
             End If
-            If BackBufferDrawPlate.Width <> Ctrl.Width And BackBufferDrawPlate.Height <> Ctrl.Height Then
+            If BackBufferDrawPlate.Width <> Ctrl.Width Or BackBufferDrawPlate.Height <> Ctrl.Height Then
                 BackBufferDrawPlate = New Bitmap(Ctrl.Width, Ctrl.Height)
             End If
             gPlate = Graphics.FromImage(BackBufferDrawPlate)
@@ -228,7 +228,7 @@ Partial Public Class DrawPlate
 
                     End If
 
-                    If Track_index = 0 Then
+                    If SinglePlateStruct.PlateCoor.Track Is Nothing OrElse SinglePlateStruct.PlateCoor.Track.Length = 0 Then
 
                         If SinglePlateStruct.PlateCoor.Trans IsNot Nothing Then
 
@@ -292,6 +292,7 @@ Partial Public Class DrawPlate
                 pnXaxis.Dispose()
 
                 Dim fntAxisTxt As New Font("Arial", 8)
+                fntAxisTxt.Dispose()
 
             End If
 
@@ -343,6 +344,8 @@ Partial Public Class DrawPlate
 
             Ctrl.Image = Common.CommonAttributes.PLATEBMP
 
+            gPlate.Dispose()
+            BackBufferDrawPlate.Dispose()
             BackBufferDrawPlate = Nothing
 
         End If
@@ -383,6 +386,7 @@ Partial Public Class DrawPlate
         pnXaxis.Dispose()
 
         Dim fntAxisTxt As New Font("Arial", 8)
+        fntAxisTxt.Dispose()
 
         Dim UB As Int32
 
@@ -417,6 +421,7 @@ Partial Public Class DrawPlate
         Common.CommonAtt.BarePlate = BMP.Clone
         Ctrl.Image = Common.CommonAtt.BarePlate
 
+        G.Dispose()
         BMP.Dispose()
 
     End Sub
