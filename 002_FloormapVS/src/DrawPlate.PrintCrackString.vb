@@ -169,6 +169,8 @@ Partial Public Class DrawPlate
                     g.ResetTransform()
             End Select
         End If
+        CrakStrFrmt.Dispose()
+        FrmtPlateDirect.Dispose()
     End Sub
     ''' <summary>
     ''' Measures the text with CrackFont, the same font used to draw it, so the size fits the drawn
