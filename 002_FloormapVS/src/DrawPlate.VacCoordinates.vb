@@ -277,6 +277,10 @@ Partial Public Class DrawPlate
 
         Catch ex As Exception
 
+        Finally
+            bm.Dispose()
+            f.Dispose()
+            tf.Dispose()
         End Try
     End Sub
 
