@@ -23,6 +23,7 @@ Partial Public Class DrawPlate
         g.FillRectangle(Nb, PlateCoor.PlateDimens)
         g.DrawRectangle(P, PlateCoor.PlateDimens.X, PlateCoor.PlateDimens.Y, PlateCoor.PlateDimens.Width, PlateCoor.PlateDimens.Height)
         Dim TransBrush As Pen = New Pen(System.Drawing.Color.Black, -1)
+        TransBrush.Dispose()
 
         Dim i As Integer
 
@@ -264,6 +265,7 @@ Partial Public Class DrawPlate
             g.RotateTransform(90)
 
             g.DrawString("Y-axis", AxisFont, Brushes.Black, 0, 0)
+            AxisFont.Dispose()
 
             g.ResetTransform()
             g.TranslateTransform(e.MarginBounds.Top / 2, e.MarginBounds.Left / 2)
@@ -287,6 +289,7 @@ Partial Public Class DrawPlate
             g.RotateTransform(90)
 
             g.DrawString("X-axis", AxisFont, Brushes.Black, 0, -AxisFont.Height / 2)
+            AxisFont.Dispose()
 
             g.ResetTransform()
             g.TranslateTransform(e.MarginBounds.Top / 2, e.MarginBounds.Left / 2)
