@@ -68,7 +68,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
                         For n = 0 To Max
                             ' An exception for one stretch is swallowed. That stretch keeps
                             ' whatever rectangle it already had, and the remaining stretches and
@@ -110,7 +110,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
 
                         For n = 0 To Max
                             Try
@@ -146,7 +146,7 @@ Partial Public Class DrawPlate
 
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
 
                         For n = 0 To Max
                             Try
@@ -171,7 +171,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
                         For n = 0 To Max
                             Try
                                 PlateCoor.Trans(nt).Nots(n).Rect.X = PlateLeft + TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr(n).Start * PlateCoor.Scale
@@ -207,7 +207,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
 
                         For n = 0 To Max
                             Try
@@ -232,7 +232,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
 
                         For n = 0 To Max
                             Try
@@ -266,7 +266,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
                         For n = 0 To Max
                             Try
                                 PlateCoor.Trans(nt).Nots(n).Rect.X = PlateLeft + TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr(n).Start * PlateCoor.Scale
@@ -290,7 +290,7 @@ Partial Public Class DrawPlate
                         Max = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr.Length - 1
                         Dim n As Integer
 
-                        ReDim PlateCoor.Trans(nt).Nots(n + 1)
+                        ReDim PlateCoor.Trans(nt).Nots(Max)
                         For n = 0 To Max
                             Try
                                 PlateCoor.Trans(nt).Nots(n).Rect.X = PlateRight - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(nt).NotsArr(n).Ends * PlateCoor.Scale
