@@ -52,9 +52,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
             ' Trans is cleared before the Try, so it is empty even when the layout below throws.
             SinglePlateStruct.PlateCoor.Trans = Nothing
 
-            ' Any exception inside this Try is swallowed by the empty Catch at the end. Tracks
-            ' after the failing one keep the empty rectangles from the ReDim above, and the defect
-            ' placement for this plate is skipped. GC.Collect still runs.
+            ' Any exception inside this Try is passed on to the caller by the Catch at the end.
+            ' Tracks after the failing one keep the empty rectangles from the ReDim above, and the
+            ' defect placement for this plate is skipped. GC.Collect is not reached.
             Try
 
                 ' PlateHeight is the cross-track size, in pixels, of every track and notch: the
@@ -78,7 +78,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
 
                         Ex = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                        Ex.ToUpper()
+                        Ex = Ex.ToUpper()
                         Scan = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                         Scan.ToUpper()
 
@@ -932,7 +932,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                         Ex = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
 
-                        Ex.ToUpper()
+                        Ex = Ex.ToUpper()
                         Scan = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                         Scan.ToUpper()
 
@@ -1752,10 +1752,11 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                 End Select
 
             Catch exc As Exception
+                Throw
             End Try
-            ' GC.Collect forces a full collection on every call that gets this far, including
-            ' after a swallowed exception. The early Exit Sub for a plate with no tracks never
-            ' reaches it.
+            ' GC.Collect forces a full collection on every call that gets this far. An exception
+            ' passed on from the Try, and the early Exit Sub for a plate with no tracks, never
+            ' reach it.
             GC.Collect()
         End Sub
 
