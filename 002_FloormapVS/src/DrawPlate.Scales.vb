@@ -146,6 +146,8 @@ Partial Public Class DrawPlate
         FormParent.HorScaleBox.Image = HorScaleBMP
         FormParent.HorScaleBox.Update()
 
+        scaleBMPG.Dispose()
+        scaleTextF.Dispose()
         scaleBMP.Dispose()
         GC.Collect()
         HScaleIsDrawn = True
@@ -177,6 +179,8 @@ Partial Public Class DrawPlate
         Pic_G.DrawLine(Pens.Blue, MouseX, 0, MouseX, Pic.Height)
         ' The next call erases this column, so it must always hold the last x drawn on this Pic.
         PrevHScalePos = MouseX
+        Pic_G.Dispose()
+        scaleTextF.Dispose()
         GC.Collect()
     End Sub
 
@@ -287,9 +291,13 @@ Partial Public Class DrawPlate
 
         ' The finished bitmap goes straight to the screen and is not kept. It disappears on the
         ' next repaint of Pic.
-        Pic.CreateGraphics.DrawImage(scaleBMP, 0, 0)
+        Using Pic_G As Graphics = Pic.CreateGraphics
+            Pic_G.DrawImage(scaleBMP, 0, 0)
+        End Using
 
         'Clean-up.
+        scaleBMPG.Dispose()
+        scaleTextF.Dispose()
         scaleBMP.Dispose()
         GC.Collect()
     End Sub
@@ -428,6 +436,8 @@ Partial Public Class DrawPlate
         FormParent.VerScaleBox.Update()
         ' Flags the vertical ruler as drawn once its image has been assigned to VerScaleBox.
         VScaleIsDrawn = True
+        VScaleG.Dispose()
+        VScaleFont.Dispose()
         VScaleBMP.Dispose()
         GC.Collect()
 
