@@ -22,6 +22,8 @@ Partial Public Class DrawPlate
                 G.DrawLine(Pens.Blue, 0, MouseY, Pic.Width, MouseY)
                 ' Recorded so the next call erases exactly this row.
                 CommonAttributes.PrevVScalePos = MouseY
+                F.Dispose()
+                G.Dispose()
                 GC.Collect()
             End If
         End If
@@ -98,6 +100,7 @@ Partial Public Class DrawPlate
         ' untransformed.
         g.ResetTransform()
         p.Dispose()
+        f.Dispose()
         GC.Collect()
     End Sub
 
@@ -171,6 +174,8 @@ Partial Public Class DrawPlate
                     g.DrawString(FormParent.Measure_Display(k, 0) & units, f, Brushes.Black, x, rect.Top + (rect.Height * 0.25))
                 Next
         End Select
+        p.Dispose()
+        f.Dispose()
         GC.Collect()
     End Sub
 
@@ -235,6 +240,7 @@ Partial Public Class DrawPlate
                     i += 1
                 Next
         End Select
+        p.Dispose()
         GC.Collect()
     End Sub
 
@@ -251,8 +257,8 @@ Partial Public Class DrawPlate
         PlateCoor.Row = Row
         PlateCoor.Plate = Plate
         Scale = Scale / 10
-        If PlateCoor.Row - 1 <= 1 Then PlateCoor.Row = 1
-        If PlateCoor.Plate - 1 <= 1 Then PlateCoor.Plate = 1
+        If PlateCoor.Row < 1 Then PlateCoor.Row = 1
+        If PlateCoor.Plate < 1 Then PlateCoor.Plate = 1
         ' This test is against "H" exactly, before the ToUpper applied below, so any other value,
         ' lowercase included, takes the vertical path.
         If SecTank.Row(PlateCoor.Row - 1).Plates(PlateCoor.Plate - 1).PlateOrientation = "H" Then
