@@ -68,10 +68,10 @@ Partial Public Class DrawPlate
         ' caught locally ends layout for the whole plate. Later tracks keep their default
         ' rectangles, and the hand-off at the end of the datum branch does not run.
         Try
-            ' Only the exact strings "H" and "V" select a branch. Any other value falls through
+            ' Only "H" and "V", in either case, select a branch. Any other value falls through
             ' the Select with no track placed and no hand-off.
             Dim Orient As String = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).PlateOrientation
-            Orient.ToUpper()
+            Orient = Orient.ToUpper()
 
             '-------------------------------------------------------------
             ' PURPOSE: DETERMINE THE STARTING POINT BASED ON THE ORIENT-
@@ -87,7 +87,7 @@ Partial Public Class DrawPlate
                     ' Only "BL", "BR", "TL" and "TR" select a branch. Any other datum leaves every
                     ' track at its default and skips the hand-off.
                     Dim Datum As String = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    Datum.ToUpper()
+                    Datum = Datum.ToUpper()
                     ' Only "Fixed" and "Raster" place tracks. With any other value the scan Select
                     ' matches nothing, yet the hand-off after it still runs with every track
                     ' rectangle at its default.
@@ -131,8 +131,8 @@ Partial Public Class DrawPlate
                                             ' nots loop starts at 1. Its span, Ends - Start, is
                                             ' how far the track rectangle is cut back at its
                                             ' start.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(x).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(x).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(x).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(x).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             ' No entry 0, or no list at all, means no cut-back.
@@ -233,8 +233,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Same cut-back source as the fixed case. A failed
                                             ' read leaves length 0, so the track is not cut back.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -404,8 +404,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -482,8 +482,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -634,8 +634,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -711,8 +711,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -859,8 +859,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -931,8 +931,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1043,10 +1043,10 @@ Partial Public Class DrawPlate
                     '------------------------
                 Case "V"
                     ' In vertical orientation each track is a column. Its scaled length runs along
-                    ' Y, and TrGroup * Scale becomes the rectangle Width. Only the exact datum
-                    ' strings below select a branch.
+                    ' Y, and TrGroup * Scale becomes the rectangle Width. Only the datum strings
+                    ' below, in any case, select a branch.
                     Dim Datum As String = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    Datum.ToUpper()
+                    Datum = Datum.ToUpper()
                     ' Only "Fixed" and "Raster" place columns. With any other value the hand-off
                     ' still runs on default rectangles.
                     Dim ScanMeth As String = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
@@ -1086,8 +1086,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1166,8 +1166,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1309,8 +1309,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1381,8 +1381,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1510,8 +1510,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1580,8 +1580,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1717,8 +1717,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
@@ -1784,8 +1784,8 @@ Partial Public Class DrawPlate
                                         Try
                                             ' Entry 0 gives the cut-back. A failed read leaves it
                                             ' 0.
-                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
-                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
+                                            Ends = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Ends
+                                            Start = TankData.SecTank.Row(Row - 1).Plates(Plate - 1).Track(X).NotsArr(0).Start
                                             length = Ends - Start
                                         Catch ex As Exception
                                             Ends = 0
