@@ -82,7 +82,7 @@ Partial Public Class DrawPlate
                     PlateCoor.Trans(Trans).Defects(I).Loss = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
                     PlateCoor.Trans(Trans).Defects(I).Channel = Channel
                     PlateCoor.Trans(Trans).Defects(I).Rect.X = PlateCoor.Trans(Trans).Rect.Right - PlateCoor.DefectWidth * (16 - Channel)
-                    Dim intY As Integer = CInt(PlateCoor.Trans(Trans).Rect.Top + dblDist + PlateCoor.DefectLength)
+                    Dim intY As Integer = CInt(PlateCoor.Trans(Trans).Rect.Top + dblDist)
                     PlateCoor.Trans(Trans).Defects(I).Rect.Y = intY
                     PlateCoor.Trans(Trans).Defects(I).Rect.Width = PlateCoor.DefectWidth
                     PlateCoor.Trans(Trans).Defects(I).Rect.Height = PlateCoor.DefectLength
