@@ -55,14 +55,14 @@ Partial Public Class DrawPlate
             ' Only "H" and "V" are laid out. Any other orientation leaves every track at its
             ' default rectangle and never reaches a defect call.
             Dim Orientation As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation
-            Orientation.ToUpper()
+            Orientation = Orientation.ToUpper()
             Select Case Orientation
                 Case "H" 'Horizontal'***************************************************
-                    ' Datum must read "BL", "BR", "TL" or "TR" and Method must read "Fixed" or
-                    ' "Raster", exactly as the Case labels are written. An unmatched Datum places
-                    ' no track and skips the defect call.
+                    ' Datum must read "BL", "BR", "TL" or "TR" in any case, and Method must read
+                    ' "Fixed" or "Raster", exactly as the Case labels are written. An unmatched
+                    ' Datum places no track and skips the defect call.
                     Dim Datum As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    Datum.ToUpper()
+                    Datum = Datum.ToUpper()
                     Dim Method As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                     Method.ToUpper()
                     Select Case Datum
@@ -686,7 +686,7 @@ Partial Public Class DrawPlate
                 ' which Overlap routine places the column.
                 Case "V" 'Vertical'**********************************************
                     Dim Datum As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    Datum.ToUpper()
+                    Datum = Datum.ToUpper()
                     Dim Method As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                     Method.ToUpper()
                     Select Case Datum
