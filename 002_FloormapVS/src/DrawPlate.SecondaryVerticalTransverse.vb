@@ -69,9 +69,9 @@ Partial Public Class DrawPlate
                     ' - DEFECTLENGTH, SO THE CELL'S RIGHT EDGE LANDS ON THE SCALED DISTANCE
                     ' MEASURED IN FROM THE RIGHT EDGE.
                     PlateCoor.Trans(Trans).Defects(Defect).Rect.X = Right - DistanceT - PlateCoor.DefectLength - SecTank.Row(Row).Plates(Plate).Transverse(Trans).DistanceY * PlateCoor.Scale
-                    ' HERE THE OFFSET IS CHANNEL RATHER THAN CHANNEL - 1, SO CHANNEL 1 LANDS ONE
-                    ' DEFECTWIDTH BELOW THE TRACK TOP.
-                    NotY = PlateCoor.Trans(Trans).Rect.Top + PlateCoor.DefectWidth * (Channel)
+                    ' AS IN THE LEFT-TO-RIGHT CASE, THE OFFSET IS CHANNEL - 1, SO CHANNEL 1 SITS
+                    ' FLUSH WITH THE TRACK TOP.
+                    NotY = PlateCoor.Trans(Trans).Rect.Top + PlateCoor.DefectWidth * (Channel - 1)
                     PlateCoor.Trans(Trans).Defects(Defect).Rect.Y = NotY
                     PlateCoor.Trans(Trans).Defects(Defect).Rect.Width = PlateCoor.DefectLength
                     PlateCoor.Trans(Trans).Defects(Defect).Rect.Height = PlateCoor.DefectWidth
@@ -175,7 +175,7 @@ Partial Public Class DrawPlate
 
                         ' ROW AND PLATE ARE PASSED ONE-BASED, AS THEY WERE RECEIVED. COUNTERT IS
                         ' PASSED ZERO-BASED.
-                        VertTransDefects(True, True, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(True, True, Row, Plate, CounterT)
 
                     Else
                         ' THE MIRRORED TRACK STARTS LENGTH IN FROM THE RIGHT EDGE. WITH THE SAME
@@ -201,7 +201,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
 
-                        VertTransDefects(False, False, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(False, False, Row, Plate, CounterT)
 
                     End If
                 Next
@@ -209,10 +209,10 @@ Partial Public Class DrawPlate
                 Dim i As Integer
                 For CounterT = 0 To UBoundVal - 1
                     If SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).ScanDirection.ToUpper = "SAME" Then
-                        ' LENGTH AND DISTANCEY ARE BOTH SUBTRACTED FROM PLATERIGHT. EXAMPLE:
-                        ' PLATERIGHT 600, LENGTH 1000, DISTANCEY 100 AND SCALE 0.2 GIVE X 380 AND
+                        ' THE TRACK STARTS LENGTH IN FROM PLATERIGHT. EXAMPLE:
+                        ' PLATERIGHT 600, LENGTH 1000, DISTANCEY 100 AND SCALE 0.2 GIVE X 400 AND
                         ' WIDTH 180.
-                        PlateCoor.Trans(CounterT).Rect.X = PlateRight - (SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).Length + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceY) * PlateCoor.Scale
+                        PlateCoor.Trans(CounterT).Rect.X = PlateRight - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).Length * PlateCoor.Scale
                         PlateCoor.Trans(CounterT).Rect.Y = PlateBottom - ScaledTrackWidth - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceX * PlateCoor.Scale
                         PlateCoor.Trans(CounterT).Rect.Height = ScaledTrackWidth
                         PlateCoor.Trans(CounterT).Rect.Width = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceY * PlateCoor.Scale
@@ -231,7 +231,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
 
-                        VertTransDefects(False, False, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(False, False, Row, Plate, CounterT)
                     Else
                         PlateCoor.Trans(CounterT).Rect.X = PlateLeft + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(CounterT).Rect.Y = PlateBottom - ScaledTrackWidth - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceX * PlateCoor.Scale
@@ -251,7 +251,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Width = (SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr(i).Ends - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr(i).Start) * PlateCoor.Scale
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
-                        VertTransDefects(True, True, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(True, True, Row, Plate, CounterT)
                     End If
                 Next
             Case "TR"
@@ -279,7 +279,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
 
-                        VertTransDefects(False, False, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(False, False, Row, Plate, CounterT)
                     Else
                         PlateCoor.Trans(CounterT).Rect.X = PlateLeft + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(CounterT).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).DistanceX * PlateCoor.Scale
@@ -299,7 +299,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Width = (SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr(i).Ends - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr(i).Start) * PlateCoor.Scale
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
-                        VertTransDefects(True, True, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(True, True, Row, Plate, CounterT)
 
                     End If
                 Next
@@ -313,7 +313,7 @@ Partial Public Class DrawPlate
 
                         ' IN THIS BRANCH THE DEFECTS ARE LAID OUT BEFORE THE GAPS. ONLY THE TRACK
                         ' RECTANGLE HAS TO BE SET BEFORE THIS CALL.
-                        VertTransDefects(True, True, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(True, True, Row, Plate, CounterT)
                         'GET NOTS VALUE
                         Dim NoTLengths As Integer
                         NoTLengths = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(CounterT).NotsArr.Length - 1
@@ -348,7 +348,7 @@ Partial Public Class DrawPlate
                             PlateCoor.Trans(CounterT).Nots(i).Rect.Height = ScaledTrackWidth
                         Next
 
-                        VertTransDefects(False, False, Row, Plate, CounterT)
+                        SecondaryVertTransDefects(False, False, Row, Plate, CounterT)
                     End If
                 Next
         End Select
