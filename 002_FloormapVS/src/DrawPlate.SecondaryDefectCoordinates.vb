@@ -30,7 +30,7 @@ Partial Public Class DrawPlate
         Dim HTrackDefectWidth As Double
         Dim PlateOrientation As String = TankData.SecTank.Row(Row).Plates(Plate).PlateOrientation
         Dim TankDatum As String = TankData.SecTank.Row(Row).Plates(Plate).TankDatum.ToString()
-        TankDatum.ToUpper()
+        TankDatum = TankDatum.ToUpper()
         Dim ScanMethod As String = TankData.SecTank.Row(Row).Plates(Plate).ScanMethod.ToString()
         ScanMethod.ToUpper()
         Dim ICount As Integer
