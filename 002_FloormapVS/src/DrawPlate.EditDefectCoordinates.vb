@@ -21,7 +21,7 @@ Partial Public Class DrawPlate
         ' rectangles.
         PlateOrient = TankData.Tank.Row(Row).Plates(Plate).PlateOrientation
         DatumDirection = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToString()
-        DatumDirection.ToUpper()
+        DatumDirection = DatumDirection.ToUpper()
         Dim ScanningMehtodUsed As String
         ScanningMehtodUsed = TankData.Tank.Row(Row).Plates(Plate).ScanMethod.ToString()
         ScanningMehtodUsed.ToUpper()
@@ -493,12 +493,12 @@ Partial Public Class DrawPlate
                                                 DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
-                                                ' In this branch both machine models use channel - 1
-                                                ' from the left edge.
+                                                ' In this branch NS_7 uses channel - 1 and the other
+                                                ' models use channel, from the left edge.
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
                                                     SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (SinglePlateStruct.EditPlate.DefectWidth * (DefectChannel - 1)) + MultiFactorYOffset
                                                 Else
-                                                    SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (SinglePlateStruct.EditPlate.DefectWidth * (DefectChannel - 1)) + MultiFactorYOffset
+                                                    SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (SinglePlateStruct.EditPlate.DefectWidth * DefectChannel) + MultiFactorYOffset
                                                 End If
                                                 DefectY = DefectTop - DefectX - SinglePlateStruct.EditPlate.DefectLength + MultiFactorXOffset
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.Y = DefectY
