@@ -121,9 +121,9 @@ Partial Public Class DrawPlate
                     TransverseLength = SinglePlateStruct.EditPlate.Trans.Length - 1
                 Catch ex As Exception
                     ' Trans being Nothing makes Length throw. Execution then resumes at
-                    ' DrawDefectPolygons, which lies after the DefectDrawing call, so that call is
-                    ' not made in this case.
-                    GoTo DrawDefectPolygons
+                    ' DrawDefects, just before the DefectDrawing call, so the defects are still
+                    ' drawn in this case.
+                    GoTo DrawDefects
                 End Try
 
                 For TransverseCounter As Integer = 0 To TransverseLength
@@ -166,6 +166,7 @@ Partial Public Class DrawPlate
         Catch ex As Exception
         End Try
 
+DrawDefects:
         '+++++ DRAW DEFECTS +++++
         DefectDrawing(SinglePlateStruct.EditPlate, g, SinglePlateStruct.EditPlate.Row, SinglePlateStruct.EditPlate.Plate, ColourClass.DefectDrawingColour.Colour, False)
 
@@ -190,18 +191,25 @@ DrawDefectPolygons:
 
         End Try
 
+        g.Dispose()
+
         '+++++ Assign to Picture Box +++++
+        Dim PreviousEditPlateBmp As Image = Common.CommonAtt.EDITPLATEBMP
         Common.CommonAtt.EDITPLATEBMP = BackBuffer_EditPlate.Clone
         ' The control shows the clone stored in EDITPLATEBMP, so that field and Ctrl.Image refer
         ' to the same bitmap.
         Ctrl.Image = Common.CommonAtt.EDITPLATEBMP
+        If PreviousEditPlateBmp IsNot Nothing Then PreviousEditPlateBmp.Dispose()
 
         '+++++ Dispose Backbuffer +++++
+        BackBuffer_EditPlate.Dispose()
         BackBuffer_EditPlate = Nothing
     End Sub
 
     Private Sub DrawPolygon(g As Graphics, Row As Integer, Plate As Integer, Scale As Double, IsEditPlate As Boolean)
         Dim Line1 As Point, Line2 As Point
+        Dim B As New SolidBrush(Color.Black)
+        Dim P As New Pen(Color.Black)
         ' Any exception, such as an out-of-range Row or Plate, ends the routine silently. Polygons
         ' already painted stay on g.
         Try
@@ -217,8 +225,6 @@ DrawDefectPolygons:
             Dim CurrentPolygon As Integer, CurrentPolyPoint As Integer, Loss As Integer
             Dim PolyColour As Color = Nothing
 
-            Dim B As New SolidBrush(Color.Black)
-            Dim P As New Pen(Color.Black)
 
             For CurrentPolygon = 1 To Length
                 Dim gpDefectPoly As New Drawing2D.GraphicsPath
@@ -270,12 +276,14 @@ DrawDefectPolygons:
                         Case Common.SurfaceType.Bottom
                             '-------------- Only want bottom surface colored
                             If TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(CurrentPolygon).SurfaceOrigin = SurfaceSetting.SurfaceDataSetting.Top Then
+                                gpDefectPoly.Dispose()
                                 Continue For
                             End If
 
                         Case Common.SurfaceType.Top
                             '-------------- Only want top surface colored
                             If TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(CurrentPolygon).SurfaceOrigin = SurfaceSetting.SurfaceDataSetting.Bottom Then
+                                gpDefectPoly.Dispose()
                                 Continue For
                             End If
 
@@ -295,8 +303,10 @@ DrawDefectPolygons:
                 gpDefectPoly.Dispose()
             Next
 
-            B.Dispose()
         Catch ex As Exception
+        Finally
+            B.Dispose()
+            P.Dispose()
         End Try
 
     End Sub
@@ -387,10 +397,11 @@ DrawDefectPolygons:
                         x = TankData.Real_Pictures.Ring(ring_index).Annular(annular_index).Real_Representation(i).X * scale
                         y = TankData.Real_Pictures.Ring(ring_index).Annular(annular_index).Real_Representation(i).Y * scale
 
-                        Dim rr As New Drawing2D.GraphicsPath
+                        Dim rr As Drawing2D.GraphicsPath
                         rr = Draw_real_representations_get_shape_annular(x, y, scale)
                         g.DrawPath(P, rr)
                         g.FillPath(Forms.FormParent.Image_Ref_brush, rr)
+                        rr.Dispose()
 
                     Catch ex As Exception
 
@@ -412,10 +423,11 @@ DrawDefectPolygons:
                         x = TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation(i).X * scale
                         y = TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation(i).Y * scale
 
-                        Dim rr As New Drawing2D.GraphicsPath
+                        Dim rr As Drawing2D.GraphicsPath
                         rr = Draw_real_representations_get_shape(x, y, scale, PlateRef, PlateRect)
                         g.DrawPath(P, rr)
                         g.FillPath(Forms.FormParent.Image_Ref_brush, rr)
+                        rr.Dispose()
 
                     Catch ex As Exception
 
@@ -424,6 +436,7 @@ DrawDefectPolygons:
                 Next
             End If
         End If
+        P.Dispose()
     End Sub
 
 
@@ -474,6 +487,8 @@ DrawDefectPolygons:
                 g.FillEllipse(bSurface, Rect)
 
         End Select
+        P.Dispose()
+        bSurface.Dispose()
     End Sub
 #End Region
 
@@ -495,8 +510,8 @@ DrawDefectPolygons:
         Dim PreviousVScrollBarValue As Integer = SinglePlateStruct.PlateCoor.PreviousVScrollBarValue
         Dim PreviousHScrollBarValue As Integer = SinglePlateStruct.PlateCoor.PreviousHScrollBarValue
         ' The scroll values are zeroed while the plate is laid out and drawn, then restored at the
-        ' end, so the caller's scroll position survives. An exception in between leaves them at
-        ' zero.
+        ' end, so the caller's scroll position survives. An exception in between still restores
+        ' them.
         SinglePlateStruct.PlateCoor.PreviousVScrollBarValue = 0
         SinglePlateStruct.PlateCoor.PreviousHScrollBarValue = 0
 
@@ -504,6 +519,7 @@ DrawDefectPolygons:
         Dim VertScroll As Integer = SinglePlateStruct.PlateCoor.VertScroll
         SinglePlateStruct.PlateCoor.HorScroll = 0
         SinglePlateStruct.PlateCoor.VertScroll = 0
+        Try
 
         ' "H" is compared case-sensitively, so "h" goes to SetScaleVert even though PlateOrient is
         ' stored uppercased.
@@ -532,11 +548,13 @@ DrawDefectPolygons:
         '++++ Draw Bare Plate
         DrawBarePlate(Ctrl)
 
+        Finally
         SinglePlateStruct.PlateCoor.PreviousVScrollBarValue = PreviousVScrollBarValue
         SinglePlateStruct.PlateCoor.PreviousHScrollBarValue = PreviousHScrollBarValue
 
         SinglePlateStruct.PlateCoor.VertScroll = VertScroll
         SinglePlateStruct.PlateCoor.HorScroll = HorScroll
+        End Try
     End Sub
 #End Region
 
