@@ -28,6 +28,7 @@ Partial Public Class DrawPlate
             Try
                 SinglePlateStruct.PlateCoor.PlateRef = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToUpper
             Catch ex As Exception
+                SinglePlateStruct.PlateCoor.PlateRef = ""
             End Try
             Try
                 SinglePlateStruct.PlateCoor.PlateOrient = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation.ToUpper
@@ -92,9 +93,12 @@ Partial Public Class DrawPlate
             myPen = New Pen(Color.Red)
             myPen.Width = 2
             gr.DrawPath(myPen, gp)
+            myPen.Dispose()
             ' Drawing through CreateGraphics is not kept, so the control's next repaint removes
             ' the outline.
-            ctrl.CreateGraphics.DrawImage(BMP, 0, 0)
+            Using ctrlGr As Graphics = ctrl.CreateGraphics
+                ctrlGr.DrawImage(BMP, 0, 0)
+            End Using
             gp.Dispose()
             gr.Flush()
             gr.Dispose()
@@ -153,7 +157,10 @@ Partial Public Class DrawPlate
             myPen = New Pen(Color.Red)
             myPen.Width = 2
             gr.DrawPath(myPen, gp)
-            ctrl.CreateGraphics.DrawImage(BMP, 0, 0)
+            myPen.Dispose()
+            Using ctrlGr As Graphics = ctrl.CreateGraphics
+                ctrlGr.DrawImage(BMP, 0, 0)
+            End Using
             gp.Dispose()
             gr.Flush()
             gr.Dispose()
@@ -247,16 +254,17 @@ Partial Public Class DrawPlate
         If TankData.Tank.Row(Row).Plates(Plate).Track IsNot Nothing Then
             LastTrack = TankData.Tank.Row(Row).Plates(Plate).Track.Length - 1
         Else
-            LastTrack = 0
+            LastTrack = -1
         End If
         FillPlateCoordinatesPRINT(Ctrl, 0)
-        ' Only plates with two or more tracks get track and defect coordinates. With none or one
-        ' track, Track is set to two default entries.
-        If LastTrack > 0 Then
+        ' Only plates with at least one track get track and defect coordinates. With none,
+        ' Track is set to two default entries and Trans to one.
+        If LastTrack >= 0 Then
             FillTrackCoordinatesPRINT(Row + 1, Plate + 1)
             FillDefectCoordinatesPRINT(Row + 1, Plate + 1, LastTrack)
         Else
             ReDim SinglePlateStruct.PlateCoor.Track(1)
+            ReDim SinglePlateStruct.PlateCoor.Trans(0)
         End If
         PrintPlate(Ctrl, e.Graphics, e)
         SinglePlateStruct.PlateCoor = SinglePlateStruct.TempPlate
@@ -271,10 +279,18 @@ Partial Public Class DrawPlate
         SinglePlateStruct.PlateCoor.PlateLen = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateLength)
         SinglePlateStruct.PlateCoor.PlateRef = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToUpper
         SinglePlateStruct.PlateCoor.PlateOrient = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation.ToUpper
-        Dim LastTrack As Integer = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track.Length - 1
+        Dim LastTrack As Integer = 0
+        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track IsNot Nothing Then
+            LastTrack = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track.Length - 1
+        End If
         FillPlateCoordinatesPRINT(Ctrl, offsetX)
-        FillTrackCoordinatesPRINT(Row, Plate)
-        FillDefectCoordinatesPRINT(Row, Plate, LastTrack)
+        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track IsNot Nothing Then
+            FillTrackCoordinatesPRINT(Row, Plate)
+            FillDefectCoordinatesPRINT(Row, Plate, LastTrack)
+        Else
+            ReDim SinglePlateStruct.PlateCoor.Track(1)
+            ReDim SinglePlateStruct.PlateCoor.Trans(0)
+        End If
         ' CInt rounds half to even, so an offsetX of 2.5 becomes 2.
         PrintVacPlate(Ctrl, e.Graphics, Row, Plate, CInt(offsetX))
     End Sub
