@@ -52,20 +52,19 @@ Partial Public Class DrawPlate
         SinglePlateStruct.PriPlate.Trans = Nothing
         Try
             Dim Orientation As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).PlateOrientation
-            Orientation.ToUpper()
-            ' Select Case compares the stored string exactly as read. Only "H" or "V" selects a
-            ' layout; any other value leaves every track at its default rectangle, and no
-            ' transverse fill runs.
+            Orientation = Orientation.ToUpper()
+            ' Only "H" or "V", in either case, selects a layout; any other value leaves every
+            ' track at its default rectangle, and no transverse fill runs.
             Select Case Orientation
                 ' Horizontal plates: tracks run left-right, so the scaled track length is the
                 ' rectangle width and HeightOfTrack is its height.
                 Case Is = "H"
                     Dim TankDatum As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    TankDatum.ToUpper()
+                    TankDatum = TankDatum.ToUpper()
                     Dim ScanMethod As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                     ScanMethod.ToUpper()
-                    ' The datum must match one of the four corner codes exactly. Any other value
-                    ' places no tracks and skips FillTransDefects.
+                    ' The datum must match one of the four corner codes, in any case. Any other
+                    ' value places no tracks and skips FillTransDefects.
                     Select Case TankDatum
                         Case "BL"
                             ' Left datums measure along the track from the plate's screen left
@@ -612,7 +611,7 @@ Partial Public Class DrawPlate
                 ' so a bottom start subtracts from PltBottom.
                 Case Is = "V"
                     Dim TankDatum As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).TankDatum.ToString
-                    TankDatum.ToUpper()
+                    TankDatum = TankDatum.ToUpper()
                     Dim ScanMethod As String = TankData.Tank.Row(Row - 1).Plates(Plate - 1).ScanMethod.ToString
                     ScanMethod.ToUpper()
                     Select Case TankDatum
@@ -772,6 +771,16 @@ Partial Public Class DrawPlate
                             Select Case ScanMethod
                                 Case Is = "Fixed"
                                     For TrackNumber = 0 To NextTrack
+                                        Try
+                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(0).Ends
+                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(0).Start
+                                            CalcNotWidth = Ends - Start
+                                        Catch ex As Exception
+                                            Ends = 0
+                                            Start = 0
+                                            CalcNotWidth = 0
+                                        End Try
+                                        DefectsNearEnd = CInt(CalcNotWidth * SinglePlateStruct.PriPlate.Scale)
                                         Dim WidthOfTrack As Integer = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).Length * SinglePlateStruct.PriPlate.Scale)
                                         Dim XPos As Integer = CInt(PltLeft - ((TrackNumber + 1) * HeightOfTrack))
                                         ' Gets the screen left edge first, the same order
@@ -1004,6 +1013,16 @@ Partial Public Class DrawPlate
                             Select Case ScanMethod
                                 Case Is = "Fixed"
                                     For TrackNumber = 0 To NextTrack
+                                        Try
+                                            Ends = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(0).Ends
+                                            Start = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(0).Start
+                                            CalcNotWidth = Ends - Start
+                                        Catch ex As Exception
+                                            Ends = 0
+                                            Start = 0
+                                            CalcNotWidth = 0
+                                        End Try
+                                        DefectsNearEnd = CInt(CalcNotWidth * SinglePlateStruct.PriPlate.Scale)
                                         Dim WidthOfTrack As Integer = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).Length * SinglePlateStruct.PriPlate.Scale)
                                         Dim XPos As Integer = CInt(PltLeft - ((TrackNumber + 1) * HeightOfTrack))
                                         ' Gets the screen left edge first, matching the other
