@@ -164,10 +164,10 @@ Partial Public Class DrawPlate
             ' Compared case-sensitively against TankData, so any value other than exactly "H"
             ' takes the vertical layout.
             If TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).PlateOrientation = "H" Then
-                ' On-screen plate width if the length were fitted to the control height. Example:
-                ' height 400, length 2000, width 1800 and scale 1 give 360, which fits, so a reset
-                ' picks 0.95.
-                Dim PlateWidthHorizontal As Double = (TankData.Tank.Row(Row).Plates(Plate).PlateWidth * ((Ctrl.Height / TankData.Tank.Row(Row).Plates(Plate).PlateLength) * scale))
+                ' On-screen plate width with the length fitted to the control width, as the
+                ' horizontal layout does. Example: control width 400, length 2000, plate width
+                ' 1800 and scale 1 give 360, which fits a control 400 high, so a reset picks 0.95.
+                Dim PlateWidthHorizontal As Double = (TankData.Tank.Row(Row).Plates(Plate).PlateWidth * ((Ctrl.Width / TankData.Tank.Row(Row).Plates(Plate).PlateLength) * scale))
                 ' Reset only applies to horizontal plates; the vertical branch keeps the scale
                 ' passed in.
                 If Reset Then
@@ -269,7 +269,6 @@ Partial Public Class DrawPlate
                     ' around them.
                     x = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(annular).Real_Representation(i).X * scale)
                     y = CInt(TankData.Real_Pictures.Ring(CommonAtt.annular_ring_number).Annular(annular).Real_Representation(i).Y * scale)
-                    gp = New System.Drawing.Drawing2D.GraphicsPath()
                     gp = Draw_real_representations_get_shape_annular(x, y, scale)
 
                     gp.CloseFigure()
@@ -295,7 +294,6 @@ Partial Public Class DrawPlate
                 For i As Integer = 0 To TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation.Length - 1
                     x = CInt(TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation(i).X * scale)
                     y = CInt(TankData.Real_Pictures.Row(row).Plate(plate).Real_Representation(i).Y * scale)
-                    gp = New System.Drawing.Drawing2D.GraphicsPath
                     gp = Draw_real_representations_get_shape(x, y, scale, PlateRef, PlateRect)
 
                     gp.CloseFigure()
