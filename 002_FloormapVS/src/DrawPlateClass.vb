@@ -6,8 +6,8 @@ Partial Public Class DrawPlate
     ''' direction (ToRight). Row and Plate arrive 1-based; Trans is used 0-based throughout.
     ''' </summary>
     Private Sub VertTransDefects(TopSide As Boolean, ToRight As Boolean, Row As Integer, Plate As Integer, Trans As Integer)
-        ' Any exception ends the method silently, leaving entries not yet reached at their default
-        ' values.
+        ' Any exception ends the method silently and empties this transverse's defect array, so no
+        ' partly laid out defects are drawn.
         Try
             ' Row and Plate are still 1-based here, so this read must stay ahead of the decrement
             ' below.
@@ -139,6 +139,9 @@ Partial Public Class DrawPlate
                 End If
             End If
         Catch ex As Exception
+            If SinglePlateStruct.PlateCoor.Trans IsNot Nothing AndAlso Trans >= 0 AndAlso Trans < SinglePlateStruct.PlateCoor.Trans.Length Then
+                ReDim SinglePlateStruct.PlateCoor.Trans(Trans).Defects(-1)
+            End If
         End Try
     End Sub
 
