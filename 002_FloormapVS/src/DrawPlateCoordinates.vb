@@ -24,7 +24,7 @@ Partial Public Class DrawPlate
         Plate = Plate - 1
         Orientation = TankData.Tank.Row(Row).Plates(Plate).PlateOrientation
         TankDatum = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToString
-        TankDatum.ToUpper()
+        TankDatum = TankDatum.ToUpper()
         ScanPattern = TankData.Tank.Row(Row).Plates(Plate).ScanMethod.ToString
         ScanPattern.ToUpper()
 
@@ -372,6 +372,8 @@ Partial Public Class DrawPlate
         Dim g1 As Graphics = Graphics.FromImage(Clearbitmap)
         Dim f As Font = New System.Drawing.Font("Arial", 6)
         g1.DrawString("0", f, Brushes.Black, 0, 0)
+        g1.Dispose()
+        f.Dispose()
 
         Dim g As Graphics = Pic.CreateGraphics
         g.DrawImage(Clearbitmap, 0, 0)
