@@ -482,9 +482,12 @@ CheckTrack:
                 If e.Y >= SinglePlateStruct.EditPlate.Track(tr).Rect.Top Then
                     If e.Y <= SinglePlateStruct.EditPlate.Track(tr).Rect.Bottom Then
                         ED.Track = tr + 1
-                        If Y > SinglePlateStruct.EditPlate.PlateWidth - 250 * SinglePlateStruct.EditPlate.Scale Then
-                            ED.Channel = SinglePlateStruct.EditPlate.Track(tr).Defects(Co).Channel
-                        End If
+                        Try
+                            If Y > SinglePlateStruct.EditPlate.PlateWidth - 250 * SinglePlateStruct.EditPlate.Scale Then
+                                ED.Channel = SinglePlateStruct.EditPlate.Track(tr).Defects(Co).Channel
+                            End If
+                        Catch
+                        End Try
                         FindEditDataMouseMove = ED
 
                         Try
@@ -931,6 +934,8 @@ CheckTrackVertical:
         Dim Y1 As Integer
         Dim X2 As Integer
         Dim Y2 As Integer
+        Dim TransWidth As Integer = TankData.Tank.Row(PRow).Plates(PPla).FloormapDataWidth
+        If TransWidth <= 0 Then TransWidth = Common.CommonAtt.TrackWidth3D
         With SinglePlateStruct.EditPlate
             Try
 
@@ -948,16 +953,15 @@ CheckTrackVertical:
                             TA(scan).ScanDirection = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).ScanDirection
                             Try
 
-                                TA(scan).ScanDirection.ToUpper()
+                                TA(scan).ScanDirection = TA(scan).ScanDirection.ToUpper()
                             Catch
                             End Try
                             Select Case TankData.Tank.Row(PRow).Plates(PPla).TankDatum
                                 Case "BR"
-                                    ' The strip covers x from DistanceX to DistanceX + 250, and
-                                    ' all four datums use the same bounds. The 250 here is a
-                                    ' literal, while the channel math in OverTransHorizontal uses
-                                    ' the plate's FloormapDataWidth.
-                                    Y1 = TA(scan).DistanceX + 250
+                                    ' The strip covers x from DistanceX to DistanceX plus the
+                                    ' plate's FloormapDataWidth, and all four datums use the same
+                                    ' bounds, as the channel math in OverTransHorizontal does.
+                                    Y1 = TA(scan).DistanceX + TransWidth
                                     X1 = TA(scan).DistanceX
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         ' SAME covers y from Start up to the strip's Length, which
@@ -977,7 +981,7 @@ CheckTrackVertical:
                                             X2 = TankData.Tank.Row(PRow).Plates(PPla).PlateWidth - TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).Length
                                     End Select
                                 Case "BL"
-                                    Y1 = TA(scan).DistanceX + 250
+                                    Y1 = TA(scan).DistanceX + TransWidth
                                     X1 = TA(scan).DistanceX
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
@@ -989,7 +993,7 @@ CheckTrackVertical:
                                     End Select
 
                                 Case "TR"
-                                    Y1 = TA(scan).DistanceX + 250
+                                    Y1 = TA(scan).DistanceX + TransWidth
                                     X1 = TA(scan).DistanceX
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
@@ -1000,7 +1004,7 @@ CheckTrackVertical:
                                             X2 = TankData.Tank.Row(PRow).Plates(PPla).PlateWidth - TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).Length
                                     End Select
                                 Case "TL"
-                                    Y1 = TA(scan).DistanceX + 250
+                                    Y1 = TA(scan).DistanceX + TransWidth
                                     X1 = TA(scan).DistanceX
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
@@ -1037,11 +1041,12 @@ CheckTrackVertical:
                             TA(scan).DistanceX = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).DistanceX
                             TA(scan).Start = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).DistanceY
                             TA(scan).ScanDirection = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).ScanDirection
+                            If TA(scan).ScanDirection IsNot Nothing Then TA(scan).ScanDirection = TA(scan).ScanDirection.ToUpper()
                             Select Case TankData.Tank.Row(PRow).Plates(PPla).TankDatum
 
                                 Case "BR"
                                     X2 = TA(scan).DistanceX
-                                    Y2 = TA(scan).DistanceX + 250
+                                    Y2 = TA(scan).DistanceX + TransWidth
 
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
@@ -1053,7 +1058,7 @@ CheckTrackVertical:
                                     End Select
                                 Case "BL"
                                     X2 = TA(scan).DistanceX
-                                    Y2 = TA(scan).DistanceX + 250
+                                    Y2 = TA(scan).DistanceX + TransWidth
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
                                             Y1 = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).Length
@@ -1064,7 +1069,7 @@ CheckTrackVertical:
                                     End Select
                                 Case "TR"
                                     X2 = TA(scan).DistanceX
-                                    Y2 = TA(scan).DistanceX + 250
+                                    Y2 = TA(scan).DistanceX + TransWidth
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
                                             X1 = TA(scan).Start
@@ -1075,7 +1080,7 @@ CheckTrackVertical:
                                     End Select
                                 Case "TL"
                                     X2 = TA(scan).DistanceX
-                                    Y2 = TA(scan).DistanceX + 250
+                                    Y2 = TA(scan).DistanceX + TransWidth
                                     Select Case TA(scan).ScanDirection.ToUpper()
                                         Case "SAME"
                                             Y1 = TankData.Tank.Row(PRow).Plates(PPla).Transverse(scan).Length
@@ -1229,7 +1234,7 @@ CheckTrackVertical:
 
                 Else
                     TransLocation.Distance = x
-                    TransLocation.Channel = Math.Round(16 - (CDbl(y - TA(TransLoop).DistanceX) / CDbl(TrackWidth) * NoOfChannel))
+                    TransLocation.Channel = Math.Round(NoOfChannel - (CDbl(y - TA(TransLoop).DistanceX) / CDbl(TrackWidth) * NoOfChannel))
                 End If
             Case "BL"
                 If TA(TransLoop).ScanDirection = "OPPOSITE" Then
@@ -1465,9 +1470,8 @@ CheckTrackVertical:
         End Select
     End Sub
     ''' <summary>
-    ''' Works like SetFloormapSettings for an annular plate, except that No_Channels is computed
-    ''' before the zero check. So a FloormapDataWidth of 0 gives 0 channels, while TrackWidth falls
-    ''' back to TrackWidth3D. A negative width is not replaced.
+    ''' Works like SetFloormapSettings for an annular plate. A FloormapDataWidth of 0 falls back to
+    ''' TrackWidth3D before No_Channels is computed. A negative width is not replaced.
     ''' </summary>
     Public Sub SetFloormapSettings_Annular(ByVal AnnularIndex As Integer)
 
@@ -1480,10 +1484,10 @@ CheckTrackVertical:
                 Common.CommonAtt.SideOffset = SideOffset
             Case MachineType.FM3D
                 TrackWidth = TankData.Annular_tracks.Annular(AnnularIndex).FloormapDataWidth
-                No_Channels = Convert.ToInt32(TrackWidth / 300 * Common.CommonAtt.NumberOfChannels_3D)
                 If TrackWidth = 0 Then
                     TrackWidth = CommonAtt.TrackWidth3D
                 End If
+                No_Channels = Convert.ToInt32(TrackWidth / 300 * Common.CommonAtt.NumberOfChannels_3D)
                 SideOffset = 10
                 Common.CommonAtt.SideOffset = SideOffset
                 Common.CommonAtt.DefectWidthinMM = Math.Round(CommonAtt.DefectWidthinMM_3D)
@@ -2539,8 +2543,9 @@ CheckTrackVertical:
     End Function
     ''' <summary>
     ''' Lays out the tracks across the plate in mm and returns the 1-based index of the first track
-    ''' containing the position (y on "H", x on "V"). It also returns, through PositionInTrackRatio,
-    ''' the position inside that track as a fraction of TrackWidth. Track 1 starts at the plate's
+    ''' ending at or past the position (y on "H", x on "V"). It also returns, through
+    ''' PositionInTrackRatio, the position inside that track as a fraction of TrackWidth (below 0 for
+    ''' a position in a gap before the track). Track 1 starts at the plate's
     ''' SideOffset, and each later track starts at the previous end minus that track's Overlap.
     ''' Example with SideOffset 25, TrackWidth 250 and overlaps of 10: tracks run 25-275, 265-515
     ''' and 505-755, and y 270 falls in track 1 with ratio 245 / 250 = 0.98, plus the FM3D offset.
@@ -2559,6 +2564,14 @@ CheckTrackVertical:
         ' SetFloormapSettings runs first so TrackWidth matches this plate; it also writes
         ' CommonAtt.SideOffset.
         SetFloormapSettings(RowIndex, PlateIndex)
+        ' A position inside a side offset is taken at the nearest edge of the scanned area, so it
+        ' falls in the first or the last laid-out track.
+        Dim AcrossMin As Integer = TankData.Tank.Row(RowIndex).Plates(PlateIndex).SideOffset
+        Dim AcrossMax As Integer = TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateWidth - AcrossMin
+        If AcrossMax >= AcrossMin Then
+            x = Math.Min(Math.Max(x, AcrossMin), AcrossMax)
+            y = Math.Min(Math.Max(y, AcrossMin), AcrossMax)
+        End If
         ' The loop lays out 11 tracks past the recorded ones, so points beyond them still get a
         ' number. Those extra tracks reuse the last recorded overlap, which is 0 when only one
         ' track is recorded. With no hit at all the result is Track.Length + 11 and
@@ -2593,8 +2606,9 @@ CheckTrackVertical:
                         TrackStart = TrackEnd - TrackWidth
                     End If
                     ' Both ends are inclusive and tracks are tried in index order, so a point
-                    ' inside an overlap belongs to the lower-numbered track.
-                    If y >= TrackStart And y <= TrackEnd Then
+                    ' inside an overlap belongs to the lower-numbered track, and a point in a gap
+                    ' between two tracks to the next one.
+                    If y <= TrackEnd Then
                         ' Iteration grows by one on every pass, and this extra step on a hit makes
                         ' the result DTIndex + 1.
                         Iteration += 1
@@ -2624,7 +2638,7 @@ CheckTrackVertical:
                         TrackEnd = TankData.Tank.Row(RowIndex).Plates(PlateIndex).PlateWidth - TankData.Tank.Row(RowIndex).Plates(PlateIndex).SideOffset
                         TrackStart = TrackEnd - TrackWidth
                     End If
-                    If x >= TrackStart And x <= TrackEnd Then
+                    If x <= TrackEnd Then
                         PositionInTrackRatio = ((x - (TrackStart)) + CalculateFloormapDefectOffsetBasedOnTrackWidth()) / (TrackWidth)
                         Iteration += 1
 
