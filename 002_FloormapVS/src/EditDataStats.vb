@@ -340,6 +340,7 @@ Public Class EditDataStats
                                     If TankData.Tank.Row(i).Plates(j).Transverse(It).DefectArr(ID).Loss > UpperThreshold Or TankData.Tank.Row(i).Plates(j).Transverse(It).DefectArr(ID).Loss < LowerThreshold Then
                                         AddStats(True, TankData.Tank.Row(i).Plates(j).Transverse(It).DefectArr(ID).Loss, i, j, It, True)
                                         Array.Clear(TankData.Tank.Row(i).Plates(j).Transverse(It).DefectArr, ID, 1)
+                                        CounterD += 1
                                     End If
                                 Next ID
                                 If CounterD > 0 Then 'Puts values into temp array if nesesarry.
@@ -363,19 +364,23 @@ Public Class EditDataStats
                     Dim Splate As New SinglePlateStruct
                     Try 'Loop through all the track in the Plate structure. NOT TANK DATA.
                         For IT = 0 To SinglePlateStruct.EditPlate.Track.Length - 1
-                            If SinglePlateStruct.EditPlate.Track(IT).Defects(ID).Loss > UpperThreshold Or SinglePlateStruct.EditPlate.Track(IT).Defects(ID).Loss < LowerThreshold Then
-                                Array.Clear(SinglePlateStruct.EditPlate.Track(IT).Defects, ID, 1)
-                                SinglePlateStruct.EditPlate.Track(IT).Defects(ID) = Nothing
-                            End If
+                            For ID = 0 To SinglePlateStruct.EditPlate.Track(IT).Defects.Length - 1
+                                If SinglePlateStruct.EditPlate.Track(IT).Defects(ID).Loss > UpperThreshold Or SinglePlateStruct.EditPlate.Track(IT).Defects(ID).Loss < LowerThreshold Then
+                                    Array.Clear(SinglePlateStruct.EditPlate.Track(IT).Defects, ID, 1)
+                                    SinglePlateStruct.EditPlate.Track(IT).Defects(ID) = Nothing
+                                End If
+                            Next ID
                         Next IT
                     Catch ex As Exception
                     End Try
                     Try 'Loop through all the Transverse in the Plate structure. NOT TANK DATA.
                         For It = 0 To SinglePlateStruct.EditPlate.Trans.Length - 1
-                            If SinglePlateStruct.EditPlate.Trans(It).Defects(ID).Loss > UpperThreshold Or SinglePlateStruct.EditPlate.Trans(It).Defects(ID).Loss < LowerThreshold Then
-                                Array.Clear(SinglePlateStruct.EditPlate.Trans(It).Defects, ID, 1)
-                                SinglePlateStruct.EditPlate.Trans(It).Defects(ID) = Nothing
-                            End If
+                            For ID = 0 To SinglePlateStruct.EditPlate.Trans(It).Defects.Length - 1
+                                If SinglePlateStruct.EditPlate.Trans(It).Defects(ID).Loss > UpperThreshold Or SinglePlateStruct.EditPlate.Trans(It).Defects(ID).Loss < LowerThreshold Then
+                                    Array.Clear(SinglePlateStruct.EditPlate.Trans(It).Defects, ID, 1)
+                                    SinglePlateStruct.EditPlate.Trans(It).Defects(ID) = Nothing
+                                End If
+                            Next ID
                         Next It
                     Catch ex As Exception
                     End Try
@@ -655,12 +660,13 @@ track:      Dim LoopStart As Integer
                 TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Type = type
                 TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).TopOrBottom = CInt(SurfaceOrigin)
                 If Common.CommonAtt.DeleteDefect = True Then
-                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.TrackLoop).Channel = Nothing
+                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Channel = Nothing
                     TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Loss = Nothing
-                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.TrackLoop).Distance = Nothing
-                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.TrackLoop).Type = 0
+                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Distance = Nothing
+                    TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Type = 0
+                    AddStats(True, NewLoss, EditData.EditDataTemp.Row, EditData.EditDataTemp.Plate, EditData.EditDataTemp.Track, True)
                     Dim tempPlate As New SinglePlateStruct
-                    SinglePlateStruct.EditPlate.Trans(EditData.EditDataTemp.Track).Defects(EditData.EditDataTemp.DefectLoop).Rect = Nothing
+                    SinglePlateStruct.EditPlate.Trans(EditData.EditDataTemp.Track - 1).Defects(EditData.EditDataTemp.DefectLoop).Rect = Nothing
 
                 End If
             Else
@@ -688,6 +694,7 @@ track:      Dim LoopStart As Integer
                     TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Loss = Nothing
                     TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Distance = Nothing
                     TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(EditData.EditDataTemp.DefectLoop).Type = 0
+                    AddStats(True, NewLoss, EditData.EditDataTemp.Row, EditData.EditDataTemp.Plate, EditData.EditDataTemp.Track, False)
                 End If
             End If
 
@@ -717,7 +724,7 @@ track:      Dim LoopStart As Integer
                 Stat = TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr.Length + 1
             End Try
             ' Preserve keeps the existing defects while the array grows.
-            ReDim Preserve TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(Stat)
+            ReDim Preserve TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1)
 
             TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1).Channel = EditData.EditDataTemp.Channel
             TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Transverse(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1).Loss = Loss
@@ -734,7 +741,7 @@ track:      Dim LoopStart As Integer
                 ReDim TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(0)
                 Stat = TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr.Length + 1
             End Try
-            ReDim Preserve TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(Stat)
+            ReDim Preserve TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1)
             TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1).Channel = EditData.EditDataTemp.Channel
             TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1).Loss = Loss
             TankData.Tank.Row(EditData.EditDataTemp.Row - 1).Plates(EditData.EditDataTemp.Plate - 1).Track(EditData.EditDataTemp.Track - 1).DefectArr(Stat - 1).Distance = EditData.EditDataTemp.Distance
@@ -761,14 +768,16 @@ track:      Dim LoopStart As Integer
                 ' creates one.
                 Stat = TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr.Length + 1 'finds the number of info in the struct
             Catch ex As Exception
-                ReDim Preserve TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop)
+                If TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track Is Nothing OrElse TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track.Length <= EditData.EditDataTemp.TrackLoop Then
+                    ReDim Preserve TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop)
+                End If
 
                 ' Both the defect and the NotsArr arrays are created for a track that had none.
                 ReDim TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(0)
                 ReDim TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).NotsArr(0)
                 Stat = TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr.Length + 1
             End Try
-            ReDim Preserve TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(Stat)
+            ReDim Preserve TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(Stat - 1)
             TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(Stat - 1).Channel = EditData.EditDataTemp.Channel
             TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(Stat - 1).Loss = Loss
             TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).Annular_track(EditData.EditDataTemp.TrackLoop).DefectArr(Stat - 1).Distance = EditData.EditDataTemp.Distance
