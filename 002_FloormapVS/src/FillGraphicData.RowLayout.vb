@@ -35,7 +35,10 @@ Partial Public Class FillGraphicData
         ' because DirectlyBeneath reads row + 1, which must already be placed. Reversing this loop
         ' would stack plates on empty rectangles.
         For c = 0 To RowToStartAt - 1 'This fills the rows that are above the centre row
-            FillAboveRow(RowToStartAt - 1 - c, Common.CommonAtt.ScrollOffsetX, Ctrl) 'start with the row above the center
+            Try
+                FillAboveRow(RowToStartAt - 1 - c, Common.CommonAtt.ScrollOffsetX, Ctrl) 'start with the row above the center
+            Catch ex As Exception
+            End Try
         Next c
         'fill the rows below the center
         For c = RowToStartAt + 1 To TankData.Tank.Row.Length - 1
@@ -77,6 +80,7 @@ Partial Public Class FillGraphicData
                     ReDim GraphicsData.DrawData.Row(CentreRow).PlateArr(0 To 0)
                 End Try
             Else
+                DimensionalizeRowStruct()
                 ReDim GraphicsData.DrawData.Row(CentreRow).PlateArr(0 To 0)
             End If
 
