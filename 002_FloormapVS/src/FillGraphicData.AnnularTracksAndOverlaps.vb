@@ -119,10 +119,9 @@ Partial Public Class FillGraphicData
                                     GraphicsData.DrawData.Annular_data(RowLoop).TrackArr(TrackLoop).Rect.X = 0.0 + TrackLength
 
                                     Try
-                                        ' Exit For here leaves the track loop, not just the gap
-                                        ' loop, so when one track has no gap list the later tracks
-                                        ' of this plate keep whatever rectangles they already had.
-                                        If TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr Is Nothing Then Exit For
+                                        ' A track with no gap list has no gaps to draw, so the
+                                        ' loop moves on to the next track of this plate.
+                                        If TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr Is Nothing Then Continue For
                                         NotMaxLoop = TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr.Length - 1
                                     Catch
                                         Exit For
@@ -193,7 +192,7 @@ Partial Public Class FillGraphicData
                                     GraphicsData.DrawData.Annular_data(RowLoop).TrackArr(TrackLoop).Rect.Height = ScaledTrackWidth
 
                                     Try
-                                        If TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr Is Nothing Then Exit For
+                                        If TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr Is Nothing Then Continue For
                                         NotMaxLoop = TankData.Annular_tracks.Annular(RowLoop).Annular_track(TrackLoop).NotsArr.Length - 1
                                     Catch
                                         Exit For
@@ -261,8 +260,8 @@ Partial Public Class FillGraphicData
 
     End Sub
     ''' <summary>
-    ''' This is the outer ring version. Unlike the floor plate version, it has no fallback for the
-    ''' 3D width, so a FloormapDataWidth of 0 gives a TrackWidth of 0 and a defect width of 0.
+    ''' This is the outer ring version. Like the floor plate version, a FloormapDataWidth of zero
+    ''' or less falls back to the shared 3D track width.
     ''' </summary>
     Private Sub SetupTrackAndDefects(ByRef AnnularIndex As Integer, ByRef TrackWidth As Integer, ByRef DefectLength As Double, ByRef DefectWidth As Double, ByRef ScaledDefectLength As Double, ByRef ScaledDefectWidth As Double, ByVal Scale As Double)
         TankData.Tank.MachineUsed = Common.CommonAtt.MachineUsed
@@ -275,6 +274,9 @@ Partial Public Class FillGraphicData
                 DefectWidth = 15
             Case Common.MachineType.FM3D    'FM3D
                 TrackWidth = TankData.Annular_tracks.Annular(AnnularIndex).FloormapDataWidth
+                If TrackWidth <= 0 Then
+                    TrackWidth = Common.CommonAtt.TrackWidth3D
+                End If
                 DefectWidth = Common.CommonAtt.DefectWidthinMM_3D
                 DefectLength = Common.CommonAtt.DefectLengthinMM_3D
                 Common.CommonAtt.DefectLength = CDec(Common.CommonAtt.DefectLengthinMM_3D * Scale)
