@@ -105,7 +105,7 @@ Partial Public Class FillGraphicData
                         dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
                         dry = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Right)
                         drx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Top)
-                        orientation.ToUpper()
+                        orientation = orientation.ToUpper()
                         ' Only the "H" and "V" cases lay anything out. Any other value leaves the
                         ' plate's tracks at their first-pass defaults, and no transverse defects
                         ' are placed for it.
@@ -118,7 +118,7 @@ Partial Public Class FillGraphicData
                             ' Fixed tracks to the left edge, R datums to the right.
                             Case "H"
                                 Dim strdtm As String = TankData.Tank.Row(m).Plates(i).TankDatum.ToString()
-                                strdtm.ToUpper()
+                                strdtm = strdtm.ToUpper()
                                 ' Only "Fixed" and "Raster" lay out tracks. Any other scan method
                                 ' places no track rectangles but still reaches the
                                 ' transverse-defect calls.
@@ -775,7 +775,7 @@ SkipNots:
                             ' Fixed tracks to the bottom edge, T datums to the top.
                             Case "V"
                                 Dim strdtm As String = TankData.Tank.Row(m).Plates(i).TankDatum.ToString()
-                                strdtm.ToUpper()
+                                strdtm = strdtm.ToUpper()
                                 Dim strScanMethod As String = TankData.Tank.Row(m).Plates(i).ScanMethod.ToString()
                                 strScanMethod.ToUpper()
                                 Select Case strdtm
