@@ -439,7 +439,7 @@ Partial Public Class FillGraphicData
                             Case "Raster"
                                 If CInt(Math.IEEERemainder(Track, 2)) <> 0 Then
                                     For idx = 0 To DefectCount - 1
-                                        Distance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(idx).Distance
+                                        Distance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(idx).Distance + 7.5
                                         Channel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(idx).Channel
                                         Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(idx).Loss
                                         DrawWidth = Distance * CommonAtt.Scale
@@ -778,7 +778,7 @@ Partial Public Class FillGraphicData
                                             Else
                                                 GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Rect.X = BottomRight - (ChannelWidth * (Channel + 2)) - TrackDistFromDatumOffst
                                             End If
-                                            CentreY = TopRight + DrawWidth + DefectLength - ChannelOffset
+                                            CentreY = TopRight + DrawWidth - ChannelOffset
                                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Rect.Y = CentreY
                                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Rect.Width = DefectWidth
                                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TrackArr(Track).TrackDefect(idx).Rect.Height = DefectLength
