@@ -189,10 +189,8 @@ Partial Public Class FillGraphicData
                     If ScanDirection = "" Or ScanDirection = Nothing Then
                         ScanDirection = "SAME"
                     End If
-                    ' Unlike BL and BR, any exception on a strip is swallowed here. That strip
-                    ' stays partly filled and the loop goes on with the next one. In BL and BR an
-                    ' exception leaves the method and the remaining strips keep default
-                    ' rectangles.
+                    ' An exception on a strip resets that strip to an empty entry, so it is not
+                    ' drawn half filled, and the loop goes on with the next one.
                     Try
                         If ScanDirection.ToUpper = "SAME" Then
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a).TransRect.X = CType(PlateRight - (TankData.Tank.Row(Row).Plates(Plate).Transverse(a).DistanceX * Common.CommonAtt.Scale) - ScaledTrackwidth + WidthAjustment, Single)
@@ -239,6 +237,7 @@ Partial Public Class FillGraphicData
                         End If
                     Catch ex As Exception
                         'If Transverse Has Scandirection but is empty
+                        GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a) = Nothing
                     End Try
                 Next a
             ' Top left uses the same X rule as BL and the same vertical rule as TR.
@@ -281,8 +280,8 @@ Partial Public Class FillGraphicData
                                 Dim NumNots As Integer = TankData.Tank.Row(Row).Plates(Plate).Transverse(a).NotsArr.Length
                                 NumNots -= 1
                                 ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a).NotArr(NumNots)
-                                ' A failure inside this loop leaves the later stretches at default
-                                ' values but still lets TransDefects run for the strip.
+                                ' A failure inside this loop skips TransDefects for the strip, and the
+                                ' outer Catch resets the strip.
                                 Try
                                     For jNot = 0 To NumNots
                                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a).NotArr(jNot).NotRect.X = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a).TransRect.X
@@ -291,12 +290,14 @@ Partial Public Class FillGraphicData
                                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a).NotArr(jNot).NotRect.Height = CType(((TankData.Tank.Row(Row).Plates(Plate).Transverse(a).NotsArr(jNot).Ends - TankData.Tank.Row(Row).Plates(Plate).Transverse(a).NotsArr(jNot).Start) * Common.CommonAtt.Scale) - (0), Single)
                                     Next jNot
                                 Catch ex As Exception
+                                    Throw
                                 End Try
 
                                 TransDefects(True, True, Row, Plate, a)
                             End If
                         End If
                     Catch ex As Exception
+                        GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(a) = Nothing
                     End Try
                 Next a
             Case Else
