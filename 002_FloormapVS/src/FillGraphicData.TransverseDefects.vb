@@ -131,9 +131,9 @@ Partial Public Class FillGraphicData
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).Channel = ChanNum
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).DefectID = DefectID
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).Rect.X = DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransRect.Right - (DefectHeight * ChanNum) - WidthOffset
-                    ' The length is subtracted here, so the rectangle's lower edge sits at the
-                    ' scanned position below Top.
-                    PosY = DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransRect.Top + TempY - AbsDefectLen
+                    ' Distance grows downward from the top, so the rectangle's upper edge sits
+                    ' at the scanned position below Top.
+                    PosY = DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransRect.Top + TempY
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).Rect.Y = PosY
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).Rect.Width = DefectChanBand
                     DrawData.Row(Row).PlateArr(Plate).TransArr(Trans).TransDefect(i).Rect.Height = AbsDefectLen
