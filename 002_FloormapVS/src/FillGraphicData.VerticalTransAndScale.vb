@@ -87,8 +87,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = (PlateBottom - ((TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale)) - ScaledTrackWidth) + SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             ' Mirrored gaps take X from Ends, so the gap's right edge falls at
                             ' PlateRight - Start. The width is Ends - Start on either side.
@@ -111,8 +111,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateBottom - ScaledTrackWidth - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) + SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.X = CSng(PlateRight - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(CurrNots).Ends * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
@@ -125,8 +125,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateBottom - ScaledTrackWidth - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) + SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.X = CSng(PlateLeft + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(CurrNots).Start * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
@@ -149,8 +149,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateTop + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) - SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For RecNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(RecNots).NotRect.X = CSng(PlateRight - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(RecNots).Ends * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(RecNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
@@ -163,8 +163,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateTop + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) - SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.X = CSng(PlateLeft + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(CurrNots).Start * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
@@ -185,8 +185,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateTop + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) - SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.X = CSng(PlateLeft + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(CurrNots).Start * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
@@ -199,8 +199,8 @@ Partial Public Class FillGraphicData
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y = PlateTop + (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceX * Common.CommonAtt.Scale) - SendTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Height = ScaledTrackWidth
                         GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Width = (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).Length * Common.CommonAtt.Scale) - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).DistanceY * Common.CommonAtt.Scale)
-                        NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
-                        ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr Is Nothing Then NotsInanArray = -1 Else NotsInanArray = TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr.Length - 1
+                        If TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr IsNot Nothing Then ReDim GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(NotsInanArray)
                         For CurrNots = 0 To NotsInanArray
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.X = CSng(PlateRight - (TankData.Tank.Row(Row).Plates(Plate).Transverse(CurrTrans).NotsArr(CurrNots).Ends * Common.CommonAtt.Scale))
                             GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).NotArr(CurrNots).NotRect.Y = GraphicsData.DrawData.Row(Row).PlateArr(Plate).TransArr(CurrTrans).TransRect.Y
