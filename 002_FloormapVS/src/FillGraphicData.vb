@@ -195,6 +195,8 @@ Partial Public Class FillGraphicData
 				Try
 					DimensionalizeRowStruct()
 				Catch
+					CommonAtt.ScrollOffsetX = CurrentScrollX
+					CommonAtt.ScrollOffsetY = CurrentScrollY
 					Exit Sub
 				End Try
 				IsCanvasInit = True
@@ -231,6 +233,8 @@ Partial Public Class FillGraphicData
 					Try
 						FillCentreRow(maxRowIndex, CommonAtt.ScrollOffsetX, CommonAtt.ScrollOffsetY)
 					Catch
+						CommonAtt.ScrollOffsetX = CurrentScrollX
+						CommonAtt.ScrollOffsetY = CurrentScrollY
 						Exit Sub
 					End Try
 					'Fill in all of the rows above the centre row.
@@ -312,6 +316,7 @@ Partial Public Class FillGraphicData
 	Sub ScrollHor(Xoffset As Integer)
 		Try
 			For RowIndex = 0 To TankData.Tank.Row.Length - 1
+				If GraphicsData.DrawData.Row(RowIndex).PlateArr Is Nothing Then Continue For
 				For PlateIndex = 0 To GraphicsData.DrawData.Row(RowIndex).PlateArr.Length - 1
 					GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.X += Xoffset
 					Dim PlateTrackIndex As Integer
@@ -408,6 +413,7 @@ Partial Public Class FillGraphicData
 	Sub ScrollVert(YOffset As Integer)
 		Try
 			For RowIndex = 0 To TankData.Tank.Row.Length - 1
+				If GraphicsData.DrawData.Row(RowIndex).PlateArr Is Nothing Then Continue For
 				For PlateIndex = 0 To GraphicsData.DrawData.Row(RowIndex).PlateArr.Length - 1
 					GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Y += YOffset
 					Dim PlateTrackIndex As Integer
