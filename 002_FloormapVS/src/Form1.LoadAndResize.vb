@@ -106,7 +106,10 @@ Partial Public Class Form1
             ClearTankCusotmisation()
             enableForm(False)
         Catch ex As Exception
-
+            ThreadExecuting = False
+            enableForm(False)
+            Me.Enabled = True
+            MsgBox(ex.Message)
         End Try
         Exit Sub
 
@@ -224,6 +227,7 @@ Partial Public Class Form1
             LoadThread()
 
             If cancelled Then
+                Me.Enabled = True
                 Return False
             End If
             ReInitialiseTankNumbering()
