@@ -98,6 +98,8 @@ Partial Public Class Form1
                 GB23Expanded = False
             Case 7
                 GB7Expanded = False
+            Case 20
+                GB20Expanded = False
         End Select
         ScrollInProgress = False
     End Sub
@@ -901,7 +903,7 @@ Private Sub ResetStatisticsData()
             ImportWindow.setThreshold(Me, False)
             Import2000Process()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
