@@ -16,7 +16,7 @@ Partial Public Class Form1
     ''' </summary>
     Dim import_successful As Boolean
     ''' <summary>
-    ''' The polling loops run DoEvents only when no input or posted message is waiting.
+    ''' ShowProgressThread's loop runs DoEvents only when no input or posted message is waiting.
     ''' </summary>
     Private Declare Function GetQueueStatus Lib "user32" (ByVal flags As Integer) As Integer
     Const MessageFlag As Integer = &H4FF 'QS_ALLINPUT
@@ -34,20 +34,18 @@ Partial Public Class Form1
         ' wait loops below depend on those flags.
         Dim importThread As New System.Threading.Thread(AddressOf Import2000)
         importThread.Priority = ThreadPriority.Highest
-        importThread.Start()
         ThreadExecuting = True
+        importThread.Start()
 
         Dim p As New Progress
         p.Owner = Me
 
         disableForm()
 
-        ' Waits for the worker to set ShowProgress. DoEvents runs only when
-        ' GetQueueStatus(MessageFlag) returns 0.
+        ' Waits for the worker to set ShowProgress, pumping messages on every pass: the worker
+        ' shows its dialogs on this thread through Invoke.
         While ShowProgress = False
-            If GetQueueStatus(MessageFlag) = 0 Then
-                Application.DoEvents()
-            End If
+            Application.DoEvents()
         End While
 
         Dim tmr As New System.Windows.Forms.Timer
@@ -64,9 +62,7 @@ Partial Public Class Form1
             p.Label1.Text = UpperLabel
             p.Label2.Text = LowerLabel
 
-            If GetQueueStatus(MessageFlag) = 0 Then
-                Application.DoEvents()
-            End If
+            Application.DoEvents()
             ' The 20 ms sleep keeps this polling loop from taking a full core away from the
             ' worker.
             System.Threading.Thread.Sleep(20)
@@ -137,15 +133,14 @@ Partial Public Class Form1
         ' Runs the importFM3 worker.
         Dim importThread As New System.Threading.Thread(AddressOf importFM3)
         importThread.Priority = ThreadPriority.Highest
-        importThread.Start()
         ThreadExecuting = True
+        importThread.Start()
 
         Dim p As New Progress
         p.Owner = Me
 
         disableForm()
-        ' Unlike Import2000Process, this wait pumps messages on every pass and sleeps 15 ms
-        ' between checks.
+        ' Unlike Import2000Process, this wait sleeps 15 ms between checks.
         While ShowProgress = False
             Application.DoEvents()
             System.Threading.Thread.Sleep(15)
@@ -252,8 +247,11 @@ Partial Public Class Form1
             If i.setThreshold(Me, False) = Windows.Forms.DialogResult.OK Then
                 ImportVSProcess()
 
-                ' Annular patches from the previous tank are dropped after a new import.
-                AnnularPatch.AnnularPatches = Nothing
+                ' Annular patches from the previous tank are dropped after a new import, and kept
+                ' when the import was cancelled and left that tank loaded.
+                If import_successful OrElse Not Common.CommonAtt.LoadFlag Then
+                    AnnularPatch.AnnularPatches = Nothing
+                End If
                 Dim e As New EditData
                 e.FillRowComboEditData()
                 FillAnnularComboBoxPlateView(True)
@@ -299,8 +297,8 @@ Partial Public Class Form1
 
         Dim importThread As New System.Threading.Thread(AddressOf importVS)
         importThread.Priority = ThreadPriority.Highest
-        importThread.Start()
         ThreadExecuting = True
+        importThread.Start()
 
         Dim p As New Progress
         p.Owner = Me
@@ -420,8 +418,8 @@ Partial Public Class Form1
 
         Dim importThread As New System.Threading.Thread(AddressOf importVS)
         importThread.Priority = ThreadPriority.Highest
-        importThread.Start()
         ThreadExecuting = True
+        importThread.Start()
 
         Dim p As New Progress
         p.Owner = Me
@@ -557,7 +555,7 @@ Partial Public Class Form1
             End Try
             Try
                 If Not TankData.Tank.Annular.MPI Is Nothing Then
-                    Array.Clear(TankData.Tank.Annular.MPI, 0, TankData.Tank.Annular.MPI.Length - 1)
+                    Array.Clear(TankData.Tank.Annular.MPI, 0, TankData.Tank.Annular.MPI.Length)
                 End If
             Catch ex As Exception
             End Try
@@ -829,7 +827,7 @@ Partial Public Class Form1
         Try
             s.saveTNK()
         Catch ex As Exception
-
+            MessageBox.Show("The tank file could not be saved." & vbNewLine & vbNewLine & ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' On the form's thread, which pumps messages while it waits for this worker.
         Invoke(New MethodInvoker(Sub() enableForm(False)))
