@@ -241,6 +241,19 @@ Public Class ViewEditTests
         Dim d = SinglePlateStruct.PlateCoor.Track.Where(Function(t) t.Defects IsNot Nothing).SelectMany(Function(t) t.Defects).First(Function(x) x.Loss = 20)
         Raise(f.PictureBox3, "OnMouseMove", Mouse(d.Rect.X + d.Rect.Width / 2, d.Rect.Y + d.Rect.Height / 2, MouseButtons.None))
         Assert.Equal("6.4 mm of 8  mm", f.Label149.Text)
+        ' A vertical plate's transverse track shows each of its three unscanned stretches.
+        Dim stretches = {New DataStruct.TransNots With {.Start = 100, .Ends = 200}, New DataStruct.TransNots With {.Start = 400, .Ends = 500}, New DataStruct.TransNots With {.Start = 700, .Ends = 800}}
+        TankData.Tank.Row(0).Plates(0).PlateOrientation = "V"
+        TankData.Tank.Row(0).Plates(0).Transverse = {New DataStruct.Trans With {.ScanDirection = "SAME", .DistanceX = 500, .Length = 3000, .DefectArr = {}, .NotsArr = stretches}}
+        OpenPlate(1, 1)
+        Assert.Equal(3, SinglePlateStruct.PlateCoor.Trans(0).Nots.Length)
+        Assert.True(SinglePlateStruct.PlateCoor.Trans(0).Nots(2).Rect.Width > 0)
+        ' With plate-to-front on, a plate scanned by its transverse track alone shows its defect.
+        f.MenuItem44.PerformClick()
+        TankData.Tank.Row(0).Plates(0).Track = {}
+        TankData.Tank.Row(0).Plates(0).Transverse(0).DefectArr = {New DataStruct.TransDefect With {.Channel = 1, .Distance = 1000, .Loss = 25}}
+        OpenPlate(1, 1)
+        Assert.True(BandPixels(f.PictureBox3.Image) > 0)
     End Sub
 
     <Fact>
