@@ -88,5 +88,35 @@ Public Class PrintingTests
                 GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ToolBarButtonClickEventArgs(print)})
             End Sub, Sub() f.PrintCurrentPlateToolStripMenuItem.PerformClick())
         Assert.Equal(1, PrintedPages(since))
+        ' A plate with a single track prints that track's discontinuities.
+        Dim r = Common.CommonAtt.CurrRow - 1, p = Common.CommonAtt.CurrPlate - 1
+        TankData.Tank.Row(r).Plates(p).Track = {TankData.Tank.Row(r).Plates(p).Track.First(
+            Function(t) t.DefectArr IsNot Nothing AndAlso t.DefectArr.Any(Function(d) d.Loss >= 20 AndAlso d.Loss < 30))}
+        Dim withDiscontinuities = Less30Pixels(f)
+        TankData.Tank.Row(r).Plates(p).Track(0).DefectArr = {}
+        Assert.True(withDiscontinuities > Less30Pixels(f))
     End Sub
+
+    ''' <summary>
+    ''' Print Current Plate's page, rendered from its preview without a printer: the count of its
+    ''' pixels in the 20-30 % colour.
+    ''' </summary>
+    Private Shared Function Less30Pixels(f As Form1) As Integer
+        Dim doc As PrintDocument = Nothing
+        TestUi.Answering(Sub(w)
+                             If TypeOf w Is PrintPreviewDialog Then doc = DirectCast(w, PrintPreviewDialog).Document
+                             w.Close()
+                         End Sub, Sub() f.PrintCurrentPlateToolStripMenuItem.PerformClick())
+        Dim pages As New PreviewPrintController
+        doc.PrintController = pages
+        doc.Print()
+        Dim page As New Drawing.Bitmap(pages.GetPreviewPageInfo()(0).Image)
+        Dim band = ColourClass.Colour.Less30.ToArgb, n = 0
+        For x = 0 To page.Width - 1
+            For y = 0 To page.Height - 1
+                If page.GetPixel(x, y).ToArgb = band Then n += 1
+            Next
+        Next
+        Return n
+    End Function
 End Class
