@@ -303,9 +303,21 @@ Public Class ViewEditTests
     Public Sub ApplyDiscontinuityAddsItToTheTrackAtTheGivenPoint()
         OpenEditData()
         Dim before = Defects(EditedPlate(), 77).Count
+        Dim tracks = EditedPlate().Track.Length
+        Dim slots = EditedPlate().Track.Sum(Function(t) t.DefectArr.Length)
         f.TextBox9.Text = "1000" : f.TextBox10.Text = "500" : f.TextBox8.Text = "77"
         Click(f.Button29)
         Assert.Equal(before + 1, Defects(EditedPlate(), 77).Count)
+        ' The track's array grows by the one discontinuity, without an empty slot.
+        Assert.Equal(slots + 1, EditedPlate().Track.Sum(Function(t) t.DefectArr.Length))
+        ' A point in the gap between tracks 1 and 2, or in a side margin, goes to a track of the
+        ' plate; no empty tracks are added.
+        For Each y In {"300", "10", "1990"}
+            f.TextBox9.Text = "1000" : f.TextBox10.Text = y : f.TextBox8.Text = "77"
+            Click(f.Button29)
+        Next
+        Assert.Equal(tracks, EditedPlate().Track.Length)
+        Assert.Equal(before + 4, Defects(EditedPlate(), 77).Count)
     End Sub
 
     <Fact>
@@ -313,8 +325,11 @@ Public Class ViewEditTests
         OpenEditData()
         f.RadioButton20.Checked = True
         f.ComboBox9.SelectedIndex = 1
+        Dim slots = TankData.Annular_tracks.Annular(1).Annular_track.Sum(Function(t) t.DefectArr.Length)
         f.TextBox9.Text = "3000" : f.TextBox10.Text = "350" : f.TextBox8.Text = "60"
         Click(f.Button29)
+        ' The ring's track grows by the one discontinuity, without an empty slot.
+        Assert.Equal(slots + 1, TankData.Annular_tracks.Annular(1).Annular_track.Sum(Function(t) t.DefectArr.Length))
         ' Drawn within its track on the annular's plate view, then on the ring of the Tank View.
         Dim track = SinglePlateStruct.PlateCoor.Track.Single(Function(t) t.Defects IsNot Nothing AndAlso t.Defects.Any(Function(d) d.Loss = 60))
         Dim drawn = track.Defects.Single(Function(d) d.Loss = 60).Rect
