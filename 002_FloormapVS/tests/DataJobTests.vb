@@ -199,12 +199,19 @@ Public Class DataJobTests
         Save(Path.Combine(Folder, "T2.tkf"), "OK")
         TankData.Tank.TankID = "Demo"
         Main.TabControl1.SelectedIndex = 3
+        Dim zoom = Common.CommonAtt.ZoomFactor
+
+        ' A cancelled file dialog loads nothing and leaves the comparison's buttons off.
+        TestUi.Answering(Sub(f) f.BeginInvoke(New Action(AddressOf f.Close)), Sub() Main.Button20.PerformClick())
+        Assert.False(Main.Button11.Enabled)
 
         Run(Sub() Main.Button20.PerformClick(), Path.Combine(Folder, "T2", "T2.tkf"), "No")
 
         Assert.Equal("Second", TankData.SecTank.TankID)
         Assert.Equal("Demo", TankData.Tank.TankID)
         Assert.True(Main.Button11.Enabled)
+        ' The Tank View keeps its zoom (0.8 after the load) through the comparison.
+        Assert.Equal(zoom, Common.CommonAtt.ZoomFactor)
     End Sub
 
     ''' <summary>
