@@ -334,8 +334,14 @@ Public Class ViewEditTests
         Dim track = SinglePlateStruct.PlateCoor.Track.Single(Function(t) t.Defects IsNot Nothing AndAlso t.Defects.Any(Function(d) d.Loss = 60))
         Dim drawn = track.Defects.Single(Function(d) d.Loss = 60).Rect
         Assert.True(drawn.Width > 0 AndAlso track.Rect.Contains(drawn.X, drawn.Y))
+        Dim centre = Function() CType(f.PictureBox10.Image, Bitmap).GetPixel(CInt(drawn.X + drawn.Width / 2), CInt(drawn.Y + drawn.Height / 2)).ToArgb()
+        Dim shown = centre()
         f.TabControl1.SelectTab("Tank_View")
         Assert.Contains(GraphicsData.DrawData.Annular_data(1).TrackArr.SelectMany(Function(t) t.TrackDefect), Function(d) d.Loss = 60 AndAlso d.Rect.Width > 0)
+        ' A minimum threshold above its loss takes it off the annular's view too (the maximum stays 100).
+        Slide(f.TrackBar2, 70)
+        f.ComboBox9.SelectedIndex = 0 : f.ComboBox9.SelectedIndex = 1
+        Assert.NotEqual(shown, centre())
     End Sub
 
     <Fact>
