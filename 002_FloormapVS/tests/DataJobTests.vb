@@ -169,6 +169,10 @@ Public Class DataJobTests
     Public Sub AnImportedTankIsSavedWithTheNorthItShows()
         LoadDemo(Full:=True)
         SetNorth(291) ' the import shows the new tank at 0 degrees
+        AnnularPatch.AnnularPatches.Annular_Patch = {New AnnularPatch.d With {.PatchPlate = {New DataStruct.Patch With {.Width = 50}}}}
+        Dim patches = Bytes(AnnularPatch.AnnularPatches)
+        Run(Sub() Main.FloormapVSDataToolStripMenuItem.PerformClick(), "", "Set", "Cancel", "OK") ' Cancel at the save prompt
+        Assert.Equal(patches, Bytes(AnnularPatch.AnnularPatches))
         ImportFiles.WriteVsHeader(Folder, "T-VS")
         ImportFiles.WriteVsPlate(Folder, 1, 1, 0)
         Run(Sub() Main.FloormapVSDataToolStripMenuItem.PerformClick(), Path.Combine(Folder, "r1p1.fm2"), "Set", "No", "OK")
