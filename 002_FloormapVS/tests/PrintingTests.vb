@@ -110,13 +110,6 @@ Public Class PrintingTests
         Dim pages As New PreviewPrintController
         doc.PrintController = pages
         doc.Print()
-        Dim page As New Drawing.Bitmap(pages.GetPreviewPageInfo()(0).Image)
-        Dim band = ColourClass.Colour.Less30.ToArgb, n = 0
-        For x = 0 To page.Width - 1
-            For y = 0 To page.Height - 1
-                If page.GetPixel(x, y).ToArgb = band Then n += 1
-            Next
-        Next
-        Return n
+        Return ViewEditTests.BandPixels(pages.GetPreviewPageInfo()(0).Image)
     End Function
 End Class

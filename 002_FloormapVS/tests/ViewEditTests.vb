@@ -84,7 +84,7 @@ Public Class ViewEditTests
     ''' Pixels drawn in the legend's colour for 20-30% loss, the band of most of the demo's
     ''' discontinuities (other bands' colours are shared with markers and labels).
     ''' </summary>
-    Private Shared Function BandPixels(img As Image) As Integer
+    Friend Shared Function BandPixels(img As Image) As Integer
         Dim band = ColourClass.Colour.Less30.ToArgb
         Dim b As New Bitmap(img)
         Dim n = 0
