@@ -77,7 +77,9 @@ Public Class PrintingTests
     Public Sub PrintCurrentPlatePrintsOnePageFromThePreviewsPrintButton()
         Dim f = DemoTank()
         Dim tabs = f.TabControl1.Handle ' tab changes are raised once the tab control has its window
-        f.TabControl1.SelectedIndex = 1 ' Plate View, on the tank's first plate
+        ' Plate View, on the tank's first plate (moving over the Tank View's plates changes the current one).
+        Common.CommonAtt.CurrRow = 1 : Common.CommonAtt.CurrPlate = 1
+        f.TabControl1.SelectedIndex = 1
         Assert.True(f.PrintCurrentPlateToolStripMenuItem.Enabled)
         Dim since = DateTime.UtcNow
         TestUi.Answering(

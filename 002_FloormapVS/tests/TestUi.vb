@@ -1,18 +1,25 @@
 ''' <summary>
 ''' Runs a piece of the program while a timer answers the modal windows it opens (message boxes,
 ''' dialogs), so a test never waits for a person. Each window is passed once to answer, which
-''' sets what it needs and closes it; the windows' titles are returned for checks.
+''' sets what it needs and closes it; the windows' titles are returned for checks. A window whose
+''' answer fails is closed, so the work goes on to its end, and the failure is thrown then.
 ''' </summary>
 Public Module TestUi
     Public Function Answering(ByVal answer As Action(Of Form), ByVal work As Action) As List(Of String)
         Dim seen As New List(Of String)
         Dim done As New HashSet(Of Form)
+        Dim failed As Exception = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If f.Modal AndAlso f.Visible AndAlso done.Add(f) Then
                                        seen.Add(f.Text)
-                                       If answer Is Nothing Then f.Close() Else answer(f)
+                                       Try
+                                           If answer Is Nothing Then f.Close() Else answer(f)
+                                       Catch ex As Exception
+                                           If failed Is Nothing Then failed = New InvalidOperationException("Answering """ & f.Text & """ failed.", ex)
+                                           f.Close()
+                                       End Try
                                    End If
                                Next
                            End Sub
@@ -22,6 +29,7 @@ Public Module TestUi
         Finally
             t.Stop()
         End Try
+        If failed IsNot Nothing Then Throw failed
         Return seen
     End Function
 

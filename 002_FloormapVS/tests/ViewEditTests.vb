@@ -571,7 +571,13 @@ Public Class ViewEditTests
         LoadDemo(True)
         f.TabControl1.SelectTab("Weld_Inspection")
         Dim pr = GraphicsData.VacTank.Row(1).PlateArr(2).PlateRect
+        Common.CommonAtt.VacRow = 0
         Raise(f.PictureBox11, "OnMouseMove", Mouse(pr.X + pr.Width / 2, pr.Y + pr.Height / 2, MouseButtons.None))
+        ' The plate under the mouse is found on a thread the move starts.
+        For i = 1 To 200
+            If Common.CommonAtt.VacRow > 0 Then Exit For
+            Threading.Thread.Sleep(25)
+        Next
         Raise(f.PictureBox11, "OnDoubleClick", EventArgs.Empty)
         Dim d = SinglePlateStruct.PlateCoor.PlateDimens
         TestUi.Answering(Sub(w)
