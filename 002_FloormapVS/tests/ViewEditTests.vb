@@ -35,8 +35,13 @@ Public Class ViewEditTests
         ' The side panel's group boxes slide open on their own thread; mouse moves on the maps are
         ' ignored until it ends.
         Dim scrolling = GetType(Form1).GetField("ScrollInProgress", Flags)
+        WaitUntil(Function() Not CBool(scrolling.GetValue(f)))
+    End Sub
+
+    ''' <summary>Pumps messages until done holds, for at most 5 seconds.</summary>
+    Private Shared Sub WaitUntil(done As Func(Of Boolean))
         For i = 1 To 200
-            If Not CBool(scrolling.GetValue(f)) Then Exit For
+            If done() Then Exit For
             Application.DoEvents()
             Threading.Thread.Sleep(25)
         Next
@@ -574,10 +579,7 @@ Public Class ViewEditTests
         Common.CommonAtt.VacRow = 0
         Raise(f.PictureBox11, "OnMouseMove", Mouse(pr.X + pr.Width / 2, pr.Y + pr.Height / 2, MouseButtons.None))
         ' The plate under the mouse is found on a thread the move starts.
-        For i = 1 To 200
-            If Common.CommonAtt.VacRow > 0 Then Exit For
-            Threading.Thread.Sleep(25)
-        Next
+        WaitUntil(Function() Common.CommonAtt.VacRow > 0)
         Raise(f.PictureBox11, "OnDoubleClick", EventArgs.Empty)
         Dim d = SinglePlateStruct.PlateCoor.PlateDimens
         TestUi.Answering(Sub(w)
