@@ -197,10 +197,10 @@ Partial Public Class Form1
         MapHeight = CInt((PictureBox1.Height / (ZoomFactor / 2)) / 10)
 
         NewZoomRect = New Rectangle
-        ' The box is placed relative to the centre and moves opposite to the offset. E.g. width
-        ' 200, MapWidth 72 and X1 60 give 100 - 36 - 60 = 4.
-        NewZoomRect.X = (ClientRect.Width / 2) - (MapWidth / 2) - X1
-        NewZoomRect.Y = (ClientRect.Height / 2) - (MapHeight / 2) - Y1
+        ' The box is placed relative to the centre and moves opposite to the offset. E.g. margin
+        ' 0, width 200, MapWidth 72 and X1 60 give 100 - 36 - 60 = 4.
+        NewZoomRect.X = ImageX + (ClientRect.Width / 2) - (MapWidth / 2) - X1
+        NewZoomRect.Y = ImageY + (ClientRect.Height / 2) - (MapHeight / 2) - Y1
         NewZoomRect.Width = MapWidth
         NewZoomRect.Height = MapHeight
 
@@ -304,7 +304,7 @@ Partial Public Class Form1
     End Sub
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         'max value
-        ShowMaxTrack = True
+        ShowMaxTrack = RadioButton4.Checked
         ShowBloatedDefects = False
         TrackBar23.Enabled = False
         If LoadFlag Then
@@ -489,6 +489,7 @@ Partial Public Class Form1
             ' outlines.
             PrevZoomRect = ZoomRect
             PictureBox2.Update()
+            g.Dispose()
 
         Catch ex As Exception
             'ignore
@@ -740,8 +741,8 @@ Partial Public Class Form1
 
         DrawTank()
 
-        PreviousVScrollBarValue = CInt(XOffset)
-        PreviousHScrollBarValue = CInt(YOffset)
+        PreviousHScrollBarValue = CInt(XOffset)
+        PreviousVScrollBarValue = CInt(YOffset)
 
         ' Redraws the red box from the new scroll percentages.
         ZoomChangeThumbnailZoom()
@@ -757,6 +758,7 @@ Partial Public Class Form1
             ' the pointer leaves.
             g.DrawImage(THUMBBMP, PrevZoomRect, PrevZoomRect, GraphicsUnit.Pixel)
             g.DrawRectangle(Pens.Red, PrevPosZoomRect)
+            g.Dispose()
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             'ignore
@@ -843,7 +845,7 @@ Partial Public Class Form1
                         Dim PercentageY As Double = ((1 / CommonAtt.VScroll.Maximum) * dy) * CommonAtt.Scale
 
                         ' A Double compared with Nothing means 0, so a previous value of exactly 0
-                        ' is replaced by the current one and adds no change.
+                        ' is replaced by the current one.
                         If PrevPercentageX = Nothing Then
                             PrevPercentageX = PercentageX
                         End If
@@ -852,8 +854,8 @@ Partial Public Class Form1
                             PrevPercentageY = PercentageY
                         End If
 
-                        CommonAtt.HScroll.Percentage += (PercentageX - PrevPercentageX)
-                        CommonAtt.VScroll.Percentage += (PercentageY - PrevPercentageY)
+                        CommonAtt.HScroll.Percentage += PercentageX
+                        CommonAtt.VScroll.Percentage += PercentageY
 
                         PrevPercentageX = PercentageX
                         PrevPercentageY = PercentageY
