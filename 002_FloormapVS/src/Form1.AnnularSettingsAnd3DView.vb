@@ -141,9 +141,9 @@ Partial Public Class Form1
         Else
             Try
 
-                ' Ring 1 is the inner annular in TankData.Tank.Annular. Ring n above 1 lives at
-                ' Outer_Annulars.Annular(n - 2), so ring 2 is element 0.
-                Dim outer_ring_number As Integer = annular_ring - 2
+                ' annular_ring is zero-based: ring 1 (0) is the inner annular in TankData.Tank.Annular.
+                ' Ring n above 1 lives at Outer_Annulars.Annular(n - 2), so ring 2 (1) is element 0.
+                Dim outer_ring_number As Integer = annular_ring - 1
                 ' Outer rings always get their plate count reset, whatever resetNumberOfAnnulars
                 ' says. Any exception in this branch is swallowed, but the tank is still redrawn.
                 If RadioButton22.Checked = True Then
@@ -174,9 +174,9 @@ Partial Public Class Form1
 
     Private Sub AnnularSettingsRetrive(ByVal annular_ring As Integer)
         Try
-            ' Ring 1 reads the inner annular, and any other ring reads Outer_Annulars at
-            ' annular_ring - 2.
-            If annular_ring = 1 Then
+            ' annular_ring is zero-based: ring 1 (0) reads the inner annular, and any other ring
+            ' reads Outer_Annulars at annular_ring - 1.
+            If annular_ring = 0 Then
                 RadioButton21.Checked = TankData.Tank.Annular.IsPlateAbove
                 CommonAtt.DrawAnnularPlate = RadioButton21.Checked
                 TextBox1.Text = TankData.Tank.Annular.NoOfPlates
@@ -188,7 +188,7 @@ Partial Public Class Form1
                 TextBox3.Text = (Measure_Display(TankData.Tank.Annular.InnerDiameter))
 
             Else
-                Dim outer_ring_number As Integer = annular_ring - 2
+                Dim outer_ring_number As Integer = annular_ring - 1
 
                 RadioButton21.Checked = TankData.Outer_Annulars.Annular(outer_ring_number).IsPlateAbove
                 CommonAtt.DrawAnnularPlate = RadioButton21.Checked
@@ -228,7 +228,7 @@ Partial Public Class Form1
                 ' If the outer ring lookup fails, its offset stays unchanged, but the live redraw
                 ' below still runs.
                 Try
-                    Dim outer_ring_number As Integer = CommonAtt.annular_ring_number - 2
+                    Dim outer_ring_number As Integer = CommonAtt.annular_ring_number - 1
                     TankData.Outer_Annulars.Annular(outer_ring_number).AngleOffset = TrackBar6.Value
                 Catch ex As Exception
 
@@ -368,6 +368,7 @@ Partial Public Class Form1
                 Dim platesize As Integer = XYStruct.PatchPlate.Coors.Length
 
                 Dim itemBrush As New SolidBrush(Color.Black)
+                itemBrush.Dispose()
 
 
                 Dim a2DPlate As New a2DPlate
@@ -437,7 +438,7 @@ Partial Public Class Form1
 
             Panel21.Top = HorScaleBox.Top
             Panel21.Left = VerScaleBox.Left
-            Panel21.Width = HorScaleBox.Height
+            Panel21.Height = HorScaleBox.Height
             Panel21.Width = VerScaleBox.Width
             PictureBox3.Top = HorScaleBox.Bottom
             PictureBox3.Width = HorScaleBox.Width
@@ -460,7 +461,7 @@ Partial Public Class Form1
                 VerScaleBox.Height = CInt((r.Bottom - 16 - StatusBar1.Height) / 2 - HorScaleBox.Height)
                 Panel21.Top = HorScaleBox.Top
                 Panel21.Left = VerScaleBox.Left
-                Panel21.Width = HorScaleBox.Height
+                Panel21.Height = HorScaleBox.Height
                 Panel21.Width = VerScaleBox.Width
                 PictureBox3.Top = HorScaleBox.Bottom
                 PictureBox3.Width = HorScaleBox.Width
