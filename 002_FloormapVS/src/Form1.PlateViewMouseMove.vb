@@ -217,7 +217,7 @@ Partial Public Class Form1
                         MoveHeight = PPStartPt.Y - e.Y
                     End If
 
-                    If MoveHeight > ClipRect.Height Then
+                    If MoveHeight > manwayscale Then
                         HeightExceeds = True
                     Else
                         HeightExceeds = False
@@ -316,6 +316,7 @@ Partial Public Class Form1
                     ' *** draw the START POINT
                     hwnd.FillEllipse(Brushes.Blue, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
                     hwnd.DrawEllipse(Pens.Black, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
+                    hwnd.Dispose()
                     ' The saved rectangle is grown by 4 px on each side. The next move copies that
                     ' area back from PLATEBMP, which erases the black outline just drawn before
                     ' the new outline goes on.
@@ -713,6 +714,8 @@ CheckPlateDrag:
         If pt = 0 Then
             PreviousAnnularIndex = 0
             Label113.Visible = False
+            Common.CommonAtt.LabelText_PlateView = ""
+            Exit Sub
         End If
 
         If TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly Is Nothing Then
@@ -720,8 +723,7 @@ CheckPlateDrag:
             Dim voice As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Loss.ToString) & " %" & vbNewLine
             voice = voice & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Type
 
-            ' A miss sets PreviousAnnularIndex to 0 above, so a result of 0 never gets past this
-            ' test. The text built from item 0 is then discarded.
+            ' A miss leaves the method above, so a result of 0 never reaches this test.
             If pt <> PreviousAnnularIndex Then
                 Common.CommonAtt.NotCommentMessage.Position.X = e.X
                 Common.CommonAtt.NotCommentMessage.Position.Y = e.Y
