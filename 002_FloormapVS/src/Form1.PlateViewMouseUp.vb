@@ -202,6 +202,7 @@ Partial Public Class Form1
                         ' patch items.
                         Me.MenuItem38.Enabled = False
                         Me.MenuItem39.Enabled = False
+                        Me.MenuItem107.Enabled = False
                         Try
                             PlateMenu.Show(Me.PictureBox3, MouseStart)
                         Catch ex As Exception
@@ -250,6 +251,7 @@ Partial Public Class Form1
                         End Try
                         Me.MenuItem38.Enabled = False
                         Me.MenuItem39.Enabled = False
+                        Me.MenuItem107.Enabled = False
                         Try
                             PlateMenu.Show(Me.PictureBox3, MouseStart)
                         Catch ex As Exception
