@@ -462,11 +462,11 @@ Partial Public Class Form1
 
         GroupBox11.Visible = False
         GroupBox12.Visible = False
-        GroupBox12.Visible = False
+        GroupBox13.Visible = False
 
         GroupBox11.Height = 0
         GroupBox12.Height = 0
-        GroupBox12.Height = 0
+        GroupBox13.Height = 0
 
         GroupBox11.Top = Button11.Bottom
         GroupBox12.Top = Button12.Bottom
@@ -695,7 +695,7 @@ Partial Public Class Form1
 
         Common.CommonAtt.TrackWidth3D = Common.CommonAtt.TrackWidth_3D
 
-        ' Note that the channel count does not rise with resolution: 15x15 uses 5 channels while
+        ' Note that the channel count rises with resolution: 15x15 uses 3 channels while
         ' 20x20 uses 4.
         Select Case ImportResolution
             Case Common.ImportResolution.is_5x6
@@ -709,7 +709,7 @@ Partial Public Class Form1
             Case Common.ImportResolution.is_15x15
                 Common.CommonAtt.DefectLengthinMM_3D = 16
                 Common.CommonAtt.DefectWidthinMM = 15
-                Common.CommonAtt.NumberOfChannelsToConsume = 5
+                Common.CommonAtt.NumberOfChannelsToConsume = 3
             Case Common.ImportResolution.is_20x20
                 Common.CommonAtt.DefectLengthinMM_3D = 20
                 Common.CommonAtt.DefectWidthinMM = 20
@@ -721,7 +721,7 @@ Partial Public Class Form1
                 Common.CommonAtt.NumberOfChannelsToConsume = 1
         End Select
 
-        ' Examples: 1 channel gives 4.6875, 2 give 9.375, 4 give 18.75, and 5 give 23.4375.
+        ' Examples: 1 channel gives 4.6875, 2 give 9.375, 3 give 14.0625, and 4 give 18.75.
         Common.CommonAtt.DefectWidthinMM_3D = Common.CommonAtt.DefectWidthinMM_3D_Physical * Common.CommonAtt.NumberOfChannelsToConsume
         Common.CommonAtt.SideOffset = Common.CommonAtt.SideOffset_3D
         Common.CommonAtt.defect_offset = 0
