@@ -442,6 +442,8 @@ Partial Public Class Form1
                     "Client: " & TankData.Tank.Client & vbCrLf & _
                     "Import Threshold: " & CommonAtt.importThreshold & "%"
         Label3.Text = Label1.Text
+        Label6.Text = Label1.Text
+        Label2.Text = Label1.Text
     End Sub
 
     Private Sub TextBox27_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBox27.TextChanged
@@ -458,6 +460,8 @@ Partial Public Class Form1
                     "Client: " & TankData.Tank.Client & vbCrLf & _
                     "Import Threshold: " & CommonAtt.importThreshold & "%"
         Label3.Text = Label1.Text
+        Label6.Text = Label1.Text
+        Label2.Text = Label1.Text
     End Sub
 
     Private Sub TextBox6_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBox6.TextChanged
