@@ -241,7 +241,7 @@ Partial Public Class Form1
             SetTrackChannelDistance(EditData.EditDataTemp.Track, EditData.EditDataTemp.IsTransverse, EditData.EditDataTemp.Channel, EditData.EditDataTemp.Distance)
             TextBox8.Text = EditData.EditDataTemp.Loss
             ComboBox8.Text = EditData.EditDataTemp.Type
-            Select Case MsgBox("Are you sure you wish to delete the discontinuity at " & EditData.XEditCoor & ", " & EditData.YEditCoor & " ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, "Delete discontinuity")
+            Select Case MsgBox("Are you sure you wish to delete the discontinuity at " & EditData.XEditCoor & ", " & EditData.YEditCoor & " ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Delete discontinuity")
                 ' MsgBox returns MsgBoxResult, whose Yes and No values equal those of
                 ' DialogResult, so these cases match.
                 Case DialogResult.Yes
@@ -289,11 +289,13 @@ Partial Public Class Form1
 
             Catch ex As Exception
                 MsgBox("Only whole numbers (in mm) allowed for X and Y coordinates", MsgBoxStyle.Exclamation, "Invalid Input")
+                Exit Sub
             End Try
-            ' This throw is caught by the outer handler with no message, so an over-range loss is
-            ' ignored and only Panel65 is shown again.
-            If Loss > 100 Then
-                Throw New Exception("Loss must be between 0% and 100%")
+            ' An out-of-range loss is reported and the apply step stops without changing the
+            ' plate.
+            If Loss > 100 OrElse Loss < 0 Then
+                MsgBox("Loss must be between 0% and 100%", MsgBoxStyle.Exclamation, "Invalid Input")
+                Exit Sub
             End If
             'check if input valid
             Dim newx, newy As Integer
@@ -472,6 +474,7 @@ Partial Public Class Form1
         ReportDialog.Icon = Me.Icon
         ReportDialog.StartPosition = FormStartPosition.CenterParent
         ReportDialog.ShowDialog(FormParent)
+        ReportDialog.Dispose()
     End Sub
     Private Sub MenuItem17_Click(sender As Object, e As EventArgs) Handles MenuItem17.Click, PrintReportToolStripMenuItem.Click
         PrintReport()
@@ -507,8 +510,9 @@ Partial Public Class Form1
             Else
 
             End If
+            ReportDialog.Dispose()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Print")
         End Try
     End Sub
 
