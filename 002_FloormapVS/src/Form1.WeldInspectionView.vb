@@ -158,6 +158,7 @@ Partial Public Class Form1
 
                         Catch ex As Exception
                         End Try
+                        G.Dispose()
 
                     End If
 
@@ -236,6 +237,7 @@ Partial Public Class Form1
                     NewMPI.TextBox2.Text = EndAng
                     NewMPI.Label3.Text = NewMPI.CalculateDistance_String(Math.Abs(m - StartAng))
                     NewMPI.ShowDialog(FormParent)
+                    NewMPI.Dispose()
 
                     ' Order matters. A 12 px white ring over the preview area is drawn first, then
                     ' the stored MPIs, then the 1 px black outline, so the outline stays on top.
@@ -258,6 +260,7 @@ Partial Public Class Form1
                     OutRect.Height = OutRect.Height - 8
 
                     G.DrawArc(mPen2, OutRect, 0, 360)
+                    G.Dispose()
 
                 End If
             End If
@@ -273,7 +276,7 @@ Partial Public Class Form1
         Dim VacRect As New Vacuum(Me, PictureBox11, StatusBar1, VacInfoLabel, VacMenu)
         Vacuum.VacMouse = e
         Dim MouseLoc As New Point
-        Dim MyFont As New Font("Arial", 10, FontStyle.Bold)
+        Static MyFont As New Font("Arial", 10, FontStyle.Bold)
 
         If CommonAtt.ShowVacPlate = False Then
             CommonAtt.VacMouse = e
@@ -383,9 +386,12 @@ Partial Public Class Form1
 
                         g.DrawArc(myPen3, InnerRect, TempStart, SweepAngle)
                         PrevAngle = mt
+                        myPen3.Dispose()
+                        myPen4.Dispose()
                     End If
 
                 End If
+                g.Dispose()
             End If
 
             ' MouseAngle is the unshifted CalcAngle value, the same frame as the StartAng and
@@ -504,7 +510,7 @@ Partial Public Class Form1
                 Dim Stop_Num As Integer
 
                 For i = 0 To Cnt
-                    Dim Path As New System.Drawing.Drawing2D.GraphicsPath
+                    Using Path As New System.Drawing.Drawing2D.GraphicsPath
                     Path.AddRectangle(SinglePlateStruct.PlateCoor.Vacs(i).Rect)
                     If Path.IsVisible(e.X, e.Y) Then
                         ' Sides 1 and 3 store their extent in X1 and X2, and sides 2 and 4 in Y1
@@ -551,6 +557,7 @@ Partial Public Class Form1
                         VacInfoLabel.Width = 0
                         VacInfoLabel.Height = 0
                     End If
+                    End Using
                 Next
             Catch ex As Exception
 
@@ -637,6 +644,7 @@ Partial Public Class Form1
                             ' Draws a red line from the top of the inner circle down to its
                             ' centre.
                             g.DrawLine(Pens.Red, InnerRect.X + (InnerRect.Width / 2), InnerRect.Y, InnerRect.X + (InnerRect.Width / 2), InnerRect.Y + (InnerRect.Height / 2))
+                            g.Dispose()
 
                             Dim m As Double = VacRect.CalcAngle(e.X, e.Y, CentreX, CentreY, InnerRect)
 
