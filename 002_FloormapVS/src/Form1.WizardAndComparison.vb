@@ -49,7 +49,7 @@ Partial Public Class Form1
                 SinglePlateStruct.PlateCoor.Vacs(i) = SinglePlateStruct.PlateCoor.Vacs(i + 1)
             Catch
             End Try
-            If i = qty - 1 Then
+            If i = qty Then
                 With TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(i)
                     .Side = 0
                     .X1 = 0
@@ -79,6 +79,7 @@ Partial Public Class Form1
             G.FillRectangle(Brushes.Red, SinglePlateStruct.PlateCoor.Vacs(i).Rect)
             G.DrawRectangle(Pens.Black, SinglePlateStruct.PlateCoor.Vacs(i).Rect)
         Next
+        G.Dispose()
         PictureBox11.BackgroundImage = Common.CommonAtt.BarePlate
     End Sub
 
@@ -305,7 +306,7 @@ Partial Public Class Form1
 
     Public Sub SetMousePos(ByVal xPos As Long, ByVal yPos As Long)
 
-        SetCursorPos(xPos, yPos)
+        System.Windows.Forms.Cursor.Position = New Point(CInt(xPos), CInt(yPos))
     End Sub
 
     Private CompMouseDown As Boolean
@@ -525,6 +526,10 @@ Partial Public Class Form1
         ' native size from the origin.
         g1.DrawImage(Common.CommonAtt.SECcompBMP, rect, 0, 0, Common.CommonAtt.SECcompBMP.Width, Common.CommonAtt.SECcompBMP.Height, GraphicsUnit.Pixel, imgAttribute)
         g.DrawImage(img1, 0, 0)
+        imgAttribute.Dispose()
+        g1.Dispose()
+        g.Dispose()
+        img1.Dispose()
         img1 = Nothing
     End Sub
 
