@@ -359,11 +359,11 @@ Track:
             HRect.X = PrevMousePos16.X
             HRect.Y = 0
             HRect.Width = 1
-            HRect.Height = PictureBox11.Height
+            HRect.Height = PictureBox16.Height
             VRect = New Rectangle
             VRect.X = 0
             VRect.Y = PrevMousePos16.Y
-            VRect.Width = PictureBox11.Width
+            VRect.Width = PictureBox16.Width
             VRect.Height = 1
 
             'Lock the object for multiple thread concurrent access
