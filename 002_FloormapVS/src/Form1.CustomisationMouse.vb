@@ -132,6 +132,8 @@ Partial Public Class Form1
             DrawObj.ToXYRelatives(Tank.shapes.Shapes(Tank.shapes.Shapes.Length - 1), PictureBox17)
             DrawObj.DrawShapes(gr1, PictureBox17, False, False)
             gr2.DrawImage(AppBMP, 0, 0)
+            gr1.Dispose()
+            gr2.Dispose()
         Else
             ' The context menu is offered only when the press hit a shape, because ShapeIndex + 1
             ' is -1 otherwise.
@@ -243,6 +245,7 @@ Partial Public Class Form1
                     Dim g As Graphics = PictureBox17.CreateGraphics
                     DrawObj.DrawShapes(g, PictureBox17, False, False)
                     g.DrawImage(AppBMP, 0, 0)
+                    g.Dispose()
                 End If
             End If
         End If
@@ -256,13 +259,14 @@ Partial Public Class Form1
                 Dim i As Integer
                 Dim p1 As New Point
                 p1.X = e.X: p1.Y = e.Y
-                Dim G As Graphics = PictureBox17.CreateGraphics
+                Using G As Graphics = PictureBox17.CreateGraphics
                 Dim DrawObj As New DrawGraphicData
 
                 ' This walks from the last shape to the first, so where shapes overlap, the one
                 ' drawn last (on top) is picked. The first path that contains the point ends the
                 ' search.
                 For i = Tank.shapes.Shapes.Length - 1 To 0 Step -1
+                    If pathHitTest IsNot Nothing Then pathHitTest.Dispose()
                     pathHitTest = New Drawing2D.GraphicsPath
                     Dim Str As String = ""
                     If Tank.shapes.Shapes(i) IsNot Nothing Then
@@ -321,9 +325,11 @@ Partial Public Class Form1
                 Next
                 DrawObj = Nothing
                 Return -1
+                End Using
             End If
         Catch ex As Exception
             GC.Collect()
+            Return -1
         End Try
     End Function
     Private Sub PictureBox11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox11.Click
@@ -331,6 +337,7 @@ Partial Public Class Form1
     Private Sub TextBox17_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox17.TextChanged
         Try
             If NewShape = False Then
+                If ShapeIndex >= 0 Then Tank.shapes.Shapes(ShapeIndex + 1).Height = Measure_ConvertToMM(TextBox17.Text)
                 ModifyShape(ShapeIndex)
             Else
                 'Height
@@ -344,6 +351,7 @@ Partial Public Class Form1
     Private Sub TextBox18_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox18.TextChanged
         Try
             If NewShape = False Then
+                If ShapeIndex >= 0 Then Tank.shapes.Shapes(ShapeIndex + 1).Width = Measure_ConvertToMM(TextBox18.Text)
                 ModifyShape(ShapeIndex)
 
             Else
@@ -391,12 +399,13 @@ Partial Public Class Form1
         PictureBox17.Image = AppBMP
         PictureBox17.Update()
         DrawObj.DrawShapes(g, PictureBox17, RefreshAllShapes, False)
+        g.Dispose()
     End Sub
     Private Sub CheckBox11_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox11.CheckedChanged
         If NewShape = False Then 'user is modifying a shape
             Try
                 Dim mTankData As New TankData
-                If ShapeIndex < 1 Then Exit Sub
+                If ShapeIndex < 0 Then Exit Sub
                 If CheckBox11.Checked = True Then
                     Panel31.Enabled = True
                     Tank.shapes.Shapes(ShapeIndex + 1).FillColour = Panel31.BackColor
@@ -508,7 +517,7 @@ Partial Public Class Form1
                 Tank.shapes.Shapes(AtIndex).YCoor = MouseChangeY
             End If
         End If
-        If AtIndex < Tank.shapes.Shapes.Length Then
+        If AtIndex < Tank.shapes.Shapes.Length AndAlso Tank.shapes.Shapes(AtIndex).FillColour <> Nothing Then
             Tank.shapes.Shapes(AtIndex).FillColour = Panel31.BackColor
         End If
         ' Redraw onto a fresh copy of the map without shapes, so the shape's old position and
@@ -518,6 +527,7 @@ Partial Public Class Form1
             AppBMP = BMPWithoutShapes.Clone
             Dim g As Graphics = Graphics.FromImage(AppBMP)
             DrawObj.DrawShapes(g, PictureBox17, False, False)
+            g.Dispose()
             PictureBox17.Image = AppBMP
         End If
 
@@ -526,13 +536,14 @@ Partial Public Class Form1
     Private Sub MenuItem25_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
         'Delete the shape at index ShapeIndex
         DeleteShape(ShapeIndex)
-        PictureBox17.CreateGraphics()
+        PictureBox17.CreateGraphics().Dispose()
         ' The deleted shape's pixels are still in the old AppBMP, so the image is rebuilt from
         ' BMPWithoutShapes rather than drawn over.
         AppBMP = BMPWithoutShapes.Clone
         Dim DrawObj As New DrawGraphicData
         Dim g As Graphics = Graphics.FromImage(AppBMP)
         DrawObj.DrawShapes(g, PictureBox17, NewShape, False)
+        g.Dispose()
         PictureBox17.Image = AppBMP
         PictureBox17.Update()
     End Sub
