@@ -111,7 +111,7 @@ Partial Public Class Form1
                     If LoadFlag = True Then
                         EnableAnnularSelector()
                         ' The defect list is hidden for annular plates.
-                        If Panel_DefectList.Visible = True Then Panel_DefectList.Visible = False
+                        If CommonAtt.DrawAnnularPlate = True AndAlso Panel_DefectList.Visible = True Then Panel_DefectList.Visible = False
                         If CommonAtt.DrawAnnularPlate = True Then
                             StatusBar1.Panels(0).Text = "Rendering Annular Plate"
                             DrawAnnularInPlateView()
@@ -290,7 +290,9 @@ Partial Public Class Form1
                                 Dim Data As New EditData
                                 Data.FillPlateData()
                                 Data.FillAnnularComboEditData(False)
-                                DrawAnnular(PictureBox10.CreateGraphics, PictureBox10, True)
+                                Using annularGraphics As Graphics = PictureBox10.CreateGraphics
+                                    DrawAnnular(annularGraphics, PictureBox10, True)
+                                End Using
                             Catch ex As Exception
 
                             End Try
