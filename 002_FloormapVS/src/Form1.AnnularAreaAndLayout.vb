@@ -26,7 +26,7 @@ Partial Public Class Form1
             For i = 0 To PolygonPoints.Length - 2
                 PolygonPoints(i) = PolygonPoints(i + 1)
             Next
-            ReDim Preserve PolygonPoints(PolygonPoints.Length - 1)
+            ReDim Preserve PolygonPoints(PolygonPoints.Length - 2)
             ReDim Preserve polyPoints(0)
             NewPolygon = True
             TrackBar22.Enabled = True
@@ -137,14 +137,14 @@ Partial Public Class Form1
     ''' Sets the annular's condition to the largest Loss among its defects.
     ''' </summary>
     Private Sub ConditionAnnularMaximum()
-        ' quads is the highest index. Zero or less (one slot or an empty array) gives condition 0.
+        ' quads is the highest index. Less than zero (an empty array) gives condition 0.
         ' With the first defect in index 1, indices 0 and 1 are both scanned.
         Dim quads As Integer = TankData.Tank.Annular.r(AnnularIndex).Poly.Length - 1
         Dim max As Integer = 0
         Dim loss As Integer = 0
         Dim i As Integer
 
-        If quads <= 0 Then
+        If quads < 0 Then
             max = 0
         Else
             For i = 0 To quads
@@ -178,6 +178,7 @@ Partial Public Class Form1
         ' these markers.
         Dim G As Graphics = PictureBox10.CreateGraphics
         DrawPolyPoints(G)
+        G.Dispose()
     End Sub
 
     Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click
@@ -585,7 +586,7 @@ Partial Public Class Form1
 
         Dim LoadTst As New Load
         LoadTst.LoadTESTData()
-        Me.Cursor = Cursors.Default
+        Me.BeginInvoke(New MethodInvoker(Sub() Me.Cursor = Cursors.Default))
 
     End Sub
 
