@@ -326,7 +326,7 @@ Partial Public Class Form1
                                 Count = 0
                                 g.DrawImage(CommonAtt.LAYOUTBMP, 0, 0, CommonAtt.LAYOUTBMP.Width, CommonAtt.LAYOUTBMP.Height)
                                 ' Group move for the selected row and every row after it.
-                                For Row = RowIndex To TankData.Tank.Row.Length
+                                For Row = RowIndex To TankData.Tank.Row.Length - 1
                                     Try
                                         PlateY = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
@@ -337,7 +337,7 @@ Partial Public Class Form1
                                     Next
                                 Next
                                 Count = 0
-                                For Row = RowIndex To TankData.Tank.Row.Length
+                                For Row = RowIndex To TankData.Tank.Row.Length - 1
                                     Try
                                         PlateY = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
@@ -401,6 +401,7 @@ Partial Public Class Form1
                                 Next
 
                         End Select
+                        g.Dispose()
                     End If
                 Catch
 
@@ -537,6 +538,8 @@ Partial Public Class Form1
             ' under the cursor.
             Dim RowTemp As Integer = CommonAtt.LayoutRow
             Dim PlateTemp As Integer = CommonAtt.LayoutPlate
+            Dim RowSnapTemp As Integer = CommonAtt.LayoutRow_SnapTo
+            Dim PlateSnapTemp As Integer = CommonAtt.LayoutPlate_SnapTo
 
             Dim SearchRowPlate = New SearchRowPlate
             SearchRowPlate.SearchRowPlateLayout(e, False)
@@ -570,8 +573,8 @@ Partial Public Class Form1
             ' Any result other than OK puts back both the selection and the snap target from
             ' before the click.
             If snapto.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                CommonAtt.LayoutRow_SnapTo = RowTemp - 1
-                CommonAtt.LayoutPlate_SnapTo = PlateTemp - 1
+                CommonAtt.LayoutRow_SnapTo = RowSnapTemp
+                CommonAtt.LayoutPlate_SnapTo = PlateSnapTemp
                 CommonAtt.LayoutRow = RowTemp
                 CommonAtt.LayoutPlate = PlateTemp
             End If
