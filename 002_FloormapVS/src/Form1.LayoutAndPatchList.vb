@@ -539,6 +539,8 @@ Partial Public Class Form1
         DrawShape.DrawShapes(DrawBmp, PictureBox17, NewShape, False)
         PictureBox17.Image = Common.CommonAtt.AppBMP
         PictureBox17.Update()
+        DrawBmp.Dispose()
+        g.Dispose()
     End Sub
 
     Private Sub Panel39_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel39.Paint
@@ -578,6 +580,8 @@ Partial Public Class Form1
 
             Dim InvertPen As System.Drawing.Pen = New System.Drawing.Pen(Color.White, 12)
             Dim WhitePen As System.Drawing.Pen = New System.Drawing.Pen(Color.Black, 1)
+            InvertPen.Dispose()
+            WhitePen.Dispose()
 
             Dim SaveZoom As Double
             SaveZoom = Common.CommonAtt.ZoomFactor
