@@ -410,7 +410,7 @@ Partial Public Class Form1
         ' SinglePlateStruct.PlateCoor.
         Dim Datum As String = TankData.Tank.Row(Row).Plates(Plate).TankDatum.ToString
 
-        Datum.ToUpper()
+        Datum = Datum.ToUpper()
 
         Select Case Datum
             Case "BR"
@@ -527,6 +527,16 @@ Partial Public Class Form1
                 Dim x1, y1 As Single
 
 
+                ' If either box fails to parse, no point is appended.
+                Try
+                    X = CInt(Measure_ConvertToMM(CDbl(TextBox31.Text)))
+                    Y = CInt(Measure_ConvertToMM(CDbl(TextBox32.Text)))
+
+                Catch ex As Exception
+                    MsgBox("Numbers only", MsgBoxStyle.Exclamation, "Northwind Inspection Mapping System")
+                    Exit Sub
+                End Try
+
                 ' PolygonPoints must not be Nothing here, since .Length is read before the first
                 ' point is added. Each call grows the array by one slot.
                 ReDim Preserve CommonAtt.PolygonPoints(0 To CommonAtt.PolygonPoints.Length)
@@ -534,16 +544,6 @@ Partial Public Class Form1
                 ' Sized from PolygonPoints after it has grown. Both arrays are written at index
                 ' PolygonPoints.Length - 1.
                 ReDim Preserve CommonAtt.polyPoints(0 To CommonAtt.PolygonPoints.Length)
-
-                ' If either box fails to parse, X and Y keep 0 or the value parsed before the
-                ' failure, and the point is still appended.
-                Try
-                    X = CInt(Measure_ConvertToMM(CDbl(TextBox31.Text)))
-                    Y = CInt(Measure_ConvertToMM(CDbl(TextBox32.Text)))
-
-                Catch ex As Exception
-
-                End Try
 
                 If CommonAtt.DrawAnnularPlate Then
 
@@ -577,6 +577,7 @@ Partial Public Class Form1
                 ' Drawing through CreateGraphics is not kept when PictureBox10 repaints.
                 p = PictureBox10.CreateGraphics()
                 DrawPolyPoints(p)
+                p.Dispose()
 
                 ' Play Sound
 
