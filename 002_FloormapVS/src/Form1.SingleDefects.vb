@@ -154,7 +154,7 @@ Partial Public Class Form1
                 openprogress.ProgressBar1.Value = 10
                 Dim get_row_file As GetNewData = New GetNewData
 
-                ' Any exception from here on is swallowed by the outer Catch. Control then goes
+                ' Any exception from here on is reported by the outer Catch. Control then goes
                 ' straight to the cleanup, and EditRow and EditPlate stay unchanged.
                 get_row_file.ImportSingleFile(importRowfile, row, plate)
                 openprogress.ProgressBar1.Value = 50
@@ -174,6 +174,7 @@ Partial Public Class Form1
 
 
             Catch ex As Exception
+                MsgBox("Plate substitution failed: " & ex.Message, MsgBoxStyle.Exclamation, "Tankview Inspection Mapping System")
             End Try
         End If
         ' Runs on every path, including a cancelled dialog or a failed import. Closing a form that
@@ -281,7 +282,6 @@ Partial Public Class Form1
                 Else
                     StatusBar1.Panels(1).Text = "From plate reference, X: " & Measure_Display(tempclick) & ", Y: " & Measure_Display(tempclick2)
                 End If
-                StatusBar1.Panels(1).Text = "From plate reference, X: " & Measure_Display(tempclick) & ", Y: " & Measure_Display(tempclick2)
             End If
 
             ' The four corners form a rectangle centred on the point. For a centre of (100, 50)
@@ -538,6 +538,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button57_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button57.Click
+        GroupBox9.Enabled = True
         Label188.Visible = False
         Panel25.Visible = False
         Button54.Text = "Add Single discontinuity"
