@@ -147,6 +147,7 @@ Partial Public Class Form1
                     DefectSelectionPoint_StartForDrawing.X = e.X
                 Else
                     DefectSelectionPoint_EndForDrawing.X = e.X
+                    DefectSelectionPoint_StartForDrawing.X = DefectSelectionPoint_InitialForDrawing.X
                 End If
 
                 If e.Y <= DefectSelectionPoint_InitialForDrawing.Y Then
@@ -154,6 +155,7 @@ Partial Public Class Form1
                     DefectSelectionPoint_StartForDrawing.Y = e.Y
                 Else
                     DefectSelectionPoint_EndForDrawing.Y = e.Y
+                    DefectSelectionPoint_StartForDrawing.Y = DefectSelectionPoint_InitialForDrawing.Y
                 End If
 
                 DefectSelectionRect.Width = Math.Abs(DefectSelectionPoint_EndForDrawing.X - DefectSelectionPoint_StartForDrawing.X)
@@ -173,6 +175,7 @@ Partial Public Class Form1
 
                 'DRAW NEW PLATE 
                 GR.DrawRectangle(Pens.Black, DefectSelectionRect)
+                GR.Dispose()
 
                 ' ====================================
                 DefectSelectionRect_Prev = DefectSelectionRect
@@ -286,6 +289,7 @@ Partial Public Class Form1
         Try
             Dim XOffset As Integer = 5
             Dim YOffset As Integer = 5
+            If g_DrawLabel IsNot Nothing Then g_DrawLabel.Dispose()
             g_DrawLabel = ParentPictureBox.CreateGraphics()
             StringSize = g_DrawLabel.MeasureString(text, Label.Font)
             ' An empty measurement leaves the label's size, text and visibility unchanged.
