@@ -467,8 +467,14 @@ Partial Public Class Form1
                     If Common.CommonAtt.SingleDefect = False And Common.CommonAtt.NewPolygon = False Then
                         Dim tempAnn As New DrawAnnulars
                         ' The image and the background each get their own copy.
-                        PictureBox10.Image = tempAnn.DrawAnnular(PictureBox10, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, True, False).Clone
+                        Dim drawnAnn As Image = tempAnn.DrawAnnular(PictureBox10, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, True, False)
+                        Dim oldImage As Image = PictureBox10.Image
+                        Dim oldBack As Image = PictureBox10.BackgroundImage
+                        PictureBox10.Image = drawnAnn.Clone
                         PictureBox10.BackgroundImage = PictureBox10.Image.Clone()
+                        drawnAnn.Dispose()
+                        If oldImage IsNot Nothing Then oldImage.Dispose()
+                        If oldBack IsNot Nothing Then oldBack.Dispose()
                     End If
                 End If
 
@@ -508,7 +514,7 @@ Partial Public Class Form1
                             End If
                             MenuItem28.Enabled = True
                             MenuItem29.Enabled = False
-                            MenuItem31.Enabled = True
+                            MenuItem31.Enabled = (check <> 0)
                             MenuItem30.Enabled = False
                         End If
 
@@ -544,7 +550,10 @@ Partial Public Class Form1
                         If Common.CommonAtt.Show_Picture_references Then
                             Dim PicAddPoly As New DrawPlate
                             Dim tempStruct As New AnnularStruct
-                            Dim checkPoly As Integer = PicAddPoly.CheckPicturePolygon(PictureBox10.CreateGraphics, e.X, e.Y, 0, 0, Common.CommonAtt.AnnularIndex, True, 0, Nothing, AnnularStruct.AnnPlate.PlateViewScale)
+                            Dim checkPoly As Integer
+                            Using picGr As Graphics = PictureBox10.CreateGraphics
+                                checkPoly = PicAddPoly.CheckPicturePolygon(picGr, e.X, e.Y, 0, 0, Common.CommonAtt.AnnularIndex, True, 0, Nothing, AnnularStruct.AnnPlate.PlateViewScale)
+                            End Using
                             StatusBar1.Panels(2).Text = checkPoly
                             ' A negative result enables MenuItem59. Any other result enables
                             ' MenuItem60 instead.
@@ -738,8 +747,11 @@ skip:
                         MenuItem57.Enabled = True 'GO TO LAST DATA POINT
                         If Common.CommonAtt.Show_Picture_references Then
                             Dim PicAddPoly As New DrawPlate
-                            Dim checkPoly As Integer = PicAddPoly.CheckPicturePolygon(PictureBox10.CreateGraphics, e.X, e.Y,
+                            Dim checkPoly As Integer
+                            Using picGr As Graphics = PictureBox10.CreateGraphics
+                                checkPoly = PicAddPoly.CheckPicturePolygon(picGr, e.X, e.Y,
                                                     SinglePlateStruct.EditPlate.Row, SinglePlateStruct.EditPlate.Plate, 0, False, SinglePlateStruct.EditPlate.PlateRef, SinglePlateStruct.EditPlate.PlateDimens, SinglePlateStruct.EditPlate.Scale)
+                            End Using
 
                             If checkPoly < 0 Then
                                 MenuItem72.Enabled = True 'PICTURE MESURMENTS
