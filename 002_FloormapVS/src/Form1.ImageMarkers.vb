@@ -23,7 +23,7 @@ Partial Public Class Form1
         ' Any failure inside a reset is discarded. Offsets and mouse state are zeroed before the
         ' redraw, so a failed redraw still leaves them reset.
         Try
-            If RadioButton20.Checked = True Then 'plate
+            If RadioButton20.Checked = True Then 'annulars: ResetPlateView_Edit draws the annular
                 ResetPlateView_Edit()
             Else
                 ResetAnnularView_Edit()
@@ -244,6 +244,7 @@ Partial Public Class Form1
                         End Try
                     End If
                 End If
+                g.Dispose()
 
                 If i >= 0 Then
                     ' The extension is compared in lower case, so ".PDF" also goes to the document
@@ -266,7 +267,9 @@ Partial Public Class Form1
                     Else
                         'picture type
                         Try
-                            Dim b As New System.Drawing.Bitmap(System.Drawing.Image.FromFile(source))
+                            Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(source)
+                            Dim b As New System.Drawing.Bitmap(img)
+                            img.Dispose()
                             Dim width As Integer = b.Width
                             Dim height As Integer = b.Height
                             ' Widens or narrows the viewer by the picture's proportions: a 1600 x
@@ -286,7 +289,7 @@ Partial Public Class Form1
                             RR.Show()
                             b = Nothing
                         Catch ex As Exception
-
+                            MsgBox(ex.ToString)
                         End Try
                     End If
                 End If
@@ -345,6 +348,7 @@ Partial Public Class Form1
             Dim dp As New DrawPlate
             Dim g As Graphics = PictureBox10.CreateGraphics()
             Dim index As Integer = dp.CheckPicturePolygon(g, CommonAtt.EditMouse.X, CommonAtt.EditMouse.Y, SinglePlateStruct.EditPlate.Row, SinglePlateStruct.EditPlate.Plate, 0, False, SinglePlateStruct.EditPlate.PlateRef, SinglePlateStruct.EditPlate.PlateDimens, SinglePlateStruct.EditPlate.Scale)
+            g.Dispose()
             ' Both answers end add mode. Only Yes deletes and redraws.
             If (MessageBox.Show("Delete picture representation?", "Delete", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) = DialogResult.No) Then
                 addPicture = True
@@ -398,6 +402,7 @@ Partial Public Class Form1
                         End Try
                     End If
                 End If
+                g.Dispose()
 
                 If i >= 0 Then
                     Dim ext As String = Path.GetExtension(filename).ToLower
@@ -418,7 +423,9 @@ Partial Public Class Form1
                             ' An empty rectangle lifts any confinement of the mouse pointer before
                             ' the modal viewer opens.
                             Cursor.Clip = New Rectangle
-                            Dim b As New System.Drawing.Bitmap(System.Drawing.Image.FromFile(source))
+                            Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(source)
+                            Dim b As New System.Drawing.Bitmap(img)
+                            img.Dispose()
                             Dim width As Integer = b.Width
                             Dim height As Integer = b.Height
                             Dim aspectRatio As Double = width / height
@@ -434,6 +441,7 @@ Partial Public Class Form1
                             ' The edit-view double-click opens the viewer modelessly with the
                             ' button shown.
                             RR.ShowDialog()
+                            RR.Dispose()
                             b = Nothing
                         Catch ex As Exception
                             MessageBox.Show(ex.ToString)
@@ -512,6 +520,7 @@ Partial Public Class Form1
                 add_pic_start_stop()
                 DrawAnnular(g, PictureBox10, True)
             End If
+            g.Dispose()
 
         Catch ex As Exception
 
@@ -563,6 +572,7 @@ Partial Public Class Form1
             If CommonAtt.DrawAnnularPlate = True Then
                 Dim g As Graphics = PictureBox10.CreateGraphics()
                 DrawAnnular(g, PictureBox10, True)
+                g.Dispose()
             Else
                 Dim dp As New DrawPlate
                 dp.DrawEditPlate(SinglePlateStruct.EditPlate.Row, SinglePlateStruct.EditPlate.Plate, PictureBox10, CommonAtt.EditPlateScale, False)
@@ -584,6 +594,7 @@ Partial Public Class Form1
             If CommonAtt.DrawAnnularPlate = True Then
                 Dim g As Graphics = PictureBox3.CreateGraphics()
                 DrawAnnular(g, PictureBox3, False)
+                g.Dispose()
             Else
                 Dim dp As New DrawPlate
                 dp.DrawPlate(PictureBox3, True)
