@@ -180,10 +180,10 @@ Partial Public Class Form1
 
         import_successful = False
         Proc1.Priority = Threading.ThreadPriority.Normal
-        ' The worker is started before ThreadExecuting is set, and the loops below wait on flags
+        ' ThreadExecuting is set before the worker is started, and the loops below wait on flags
         ' shared with it.
-        Proc1.Start()
         ThreadExecuting = True  'keeps control in loop until MLP finished
+        Proc1.Start()
         Dim frmProgress As New Progress
         frmProgress.Owner = Me
         Call disableForm()
@@ -292,8 +292,8 @@ Partial Public Class Form1
 
         import_successful = False
         Proc1.Priority = Threading.ThreadPriority.Normal
-        Proc1.Start()
         ThreadExecuting = True  'keeps control in loop until MLP finished
+        Proc1.Start()
         Dim frmProgress As New Progress
         frmProgress.Owner = Me
         Call disableForm()
@@ -409,6 +409,7 @@ Partial Public Class Form1
 
                 PictureBox10.Update()
             End With
+            g.Dispose()
         Catch ex As Exception
         End Try
     End Sub

@@ -848,8 +848,8 @@ Partial Public Class Form1
 
             Dim pImport As New System.Threading.Thread(AddressOf SaveTankFile)
             pImport.Priority = ThreadPriority.Normal
-            pImport.Start()
             ThreadExecuting = True
+            pImport.Start()
 
             p.Owner = Me
             ' The Progress button stays disabled while the save runs.
