@@ -56,6 +56,7 @@ Partial Public Class Form1
             If Common.CommonAtt.DrawAnnularPlate = True Then
                 Dim e As Graphics = PictureBox10.CreateGraphics
                 DrawAnnular(e, PictureBox10, True)
+                e.Dispose()
                 Exit Sub
             End If
         Else
@@ -99,6 +100,7 @@ Partial Public Class Form1
             If Common.CommonAtt.DrawAnnularPlate = True Then
                 Dim e As Graphics = PictureBox10.CreateGraphics
                 DrawAnnular(e, PictureBox10, True)
+                e.Dispose()
             End If
             ' Forces Button65 to repaint its new label immediately.
             Button65.Update()
@@ -126,7 +128,9 @@ Partial Public Class Form1
     End Sub
     Private Sub ComboBox13_Click(sender As Object, e As EventArgs) Handles ComboBox13.Click
 
-
+        ' Non-numeric combo text, e.g. empty before an annular is chosen, changes nothing.
+        Dim NewAnnularValue As Integer
+        If Not Integer.TryParse(ComboBox13.Text, NewAnnularValue) Then Exit Sub
         Try
             DisablePatchPlateWidthHeight()
             ' TrackBar12 = 8 gives AnnularScale 0.8. The view offset is reset to the origin for
@@ -135,9 +139,6 @@ Partial Public Class Form1
             Common.CommonAtt.AnnularScale = TrackBar12.Value / 10
             Common.CommonAtt.AnnularViewX = 0
             Common.CommonAtt.AnnularViewY = 0
-            ' Non-numeric combo text throws here. The scale and view reset above have then already
-            ' happened, and the rest is skipped.
-            Dim NewAnnularValue = Convert.ToInt32(ComboBox13.Text)
             Common.CommonAtt.CurrentAnnular = NewAnnularValue
             ' The combo shows 1-based annular numbers; "3" becomes AnnularIndex 2.
             Common.CommonAtt.AnnularIndex = NewAnnularValue - 1
@@ -145,11 +146,17 @@ Partial Public Class Form1
 
 
             Dim NewPlateBMP As New DrawAnnulars
-            Common.CommonAttributes.PLATEBMP = CType(NewPlateBMP.DrawAnnular(Me.PictureBox3, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, False, False).Clone, Bitmap)
+            Dim DrawnAnnular = NewPlateBMP.DrawAnnular(Me.PictureBox3, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, False, False)
+            Dim OldPlateBMP = Common.CommonAttributes.PLATEBMP
+            Common.CommonAttributes.PLATEBMP = CType(DrawnAnnular.Clone, Bitmap)
             UpdatePlateViewAnnularInformation()
             ' The picture box gets its own copy, so PLATEBMP stays separate from the displayed
             ' image.
+            Dim OldPlateImage = Me.PictureBox3.Image
             Me.PictureBox3.Image = CType(Common.CommonAttributes.PLATEBMP.Clone, Image)
+            DrawnAnnular.Dispose()
+            If OldPlateBMP IsNot Nothing Then OldPlateBMP.Dispose()
+            If OldPlateImage IsNot Nothing Then OldPlateImage.Dispose()
 
             ' Annular plate mode is set only after the bitmap was drawn without error.
             Common.CommonAtt.DrawAnnularPlate = True
@@ -165,7 +172,7 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -744,7 +751,7 @@ Partial Public Class Form1
 
                         Filename = LocalPath_Filename
 
-                        If String.Compare(System.IO.Path.GetExtension(Filename), ".FM3top", True) >= 0 Then
+                        If String.Compare(System.IO.Path.GetExtension(Filename), ".FM3top", True) = 0 Then
                             If Filename = Nothing Then
 
                                 Exit Sub
@@ -783,7 +790,7 @@ Partial Public Class Form1
 
                 Filename = LocalPath_Filename
 
-                If String.Compare(System.IO.Path.GetExtension(Filename), ".FM3top", True) >= 0 Then
+                If String.Compare(System.IO.Path.GetExtension(Filename), ".FM3top", True) = 0 Then
                     If Filename = Nothing Then
 
                         Exit For
@@ -1039,6 +1046,7 @@ Partial Public Class Form1
         If Common.CommonAtt.DrawAnnularPlate = True Then
             Dim myGraphics As Graphics = PictureBox10.CreateGraphics
             DrawAnnular(myGraphics, PictureBox10, True)
+            myGraphics.Dispose()
         Else
 
             Dim EDrawPlate As New DrawPlate
