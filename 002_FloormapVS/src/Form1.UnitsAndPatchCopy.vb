@@ -70,8 +70,8 @@ Partial Public Class Form1
         Common.CommonAtt.ToInches = True
         MillimetersToolStripMenuItem.Checked = False
         ImperialToolStripMenuItem.Checked = True
-        ' The Imperial branch of Measure_Toggle does not consult PreviousUnits. Every value in the
-        ' boxes is treated as millimetres and divided by 25.4.
+        ' The Imperial branch of Measure_Toggle treats the values in the boxes as millimetres and
+        ' divides them by 25.4 unless the previous unit was already imperial.
         ChangeTextBoxes()
         DrawPlate_or_Annular()
         If Panel_DefectList.Visible = True Then
@@ -197,7 +197,11 @@ Partial Public Class Form1
                     Return Math.Round(InchtoMM(Input), Common.CommonAtt.dp)
                 End If
             Case Common.Unit.Imperial
-                Return Math.Round(MMtoInch(Input), Common.CommonAtt.dp)
+                If Common.CommonAtt.PreviousUnits = Common.Unit.Imperial Then
+                    Return Math.Round(Input, Common.CommonAtt.dp)
+                Else
+                    Return Math.Round(MMtoInch(Input), Common.CommonAtt.dp)
+                End If
             Case Common.Unit.ImperialFeet
                 Return Math.Round(MMtoInch(Input) / 12, Common.CommonAtt.dp)
             Case Else
@@ -577,7 +581,7 @@ Partial Public Class Form1
             Try
                 Dim MoveTracks(arrSize - 1) As DataStruct.Track
 
-                For i = 0 To MoveTracks.Length - 2
+                For i = 0 To MoveTracks.Length - 1
                     ' Moving up only looks at the slot just before TrackToMove_Index. If that
                     ' track has no length, every later track shifts one index earlier, removing
                     ' the empty slot.
@@ -586,7 +590,9 @@ Partial Public Class Form1
                             Change += 1
                         End If
                     End If
-                    MoveTracks(i) = TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).Track(i + Change)
+                    If i + Change <= MoveTracks.Length - 1 Then
+                        MoveTracks(i) = TankData.Tank.Row(SinglePlateStruct.EditPlate.Row).Plates(SinglePlateStruct.EditPlate.Plate).Track(i + Change)
+                    End If
                     Try
                         For j = 0 To MoveTracks(i).NotsArr.Length - 1
                             ' Defects in each moved track are renumbered to the track's new
