@@ -488,6 +488,8 @@ Public Class DefectListExport
                         excel.Quit()
                     Catch ex As Exception
                         MessageBox.Show("Cannot write Excel file.  Please check that the file is not open with another program.", "File write error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        excel.DisplayAlerts = False
+                        excel.Quit()
                     End Try
 
 

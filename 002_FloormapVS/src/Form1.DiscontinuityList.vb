@@ -292,6 +292,8 @@ Partial Public Class Form1
                             ' Commas are swapped for semicolons so a cell value never splits into
                             ' two CSV fields.
                             OutputString = OutputString & DGCell.Value.ToString.Replace(",", ";") & ","
+                        Else
+                            OutputString = OutputString & ","
                         End If
                     Catch ex As Exception
 
@@ -464,6 +466,7 @@ Partial Public Class Form1
                         Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
                         Dim IFrm As New InformationForm
+                        Dim xlApp As Excel.Application = Nothing
                         Try
                             ExportInformationDialog(IFrm)
 
@@ -471,7 +474,7 @@ Partial Public Class Form1
                             Dim DTable As DataTable = CreateDataTableFromDataGridView(DataGrid, DLES)
 
                             'Copy the DataTable to an Excel spreadsheet.
-                            Dim xlApp As Excel.Application = New Excel.Application
+                            xlApp = New Excel.Application
 
                             Dim xlWkBk As Excel.Workbook
                             xlWkBk = xlApp.Workbooks.Add()
@@ -516,6 +519,13 @@ Partial Public Class Form1
                             xlWkBk.Close()
                             xlApp.Quit()
                         Catch ex As Exception
+                            If xlApp IsNot Nothing Then
+                                Try
+                                    xlApp.DisplayAlerts = False
+                                    xlApp.Quit()
+                                Catch
+                                End Try
+                            End If
                             Windows.Forms.Cursor.Current = Cursors.Default
                             MessageBox.Show("Cannot write Excel file.  Please check that the file is not open with another program.", "File write error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         End Try
@@ -531,7 +541,8 @@ Partial Public Class Form1
 
             End Select
         Catch ex As Exception
-
+            Windows.Forms.Cursor.Current = Cursors.Default
+            MessageBox.Show("Cannot export the defect list." & vbCrLf & ex.Message, "Export error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
     End Sub

@@ -21,6 +21,9 @@ namespace Microsoft.Office.Interop.Excel
 
         public Workbooks Workbooks { get; }
 
+        /// <summary>Excel's prompts on Quit; this stand-in shows none.</summary>
+        public bool DisplayAlerts { get; set; }
+
         /// <summary>The cells of the active sheet of the workbook added last.</summary>
         public Range Cells
         {
