@@ -170,7 +170,7 @@ Partial Public Class Form1
             '* PROGRESS LOGO FOR BOTTOM RIGHT SIDE
             Dim LOGOinput = myAssembly.GetManifestResourceStream(Common.CommonAtt.AssemblyName & ".milabex-logo.png")
             Common.CommonAtt.ProgressLOGO = Image.FromStream(LOGOinput)
-            Printing.SilverLogo = Image.FromStream(LOGOinput)
+            Printing.SilverLogo = Image.FromStream(myAssembly.GetManifestResourceStream(Common.CommonAtt.AssemblyName & ".milabex-logo.png"))
 
             '* CURSOR FOR PICTURE BOX 1
             Dim Cursorinput = myAssembly.GetManifestResourceStream(Common.CommonAtt.AssemblyName & ".Cursor1.cur")
