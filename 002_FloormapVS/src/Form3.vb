@@ -316,15 +316,16 @@ Public Class Form3
 
                 End Select
 
+                Dim PlateOffset As Integer = If(SurfaceDefectsToModify = Common.SurfaceType.Top, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetTop, If(SurfaceDefectsToModify = Common.SurfaceType.Bottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetBottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffset))
                 ' Worked example: PercentModify 10, PrevBoth 0 and PercentageOffset 0 give +10.
-                ' The Both PercentageOffset is subtracted whatever surface is chosen.
+                ' The plate's stored offset for the chosen surface is subtracted.
                 For track = 0 To TankData.Tank.Row(row_no).Plates(plate_no).Track.Length - 1
                     Try
                         For defect = 0 To TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr.Length - 1
                             If TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect).Distance <> 0 Then
                                 If PerfromPercentageChange(TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect)) Then
                                     'add stats
-                                    NewLoss = TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect).Loss + PercentageModification - TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffset
+                                    NewLoss = TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect).Loss + PercentageModification - PlateOffset
                                     stats.ModifyStats(row_no, plate_no, CStr(track), TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect).Loss, NewLoss, False)
                                     TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr(defect).Loss = NewLoss
                                 End If
@@ -342,7 +343,7 @@ Public Class Form3
                                 If TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect).Distance <> 0 Then
                                     If PerfromPercentageChange(TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect)) Then
                                         'add stats
-                                        NewLoss = TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect).Loss + PercentageModification - TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffset
+                                        NewLoss = TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect).Loss + PercentageModification - PlateOffset
                                         stats.ModifyStats(row_no, plate_no, CStr(trans), TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect).Loss, NewLoss, True)
                                         TankData.Tank.Row(row_no).Plates(plate_no).Transverse(trans).DefectArr(defect).Loss = NewLoss
                                     End If
@@ -518,7 +519,7 @@ Public Class Form3
         SingleAnnularModify = False
         ' Reads the offset of the plate shown in the combos for the current surface.
         TrackBar6.Value = GetOriginalPercentageOffset()
-        Label1.Text = "Original Value + " + CStr(TrackBar6.Value) + " %"
+        Label1.Text = "Original Value " + If(TrackBar6.Value >= 0, "+ ", "") + CStr(TrackBar6.Value) + " %"
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
@@ -531,7 +532,7 @@ Public Class Form3
         SingleAnnularModify = False
         ' All annulars share one global value. No per-annular offset is read here.
         TrackBar6.Value = Common.CommonAtt.PercentModify_Annular
-        Label1.Text = "Original Value + " + CStr(TrackBar6.Value) + " %"
+        Label1.Text = "Original Value " + If(TrackBar6.Value >= 0, "+ ", "") + CStr(TrackBar6.Value) + " %"
 
     End Sub
 
