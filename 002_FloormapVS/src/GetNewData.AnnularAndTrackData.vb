@@ -40,10 +40,11 @@ Partial Public Class GetNewData
             TankData.Annular_tracks.Annular(Plate).NoOfTracks = Words(7)(1)
 
             ' The width is the third word of row 24. The offset (fifth word) is read only when the
-            ' width is not 300. With fewer than three words in the row, both are zero.
+            ' width is not 300 and the row has a fifth word; otherwise it is zero. With fewer than
+            ' three words in the row, both are zero.
             If Words(24).Count > 2 Then
                 TankData.Annular_tracks.Annular(Plate).FloormapDataWidth = Words(24)(2)
-                If Not TankData.Annular_tracks.Annular(Plate).FloormapDataWidth = 300 Then
+                If Not TankData.Annular_tracks.Annular(Plate).FloormapDataWidth = 300 AndAlso Words(24).Count > 4 Then
                     TankData.Annular_tracks.Annular(Plate).FloormapDataWidthOffset = Words(24)(4)
                 Else
                     TankData.Annular_tracks.Annular(Plate).FloormapDataWidthOffset = 0
@@ -64,7 +65,7 @@ Partial Public Class GetNewData
         For Tracks = 0 To TankData.Annular_tracks.Annular(Plate).NoOfTracks - 1
             Try
 
-                TrackLength = GetTrackData(Tracks)
+                TrackLength = GetTrackData3D(Tracks, surface)
 
                 Form1.LowerLabel = "Collecting information from Track " & (Tracks + 1) & " on Annular " & Plate + 1
 
