@@ -45,7 +45,7 @@ Partial Public Class GetNewData
             tmp = Path.GetFileNameWithoutExtension(Microsoft.VisualBasic.Right(t, t.Length - 1)).ToLower.Replace("P", "p").Split(New Char() {"p"c})
             iRow = Convert.ToInt32(tmp(0))
 
-            If iRow > iPreviousRow Then
+            If iRow <> iPreviousRow Then
                 iHighestPlateInRow = 0
 
             End If
