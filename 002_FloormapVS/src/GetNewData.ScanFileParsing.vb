@@ -39,7 +39,7 @@ Partial Public Class GetNewData
         ' validations SUCCESSFUL
 
 
-        Dim fs As New FileStream(filename, FileMode.Open)
+        Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
         ' The file is opened a second time for deserialization because the validating reader is
         ' closed by now. If deserializing throws, the empty plate is returned, never a partly
         ' filled one.
@@ -89,7 +89,7 @@ Partial Public Class GetNewData
         ' validations SUCCESSFUL
 
 
-        Dim fs As New FileStream(filename, FileMode.Open)
+        Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
         Try
             Dim serializer As New XmlSerializer(GetType(AnnularPlate))
             plate = CType(serializer.Deserialize(fs), AnnularPlate)
@@ -137,7 +137,7 @@ Partial Public Class GetNewData
         ' validations SUCCESSFUL
 
 
-        Dim fs As New FileStream(filename, FileMode.Open)
+        Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
         Try
             Dim serializer As New XmlSerializer(GetType(Scan))
             plate = CType(serializer.Deserialize(fs), Scan)
@@ -183,6 +183,7 @@ Partial Public Class GetNewData
                 lineCount += 1
             Loop
             srInput1.Close()
+            m_dataRead = True
         Catch ex As Exception
             ' Let the user know what went wrong.
             MsgBox(ex.Message, MsgBoxStyle.Critical, "Exception")
@@ -346,49 +347,49 @@ Partial Public Class GetNewData
     Private Function GetClient() As String
         Try
             GetClient = TankInfo(2)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetClient = ""
         End Try
     End Function
     Private Function GetCompany() As String
         Try
             GetCompany = TankInfo(1)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetCompany = ""
         End Try
     End Function
     Private Function GetLocation() As String
         Try
             GetLocation = TankInfo(3)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetLocation = ""
         End Try
     End Function
     Private Function GetTankID() As String
         Try
             GetTankID = TankInfo(4)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetTankID = ""
         End Try
     End Function
     Private Function EquipmentSerial() As String
         Try
             EquipmentSerial = TankInfo(6)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             EquipmentSerial = ""
         End Try
     End Function
     Private Function GetDate() As String
         Try
             GetDate = TankInfo(5)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetDate = ""
         End Try
     End Function
     Private Function GetOperator() As String
         Try
             GetOperator = TankInfo(7)(1)
-        Catch ex As NullReferenceException
+        Catch ex As Exception
             GetOperator = ""
         End Try
     End Function
@@ -436,7 +437,7 @@ Partial Public Class GetNewData
             GetPlate = Words(1)(1)
         Catch ex As NullReferenceException
             MsgBox("No Data loaded or available", MsgBoxStyle.Exclamation, "Data Exception")
-            Return ""
+            Return 0
         End Try
     End Function
 
@@ -489,7 +490,7 @@ Partial Public Class GetNewData
             Return Words(2)(1)
         Catch ex As NullReferenceException
             MsgBox("No Data loaded or available", MsgBoxStyle.Exclamation, "Data Exception")
-            Return ""
+            Return 0
         End Try
     End Function
     Private Function GetPlateWidth() As Integer
@@ -497,7 +498,7 @@ Partial Public Class GetNewData
             Return Words(3)(1)
         Catch ex As NullReferenceException
             MsgBox("No Data loaded or available", MsgBoxStyle.Exclamation, "Data Exception")
-            Return ""
+            Return 0
         End Try
     End Function
     Private Function NumberOfTracks() As Integer
