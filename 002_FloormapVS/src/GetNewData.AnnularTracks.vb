@@ -182,7 +182,7 @@ Partial Public Class GetNewData
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).Ends = Convert.ToInt32(TrackData(ColumnLoop + Defect_Ch10)(0))
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).Start = Convert.ToInt32(TrackData(ColumnLoop + Defect_Ch10 - 1)(0))
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).TrackNumber = TrackNo + 1
-                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo
+                                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo + 1
                             End If
                         End If
 
@@ -357,7 +357,7 @@ Partial Public Class GetNewData
                                     TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).Start = CInt(Convert.ToInt32(TrackData(ColumnLoop + Defect_Ch10)(0)) - scalefactorWidth)
                                     TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).Ends = CInt(Convert.ToInt32(TrackData(ColumnLoop + Defect_Ch10 - 1)(0)) - scalefactorWidth)
                                     TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).TrackNumber = TrackNo + 1
-                                    TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo
+                                    TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo + 1
                                 Catch ex As Exception
                                 End Try
 
@@ -631,7 +631,7 @@ Partial Public Class GetNewData
                                 TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).Ends = CInt(Convert.ToInt32(GetTrackDataValue(ColumnLoop + Defect_Ch10 - 1, 0)) - scalefactorWidth)
                             End If
                             TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).TrackNumber = TrackNo + 1
-                            TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo
+                            TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).NotsArr(DefectReadingNo + 1).ID = DefectReadingNo + 1
                         End If
 
                     End If

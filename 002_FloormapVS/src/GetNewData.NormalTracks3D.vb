@@ -79,7 +79,7 @@ Partial Public Class GetNewData
             ' the existing ones. If one call finds more defects than that, the index error ends
             ' the method through the outer Catch, which skips the length and the zero-defect
             ' cleanup.
-            If TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr.Length > 1 Then
+            If appendDefects_3D Then
                 ReDim Preserve TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr.Length + Common.CommonAtt.no_defects_in_plate_temp)
             Else
                 ReDim TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(Common.CommonAtt.no_defects_in_plate_temp)
@@ -150,7 +150,7 @@ Partial Public Class GetNewData
 
 
                         TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotLength + 1).TrackNumber = TrackNo + 1
-                        TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotLength + 1).ID = NotLength
+                        TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotLength + 1).ID = NotLength + 1
 
                     End If
                 End If

@@ -126,8 +126,8 @@ Partial Public Class GetNewData
 
                                 Try
                                     ' The Catch covers NotsArr being Nothing. The new gap goes to
-                                    ' index NotNumber + 1 and takes the old last index as its ID,
-                                    ' so the first added gap has ID 0, the same as NotsArr(0).
+                                    ' index NotNumber + 1 and takes that index as its ID, so the
+                                    ' first added gap has ID 1.
                                     NotNumber = TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr.Length - 1
 
                                 Catch
@@ -139,7 +139,7 @@ Partial Public Class GetNewData
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3, 0))
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3 - 1, 0))
                                 TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).TrackNumber = (TrackNo + 1)
-                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber
+                                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber + 1
                             End If
                         End If
 
@@ -310,7 +310,7 @@ Partial Public Class GetNewData
                                     TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Start = CType(Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3, 0)) - LastDist, Integer)
                                     TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).Ends = CType(Convert.ToInt32(GetTrackDataValue(DeepLength + DeepScount_3 - 1, 0)) - LastDist, Integer)
                                     TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).TrackNumber = (TrackNo + 1)
-                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber
+                                    TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).NotsArr(NotNumber + 1).ID = NotNumber + 1
                                 Catch ex As Exception
 
                                 End Try
