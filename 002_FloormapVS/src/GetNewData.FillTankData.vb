@@ -135,8 +135,8 @@ Partial Public Class GetNewData
         End If
         Track_i = 0
         TranVerse_i = 0
-        Tran = Words(12)(1)
-        Track = Words(11)(1)
+        Tran = 0
+        Track = 0
         ' If the entry is missing or not numeric, the count falls back to 0. Track and Tran are
         ' used only as gates, so 0 skips all filling of that kind.
         Try
