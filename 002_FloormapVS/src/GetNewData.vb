@@ -267,6 +267,7 @@ Partial Public Class GetNewData
         ' Annular_FileList.
         FileSorter(Additional, Common.ImportType.FM3D, Common.SurfaceType.Top, False)
         j = 0
+        ReDim FileList(0)
         sfilename = ""
         allfiles2 = IO.Directory.GetFiles(DirectoryStringWithData, "*.FM3bot")
         Array.Sort(allfiles2, StringComparer.OrdinalIgnoreCase) ' Windows lists names in this order; Mono does not
@@ -319,12 +320,12 @@ Partial Public Class GetNewData
     ''' </summary>
     Sub ExtractDefectInfo(ByRef D() As DataStruct.Defect, ByRef S As Scan, ByVal Thresh As Integer)
         Dim I, Distance, Channel, MaxLoss As Integer
-        ' Counting starts at D.Length + 1 and is raised before each write, so the first new entry
-        ' lands at index D.Length + 2. For an empty D it lands at 2.
-        Dim Counter As Integer = D.Length + 1
+        ' Counting starts at D.Length - 1 and is raised before each write, so the first new entry
+        ' lands at index D.Length. For an empty D it lands at 0.
+        Dim Counter As Integer = D.Length - 1
 
         For Distance = 0 To Convert.ToInt32(S.TrackLength)
-            For I = 0 To S.NumberOfSensors Step 4
+            For I = 0 To S.NumberOfSensors - 1 Step 4
                 MaxLoss = 0
 
                 For Channel = 0 To 3
@@ -503,7 +504,10 @@ Partial Public Class GetNewData
                     ' grows to the highest number seen so far, so files may arrive in any order,
                     ' and missing numbers leave Nothing entries.
                     Folder = Path.GetFileName(sFilename2).Substring(1, Path.GetFileName(sFilename2).Length - (System.IO.Path.GetExtension(sFilename2).Length + 1))
-                    Val1 = CInt(Folder)
+                    If Not Integer.TryParse(Folder, Val1) Then
+                        import_logg.write_to_log("Annular file skipped: " & Path.GetFileName(sFilename2))
+                        Continue For
+                    End If
                     If Convert.ToInt32(Folder) > Returncode2 Then
                         ReDim Preserve Annular_FileList(Val1)
                         Returncode2 = Convert.ToInt32(Folder)
@@ -624,9 +628,12 @@ Partial Public Class GetNewData
                 Dim allfilesAnnular() As String = IO.Directory.GetFiles(DirectoryString, "*.fma")
                 For Each sfilename In allfilesAnnular
                     TempString = Path.GetFileName(sfilename).Substring(1, Path.GetFileName(sfilename).Length - (System.IO.Path.GetExtension(sfilename).Length + 1))
-                    ' Implicit string-to-integer conversion. A non-numeric name throws, and the
-                    ' Catch below ignores it without logging.
-                    Val1 = TempString
+                    ' A non-numeric name is logged and skipped, and the loop goes on with the next file.
+                    If Not Integer.TryParse(TempString, Val1) Then
+                        Dim import_logg As New Import_logg
+                        import_logg.write_to_log("Annular file skipped: " & Path.GetFileName(sfilename))
+                        Continue For
+                    End If
                     If Convert.ToInt32(TempString) > Returncode Then
                         ReDim Preserve Annular_FileList(Val1)
                         Returncode = Convert.ToInt32(TempString)
@@ -702,8 +709,9 @@ ErrorCatch:
         On Error GoTo ErrorCatch
 
         ' Checks the file's compressed attribute bit, 2048.
-        If (GetFileAttributes(sFilename) And _
-            FILE_ATTRIBUTE_COMPRESSED) Then
+        Dim lngAttributes As Long = GetFileAttributes(sFilename) And &HFFFFFFFFL
+        If lngAttributes <> &HFFFFFFFFL AndAlso _
+            (lngAttributes And FILE_ATTRIBUTE_COMPRESSED) <> 0 Then
             FileIsCompressed = True
         Else
             FileIsCompressed = False
