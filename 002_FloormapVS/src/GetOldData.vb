@@ -192,11 +192,11 @@ Module GetOldData
                 Parts = Words_2.Split(New Char() {"p"c})
                 RowTemp = Convert.ToInt32(Parts(0))
                 ' The running plate maximum restarts when the row number rises, or when it falls
-                ' below a tenth of the previous one, e.g. previous 25, then 2.
+                ' to a tenth of the previous one or lower, e.g. previous 25, then 2.
                 If OldRow < RowTemp Then
                     PlateTemp = 0
                 End If
-                If OldRow > RowTemp * 10 Then
+                If OldRow >= RowTemp * 10 Then
                     PlateTemp = 0
                 End If
 
@@ -502,7 +502,7 @@ Module GetOldData
                         ' before the next track's packing.
                         CountChannel = 0
                     Catch ex As Exception
-
+                        CountChannel = 0
                     End Try
                 End If
             Next
@@ -791,25 +791,29 @@ found1:
                 Try
                     ' An entry naming a track that does not exist raises an exception that ends
                     ' this loop, so later entries of the file are not applied.
+                    Dim Not101 As Integer = 0
+                    Dim Not102 As Integer = 0
                     For Counter = 0 To Number - 1
                         Track = CInt(NotData.ArrayNotData(Counter)(0))
 
                         If Convert.ToInt32(NotData.ArrayNotData(Counter)(0)) = 101 Then
-                            Dim HighestNot = TankData.Tank.Row(Row).Plates(Plate).Transverse(0).NotsArr.GetUpperBound(0)
+                            Dim HighestNot = Not101
                             ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(0).NotsArr(HighestNot)
                             TankData.Tank.Row(Row).Plates(Plate).Transverse(0).ID = Convert.ToInt32(Plate + 1 & 1)
                             TankData.Tank.Row(Row).Plates(Plate).Transverse(0).NotsArr(HighestNot).Start = CInt(NotData.ArrayNotData(Counter)(1))
                             TankData.Tank.Row(Row).Plates(Plate).Transverse(0).NotsArr(HighestNot).Ends = CInt(NotData.ArrayNotData(Counter)(2))
                             TankData.Tank.Row(Row).Plates(Plate).Transverse(0).NotsArr(HighestNot).ID = Convert.ToInt32(1 & HighestNot)
+                            Not101 += 1
                         ElseIf Convert.ToInt32(NotData.ArrayNotData(Counter)(0)) = 102 Then
-                            ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(1)
+                            ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(Not102)
                             Dim HighestNot As Integer
                             Try
-                                HighestNot = TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr.GetUpperBound(0)
-                                ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(HighestNot)
+                                HighestNot = TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr.GetUpperBound(0) + 1
+                                ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(HighestNot - 1)
                                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(HighestNot - 1).ID = Convert.ToInt32(2 & HighestNot)
                                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(HighestNot - 1).Start = CInt(NotData.ArrayNotData(Counter)(1))
                                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).NotsArr(HighestNot - 1).Ends = CInt(NotData.ArrayNotData(Counter)(2))
+                                Not102 += 1
                             Catch ex As Exception
                                 MsgBox(ex.ToString)
                             End Try
@@ -847,7 +851,7 @@ found1:
                 Try
                     Dim Number As Integer = TransData.w.Length
                     ReDim Preserve TankData.Tank.Row(Row).Plates(Plate).Transverse(Number - 1)
-                    For Countt = 0 To Number
+                    For Countt = 0 To Number - 1
                         If Countt < 1 Then
                             T.tr1(Row, Plate)
                         Else
@@ -1033,7 +1037,7 @@ found1:
             Dim NumberOfExtracts As Integer = w(1).Length
             Dim ScanDirection As String = w(1)(0)(0)
             Try
-                ScanDirection.ToUpper()
+                ScanDirection = ScanDirection.ToUpper()
                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).ScanDirection = ScanDirection
                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).Length = CInt(w(1)(2)(0))
                 TankData.Tank.Row(Row).Plates(Plate).Transverse(1).DistanceY = CInt(w(1)(1)(0))
