@@ -19,5 +19,6 @@ Public Class Import_logg
         e.TextBox1.Text = Common.CommonAtt.Log
         e.Button1.Select()
         e.ShowDialog()
+        e.Dispose()
     End Sub
 End Class
