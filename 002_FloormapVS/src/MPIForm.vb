@@ -21,6 +21,10 @@ Public Class MPIForm
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim TD As New TankData
         Dim counter As Integer
+        Dim startValue, endValue As Double
+        If Not Double.TryParse(TextBox1.Text, startValue) OrElse Not Double.TryParse(TextBox2.Text, endValue) Then
+            Exit Sub
+        End If
         Try
             ' Length is the next free index. When MPI is Nothing, Length throws and the Catch
             ' creates a one-element array.
@@ -92,10 +96,11 @@ Public Class MPIForm
             EndAngle = Convert.ToDouble(TextBox2.Text)
         Catch ex As Exception
         End Try
-        angle = Math.Abs(EndAngle - StartAngle)
+        angle = EndAngle - StartAngle
+        If angle < 0 Then angle += 360
         ' Removes whole turns from angles above 360. For example, 800 gives i = 2 and leaves 80.
         If angle > 360.0 Then
-            Dim i As Integer = CInt(angle / 360)
+            Dim i As Integer = CInt(Math.Floor(angle / 360))
             angle -= (i * 360)
         End If
         Label3.Text = CalculateDistance_String(angle)
