@@ -26,6 +26,7 @@ Public Class MovePlate
 
         Try
 
+            If SinglePlateStruct.PlateCoor.Track IsNot Nothing Then
             For i = 0 To SinglePlateStruct.PlateCoor.Track.Length - 1
 
                 SinglePlateStruct.PlateCoor.Track(i).Rect.X += PlateMove
@@ -54,6 +55,7 @@ Public Class MovePlate
                 End Try
 
             Next
+            End If
 
 
             Try
@@ -211,6 +213,7 @@ Public Class MovePlate
                     End If
 
                 Next
+            End If
 
                 Try
                     If SinglePlateStruct.PlateCoor.Trans IsNot Nothing Then
@@ -229,16 +232,17 @@ Public Class MovePlate
 
                             End Try
 
+                            If SinglePlateStruct.PlateCoor.Trans(k).Defects IsNot Nothing Then
                             For m = 0 To SinglePlateStruct.PlateCoor.Trans(k).Defects.Length - 1
                                 SinglePlateStruct.PlateCoor.Trans(k).Defects(m).Rect.Y += PlateMove
                             Next
+                            End If
 
                         Next
                     End If
                 Catch ex As Exception
 
                 End Try
-            End If
         Catch
 
         End Try
@@ -294,9 +298,11 @@ Public Class MovePlate
                 Catch ex As Exception
 
                 End Try
+                If SinglePlateStruct.PriPlate.Trans(k).Defects IsNot Nothing Then
                 For m = 0 To SinglePlateStruct.PriPlate.Trans(k).Defects.Length - 1
                     SinglePlateStruct.PriPlate.Trans(k).Defects(m).Rect.Y += PlateMove
                 Next
+                End If
 
             Next
         Catch
