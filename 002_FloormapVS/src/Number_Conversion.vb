@@ -19,7 +19,7 @@ Public Class Number_Conversion
         Dim parts() As String = tmp.Split(seperator)
         ' Rounds up when the two-digit fraction is 50 or more. For example, "2.75" gives a
         ' fraction of 75 and returns 3.
-        If parts.Length > 1 AndAlso CDbl(parts(1)) >= 50.0# Then
+        If parts.Length > 1 AndAlso CDbl(parts(1).PadRight(2, "0"c)) >= 50.0# Then
             parts(0) += 1
         End If
         Return Convert.ToInt32(parts(0))
