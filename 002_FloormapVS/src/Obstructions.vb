@@ -22,10 +22,10 @@ Public Class Obstructions
         End Get
 
         Set(ByVal value As Integer)
-            __numberOfObstructions = value - 1
+            __numberOfObstructions = value
             ' ReDim takes an upper bound, so 3 gives slots 0 to 2 and 0 gives an empty array;
             ' Preserve keeps existing entries.
-            ReDim Preserve Obstructions(__numberOfObstructions)
+            ReDim Preserve Obstructions(__numberOfObstructions - 1)
         End Set
     End Property
     <XmlElement("Obstructions")>
