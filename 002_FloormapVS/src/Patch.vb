@@ -62,9 +62,9 @@ Public Class Patch
             ReDim Preserve GraphicsData.DrawData.Annular_data(Common.CommonAtt.AnnularIndex)
         End If
 
-        ' StartCorner 0, 2 and 3 all measure X from innerLeft. Any other value leaves X at 0.
+        ' StartCorner 0, 1, 2 and 3 all measure X from innerLeft. Any other value leaves X at 0.
         Select Case TankData.Annular_tracks.Annular(Common.CommonAtt.AnnularIndex).StartCorner
-            Case 0
+            Case 0, 1
                 'bottom right rect
                 Pt.X = Math.Round(e.X / Scale - AnnularStruct.AnnPlate.innerLeft / Scale, 2)
             Case 2
@@ -882,9 +882,9 @@ endPath:
                     g.TranslateTransform(AnnularStruct.AnnPlate.innerLeft + AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).X * Scale + PlateRectB.Width / 2,
                  AnnularStruct.AnnPlate.bottom - AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).Y * Scale - PlateRectB.Height / 2)
                 Case 3
-                    ' For start corner 3 the X offset is mirrored, so the patch is placed to the
-                    ' left of innerLeft.
-                    g.TranslateTransform(AnnularStruct.AnnPlate.innerLeft - AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).X * Scale - PlateRectB.Width / 2,
+                    ' For start corner 3 the X offset is measured from innerLeft, as for the
+                    ' other corners.
+                    g.TranslateTransform(AnnularStruct.AnnPlate.innerLeft + AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).X * Scale + PlateRectB.Width / 2,
                  AnnularStruct.AnnPlate.bottom - AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).Y * Scale - PlateRectB.Height / 2)
                 Case Else
                     g.TranslateTransform(AnnularStruct.AnnPlate.innerLeft + AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(selectedPatch).X * Scale + PlateRectB.Width / 2,
@@ -956,7 +956,7 @@ endPath:
             Dim myPen4 As New Pen(Color.Red, 1.0F)
             myPen4.DashStyle = DashStyle.Dash
 
-            Dim size As Integer
+            Dim size As Single
             Try
                 size = Convert.ToInt32((TankData.Tank.Row(Row).Plates(Plate).PatchPlate(selectedPatch).Comment)) / 100
                 Dim minimumsidelength As Integer
