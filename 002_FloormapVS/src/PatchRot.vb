@@ -33,7 +33,7 @@ Public Class PatchRot
         Try
             Label1.Text = "Angle: " + CStr(TrackBar1.Value)
             Dim a As New Patch
-            Dim g As Graphics = Forms.FormParent.PictureBox3.CreateGraphics
+            Using g As Graphics = Forms.FormParent.PictureBox3.CreateGraphics
 
             Common.CommonAtt.PatchAngle = TrackBar1.Value
             If Common.CommonAtt.DrawAnnularPlate = True Then
@@ -59,6 +59,7 @@ Public Class PatchRot
                 a.DrawSelectedPatches(g, Common.CommonAtt.CurrRow - 1, Common.CommonAtt.CurrPlate - 1, SinglePlateStruct.PlateCoor.Scale, Forms.FormParent.SelectedPatch, True, False)
 
             End If
+            End Using
             GC.Collect()
         Catch ex As Exception
         End Try
@@ -91,6 +92,7 @@ Public Class PatchRot
     ''' </summary>
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         closePlateRot()
+        MyBase.OnClosing(e)
     End Sub
     Private Sub PatchRot_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Dim js As New Close_Form_effects
