@@ -40,7 +40,7 @@ Public Class Plate
             Dim RowIndex As Integer = __row
 
             'Increases the number of rows in the tank object
-            If TankData.Tank.Row.Length < RowIndex Then
+            If TankData.Tank.Row.Length <= RowIndex Then
                 ' ReDim Preserve keeps the existing rows and makes RowIndex the upper bound, so
                 ' Row = 5 gives six slots, 0 to 5.
                 ReDim Preserve TankData.Tank.Row(RowIndex)
@@ -60,7 +60,7 @@ Public Class Plate
             Dim PlateIndex As Integer = __column
 
             'Increases the number of plates in the tank object
-            If TankData.Tank.Row(Row).Plates.Length < PlateIndex Then
+            If TankData.Tank.Row(Row).Plates Is Nothing OrElse TankData.Tank.Row(Row).Plates.Length <= PlateIndex Then
                 ' This reads Row, so Row must be set before Column on each plate.
                 ReDim Preserve TankData.Tank.Row(Row).Plates(PlateIndex)
             End If
