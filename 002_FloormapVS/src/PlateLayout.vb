@@ -38,6 +38,7 @@ Public Class PlateLayout
                                     " (Forms.FormParent.TrackBar18.Value / 10): " + CStr(FormParent.TrackBar18.Value / 10)
         CommonAtt.LayoutScale = NewScale
         CommonAtt.Scale = NewScale
+        Return NewScale
     End Function
     Public Sub DrawLayout(Ctrl As Control, ResetScroll As Boolean)     'This procedure draws the layout image onto the FormBack.Ctrl_Layout control.
 
@@ -222,7 +223,7 @@ Public Class PlateLayout
 
                     ' Counts from the selected row to the end of the tank, one slot per plate. An
                     ' unreadable row counts as one slot.
-                    For TabPlate = StartRow To TankData.Tank.Row.Length
+                    For TabPlate = StartRow To TankData.Tank.Row.Length - 1
                         Try
                             LastPlateInSelectedRow = TankData.Tank.Row(TabPlate).Plates.Length - 1
                         Catch ex As Exception
@@ -237,7 +238,7 @@ Public Class PlateLayout
                     ReDim CommonAtt.CursorDiffX_loop(TotalPlate)
                     ReDim CommonAtt.CursorDiffY_loop(TotalPlate)
                     RowPlate = 0
-                    For TabPlate = StartRow To TankData.Tank.Row.Length
+                    For TabPlate = StartRow To TankData.Tank.Row.Length - 1
 
 
                         Try
@@ -270,7 +271,7 @@ Public Class PlateLayout
 
 
                     TotalPlate = 0
-                    For TabPlate = StartRow To TankData.Tank.Row.Length
+                    For TabPlate = StartRow To TankData.Tank.Row.Length - 1
                         Try
                             LastPlateInSelectedRow = TankData.Tank.Row(TabPlate).Plates.Length - 1
                         Catch ex As Exception
@@ -340,23 +341,19 @@ Public Class PlateLayout
     End Sub
     Public Sub DrawMovePath(ctrl As PictureBox, XOffset As Integer, YOffset As Integer)
         Try
-            Dim gr As System.Drawing.Graphics
-            Dim bb As New System.Drawing.Drawing2D.GraphicsPath
             ' The cached layout image and the red outline are drawn off screen first, then put on
             ' the control in one step. The outline is not part of the control's image, so the next
             ' repaint removes it.
-            Dim bm2 As New System.Drawing.Bitmap(ctrl.Width, ctrl.Height)
-            gr = Graphics.FromImage(bm2)
-            Dim penpath As New Pen(Color.Red)
-            PlatePath(bb, XOffset, YOffset)
-            gr.DrawImage(CommonAtt.LAYOUTBMP, 0, 0)
-            penpath.Width = 2
-            gr.DrawPath(penpath, bb)
-            ctrl.CreateGraphics.DrawImage(bm2, 0, 0)
-            bb.Dispose()
-            gr.Flush()
-            gr.Dispose()
-            bm2.Dispose()
+            Using bb As New System.Drawing.Drawing2D.GraphicsPath, bm2 As New System.Drawing.Bitmap(ctrl.Width, ctrl.Height), penpath As New Pen(Color.Red)
+                Using gr As System.Drawing.Graphics = Graphics.FromImage(bm2), cg As System.Drawing.Graphics = ctrl.CreateGraphics
+                    PlatePath(bb, XOffset, YOffset)
+                    gr.DrawImage(CommonAtt.LAYOUTBMP, 0, 0)
+                    penpath.Width = 2
+                    gr.DrawPath(penpath, bb)
+                    gr.Flush()
+                    cg.DrawImage(bm2, 0, 0)
+                End Using
+            End Using
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
@@ -398,9 +395,9 @@ Public Class PlateLayout
         If CommonAtt.LoadFlag = False Then Exit Sub
         Dim xOffset As Integer
         If MouseScroll = False Then
-            ' Unlike HorMovement, this passes the scroll bar's position, Maximum * 2 * Percentage,
-            ' rather than the change since the last call.
-            xOffset = CommonAtt.LayoutHScroll.Maximum * 2 * CommonAtt.LayoutHScroll.Percentage
+            ' Like HorMovement, this passes the change since the last call, previous position
+            ' minus new, rather than the scroll bar's position.
+            xOffset = -(CommonAtt.LayoutHScroll.Maximum * 2 * CommonAtt.LayoutHScroll.Percentage - CommonAtt.PreviousLayoutHScrollBarValue)
             CommonAtt.PreviousLayoutHScrollBarValue = CommonAtt.LayoutHScroll.Maximum * 2 * CommonAtt.LayoutHScroll.Percentage
 
         Else
