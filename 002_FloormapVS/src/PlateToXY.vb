@@ -12,8 +12,8 @@ Public Class PlateToXY
     ''' </summary>
     Dim ChannelWidth As Integer = 16
     ''' <summary>
-    ''' Only HorTrans reads this field. The track routines use a literal 250 for track spacing, so
-    ''' changing ScanWidth moves only the right-hand transverse passes.
+    ''' Only HorTrans and VertTrans read this field. The track routines use a literal 250 for track spacing, so
+    ''' changing ScanWidth moves only the right-hand and bottom transverse passes.
     ''' </summary>
     Dim ScanWidth As Integer = 250
     Dim PP As New XYStruct
@@ -150,6 +150,7 @@ Public Class PlateToXY
     End Sub
     Private Sub HFixed(RowIndex As Integer, plateIndex As Integer, Threshold As Integer, PlateRef As String)
         Dim defectIndex As Integer = 0 '// Count of number of defects put in to array.
+        ReDim XYStruct.PatchPlate.Coors(-1)
 
         Try
             ' Length - 1 is the last index. An empty array gives -1, so the For loop below does
@@ -172,15 +173,15 @@ Public Class PlateToXY
             Try
                 NoOfDefects = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr.Length - 1
             Catch ex As Exception
-                NoOfDefects = 0
+                NoOfDefects = -1
             End Try
 
             For TrackDefectLoop = 0 To NoOfDefects
                 Loss = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr(TrackDefectLoop).Loss
                 ' Each call restarts defectIndex at 0, so this ReDim Preserve keeps earlier points
-                ' of this plate and cuts off any longer array left by an earlier plate. If a plate
-                ' has no track or transverse readings, Coors is never resized and still holds the
-                ' previous plate's points.
+                ' of this plate and cuts off any longer array left by an earlier plate. Coors is
+                ' emptied at the start of each call, so a plate with no track or transverse
+                ' readings leaves it empty.
                 ReDim Preserve XYStruct.PatchPlate.Coors(defectIndex)
                 Distance = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr(TrackDefectLoop).Distance
                 ' Channels are numbered from 1 in the readings and from 0 here, so channel 1 sits
@@ -235,6 +236,7 @@ Public Class PlateToXY
     End Sub
     Private Sub HRaster(RowIndex As Integer, plateIndex As Integer, Threshold As Integer, PlateRef As String)
         Dim defectIndex As Integer = 0
+        ReDim XYStruct.PatchPlate.Coors(-1)
         Try
             NoOfTracks = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track.Length - 1
         Catch ex As Exception
@@ -255,7 +257,7 @@ Public Class PlateToXY
             Try
                 NoOfDefects = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr.Length - 1
             Catch ex As Exception
-                NoOfDefects = 0
+                NoOfDefects = -1
             End Try
 
             ' Math.IEEERemainder rounds the quotient to even, so odd tracks give 1 or -1 (3 gives
@@ -346,6 +348,7 @@ Public Class PlateToXY
     End Sub
     Private Sub VFixed(RowIndex As Integer, plateIndex As Integer, Threshold As Integer, PlateRef As String)
         Dim defectIndex As Integer = 0 '// Count of number of defects put in to array.
+        ReDim XYStruct.PatchPlate.Coors(-1)
         Try
             NoOfTracks = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track.Length - 1
         Catch ex As Exception
@@ -363,7 +366,7 @@ Public Class PlateToXY
             Try
                 NoOfDefects = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr.Length - 1
             Catch ex As Exception
-                NoOfDefects = 0
+                NoOfDefects = -1
             End Try
 
             TrackTop = TrackLoop * 250 + SideOffset
@@ -380,9 +383,9 @@ Public Class PlateToXY
                     Case "TL"
                         TrackLeft = TrackLoop * 250 + SideOffset
                         ' PlateTop and PlateLeft are never assigned after their initialisers, so
-                        ' they stay 0 and X here equals Distance.
-                        XYStruct.PatchPlate.Coors(defectIndex).X = PlateTop + Distance
-                        XYStruct.PatchPlate.Coors(defectIndex).Y = TrackLeft + ChannelWidth * (15 - Channel)
+                        ' they stay 0 and Y here equals Distance.
+                        XYStruct.PatchPlate.Coors(defectIndex).X = TrackLeft + ChannelWidth * (15 - Channel)
+                        XYStruct.PatchPlate.Coors(defectIndex).Y = PlateTop + Distance
 
                     Case "TR"
                         ' Right-hand datums place tracks leftward from PlateRight. With PlateRight
@@ -399,7 +402,7 @@ Public Class PlateToXY
                     Case "BR"
                         TrackLeft = PlateRight - TrackLoop * 250 - SideOffset
                         XYStruct.PatchPlate.Coors(defectIndex).X = TrackLeft + ChannelWidth * Channel
-                        XYStruct.PatchPlate.Coors(defectIndex).Y = PlateTop + Distance
+                        XYStruct.PatchPlate.Coors(defectIndex).Y = PlateBottom - Distance
 
                 End Select
 
@@ -412,6 +415,7 @@ Public Class PlateToXY
     End Sub
     Private Sub VRaster(RowIndex As Integer, plateIndex As Integer, Threshold As Integer, PlateRef As String)
         Dim defectIndex As Integer = 0              '// Count of number of defects put in to array.
+        ReDim XYStruct.PatchPlate.Coors(-1)
         Try
             NoOfTracks = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track.Length - 1
         Catch ex As Exception
@@ -428,7 +432,7 @@ Public Class PlateToXY
             Try
                 NoOfDefects = TankData.Tank.Row(RowIndex).Plates(plateIndex).Track(TrackLoop).DefectArr.Length - 1
             Catch ex As Exception
-                NoOfDefects = 0
+                NoOfDefects = -1
             End Try
 
             TrackTop = TrackLoop * 250 + SideOffset
@@ -447,8 +451,8 @@ Public Class PlateToXY
                     Select Case PlateRef
                         Case "BL"
                             TrackLeft = TrackLoop * 250 + SideOffset
-                            XYStruct.PatchPlate.Coors(defectIndex).X = PlateTop + Distance
-                            XYStruct.PatchPlate.Coors(defectIndex).Y = TrackLeft + ChannelWidth * (15 - Channel)
+                            XYStruct.PatchPlate.Coors(defectIndex).X = TrackLeft + ChannelWidth * (15 - Channel)
+                            XYStruct.PatchPlate.Coors(defectIndex).Y = PlateTop + Distance
 
                         Case "BR"
                             TrackLeft = PlateRight - TrackLoop * 250 - SideOffset
@@ -469,8 +473,8 @@ Public Class PlateToXY
                     Select Case PlateRef
                         Case "TL"
                             TrackLeft = TrackLoop * 250 + SideOffset
-                            XYStruct.PatchPlate.Coors(defectIndex).X = PlateTop + Distance
-                            XYStruct.PatchPlate.Coors(defectIndex).Y = TrackLeft + ChannelWidth * (15 - Channel)
+                            XYStruct.PatchPlate.Coors(defectIndex).X = TrackLeft + ChannelWidth * (15 - Channel)
+                            XYStruct.PatchPlate.Coors(defectIndex).Y = PlateTop + Distance
 
                         Case "TR"
                             TrackLeft = PlateRight - TrackLoop * 250 - SideOffset
@@ -509,10 +513,10 @@ Public Class PlateToXY
             Catch ex As Exception
                 NoOfTransDefects = 0
             End Try
-            ' PlateBottom and PlateRight are reloaded from PlateLength and PlateWidth on every
-            ' pass, replacing the values the calling routine set.
-            PlateBottom = TankData.Tank.Row(RowIndex).Plates(plateIndex).PlateLength
-            PlateRight = TankData.Tank.Row(RowIndex).Plates(plateIndex).PlateWidth
+            ' PlateBottom and PlateRight are reloaded from PlateWidth and PlateLength on every
+            ' pass, the same values the calling routine set.
+            PlateBottom = TankData.Tank.Row(RowIndex).Plates(plateIndex).PlateWidth
+            PlateRight = TankData.Tank.Row(RowIndex).Plates(plateIndex).PlateLength
             ScanDirection = TankData.Tank.Row(RowIndex).Plates(plateIndex).Transverse(TransLoop).ScanDirection
             For TransDefectLoop = 0 To NoOfTransDefects
                 ReDim Preserve XYStruct.PatchPlate.Coors(DefectCount)
@@ -629,6 +633,7 @@ Public Class PlateToXY
 
                     Case "BL"
                         XYStruct.PatchPlate.Coors(DefectCount).Loss = Loss
+                        TrackTop = PlateBottom - TankData.Tank.Row(RowIndex).Plates(plateIndex).Transverse(TransLoop).DistanceX - ScanWidth
                         Select Case ScanDirection
                             Case "SAME"
                                 XYStruct.PatchPlate.Coors(DefectCount).X = PlateLeft + Distance - DefectWidth
@@ -641,6 +646,7 @@ Public Class PlateToXY
 
                     Case "BR"
                         XYStruct.PatchPlate.Coors(DefectCount).Loss = Loss
+                        TrackTop = PlateBottom - TankData.Tank.Row(RowIndex).Plates(plateIndex).Transverse(TransLoop).DistanceX - ScanWidth
                         Select Case ScanDirection
                             Case "SAME"
                                 XYStruct.PatchPlate.Coors(DefectCount).X = PlateRight - Distance
