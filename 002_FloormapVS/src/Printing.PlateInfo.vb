@@ -122,9 +122,9 @@ Partial Public Class Printing
 
         If TankData.Tank.Row(RowIndex).Plates(PlateIndex).Transverse Is Nothing Then
             TransverseCount = 0
-            ' When neither tracks nor transverse scans exist, the plate counts as having no
-            ' in-range defect, and DefectPoly is never examined.
-            If TrackCount = 0 Then
+            ' When neither tracks, transverse scans nor defect polygons exist, the plate counts as
+            ' having no in-range defect.
+            If TrackCount = 0 AndAlso TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly Is Nothing Then
                 Return False
             End If
         Else
@@ -179,7 +179,7 @@ Partial Public Class Printing
                 If TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly IsNot Nothing Then
                     Dim Loss As Integer
                     ' Only the first polygon set is scanned here. It is compared against the
-                    ' global loss thresholds, and any failure in this pass is swallowed, leaving
+                    ' passed thresholds, and any failure in this pass is swallowed, leaving
                     ' the result False.
                     For loop1 = 0 To TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly.Length - 1
                         Loss = TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(loop1).Loss
@@ -187,7 +187,7 @@ Partial Public Class Printing
                             MaxDefect = Loss
                         End If
 
-                        If Loss >= Common.CommonAtt.MinLossThreshold AndAlso Loss <= Common.CommonAtt.MaxLossThreshold Then
+                        If Loss >= LowerThreshold AndAlso Loss <= UpperThreshold Then
                             Return True
                         End If
                     Next
@@ -544,6 +544,9 @@ Partial Public Class Printing
         g.DrawString("Equipment Serial:", BoldSmallFont, Brushes.Black, NoteRect)
         NoteRect.X = X1 + (e.MarginBounds.Size.Width - X1) / 10 * 6.5
         g.DrawString(TankData.Tank.EquipmentSerial, SmallFont, Brushes.Black, NoteRect)
+
+        SmallFont.Dispose()
+        BoldSmallFont.Dispose()
 
 
     End Sub
