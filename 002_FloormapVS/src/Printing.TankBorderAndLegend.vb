@@ -104,16 +104,16 @@ Partial Public Class Printing
             Dim InfoBoxRect As New RectangleF
             InfoBoxRect = New RectangleF
             InfoBoxRect.X = CompanyLogoRect.Width
-            InfoBoxRect.Y = HeadingRectTxt.Bottom
+            InfoBoxRect.Y = HeadingRectTxt.Y + TankLayoutFont.GetHeight(g)
             InfoBoxRect.Width = e.MarginBounds.Size.Width * (0.6) / 2
-            ' This is 0.25 of the height, minus the silver logo, plus the heading height. A margin
-            ' height of 1000 gives 250 - 50 + 100 = 300.
-            InfoBoxRect.Height = e.MarginBounds.Size.Height * (0.25) - SilverLogoRect.Height + HeadingRectTxt.Height
+            ' The box runs from just under the heading text down to the bottom of the frame.
+            InfoBoxRect.Height = DrawingRect.Bottom - InfoBoxRect.Y
 
             strFormat.Alignment = StringAlignment.Near
 
             Dim SmallTextBoxHeight As Single
-            SmallTextBoxHeight = InfoBoxRect.Height / 8
+            ' The height is split into ten rows: a blank leading row and nine label rows.
+            SmallTextBoxHeight = InfoBoxRect.Height / 10
             Dim LableFont As Font = New Font("Arial", (SmallTextBoxHeight) / 6, System.Drawing.FontStyle.Bold)
             Dim ValueFont As Font = New Font("Arial", (SmallTextBoxHeight) / 6, System.Drawing.FontStyle.Regular)
             Dim sMaxTrackWidth As String
@@ -160,6 +160,9 @@ Partial Public Class Printing
                 g.DrawString(TankValues(i / 2), ValueFont, Brushes.Black, InfoBoxTextRect, strFormat)
                 InfoBoxTextRect.X = InfoBoxRect.X
             Next
+            TankLayoutFont.Dispose()
+            LableFont.Dispose()
+            ValueFont.Dispose()
         Else
             ' In landscape, the left 25% of the width, over the full height, is the information
             ' column.
@@ -265,7 +268,7 @@ Partial Public Class Printing
                                         TankData.Tank.Location,
                                         TankData.Tank.Client,
                                         TankData.Tank.Company,
-                                        Forms.FormParent.Measure_Display(TankData.Tank.Annular.InnerDiameter) & " " & CommonAtt.UnitTxt,
+                                        Forms.FormParent.Measure_Display((TankData.Tank.Annular.InnerDiameter + TankData.Tank.Annular.Width) * 2) & " " & CommonAtt.UnitTxt,
                                         CommonAtt.MinLossThreshold & "%",
                                         CommonAtt.MaxLossThreshold & "%",
                                         CommonAtt.BloatedDefectSize}
@@ -287,6 +290,9 @@ Partial Public Class Printing
                 g.DrawString(TankValues(i / 2), ValueFont, Brushes.Black, InfoBoxTextRect, strFormat)
                 InfoBoxTextRect.X = InfoBoxRect.X
             Next
+            TankLayoutFont.Dispose()
+            LableFont.Dispose()
+            ValueFont.Dispose()
         End If
 
         ' The page number goes bottom right in both orientations, after the frame has been drawn.
@@ -347,11 +353,15 @@ Partial Public Class Printing
                     g.DrawString(Atext, valuefont, Brushes.Black, rect.Left + 10, LegendRect.Y)
                 Case Else
             End Select
+            ABrush.Dispose()
         Next
         Dim lineheight As Integer
         LegendRect.Y = (textsize) * i + rect.Top + 1
         Dim ApenRed As New Pen(Color.Red, 2)
         lineheight = LegendRect.Bottom - (textsize / 2)
+        ApenRed.Dispose()
+        LegendFont.Dispose()
+        valuefont.Dispose()
     End Sub
 
 
@@ -455,6 +465,7 @@ Partial Public Class Printing
                     End If
                 Case Else
             End Select
+            ABrush.Dispose()
         Next
         Dim lineheight As Integer
         ' After the For loop ends, i is 10, so the weld key always sits in row 10, below every
@@ -467,6 +478,9 @@ Partial Public Class Printing
         g.DrawLine(ApenRed, LegendRect.X, lineheight, LegendRect.Right, lineheight)
         Atext = "Weld Discontinuity"
         g.DrawString(Atext, valuefont, Brushes.Black, rect.Left + 10, LegendRect.Y)
+        ApenRed.Dispose()
+        LegendFont.Dispose()
+        valuefont.Dispose()
     End Sub
 
     ''' <summary>
@@ -554,7 +568,10 @@ Partial Public Class Printing
 
                 Case Else
             End Select
+            ABrush.Dispose()
         Next
+        LegendFont.Dispose()
+        valuefont.Dispose()
 
 
     End Sub
@@ -631,7 +648,10 @@ Partial Public Class Printing
 
                 Case Else
             End Select
+            ABrush.Dispose()
         Next
+        LegendFont.Dispose()
+        valuefont.Dispose()
 
 
     End Sub
