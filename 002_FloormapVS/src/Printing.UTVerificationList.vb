@@ -318,7 +318,7 @@ Partial Public Class Printing
                                                         y = y + (TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height / 2)
                                                     Case "TR"
                                                         x = x - (TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Width / 2)
-                                                        y = y - (TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height / 2)
+                                                        y = y + (TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height / 2)
                                                 End Select
                                             End If
 
@@ -549,15 +549,14 @@ Partial Public Class Printing
                                             End If
 
                                             'comment, datae added, datemodified
-                                            TransferString = TankData.Annular_tracks.Annular(pl).UTProveUp(k).Comment
+                                            TransferString = If(TankData.Annular_tracks.Annular(pl).UTProveUp(k).Comment, String.Empty)
                                             Dim MeasureStringSize As SizeF
                                             Dim StringFormat As New StringFormat()
                                             StringFormat.Trimming = StringTrimming.None
                                             StringFormat.FormatFlags = StringFormatFlags.MeasureTrailingSpaces
 
                                             ' The comment is split on carriage returns. A Nothing
-                                            ' comment throws here, and the catch around this
-                                            ' annular moves on to the next one.
+                                            ' comment is read as empty above.
                                             Dim StringArray() As String = TransferString.Split(vbCr)
                                             Dim LongestWidth As Single = 0
                                             For Each line As String In StringArray
