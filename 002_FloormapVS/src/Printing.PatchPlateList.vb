@@ -21,16 +21,15 @@ Partial Public Class Printing
             setup.Landscape = False
             g.CompositingQuality = Drawing2D.CompositingQuality.HighSpeed
 
-            Dim Font As New Font("Arial", 9, FontStyle.Regular)
-            Dim FontBold As New Font("Arial", 9, FontStyle.Bold)
-            Dim FontHeadLineBold As New Font("Arial", 14, FontStyle.Bold)
-            Dim SubHead As New Font("Arial", 10, FontStyle.Bold)
-            Dim PlateTitle As New Font("Arial", 12, FontStyle.Regular)
-            Dim SummaryTotal As New Font("Arial", 12, FontStyle.Bold)
-
-            Dim brush As SolidBrush = New SolidBrush(System.Drawing.Color.Black)
-            Dim brush_imp As SolidBrush = New SolidBrush(System.Drawing.Color.Red)
-            Dim brush_met As SolidBrush = New SolidBrush(System.Drawing.Color.Blue)
+            Using Font As New Font("Arial", 9, FontStyle.Regular),
+                FontBold As New Font("Arial", 9, FontStyle.Bold),
+                FontHeadLineBold As New Font("Arial", 14, FontStyle.Bold),
+                SubHead As New Font("Arial", 10, FontStyle.Bold),
+                PlateTitle As New Font("Arial", 12, FontStyle.Regular),
+                SummaryTotal As New Font("Arial", 12, FontStyle.Bold),
+                brush As SolidBrush = New SolidBrush(System.Drawing.Color.Black),
+                brush_imp As SolidBrush = New SolidBrush(System.Drawing.Color.Red),
+                brush_met As SolidBrush = New SolidBrush(System.Drawing.Color.Blue)
 
             Dim rect1 As RectangleF
             rect1 = Nothing
@@ -278,6 +277,7 @@ Partial Public Class Printing
                                 If AnnularCount > 1 Then
                                     rect1.X = 0
                                     Dim ListPlateID As String
+                                    Dim PlateHeadingDrawn As Boolean = False
                                     If TankData.Tank.RowPlateCUSTOMText Then
                                         ListPlateID = "Plate " & TankData.Tank.Row(RowCount).Plates(PlateCount).CustomNumbering & ",  Total No Of Patches = " & AnnularCount - 1
                                     ElseIf TankData.Tank.RowPlateRasterText And TankData.Tank.RowPlateNumbering = False Or
@@ -295,14 +295,13 @@ Partial Public Class Printing
                                         ' the area.
                                         If (TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Height > 0 And
                                                 TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Width > 0) Then
-                                            ' The plate heading is drawn only before patch 1. A
-                                            ' plate whose listing runs onto a new page continues
-                                            ' there without a heading, and if patch 1 is skipped
-                                            ' for size, the plate has no heading at all.
-                                            If PatchCount = 1 Then
+                                            ' The plate heading is drawn before the first patch
+                                            ' listed for the plate on each page.
+                                            If Not PlateHeadingDrawn Then
                                                 rect1.Y = rect1.Y + (tf * 2)
                                                 g.DrawString(ListPlateID, PlateTitle, brush, rect1)
                                                 rect1.Y = rect1.Y + (tf * 0.5)
+                                                PlateHeadingDrawn = True
                                             End If
 
                                             CommonAtt.TotalNoOfPatches += 1
@@ -381,10 +380,9 @@ Partial Public Class Printing
                                                 ' hundredths of a percent of half the shorter side.
                                                 ' Values under 500 give a radius of 0. For example,
                                                 ' Comment 5000 on a 400 x 600 patch gives V = 50,
-                                                ' then 0.5 * 200 = 100 mm. If Comment cannot be
-                                                ' parsed by Convert.ToInt32, the exception drops the
-                                                ' rest of this plate into the Catch below.
-                                                V = Convert.ToInt32(TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Comment) / 100
+                                                ' then 0.5 * 200 = 100 mm. If Comment is not a
+                                                ' whole number, it is taken as 0.
+                                                V = CommentToInt32(TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Comment) / 100
                                                 If V < 5 Then
                                                     V = 0
                                                 End If
@@ -421,7 +419,7 @@ Partial Public Class Printing
                                                     Long_Wpd = TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Width
                                                 End If
 
-                                                V = Convert.ToInt32(TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Comment) / 100
+                                                V = CommentToInt32(TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate(PatchCount).Comment) / 100
                                                 If V < 5 Then
                                                     V = 0
                                                 End If
@@ -531,16 +529,18 @@ Partial Public Class Printing
                                     If AnnularCount > 0 Then
                                         rect1.X = 0
                                         Dim ListPlateID As String = "Total No Of Patches on Annular " & PlateCount + 1 & " = " & AnnularCount - 1
+                                        Dim PlateHeadingDrawn As Boolean = False
                                         ' On a fresh start AnnularPatchCount is 0, so slot 0 is
                                         ' listed if its Height and Width are positive. The heading
-                                        ' is still tied to slot 1.
+                                        ' is drawn before the first patch listed on each page.
                                         For PatchCount = CommonAtt.AnnularPatchCount To AnnularCount - 1
                                             If (AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Height > 0 And
                                                     AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Width > 0) Then
-                                                If PatchCount = 1 Then
+                                                If Not PlateHeadingDrawn Then
                                                     rect1.Y = rect1.Y + (tf * 2)
                                                     g.DrawString(ListPlateID, PlateTitle, brush, rect1)
                                                     rect1.Y = rect1.Y + (tf * 0.5)
+                                                    PlateHeadingDrawn = True
                                                 End If
 
                                                 CommonAtt.TotalNoOfPatches += 1
@@ -593,12 +593,12 @@ Partial Public Class Printing
                                                     rect1.X = rect1.X + (f * Loc5)
                                                     g.DrawString(Math.Round(Y_REF_DIM, 0), Font, brush, rect1)
                                                     rect1.X = rect1.X + (f * Loc6)
-                                                    ' Rounded to the nearest 10 mm, with Math.Round's
-                                                    ' to-even midpoint. For example, 1234 becomes 1230,
-                                                    ' and 125 becomes 120.
-                                                    g.DrawString(Math.Round(Math.Round(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Height / 10, 0) * 10, 0), Font, brush, rect1)
+                                                    ' Rounded up to the next 10 mm, as the units note
+                                                    ' says. For example, 1234 becomes 1240,
+                                                    ' and 125 becomes 130.
+                                                    g.DrawString(Math.Ceiling(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Height / 10) * 10, Font, brush, rect1)
                                                     rect1.X = rect1.X + (f * Loc7)
-                                                    g.DrawString(Math.Round(Math.Round(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Width / 10, 0) * 10, 0), Font, brush, rect1)
+                                                    g.DrawString(Math.Ceiling(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Width / 10) * 10, Font, brush, rect1)
                                                     rect1.X = rect1.X + (f * Loc8)
                                                     g.DrawString(Math.Round(Math.Round(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Rotaton, 0), 0), Font, brush, rect1)
                                                     rect1.X = rect1.X + (f * Loc9)
@@ -612,7 +612,7 @@ Partial Public Class Printing
                                                     ' The radius is worked out as in the plate rows but
                                                     ' with no 500 floor, so even small Comment values
                                                     ' give a radius here.
-                                                    V = Convert.ToInt32(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Comment) / 100
+                                                    V = CommentToInt32(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Comment) / 100
                                                     V = (V / 100) * (Short_Wpd / 2)
                                                     g.DrawString(Math.Round(Math.Round(V / 10, 1) * 10, 0), Font, brush, rect1)
                                                     Area_of_patch_plates_required = Area_of_patch_plates_required + (AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Height * AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Width)
@@ -640,7 +640,7 @@ Partial Public Class Printing
                                                     ' which the * 10 at display puts back. A radius of
                                                     ' 0.02 or less prints as 0, and the rest are rounded
                                                     ' to CommonAtt.dp places.
-                                                    V = Convert.ToInt32(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Comment) / 10 / 100
+                                                    V = CommentToInt32(AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Comment) / 10 / 100
                                                     V = (V / 100) * (Short_Wpd / 2)
                                                     If V <= 0.02 Then
                                                         V = 0
@@ -761,10 +761,31 @@ Partial Public Class Printing
             PlateCount = 0
             RowCount = 0
             DrawingPatchPlateList = True
+            End Using
         Catch ex As Exception
-            ' Any exception not caught inside the loops stops the print job at this page.
+            ' Any exception not caught inside the loops stops the print job at this page, and the
+            ' listing state is cleared so the next print starts from the beginning.
             es.HasMorePages = False
+            AllInfo = False
+            PlateListMorePages = False
+            CommonAtt.TotalNoOfPatches = 0
+            CommonAtt.RunPatchListOnce = False
+            CommonAtt.PrintPreview = False
+            CommonAtt.PatchCount = 0
+            CommonAtt.PlateCount = 0
+            CommonAtt.RowCount = 0
+            CommonAtt.AnnularPatchCount = 0
+            DrawingPatchPlateList = True
+            MsgBox(ex.Message, vbExclamation, "")
         End Try
     End Sub
+
+    Private Shared Function CommentToInt32(ByVal Comment As String) As Integer
+        Dim Value As Integer
+        If Not Integer.TryParse(Comment, Value) Then
+            Value = 0
+        End If
+        Return Value
+    End Function
 
 End Class
