@@ -266,6 +266,7 @@ Partial Public Class Printing
                             Common.CommonAtt.CurrentSurface_3D = temp3D
                         End If
                     End If
+                    Common.CommonAtt.ShowMaxTrack = tempb3D
                     NotFirstPage = True 'locks change
                     ' The plate Top and Bottom options decide which further whole-tank pages
                     ' follow, replacing whatever the first-page selection read.
@@ -281,8 +282,8 @@ Partial Public Class Printing
                         e.HasMorePages = True
                         TankCount = 2
                     Else
-                        ' ShowMaxTrack is written back only here, after the last whole-tank page;
-                        ' between whole-tank pages it stays False.
+                        ' ShowMaxTrack is written back after every whole-tank page, including
+                        ' this last one.
                         Common.CommonAtt.ShowMaxTrack = tempb3D
                         If Common.CommonAtt.PrintMaxTrack Then
                             nextPage = 2
@@ -1495,7 +1496,7 @@ AP:
                                 End If
                             End If
                         Catch ex As Exception
-
+                            MsgBox(ex.ToString)
                         End Try
                         ' Above PageMax the slot only has to stay out of the annular range; the
                         ' plate itself comes from RowCount and PlateCount.
@@ -1673,7 +1674,7 @@ AP:
                                 End If
                             End If
                         Catch ex As Exception
-
+                            MsgBox(ex.ToString)
                         End Try
                         nextPage += 1
                         e.HasMorePages = True
@@ -1746,7 +1747,7 @@ AP:
                                 End If
                             End If
                         Catch ex As Exception
-
+                            MsgBox(ex.ToString)
                         End Try
                         nextPage += 1
                         e.HasMorePages = True
