@@ -113,6 +113,8 @@ Partial Public Class ReportGenerator
             ' Any failure while setting up or showing the preview is reported as a printer
             ' problem.
             MsgBox("Printer Error, Please Select available printer in 'Print Menu'", vbCritical, "Milabex Inspection Mapping System")
+        Finally
+            PVT.Dispose()
         End Try
     End Sub
     Private Sub CheckBox12_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox40.CheckedChanged
@@ -149,9 +151,9 @@ Partial Public Class ReportGenerator
         CommonAtt.AllPlates = True
     End Sub
     Private Sub Button37_Click(sender As System.Object, e As System.EventArgs) Handles Button37.Click
+        ' Picture reference points are hidden for the printed copy and put back afterwards.
+        Dim Temp_Print_Reference_Points As Boolean = Common.CommonAtt.Show_Picture_references
         Try
-            ' Picture reference points are hidden for the printed copy and put back afterwards.
-            Dim Temp_Print_Reference_Points As Boolean = Common.CommonAtt.Show_Picture_references
             Common.CommonAtt.Show_Picture_references = False
 
             PT.DocTank.OriginAtMargins = True
@@ -188,10 +190,12 @@ Partial Public Class ReportGenerator
             ' Mono's preview leaves its own controller on the document; the printer's takes over again.
             PT.DocTank.PrintController = New StandardPrintController
             PT.DocTank.Print()
-            ' This runs only after Print returns. Cancelling the dialog or an exception leaves
+            ' This runs only after Print returns. Cancelling the dialog leaves
             ' Show_Picture_references False until FormClosing restores the value saved at load.
             Common.CommonAtt.Show_Picture_references = Temp_Print_Reference_Points
         Catch ex As Exception
+            Common.CommonAtt.Show_Picture_references = Temp_Print_Reference_Points
+            MsgBox("Printer Error, Please Select available printer in 'Print Menu'", vbCritical, "Milabex Inspection Mapping System")
         End Try
     End Sub
     Private Sub Button39_Click(sender As System.Object, e As System.EventArgs) Handles Button39.Click
@@ -293,7 +297,7 @@ Partial Public Class ReportGenerator
         CheckBox18.Checked = Not (CommonAtt.Trackfill)
         CheckBox30.Checked = CommonAtt.Show_Picture_references
         CheckBox31.Checked = CommonAtt.ShowBloatedDefects
-        CheckBox32.Checked = (CommonAtt.DrawUTProveUps = CheckBox32.Checked)
+        CheckBox32.Checked = CommonAtt.DrawUTProveUps
         ' The print setting starts from the drawing setting. Setting CheckBox23 then raises its
         ' handler with the same value.
         CommonAtt.PrintPatchesOnTank = CommonAtt.DrawPatchesOnTanks
