@@ -19,7 +19,7 @@ Public Class SaveOverwrite
 
     Private Sub Panel1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
 
-        Panel1.CreateGraphics.DrawIcon(SystemIcons.Exclamation, 0, 0)
+        e.Graphics.DrawIcon(SystemIcons.Exclamation, 0, 0)
 
     End Sub
 
