@@ -39,14 +39,12 @@ Public Class Scan
 
         Dim ByteArray() As Byte = Convert.FromBase64String(_Data)
 
-        ' The bound is an upper index, so 16 bytes give 5 elements. The fifth is never written and
-        ' stays 0.
-        Dim SingleArray(ByteArray.Length \ 4) As Single
+        ' The bound is an upper index, so 16 bytes give 4 elements, one per four-byte reading.
+        Dim SingleArray((ByteArray.Length \ 4) - 1) As Single
         ConvertByteArrayToSingleArray(ByteArray, SingleArray)
 
-        ' Floating division rounded to Integer: 5 elements over 2 sensors give 2.5, which rounds
-        ' to 2.
-        Dim Length As Integer = SingleArray.Length / NumberOfSensors
+        ' Integer division rounded up: 5 elements over 2 sensors give 3 rows.
+        Dim Length As Integer = (SingleArray.Length + NumberOfSensors - 1) \ NumberOfSensors
         ReDim DataArray(Length, NumberOfSensors)
         Dim count As Integer = 0
 
