@@ -69,6 +69,7 @@ Public Class SearchRowPlate
                                             Try
                                                 totaltrans = GraphicsData.DrawData.Row(row).PlateArr(plate).TransArr.Length - 1
                                             Catch
+                                                totaltrans = -1
 
                                             End Try
                                             ' TransArr is searched before TrackArr and a hit here
@@ -455,6 +456,7 @@ Public Class SearchRowPlate
                 ' the point. The bound plate - 1 is evaluated once, so reusing plate as the
                 ' counter still gives NoOfPlates passes.
                 pathPlate = New Drawing2D.GraphicsPath()
+                Using pathPlate
                 'Start1: from left(end)  Start2: to right (Start2)
                 For plate = 0 To plate - 1
                     ' Angles run clockwise from the top: X adds w times sine and Y subtracts w
@@ -491,6 +493,7 @@ Public Class SearchRowPlate
 
                     dbAngle += x
                 Next
+                End Using
             Next
         Catch ex As Exception
         End Try
