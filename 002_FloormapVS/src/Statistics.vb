@@ -41,7 +41,9 @@ Public Class Statistics
     Public Sub ShowTank(ByVal ctrl As PictureBox)
         If Common.CommonAtt.LoadFlag = True Then
             Bar(ctrl)
-            ctrl.CreateGraphics.DrawImage(Graph, 0, 0)
+            Using cg As Graphics = ctrl.CreateGraphics
+                cg.DrawImage(Graph, 0, 0)
+            End Using
         End If
     End Sub
 
@@ -77,8 +79,8 @@ Public Class Statistics
                 .ComboBox14.Items.Add(i + 1)
             Next
             ' Setting -1 is accepted and clears the selection. An index beyond the new item count
-            ' is not inside a Try. Items(0) also expects at least one plate.
-            .ComboBox14.SelectedIndex = index
+            ' is not applied. Items(0) also expects at least one plate.
+            If index < .ComboBox14.Items.Count Then .ComboBox14.SelectedIndex = index
             .ComboBox14.Text = .ComboBox14.Items(0)
             Try
                 ' When index is -1 this throws and is caught, so the text stays on the first item.
@@ -118,10 +120,9 @@ Public Class Statistics
 
             End Try
         End With
-        ' The plate picker is always rebuilt for the first row, whichever row is selected:
-        ' Items(0) holds 1, so this passes index 0. The arithmetic on the boxed item relies on
-        ' late binding.
-        STATSFillPlateCombo(FormParent.ComboBox1.Items(0) - 1)
+        ' The plate picker is rebuilt for the selected row, or for the first row when nothing is
+        ' selected.
+        STATSFillPlateCombo(Max(FormParent.ComboBox1.SelectedIndex, 0))
     End Sub
     ''' <summary>
     ''' Fills the ring picker. The loop ends at Length - 2, so the picker lists one entry fewer than
@@ -216,7 +217,7 @@ Public Class Statistics
                 intCnt = 0
                 For intLp = 0 To inttrackLen - 1
                     Try
-                        intDefLen = Tank.Row(RowCount).Plates(PlateCount).Track(intLp).DefectArr.Length - 1
+                        intDefLen = Tank.Row(RowCount).Plates(PlateCount).Track(intLp).DefectArr.Length
                     Catch ex As Exception
                         intDefLen = 1
                     End Try
@@ -435,7 +436,9 @@ Public Class Statistics
                 TitleRect.X = 0
                 TitleRect.Y = 5
                 Dim sTitle As String
-                If GetPlateStats = True Then
+                If GetPlateStats = True AndAlso AnnularTitle > 0 Then
+                    sTitle = "Number of discontinuities on annular ring " & AnnularTitle & ", in bands of 10%"
+                ElseIf GetPlateStats = True Then
                     If Tank.RowPlateNumbering Then
                         sTitle = "Number of discontinuities on plate at row " & RowTitle + 1 & " and plate number " & PlateTitle + 1 & ", in bands of 10%"
                     Else
@@ -470,11 +473,22 @@ Public Class Statistics
                 g.RotateTransform(180)
                 g.DrawString("Y Axis:  Number of discontinuities", FontName, (brushx), rectGraphic, sf2)
                 g.EndContainer(state)
+                g.Dispose()
+                Font.Dispose()
+                FontName.Dispose()
+                Pen.Dispose()
+                brushx.Dispose()
+                SF.Dispose()
+                sf2.Dispose()
 
                 ' Graph and Ctrl.Image each get their own copy, so disposing b does not affect
                 ' either of them.
+                Dim oldGraph As Bitmap = Graph
+                Dim oldImage As Image = Ctrl.Image
                 Graph = b.Clone
                 Ctrl.Image = b.Clone
+                If oldGraph IsNot Nothing Then oldGraph.Dispose()
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 b.Dispose()
                 GC.Collect()
             End If
@@ -626,6 +640,7 @@ Public Class Statistics
     ''' </summary>
     Private Sub BarPlate(ByVal Row As Integer, ByVal Plate As Integer, ByVal ctrl As Control)
 
+        AnnularTitle = 0
         RowTitle = Row
         PlateTitle = Plate
 
@@ -642,10 +657,11 @@ Public Class Statistics
         Dim intLp As Integer
         Dim intDefLen As Integer
         Dim intCnt As Integer = 0
-        ' If any track is missing, counting stops at that point and the counts so far are kept.
+        ' A track without a defect array is skipped and the other tracks are still counted.
         ' The transverse pass below still runs in its own Try.
         Try
             For intLp = 0 To (Tank.Row(Row).Plates(Plate).Track.Length) - 1
+                Try
                 For intDefCnt = 0 To (Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr.Length) - 1
                     Dim thickness As Integer = Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr(intDefCnt).Loss
                     If thickness >= 20 And thickness <= 29 Then
@@ -667,6 +683,8 @@ Public Class Statistics
                     End If
                     intCnt += 1
                 Next
+                Catch
+                End Try
             Next
         Catch
 
@@ -751,7 +769,7 @@ Public Class Statistics
         Dim intCnt2 As Integer = 0
         For intLp = 0 To intTrackLen - 1
             Try
-                intDefLen = (Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr.Length) - 1
+                intDefLen = (Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr.Length)
             Catch
 
             End Try
@@ -990,6 +1008,7 @@ Public Class Statistics
         ' A failure here keeps the counts already made. The polygon pass still runs.
         Try
             For intLp = 0 To Annular_tracks.Annular(Annular).Annular_track.Length - 1
+                Try
                 intDefLen = (Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr.Length)
                 For intDefCnt = 0 To (intDefLen - 1)
                     Dim thickness As Integer = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr(intDefCnt).Loss
@@ -1012,6 +1031,8 @@ Public Class Statistics
                     End If
                     intCnt += 1
                 Next
+                Catch
+                End Try
             Next
         Catch
         End Try
@@ -1078,7 +1099,7 @@ Public Class Statistics
         Dim intLp2 As Integer
         For intLp = 0 To intArrLen - 1
             Try
-                intDefLen = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr.Length - 1
+                intDefLen = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr.Length
             Catch
 
             End Try
@@ -1184,14 +1205,14 @@ Public Class Statistics
         Try
             If Tank.Stats.S010 > max Then max = Tank.Stats.S010
             If Tank.Stats.S1020 > max Then max = Tank.Stats.S1020
-            If Tank.Stats.S2030 > max Then max = Tank.Stats.S2030 + AnnularStatistics(0)
-            If Tank.Stats.S3040 > max Then max = Tank.Stats.S3040 + AnnularStatistics(1)
-            If Tank.Stats.S4050 > max Then max = Tank.Stats.S4050 + AnnularStatistics(2)
-            If Tank.Stats.S5060 > max Then max = Tank.Stats.S5060 + AnnularStatistics(3)
-            If Tank.Stats.S6070 > max Then max = Tank.Stats.S6070 + AnnularStatistics(4)
-            If Tank.Stats.S7080 > max Then max = Tank.Stats.S7080 + AnnularStatistics(5)
-            If Tank.Stats.S8090 > max Then max = Tank.Stats.S8090 + AnnularStatistics(6)
-            If Tank.Stats.S90100 > max Then max = Tank.Stats.S90100 + AnnularStatistics(7)
+            If Tank.Stats.S2030 + AnnularStatistics(0) > max Then max = Tank.Stats.S2030 + AnnularStatistics(0)
+            If Tank.Stats.S3040 + AnnularStatistics(1) > max Then max = Tank.Stats.S3040 + AnnularStatistics(1)
+            If Tank.Stats.S4050 + AnnularStatistics(2) > max Then max = Tank.Stats.S4050 + AnnularStatistics(2)
+            If Tank.Stats.S5060 + AnnularStatistics(3) > max Then max = Tank.Stats.S5060 + AnnularStatistics(3)
+            If Tank.Stats.S6070 + AnnularStatistics(4) > max Then max = Tank.Stats.S6070 + AnnularStatistics(4)
+            If Tank.Stats.S7080 + AnnularStatistics(5) > max Then max = Tank.Stats.S7080 + AnnularStatistics(5)
+            If Tank.Stats.S8090 + AnnularStatistics(6) > max Then max = Tank.Stats.S8090 + AnnularStatistics(6)
+            If Tank.Stats.S90100 + AnnularStatistics(7) > max Then max = Tank.Stats.S90100 + AnnularStatistics(7)
         Catch ex As Exception
 
         End Try
