@@ -227,6 +227,7 @@ Public Class UTProveUP
                         ' the marker's own placement is added to this matrix below.
                         If Tank.Row(Row).Plates(Plate).PlateOrientation.ToUpper = "V" Then
 
+                            ShapeMatrix.Dispose()
                             ShapeMatrix = g.Transform
                             ShapeMatrix.Reset()
 
@@ -253,8 +254,8 @@ Public Class UTProveUP
 
                     Dim RotateCentre_NOT_USED_AsOnePoint As New PointF
 
-                    RotateCentre_NOT_USED_AsOnePoint.X = CSng(PlateRectangle.X + (Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.X * dblScale) + PlateRectangle.Width / 2)
-                    RotateCentre_NOT_USED_AsOnePoint.Y = CSng(PlateRectangle.Y + (Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.Y * dblScale) + PlateRectangle.Height / 2)
+                    RotateCentre_NOT_USED_AsOnePoint.X = CSng(PlateRectangle.X + (Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.X * dblScale) + Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.Width * dblScale / 2)
+                    RotateCentre_NOT_USED_AsOnePoint.Y = CSng(PlateRectangle.Y + (Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.Y * dblScale) + Tank.Row(Row).Plates(Plate).UTProveUp(Index).Rect.Height * dblScale / 2)
 
                     Dim tempPatchPlateRect As New Rectangle
                     Dim NewtempPatchPlateRect As Rectangle = tempPatchPlateRect
@@ -283,6 +284,7 @@ Public Class UTProveUP
 
                     'drawing the text has problems, especially for the 80 mm patch plates
 
+                    cutShapePath.Dispose()
                     cutShapePath = RectangePath(tempPatchPlateRect, HatchWidth, dblScale, Index, ShowNumber, Printing)
 
                     If Tank.Row(Row).Plates(Plate).UTProveUp(Index).Validate = DataStruct.Validation.Validated Then
@@ -304,8 +306,12 @@ Public Class UTProveUP
                     ' Resetting after each marker keeps one marker's transform off the next. Any
                     ' exception ends the loop for the remaining markers.
                     g.ResetTransform()
+                    cutShapePath.Dispose()
+                    ShapeMatrix.Dispose()
 
                 Next
+                hb.Dispose()
+                ShapePen.Dispose()
 
 
             Catch ex As Exception
@@ -380,6 +386,7 @@ Public Class UTProveUP
                     Dim cutShapePath As New Drawing2D.GraphicsPath()
                     cutShapePath.Reset()
                     'drawing the text has problems, especially for the 80 mm patch plates
+                    cutShapePath.Dispose()
                     cutShapePath = RectangePath(tempPatchPlateRect, HatchWidth, Scale, Index, ShowNumber, Printing)
 
                     Dim ShapeMatrix As New System.Drawing.Drawing2D.Matrix
@@ -413,6 +420,7 @@ Public Class UTProveUP
 
                     Dim patchCentre As New PointF(tempPatchPlateRect.X + tempPatchPlateRect.Width / 2, tempPatchPlateRect.Y + tempPatchPlateRect.Height / 2)
 
+                    ShapeMatrix.Dispose()
                     ShapeMatrix = New System.Drawing.Drawing2D.Matrix
 
                     ' Matrix calls prepend by default, so points are moved to ptc first and then
@@ -443,11 +451,16 @@ Public Class UTProveUP
 
                     End Try
                     g.ResetTransform()
+                    cutShapePath.Dispose()
+                    ShapeMatrix.Dispose()
 
                 Catch ex As Exception
 
                 End Try
             Next
+            SB.Dispose()
+            hb.Dispose()
+            ShapePen.Dispose()
 
 
         Catch ex As Exception
@@ -542,7 +555,7 @@ Public Class UTProveUP
                                     ShapeMatrix.Translate(CSng(AnnularStruct.AnnPlate.innerLeft + ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.X * Scale) + tempPatchPlateRect.Width / 2)), CSng(AnnularStruct.AnnPlate.bottom - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.Y * Scale) + tempPatchPlateRect.Height / 2)))
                                 Case 3
                                     ' StartCorner 3 measures X leftward from innerRight.
-                                    ShapeMatrix.Translate(CSng(AnnularStruct.AnnPlate.innerRight - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.X * Scale) - tempPatchPlateRect.Width / 2)), CSng(AnnularStruct.AnnPlate.bottom - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.Y * Scale) + tempPatchPlateRect.Height / 2)))
+                                    ShapeMatrix.Translate(CSng(AnnularStruct.AnnPlate.innerRight - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.X * Scale) + tempPatchPlateRect.Width / 2)), CSng(AnnularStruct.AnnPlate.bottom - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.Y * Scale) + tempPatchPlateRect.Height / 2)))
                                 Case Else
                                     ShapeMatrix.Translate(CSng(AnnularStruct.AnnPlate.innerLeft + ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.X * Scale) + tempPatchPlateRect.Width / 2)), CSng(AnnularStruct.AnnPlate.bottom - ((Annular_tracks.Annular(AnnularNumber).UTProveUp(Index).Rect.Y * Scale) + tempPatchPlateRect.Height / 2)))
 
@@ -644,6 +657,7 @@ Public Class UTProveUP
                         Dim HatchWidth As Integer = 1
                         Dim cutShapePath As New Drawing2D.GraphicsPath()
                         'drawing the text has problems, especially for the 80 mm patch plates
+                        cutShapePath.Dispose()
                         cutShapePath = RectangePath(tempPatchPlateRect, HatchWidth, SinglePlateStruct.PlateCoor.Scale, Index, ShowNumber, Printing)
 
                         If Tank.Row(Row).Plates(Plate).UTProveUp(Index).Validate = DataStruct.Validation.Validated Then
@@ -663,11 +677,15 @@ Public Class UTProveUP
                         End Try
                         ' The reset leaves g at identity for the next marker and for the caller.
                         g.ResetTransform()
+                        cutShapePath.Dispose()
 
                     Catch
 
                     End Try
                 Next
+                SB.Dispose()
+                hb.Dispose()
+                ShapePen.Dispose()
 
             Catch
                 g.ResetTransform()
