@@ -201,6 +201,7 @@ Public Class Vacuum
         Dim CommonD As New Common
         Dim g As Graphics = Graphics.FromImage(Common.CommonAtt.VACBMP)
         DrawMPIs(g)
+        g.Dispose()
         Ctrl.Update()
 
         TankData.VacTank = TankData.Tank
@@ -649,8 +650,8 @@ Public Class Vacuum
 
         If TankD.Tank.Annular.NoOfPlates >= 3 Then
             Me.AnnularNumber = 0
-            Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + CentreX - ctrl.Left
-            Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + CentreY - ctrl.Top
+            Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Scale + CentreX - ctrl.Left
+            Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Scale + CentreY - ctrl.Top
             Dim circumference As Double
             Dim diameter As Double
             Common.CommonAtt.InnerDiameter = TankD.Tank.Annular.InnerDiameter
@@ -724,8 +725,8 @@ Public Class Vacuum
         Dim Region As New RegionCoordinates
         If TankD.Tank.Annular.NoOfPlates >= 3 Then
             Me.AnnularNumber = 0
-            Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + CentreX - ctrl.Left
-            Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + CentreY - ctrl.Top
+            Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Scale + CentreX - ctrl.Left
+            Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Scale + CentreY - ctrl.Top
             Dim circumference As Double
             Dim diameter As Double
             Common.CommonAtt.InnerDiameter = TankD.Tank.Annular.InnerDiameter
@@ -745,6 +746,7 @@ Public Class Vacuum
             RectF.Width = diameter
             RectF.Height = diameter
             Dim g As Graphics = ctrl.CreateGraphics()
+            g.Dispose()
             Dim gp As New System.Drawing.Drawing2D.GraphicsPath
             gp.AddEllipse(RectF)
             Return gp.IsVisible(e.X, e.Y)
@@ -896,6 +898,7 @@ Public Class Vacuum
                                             Try
                                                 MaxDefectLoops = GraphicsD.VacTank.Row(row).PlateArr(plate).TransArr.Length - 1
                                             Catch
+                                                MaxDefectLoops = -1
                                             End Try
                                             ' A transverse rectangle hit returns at once, and
                                             ' these are tested before ordinary tracks.
@@ -1268,11 +1271,13 @@ Public Class Vacuum
             ' catch then skips the fill for that move.
             Dim myBrush As New Drawing2D.LinearGradientBrush(newRec, Color.White, Color.Blue, 0)
             g.FillRectangle(myBrush, newRec)
+            myBrush.Dispose()
         Catch
         End Try
         ' PrevMouse feeds the next erase, and PrevScrollVacRect holds the latest strip.
         PrevMouse = VacMouse
         PrevScrollVacRect = newRec
+        g.Dispose()
     End Sub
 #End Region
     ''' <summary>
@@ -1328,6 +1333,7 @@ Public Class Vacuum
                     Form1.HoveringOverSide = True
                 Case (lines + 1)
                     g.DrawImage(Common.CommonAtt.BarePlate, 0, 0)
+                    g.Dispose()
                     Prevside = 0
                     Form1.HoveringOverSide = False
                     Return False
@@ -1336,7 +1342,7 @@ Public Class Vacuum
             If IsonRectangleSide(e, x1, y1, x2, y2) Then
                 ' When the pointer is on the same side as before, this returns True without
                 ' repainting, so the existing highlight stays.
-                If i = Prevside Then Exit Function
+                If i = Prevside Then g.Dispose() : Exit Function
                 side = i
                 Exit For
             End If
@@ -1378,6 +1384,7 @@ Public Class Vacuum
         g.DrawImage(Common.CommonAtt.BarePlate, 0, 0)
         Prevside = side
         g.DrawRectangle(Pens.Black, MouseRect)
+        g.Dispose()
 
 
     End Function
