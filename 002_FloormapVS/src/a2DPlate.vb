@@ -128,10 +128,13 @@ Public Class a2DPlate
                     Try
                         FormParent.PictureBox3.Image = CommonAttributes.PLATEBMP
                         FormParent.PictureBox3.Update()
-                        Dim blackPen As New Pen(Color.Red, 2)
+                        Using blackPen As New Pen(Color.Red, 2)
 
-                        ' Draw rectangle to screen.
-                        FormParent.PictureBox3.CreateGraphics.DrawRectangle(blackPen, SinglePlateStruct.PlateCoor.PlateDimens.X, SinglePlateStruct.PlateCoor.PlateDimens.Y, SinglePlateStruct.PlateCoor.PlateDimens.Width, SinglePlateStruct.PlateCoor.PlateDimens.Height)
+                            ' Draw rectangle to screen.
+                            Using g As Graphics = FormParent.PictureBox3.CreateGraphics
+                                g.DrawRectangle(blackPen, SinglePlateStruct.PlateCoor.PlateDimens.X, SinglePlateStruct.PlateCoor.PlateDimens.Y, SinglePlateStruct.PlateCoor.PlateDimens.Width, SinglePlateStruct.PlateCoor.PlateDimens.Height)
+                            End Using
+                        End Using
 
                     Catch ex As Exception
 
@@ -601,11 +604,12 @@ ContinueNextTrack:
                             FormParent.Label39.Text = TrackTillJ + 1
                         End If
                     Catch ex As Exception
-                        FormParent.Label39.Text = ""
-                        FormParent.Label41.Text = ""
-                        FormParent.Label149.Text = ""
-                        TrackMouseMoveComplete = True
-                        Exit Sub
+                        If FoundTrans = False Then
+                            FormParent.Label39.Text = ""
+                            FormParent.Label41.Text = ""
+                            FormParent.Label149.Text = ""
+                        End If
+                        Continue For
                     End Try
 
                     For DefTillI = 0 To DefAmt
@@ -631,6 +635,8 @@ ContinueNextTrack:
                                     ' FoundLossTrack, so the thickness and type are not refreshed.
                                     If SinglePlateStruct.PlateCoor.Track(TrackTillJ).Defects(DefTillI).Loss > 100 Then
                                         FormParent.Label41.Text = 100
+                                        TrackMouseMoveComplete = True
+                                        Exit Sub
                                     Else
                                         If (SinglePlateStruct.PlateCoor.Track(TrackTillJ).Defects(DefTillI).Loss >= CommonAtt.MinLossThreshold) And (SinglePlateStruct.PlateCoor.Track(TrackTillJ).Defects(DefTillI).Loss <= CommonAtt.MaxLossThreshold) Then
                                             FormParent.Label41.Text = SinglePlateStruct.PlateCoor.Track(TrackTillJ).Defects(DefTillI).Loss
@@ -748,7 +754,7 @@ ContinueNextTrack:
     End Sub
 
     ''' <summary>
-    ''' Starts the hover search on a separate thread, then updates the coordinate labels and the
+    ''' Runs the hover search, then updates the coordinate labels and the
     ''' vertical scale itself.
     ''' </summary>
     Public Sub GetMousePosition(ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -759,10 +765,8 @@ ContinueNextTrack:
 
 
         ' TrackMouseMove reads CommonAtt.Pic3Mouse rather than taking a parameter, so the event
-        ' must be stored there before the thread starts.
-        Dim thread As New System.Threading.Thread(AddressOf TrackMouseMove)
-
-        thread.Start()
+        ' must be stored there before it runs.
+        TrackMouseMove()
 
         Dim Draw As New DrawPlate
 
