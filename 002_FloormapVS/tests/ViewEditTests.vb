@@ -368,6 +368,15 @@ Public Class ViewEditTests
         OpenEditData()
         Dim r = SinglePlateStruct.EditPlate.PlateDimens
         Assert.NotEmpty(Defects(EditedPlate()))
+        ' A drag that swings left of its start before ending right of it selects only the right half.
+        Click(f.Button65)
+        TestUi.Answering(Sub(w) Press(w, "Yes"), Sub()
+                                                     Raise(f.PictureBox10, "OnMouseDown", Mouse(r.X + r.Width / 2, r.Y))
+                                                     Raise(f.PictureBox10, "OnMouseMove", Mouse(r.X, r.Bottom))
+                                                     Raise(f.PictureBox10, "OnMouseMove", Mouse(r.Right, r.Bottom))
+                                                     Raise(f.PictureBox10, "OnMouseUp", Mouse(r.Right, r.Bottom))
+                                                 End Sub)
+        Assert.NotEmpty(Defects(EditedPlate()))
         Click(f.Button65)
         TestUi.Answering(Sub(w) Press(w, "Yes"), Sub() Drag(f.PictureBox10, r.X, r.Y, r.Right, r.Bottom))
         Assert.Empty(Defects(EditedPlate()))
