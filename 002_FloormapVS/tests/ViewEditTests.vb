@@ -300,6 +300,15 @@ Public Class ViewEditTests
         Assert.True(first > 0)
         ' The 20-29 bar is yellow: it is drawn above the axis in the legend's 20-30 colour.
         Assert.True(BandPixels(f.PictureBox8.Image) > 0)
+        ' The floor chart counts every discontinuity of a track, the last one too.
+        With TankData.Tank.Row(1).Plates(2).Track(0)
+            ReDim Preserve .DefectArr(.DefectArr.Length)
+            .DefectArr(.DefectArr.Length - 1).Loss = 25
+        End With
+        Call New Statistics().CollectAllPlateStatistics()
+        Dim losses = TankData.Tank.Row.SelectMany(Function(r) r.Plates).SelectMany(Function(p) Defects(p).Select(Function(d) d.Loss).Concat(
+            If(p.Transverse, {}).Where(Function(t) t.DefectArr IsNot Nothing).SelectMany(Function(t) t.DefectArr).Select(Function(d) d.Loss)))
+        Assert.Equal(losses.Count(Function(l) l >= 20 AndAlso l <= 29), TankData.Tank.Stats.S2030)
     End Sub
 
     ' ---------------------------------------------------------------- Edit Data
