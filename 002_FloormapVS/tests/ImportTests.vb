@@ -267,6 +267,22 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub TenRowsKeepEachRowsPlateCountThoughRowTenIsListedFirst()
+        For r = 1 To 10
+            WritePla(folder, r, 1, 0)
+            WriteVsPlate(folder, r, 1, 0)
+        Next
+        WritePla(folder, 10, 2, 0)
+        WriteVsPlate(folder, 10, 2, 0)
+        WriteVsHeader(folder, "T-VS")
+
+        Run(f.Floormap2000DataToolStripMenuItem, Path.Combine(folder, "r1p1.pla"))
+        Assert.Equal({1, 1, 1, 1, 1, 1, 1, 1, 1, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
+        Run(f.FloormapVSDataToolStripMenuItem, Path.Combine(folder, "r1p1.fm2"))
+        Assert.Equal({1, 1, 1, 1, 1, 1, 1, 1, 1, 2}, TankData.Tank.Row.Select(Function(r) r.Plates.Length))
+    End Sub
+
+    <Fact>
     Public Sub PlateFileNamedOutsideTheRowPlatePatternFailsTheImport()
         WriteVsTank()
         File.Copy(Path.Combine(folder, "r1p1.fm2"), Path.Combine(folder, "r1p1 - Copy.fm2"))
