@@ -695,6 +695,9 @@ Public Class ViewEditTests
         f.ImperialToolStripMenuItem.PerformClick()
         Assert.Equal("in", Common.CommonAtt.UnitTxt)
         Assert.Equal(Math.Round(CDbl(mm) / 25.4, 3), CDbl(f.TextBox2.Text))
+        ' Choosing imperial again leaves the inch values as they are.
+        f.ImperialToolStripMenuItem.PerformClick()
+        Assert.Equal(Math.Round(CDbl(mm) / 25.4, 3), CDbl(f.TextBox2.Text))
         f.MillimetersToolStripMenuItem.PerformClick()
         Assert.Equal(mm, f.TextBox2.Text)
     End Sub
