@@ -630,6 +630,11 @@ Public Class ViewEditTests
         Assert.Equal({90.0, 180.0, 90.0}, {mpi.StartAngle, mpi.EndAngle, mpi.SweepAngle})
         Assert.Equal("MPI ok", mpi.Comment)
         Assert.Equal(New MPIForm().CalculateDistance_String(90), shown)
+        ' Typed angles that wrap through 0 show the distance of the sweep OK stores: 350 to 20 is 30.
+        Dim typed As New MPIForm()
+        typed.TextBox1.Text = "350" : typed.TextBox2.Text = "20"
+        GetType(Control).GetMethod("OnKeyUp", Flags).Invoke(typed.TextBox2, {New KeyEventArgs(Keys.D0)})
+        Assert.Equal(typed.CalculateDistance_String(30), typed.Label3.Text)
     End Sub
 
     ' ---------------------------------------------------------------- Patch plates
