@@ -484,6 +484,29 @@ Public Class ViewEditTests
                              End If
                          End Sub, Sub() Click(f.Button38))
         Assert.Equal(before + 10, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
+        ' One plate's bottom surface set to 20, then to 30: the second apply adds only the 10 between.
+        Dim bottom = Function() Defects(TankData.Tank.Row(1).Plates(0)).Where(Function(d) d.TopOrBottom = 0).Max(Function(d) d.Loss)
+        Dim first = 0
+        TestUi.Answering(Sub(w)
+                             If TypeOf w Is Form3 Then
+                                 Dim m = CType(w, Form3)
+                                 m.RadioButton2.Checked = True
+                                 m.ComboBox1.SelectedIndex = 1
+                                 m.ComboBox4.SelectedIndex = 2
+                                 m.ComboBox4.SelectedIndex = 0
+                                 m.TrackBar6.Value = 20
+                                 w.BeginInvoke(Sub()
+                                                   m.Button2.PerformClick()
+                                                   first = bottom()
+                                                   m.TrackBar6.Value = 30
+                                                   m.Button2.PerformClick()
+                                                   w.Close()
+                                               End Sub)
+                             Else
+                                 Press(w, "Yes")
+                             End If
+                         End Sub, Sub() Click(f.Button38))
+        Assert.Equal(first + 10, bottom())
     End Sub
 
     <Fact>
