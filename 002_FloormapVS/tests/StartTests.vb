@@ -30,6 +30,8 @@ Public Class StartTests
             Assert.Equal(Common.Unit.Imperial, Common.CommonAtt.CurrentUnits)
             Assert.True(Forms.FormParent.ImperialToolStripMenuItem.Checked)
         Finally
+            ' The units are shared by every form: later tests start from metric.
+            Forms.FormParent.SetMetric()
             If before Is Nothing Then File.Delete("./Settings.dat") Else File.WriteAllText("./Settings.dat", before)
         End Try
     End Sub
