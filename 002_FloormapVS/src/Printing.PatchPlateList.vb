@@ -749,35 +749,35 @@ Partial Public Class Printing
                 CommonAtt.RowCount = 0
             End If
             ' -----------------------------------------------------------
-            AllInfo = False
-            PlateListMorePages = False
-            CommonAtt.TotalNoOfPatches = 0
-            CommonAtt.RunPatchListOnce = False
-            CommonAtt.PrintPreview = False
-            CommonAtt.PatchCount = 0
-            CommonAtt.PlateCount = 0
-            CommonAtt.RowCount = 0
+            ClearPatchListState()
             PatchCount = 0
             PlateCount = 0
             RowCount = 0
-            DrawingPatchPlateList = True
             End Using
         Catch ex As Exception
             ' Any exception not caught inside the loops stops the print job at this page, and the
             ' listing state is cleared so the next print starts from the beginning.
             es.HasMorePages = False
-            AllInfo = False
-            PlateListMorePages = False
-            CommonAtt.TotalNoOfPatches = 0
-            CommonAtt.RunPatchListOnce = False
-            CommonAtt.PrintPreview = False
-            CommonAtt.PatchCount = 0
-            CommonAtt.PlateCount = 0
-            CommonAtt.RowCount = 0
+            ClearPatchListState()
             CommonAtt.AnnularPatchCount = 0
-            DrawingPatchPlateList = True
             MsgBox(ex.Message, vbExclamation, "")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The listing state both ends of a patch list (its last page or an error) clear, so the next
+    ''' print starts from the beginning.
+    ''' </summary>
+    Private Sub ClearPatchListState()
+        AllInfo = False
+        PlateListMorePages = False
+        CommonAtt.TotalNoOfPatches = 0
+        CommonAtt.RunPatchListOnce = False
+        CommonAtt.PrintPreview = False
+        CommonAtt.PatchCount = 0
+        CommonAtt.PlateCount = 0
+        CommonAtt.RowCount = 0
+        DrawingPatchPlateList = True
     End Sub
 
     Private Shared Function CommentToInt32(ByVal Comment As String) As Integer
