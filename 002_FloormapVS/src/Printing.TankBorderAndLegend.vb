@@ -357,9 +357,7 @@ Partial Public Class Printing
         Next
         Dim lineheight As Integer
         LegendRect.Y = (textsize) * i + rect.Top + 1
-        Dim ApenRed As New Pen(Color.Red, 2)
         lineheight = LegendRect.Bottom - (textsize / 2)
-        ApenRed.Dispose()
         LegendFont.Dispose()
         valuefont.Dispose()
     End Sub
