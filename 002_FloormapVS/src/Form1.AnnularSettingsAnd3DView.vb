@@ -367,8 +367,6 @@ Partial Public Class Form1
                 Dim platedimensions As New XYStruct
                 Dim platesize As Integer = XYStruct.PatchPlate.Coors.Length
 
-                Dim itemBrush As New SolidBrush(Color.Black)
-                itemBrush.Dispose()
 
 
                 Dim a2DPlate As New a2DPlate
