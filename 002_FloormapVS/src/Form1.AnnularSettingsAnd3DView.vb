@@ -482,23 +482,23 @@ Partial Public Class Form1
             If CommonAtt.DrawAnnularPlate = True Then
                 ' The slider holds tenths, so a value of 25 gives a scale of 2.5.
                 CommonAtt.AnnularScale = CSng(TrackBar12.Value / 10)
-                Dim rownursteip As New DrawAnnulars
+                Dim annularDrawing As New DrawAnnulars
                 ' The annular drawing is kept in PLATEBMP as well as shown in PictureBox3.
-                CommonAttributes.PLATEBMP = DirectCast(rownursteip.DrawAnnular(PictureBox3, CommonAtt.AnnularScale, CommonAtt.AnnularIndex, False, False).Clone, Bitmap)
+                CommonAttributes.PLATEBMP = DirectCast(annularDrawing.DrawAnnular(PictureBox3, CommonAtt.AnnularScale, CommonAtt.AnnularIndex, False, False).Clone, Bitmap)
                 PictureBox3.Image = CommonAttributes.PLATEBMP
-                rownursteip.DrawHScale(HorScaleBox)
-                rownursteip.DrawVScale(VerScaleBox)
-                rownursteip = Nothing
+                annularDrawing.DrawHScale(HorScaleBox)
+                annularDrawing.DrawVScale(VerScaleBox)
+                annularDrawing = Nothing
                 HorScaleBox.Update()
                 VerScaleBox.Update()
             Else
                 Dim a2DPlate As New a2DPlate
                 a2DPlate.Zoom(False)
                 a2DPlate = Nothing
-                Dim rownursteip As New DrawPlate
-                rownursteip.DrawHScale(HorScaleBox)
-                rownursteip.DrawVScale(VerScaleBox)
-                rownursteip = Nothing
+                Dim plateDrawing As New DrawPlate
+                plateDrawing.DrawHScale(HorScaleBox)
+                plateDrawing.DrawVScale(VerScaleBox)
+                plateDrawing = Nothing
 
                 HorScaleBox.Update()
                 VerScaleBox.Update()
