@@ -488,15 +488,15 @@ Partial Public Class Form1
             ' The annular index is copied at print time, so the printout uses the annular plate
             ' selected now.
             Common.CommonAtt.PrintAnnularIndex = Common.CommonAtt.AnnularIndex
-            Dim poindDocOBJ As Printing
-            poindDocOBJ = New Printing(PictureBox1)
+            Dim printDocOBJ As Printing
+            printDocOBJ = New Printing(PictureBox1)
             ' Landscape is set on the shared page settings before they are assigned to the
             ' document.
             Printing.PageSettings.Landscape = True
-            poindDocOBJ.DocPlate.OriginAtMargins = True
-            poindDocOBJ.DocPlate.DefaultPageSettings = Printing.PageSettings
+            printDocOBJ.DocPlate.OriginAtMargins = True
+            printDocOBJ.DocPlate.DefaultPageSettings = Printing.PageSettings
             Dim ReportDialog As New ReportGenerator
-            ReportDialog.PrintPreviewDialog1.Document = poindDocOBJ.DocPlate
+            ReportDialog.PrintPreviewDialog1.Document = printDocOBJ.DocPlate
             ' Mono's preview does not print from its Print button: that button closes it with OK.
             For Each Bar As ToolBar In ReportDialog.PrintPreviewDialog1.Controls.OfType(Of ToolBar)()
                 AddHandler Bar.ButtonClick, Sub(s, ev) If ev.Button.ToolTipText = "Print" Then ReportDialog.PrintPreviewDialog1.DialogResult = DialogResult.OK
@@ -505,8 +505,8 @@ Partial Public Class Form1
             ' The plate is sent to the printer only when the preview dialog returns OK.
             If res = DialogResult.OK Then
                 ' The preview left its own controller on the document; the printer's takes over again.
-                poindDocOBJ.DocPlate.PrintController = New System.Drawing.Printing.StandardPrintController
-                poindDocOBJ.DocPlate.Print()
+                printDocOBJ.DocPlate.PrintController = New System.Drawing.Printing.StandardPrintController
+                printDocOBJ.DocPlate.Print()
             Else
 
             End If
