@@ -18,9 +18,8 @@ Partial Public Class Form1
         Dim RadVal As Single
         RadVal = TrackBar21.Value
 
-        ' Despite its name, this holds the smaller of the patch width and height, because the
-        ' radius is limited by the shorter side.
-        Dim Largestmeasurement As Single
+        ' The radius is limited by the shorter side of the patch.
+        Dim ShorterSide As Single
 
         'get smallest value of width and height
         If CommonAtt.DrawAnnularPlate = True Then
@@ -29,18 +28,18 @@ Partial Public Class Form1
             ' instead.
             PatchEdits.Round_the_patch(0, 0, CommonAtt.AnnularIndex, CurrentPatch, TrackBar21.Value, True)
             If AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Width < AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Height Then
-                Largestmeasurement = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Width
+                ShorterSide = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Width
             Else
-                Largestmeasurement = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Height
+                ShorterSide = AnnularPatch.AnnularPatches.Annular_Patch(CommonAtt.AnnularIndex).PatchPlate(CurrentPatch).Height
             End If
         Else
             ' The plate coordinates are held 1-based and converted to 0-based here, so row or
             ' plate 0 would index -1.
             PatchEdits.Round_the_patch(SinglePlateStruct.PlateCoor.Row - 1, SinglePlateStruct.PlateCoor.Plate - 1, 0, CurrentPatch, TrackBar21.Value, False)
             If TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Width < TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Height Then
-                Largestmeasurement = TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Width
+                ShorterSide = TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Width
             Else
-                Largestmeasurement = TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Height
+                ShorterSide = TankData.Tank.Row(SinglePlateStruct.PlateCoor.Row - 1).Plates(SinglePlateStruct.PlateCoor.Plate - 1).PatchPlate(CurrentPatch).Height
             End If
         End If
 
@@ -48,7 +47,7 @@ Partial Public Class Form1
         ' 50 on a 400 by 600 patch gives 0.5 * (400 / 2) = 100. Values of 0 and 1 both give a
         ' radius of 0.
         If RadVal > 1 Then
-            RadVal = (RadVal / 100) * (Largestmeasurement / 2)
+            RadVal = (RadVal / 100) * (ShorterSide / 2)
         Else
             RadVal = 0
         End If
