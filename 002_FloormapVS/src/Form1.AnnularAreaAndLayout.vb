@@ -137,17 +137,17 @@ Partial Public Class Form1
     ''' Sets the annular's condition to the largest Loss among its defects.
     ''' </summary>
     Private Sub ConditionAnnularMaximum()
-        ' quads is the highest index. Less than zero (an empty array) gives condition 0.
+        ' lastPoly is the highest index. Less than zero (an empty array) gives condition 0.
         ' With the first defect in index 1, indices 0 and 1 are both scanned.
-        Dim quads As Integer = TankData.Tank.Annular.r(AnnularIndex).Poly.Length - 1
+        Dim lastPoly As Integer = TankData.Tank.Annular.r(AnnularIndex).Poly.Length - 1
         Dim max As Integer = 0
         Dim loss As Integer = 0
         Dim i As Integer
 
-        If quads < 0 Then
+        If lastPoly < 0 Then
             max = 0
         Else
-            For i = 0 To quads
+            For i = 0 To lastPoly
                 loss = TankData.Tank.Annular.r(AnnularIndex).Poly(i).Loss
                 If loss > max Then max = loss
             Next i
