@@ -616,14 +616,14 @@ Partial Public Class Form1
         Dim DrawAnnulars As New DrawAnnulars()
         ' TrackBar12.Value / 10 uses floating-point division, so a value of 25 passes 2.5.
         PictureBox3.Image = DrawAnnulars.DrawAnnular(PictureBox3, (TrackBar12.Value / 10), CommonAtt.AnnularIndex, False, False).Clone()
-        Dim RR As System.Drawing.Graphics = PictureBox3.CreateGraphics
+        Dim g As System.Drawing.Graphics = PictureBox3.CreateGraphics
         ' The drawn plate is cloned into PLATEBMP, ReversableFrameBMP and the picture box. Each
         ' holds its own bitmap, so drawing on one leaves the others unchanged.
         CommonAttributes.PLATEBMP = PictureBox3.Image.Clone() 'Save the plate image
         ReversableFrameBMP = PLATEBMP.Clone() 'Have as 2 images in case user wants to click on the plate image
         PictureBox3.Image = PLATEBMP.Clone()
         PictureBox3.Refresh()
-        RR.Dispose()
+        g.Dispose()
         Try
             'draw resized + borders around annulars
             DrawAnnulars.DrawHScale(HorScaleBox)
