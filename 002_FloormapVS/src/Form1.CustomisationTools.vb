@@ -29,7 +29,7 @@ Partial Public Class Form1
         If ShapeIndex >= 0 Then
             Dim dgd As New DrawGraphicData
             Dim Td As New TankData
-            Dim TextPathData As New System.Drawing.Drawing2D.GraphicsPath
+            Dim ShapePath As New System.Drawing.Drawing2D.GraphicsPath
             ' The type is lower-cased before matching because shapes are stored as "Line",
             ' "Square", "circle", "text" and "manway". Text and manway fall through to Case Else
             ' and leave the path empty.
@@ -38,17 +38,17 @@ Partial Public Class Form1
             PictureBox17.CreateGraphics()
             Select Case sType
                 Case "line"
-                    TextPathData = dgd.LinePath(TextPathData, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
+                    ShapePath = dgd.LinePath(ShapePath, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
                 Case "square"
-                    TextPathData = dgd.SquarePath(TextPathData, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
+                    ShapePath = dgd.SquarePath(ShapePath, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
                 Case "circle"
-                    TextPathData = dgd.CirclePath(TextPathData, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
+                    ShapePath = dgd.CirclePath(ShapePath, PictureBox17, TankData.Tank.shapes.Shapes(ShapeIndex + 1), CheckBox11.Checked)
                 Case Else
 
             End Select
             ' Drawing through CreateGraphics is not kept by the control. The red outline
             ' disappears the next time PictureBox17 repaints.
-            PictureBox17.CreateGraphics.DrawPath(System.Drawing.Pens.Red, TextPathData)
+            PictureBox17.CreateGraphics.DrawPath(System.Drawing.Pens.Red, ShapePath)
         End If
 
     End Sub
