@@ -216,7 +216,7 @@ Partial Public Class Form1
                         Dim g As Graphics = LayoutPic.CreateGraphics
                         Dim RowCount As Integer = TankData.Tank.Row.Length
                         Dim PlateX As Integer
-                        Dim PlateY As Integer
+                        Dim LastPlate As Integer
                         Dim Row As Integer
                         Dim Plate As Integer
                         ' Pixel distance from the press point divided by the layout scale gives
@@ -281,22 +281,22 @@ Partial Public Class Form1
                                 ' previous outlines disappear.
                                 For Row = 0 To RowIndex
                                     Try
-                                        PlateY = TankData.Tank.Row(Row).Plates.Length - 1
+                                        LastPlate = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
-                                        PlateY = 0
+                                        LastPlate = 0
                                     End Try
-                                    For Plate = 0 To PlateY
+                                    For Plate = 0 To LastPlate
                                         Count = Count + 1
                                     Next
                                 Next
                                 Count = 0
                                 For Row = 0 To RowIndex
                                     Try
-                                        PlateY = TankData.Tank.Row(Row).Plates.Length - 1
+                                        LastPlate = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
-                                        PlateY = 0
+                                        LastPlate = 0
                                     End Try
-                                    For Plate = 0 To PlateY
+                                    For Plate = 0 To LastPlate
                                         Try
                                             ' The per-plate offsets are read in the same
                                             ' row-then-plate order as the running Count, so
@@ -328,22 +328,22 @@ Partial Public Class Form1
                                 ' Group move for the selected row and every row after it.
                                 For Row = RowIndex To TankData.Tank.Row.Length - 1
                                     Try
-                                        PlateY = TankData.Tank.Row(Row).Plates.Length - 1
+                                        LastPlate = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
-                                        PlateY = 0
+                                        LastPlate = 0
                                     End Try
-                                    For Plate = 0 To PlateY
+                                    For Plate = 0 To LastPlate
                                         Count = Count + 1
                                     Next
                                 Next
                                 Count = 0
                                 For Row = RowIndex To TankData.Tank.Row.Length - 1
                                     Try
-                                        PlateY = TankData.Tank.Row(Row).Plates.Length - 1
+                                        LastPlate = TankData.Tank.Row(Row).Plates.Length - 1
                                     Catch ex As Exception
-                                        PlateY = 0
+                                        LastPlate = 0
                                     End Try
-                                    For Plate = 0 To PlateY
+                                    For Plate = 0 To LastPlate
                                         Try
                                             rect.X = e.X - CommonAtt.CursorDiffX_loop(Count)
                                             rect.Y = e.Y - CommonAtt.CursorDiffY_loop(Count)
@@ -371,11 +371,11 @@ Partial Public Class Form1
                                 g.DrawImage(CommonAtt.LAYOUTBMP, 0, 0, CommonAtt.LAYOUTBMP.Width, CommonAtt.LAYOUTBMP.Height)
                                 ' Row move: outlines only the plates of the selected row.
                                 Try
-                                    PlateY = TankData.Tank.Row(RowIndex).Plates.Length - 1
+                                    LastPlate = TankData.Tank.Row(RowIndex).Plates.Length - 1
                                 Catch ex As Exception
-                                    PlateY = 0
+                                    LastPlate = 0
                                 End Try
-                                For Plate = 0 To PlateY
+                                For Plate = 0 To LastPlate
                                     Try
                                         rect.X = e.X - CommonAtt.CursorDiffX_loop(Count)
                                         rect.Y = e.Y - CommonAtt.CursorDiffY_loop(Count)
