@@ -353,9 +353,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub LoadThread()
         PictureBox1.SizeMode = PictureBoxSizeMode.StretchImage
-        Dim n4 As New Load
+        Dim loader As New Load
 
-        If n4.LoadTNKData Then
+        If loader.LoadTNKData Then
             cancelled = False
             TrackBar1.Value = PlateZoomDefault
             ' TrackBar values are tenths of the zoom factor. A PlateZoomDefault of 15 gives a
