@@ -598,14 +598,14 @@ Partial Public Class Form1
 
                         ' A plate without transverse data throws on Length, and the transverse
                         ' search is skipped.
-                        Dim tempInal As Integer
+                        Dim lastTrans As Integer
                         Dim ii As Integer
                         Try
-                            tempInal = SinglePlateStruct.EditPlate.Trans.Length - 1
+                            lastTrans = SinglePlateStruct.EditPlate.Trans.Length - 1
                         Catch
                             GoTo skipTrans
                         End Try
-                        For i As Integer = 0 To tempInal
+                        For i As Integer = 0 To lastTrans
                             Dim tempInt As Integer
                             Try
                                 ' A transverse or track entry without Nots is skipped rather than
