@@ -281,7 +281,7 @@ Partial Public Class Form1
                 tempMousePoints.EditDefectMouseTrack()
                 Common.CommonAtt.DefectSelectionPoint_EndMM.X = EditData.XEditCoor
                 Common.CommonAtt.DefectSelectionPoint_EndMM.Y = EditData.YEditCoor
-                Dim tempDouble As Point
+                Dim swapMM As Point
                 ' The drag is normalised so Start is always the top-left corner. The mm values are
                 ' swapped to match. Example: a drag that began at X 200 and was released at X 120
                 ' gives Start 120, End 200 and a width of 80.
@@ -290,18 +290,18 @@ Partial Public Class Form1
                 Else
                     Common.CommonAtt.DefectSelectionPoint_EndForDrawing.X = Common.CommonAtt.DefectSelectionPoint_InitialForDrawing.X
                     Common.CommonAtt.DefectSelectionPoint_StartForDrawing.X = e.X
-                    tempDouble.X = Common.CommonAtt.DefectSelectionPoint_EndMM.X
+                    swapMM.X = Common.CommonAtt.DefectSelectionPoint_EndMM.X
                     Common.CommonAtt.DefectSelectionPoint_EndMM.X = Common.CommonAtt.DefectSelectionPoint_StartMM.X
-                    Common.CommonAtt.DefectSelectionPoint_StartMM.X = tempDouble.X
+                    Common.CommonAtt.DefectSelectionPoint_StartMM.X = swapMM.X
                 End If
                 If e.Y > Common.CommonAtt.DefectSelectionPoint_InitialForDrawing.Y Then
                     Common.CommonAtt.DefectSelectionPoint_EndForDrawing.Y = e.Y
                 Else
                     Common.CommonAtt.DefectSelectionPoint_EndForDrawing.Y = Common.CommonAtt.DefectSelectionPoint_InitialForDrawing.Y
                     Common.CommonAtt.DefectSelectionPoint_StartForDrawing.Y = e.Y
-                    tempDouble.Y = Common.CommonAtt.DefectSelectionPoint_EndMM.Y
+                    swapMM.Y = Common.CommonAtt.DefectSelectionPoint_EndMM.Y
                     Common.CommonAtt.DefectSelectionPoint_EndMM.Y = Common.CommonAtt.DefectSelectionPoint_StartMM.Y
-                    Common.CommonAtt.DefectSelectionPoint_StartMM.Y = tempDouble.Y
+                    Common.CommonAtt.DefectSelectionPoint_StartMM.Y = swapMM.Y
                 End If
                 Common.CommonAtt.DefectSelectionRect.Width = Math.Abs(Common.CommonAtt.DefectSelectionPoint_EndForDrawing.X - Common.CommonAtt.DefectSelectionPoint_StartForDrawing.X)
                 Common.CommonAtt.DefectSelectionRect.Height = Math.Abs(Common.CommonAtt.DefectSelectionPoint_EndForDrawing.Y - Common.CommonAtt.DefectSelectionPoint_StartForDrawing.Y)
