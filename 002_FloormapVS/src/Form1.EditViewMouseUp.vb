@@ -632,22 +632,22 @@ Partial Public Class Form1
                             Next
                         Next
 skipTrans:
-                        Dim X As Integer
-                        Dim tracksLen As Integer
+                        Dim firstTrack As Integer
+                        Dim lastTrack As Integer
                         Dim incVal As Integer
                         ' PlateToFront decides the search order: first track to last when True,
                         ' last to first otherwise. The first hit in that order is the one used.
                         If PlateToFront = True Then
-                            X = 0
-                            tracksLen = SinglePlateStruct.EditPlate.Track.Length - 1
+                            firstTrack = 0
+                            lastTrack = SinglePlateStruct.EditPlate.Track.Length - 1
                             incVal = 1
                         Else
-                            X = SinglePlateStruct.EditPlate.Track.Length - 1
-                            tracksLen = 0
+                            firstTrack = SinglePlateStruct.EditPlate.Track.Length - 1
+                            lastTrack = 0
                             incVal = -1
                         End If
 
-                        For i As Integer = X To tracksLen Step incVal
+                        For i As Integer = firstTrack To lastTrack Step incVal
                             Dim tempInt As Integer
                             Try
                                 tempInt = SinglePlateStruct.EditPlate.Track(i).Nots.Length - 1
