@@ -145,8 +145,8 @@ Partial Public Class Form1
             Common.CommonAtt.AnnularIndexLock = Common.CommonAtt.AnnularIndex
 
 
-            Dim NewPlateBMP As New DrawAnnulars
-            Dim DrawnAnnular = NewPlateBMP.DrawAnnular(Me.PictureBox3, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, False, False)
+            Dim clsDrawAnnulars As New DrawAnnulars
+            Dim DrawnAnnular = clsDrawAnnulars.DrawAnnular(Me.PictureBox3, Common.CommonAtt.AnnularScale, Common.CommonAtt.AnnularIndex, False, False)
             Dim OldPlateBMP = Common.CommonAttributes.PLATEBMP
             Common.CommonAttributes.PLATEBMP = CType(DrawnAnnular.Clone, Bitmap)
             UpdatePlateViewAnnularInformation()
