@@ -54,9 +54,9 @@ Partial Public Class Form1
             ' Drawing through CreateGraphics goes straight to the screen. The next Paint of
             ' PictureBox10 replaces it.
             If Common.CommonAtt.DrawAnnularPlate = True Then
-                Dim e As Graphics = PictureBox10.CreateGraphics
-                DrawAnnular(e, PictureBox10, True)
-                e.Dispose()
+                Dim g As Graphics = PictureBox10.CreateGraphics
+                DrawAnnular(g, PictureBox10, True)
+                g.Dispose()
                 Exit Sub
             End If
         Else
@@ -98,9 +98,9 @@ Partial Public Class Form1
             deleteArea_Toggle = True
 
             If Common.CommonAtt.DrawAnnularPlate = True Then
-                Dim e As Graphics = PictureBox10.CreateGraphics
-                DrawAnnular(e, PictureBox10, True)
-                e.Dispose()
+                Dim g As Graphics = PictureBox10.CreateGraphics
+                DrawAnnular(g, PictureBox10, True)
+                g.Dispose()
             End If
             ' Forces Button65 to repaint its new label immediately.
             Button65.Update()
