@@ -252,8 +252,8 @@ Partial Public Class Form1
                 If import_successful OrElse Not Common.CommonAtt.LoadFlag Then
                     AnnularPatch.AnnularPatches = Nothing
                 End If
-                Dim e As New EditData
-                e.FillRowComboEditData()
+                Dim ed As New EditData
+                ed.FillRowComboEditData()
                 FillAnnularComboBoxPlateView(True)
             End If
 
