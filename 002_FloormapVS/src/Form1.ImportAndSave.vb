@@ -1085,15 +1085,15 @@ Partial Public Class Form1
         Dim HMax As Integer = Common.CommonAtt.HScroll.Maximum
         Dim HMin As Integer = Common.CommonAtt.HScroll.Minimum
 
-        Dim oldZoom As Double = TrackBar1.Value / 10
+        Dim newZoom As Double = TrackBar1.Value / 10
         Dim aScaleH As Double
         ' Scale is in pixels per tank unit. For example, a width of 800, a TotalMaxLength of 40000
         ' and a zoom of 2 give 800 / 40000 * 2 = 0.04.
-        aScaleH = PictureBox1.Width / (Common.CommonAtt.TotalMaxLength) * oldZoom
+        aScaleH = PictureBox1.Width / (Common.CommonAtt.TotalMaxLength) * newZoom
         Common.CommonAtt.Scale = aScaleH
 
         Dim aScaleV As Double
-        aScaleV = PictureBox1.Height / (Common.CommonAtt.TotalMaxLength) * oldZoom
+        aScaleV = PictureBox1.Height / (Common.CommonAtt.TotalMaxLength) * newZoom
 
         Dim ScrollRangeX As Double = HMax - HMin
         Dim ScrollPercentageX As Double
