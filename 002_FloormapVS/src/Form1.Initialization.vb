@@ -527,9 +527,9 @@ Partial Public Class Form1
             ' A manifest resource name is the assembly name, a dot, and the file name. If the name
             ' does not match, GetManifestResourceStream returns Nothing and Image.FromStream
             ' throws.
-            Dim DefectImage_4 As System.IO.Stream = thisExe.GetManifestResourceStream(Common.CommonAtt.AssemblyName & ".milabex-logo.png")    'logo in bitmap progress bar
+            Dim LOGOinput As System.IO.Stream = thisExe.GetManifestResourceStream(Common.CommonAtt.AssemblyName & ".milabex-logo.png")    'logo in bitmap progress bar
 
-            Common.CommonAtt.ProgressLOGO = CType(Image.FromStream(DefectImage_4), Bitmap)
+            Common.CommonAtt.ProgressLOGO = CType(Image.FromStream(LOGOinput), Bitmap)
 
             ' Row and plate numbering starts at 1.
             Common.CommonAtt.CurrRow = 1
