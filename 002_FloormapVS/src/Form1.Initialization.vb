@@ -656,8 +656,7 @@ Partial Public Class Form1
 
             Common.CommonAtt.CurrentUnits = Settings.CurrentUnits
 
-            Dim i = Common.CommonAtt.CurrentUnits
-            Select Case i
+            Select Case Common.CommonAtt.CurrentUnits
                 Case Common.Unit.Metric
                     SetMetric()
                 Case Common.Unit.Imperial
