@@ -83,7 +83,7 @@ Partial Public Class Form1
                 Dim LayoutDiffX, LayoutDiffY As Double
                 LayoutDiffX = Common.CommonAtt.LayoutDiffX
                 LayoutDiffY = Common.CommonAtt.LayoutDiffY
-                Dim row, plate, rowstart As Integer
+                Dim row, plate, moveMethod As Integer
                 row = Common.CommonAtt.LayoutRow - 1
                 plate = Common.CommonAtt.LayoutPlate - 1
                 Dim passes As Integer
@@ -93,9 +93,9 @@ Partial Public Class Form1
                     ' Selects which plates get the drag delta: 0 the selected plate, 1 rows 0 to
                     ' row, 2 row onwards, 3 the current row. Any other value moves nothing but
                     ' still redraws.
-                    rowstart = Common.CommonAtt.Select_Plate_Move_Method
+                    moveMethod = Common.CommonAtt.Select_Plate_Move_Method
 
-                    Select Case rowstart
+                    Select Case moveMethod
                         Case 0  '  Just the Selected plate"
                             With TankData.Tank.Row(row).Plates(plate)
                                 ' Convert.ToInt32 rounds half to even, so a drag of 2.5 adds 2 and
