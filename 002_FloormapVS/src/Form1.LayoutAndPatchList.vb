@@ -579,9 +579,9 @@ Partial Public Class Form1
             End If
 
             Dim InvertPen As System.Drawing.Pen = New System.Drawing.Pen(Color.White, 12)
-            Dim WhitePen As System.Drawing.Pen = New System.Drawing.Pen(Color.Black, 1)
+            Dim BlackPen As System.Drawing.Pen = New System.Drawing.Pen(Color.Black, 1)
             InvertPen.Dispose()
-            WhitePen.Dispose()
+            BlackPen.Dispose()
 
             Dim SaveZoom As Double
             SaveZoom = Common.CommonAtt.ZoomFactor
