@@ -23,16 +23,16 @@ Partial Public Class Form1
         ' Any failure inside a reset is discarded. Offsets and mouse state are zeroed before the
         ' redraw, so a failed redraw still leaves them reset.
         Try
-            If RadioButton20.Checked = True Then 'annulars: ResetPlateView_Edit draws the annular
-                ResetPlateView_Edit()
-            Else
+            If RadioButton20.Checked = True Then 'annulars
                 ResetAnnularView_Edit()
+            Else
+                ResetPlateView_Edit()
             End If
         Catch ex As Exception
         End Try
     End Sub
 
-    Sub ResetPlateView_Edit()
+    Sub ResetAnnularView_Edit()
         Common.CommonAtt.EditOffsetX = 0
         CommonAtt.EditOffsety = 0
         pathChangeMouseX = 0
@@ -60,7 +60,7 @@ Partial Public Class Form1
 
 
     End Sub
-    Sub ResetAnnularView_Edit()
+    Sub ResetPlateView_Edit()
         CommonAtt.EditOffsetX = 0
         CommonAtt.EditOffsety = 0
         pathChangeMouseX = 0
