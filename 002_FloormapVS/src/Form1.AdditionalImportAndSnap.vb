@@ -737,7 +737,7 @@ Partial Public Class Form1
 
             Dim settmpAnnularVal As String
             ' Choosing an annular resets zoom to 0.8 (slider 8 / 10) and resets the pan to 0.
-            TrackBar12.Value = 8
+            TrackBar12.Value = PlateZoomDefault
             CommonAtt.AnnularScale = TrackBar12.Value / 10
 
             CommonAtt.AnnularViewX = 0

@@ -135,7 +135,7 @@ Partial Public Class Form1
             DisablePatchPlateWidthHeight()
             ' TrackBar12 = 8 gives AnnularScale 0.8. The view offset is reset to the origin for
             ' the newly chosen annular.
-            TrackBar12.Value = 8
+            TrackBar12.Value = PlateZoomDefault
             Common.CommonAtt.AnnularScale = TrackBar12.Value / 10
             Common.CommonAtt.AnnularViewX = 0
             Common.CommonAtt.AnnularViewY = 0

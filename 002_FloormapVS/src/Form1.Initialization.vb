@@ -357,7 +357,7 @@ Partial Public Class Form1
         s = "Minimum Threshold Value: " & TrackBar2.Value & " %"
         Label18.Text = s
         Label44.Text = s
-        TrackBar12.Value = 8
+        TrackBar12.Value = PlateZoomDefault
         TabControl1.Enabled = False         'disable tabs for sensepass
         ' This removes the third tab. It throws if there are fewer than three pages, and the later
         ' tabs shift down by one.
