@@ -23,7 +23,7 @@ Partial Public Class Form1
     ''' boxes below it at every step.
     ''' </summary>
     Private Sub CompressThread2()
-        Dim iterations As Integer = -15
+        Dim StepSize As Integer = -15
         Dim CurrentTabIDHeight As Integer
 
         Select Case GroupBoxID
@@ -44,7 +44,7 @@ Partial Public Class Form1
         ' Heights step down by 15 from the target toward 0. For a target of 100 the steps are 100,
         ' 85 … 10, so the last height set is 10, and 0 is reached only when the target is a
         ' multiple of 15.
-        For i As Integer = CurrentTabIDHeight To 0 Step iterations
+        For i As Integer = CurrentTabIDHeight To 0 Step StepSize
             TempGB.Height = i
             ' Each box is placed 8 px above its button's bottom so it tucks under the button, and
             ' the next button goes 8 px below whichever ends lower. With Button5.Bottom at 100,
@@ -110,7 +110,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ExpandThread2()
         Dim ret As Integer = 0
-        Dim iterations As Integer = 15
+        Dim StepSize As Integer = 15
 
 
         ' Every box is first pinned to its button so that the first frame starts from the same
@@ -141,7 +141,7 @@ Partial Public Class Form1
         ' Heights step up by 15 from 0. For a target of 100 the steps are 0, 15 … 90, so the final
         ' height is the target rounded down to a multiple of 15. If GroupBoxID matches no case
         ' above, the target stays 0 and the loop runs once at height 0.
-        For i As Integer = ret To CurrentTabIDHeight Step iterations
+        For i As Integer = ret To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox5.Top = Button5.Bottom - 8
             If GroupBox5.Bottom <= Button5.Bottom Then
@@ -196,7 +196,7 @@ Partial Public Class Form1
     ''' Collapses the panel chosen by GroupBoxID (8, 9, 10, 26, 49 or 30).
     ''' </summary>
     Private Sub CompressThread3()
-        Dim iterations As Integer = -15
+        Dim StepSize As Integer = -15
         Dim CurrentTabIDHeight As Integer
 
 
@@ -218,7 +218,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = CurrentTabIDHeight To 0 Step iterations
+        For i As Integer = CurrentTabIDHeight To 0 Step StepSize
             TempGB.Height = i
             ' The same top-to-bottom chain applies here, with the pairs Button8/GroupBox8,
             ' Button9/GroupBox9, Button10/GroupBox10, Button47/GroupBox26, Button49/GroupBox49 and
@@ -286,7 +286,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ExpandThread3()
         Dim ret As Integer = 0
-        Dim iterations As Integer = 15
+        Dim StepSize As Integer = 15
 
         GroupBox8.Top = Button8.Bottom - 8
         GroupBox9.Top = Button9.Bottom - 8
@@ -314,7 +314,7 @@ Partial Public Class Form1
                 CurrentTabIDHeight = GetLowestControlPoint(GroupBox30) + ExtraScroll
         End Select
 
-        For i As Integer = ret To CurrentTabIDHeight Step iterations
+        For i As Integer = ret To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox8.Top = Button8.Bottom - 8
 
@@ -427,7 +427,7 @@ Partial Public Class Form1
     ''' Collapses panel 11 or 12 and restacks Button12, Button13 and GroupBox13.
     ''' </summary>
     Private Sub CompressThread4()
-        Dim iterations As Integer = -15
+        Dim StepSize As Integer = -15
         Dim CurrentTabIDHeight As Integer
 
         Select Case GroupBoxID
@@ -438,7 +438,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = CurrentTabIDHeight To 0 Step iterations
+        For i As Integer = CurrentTabIDHeight To 0 Step StepSize
             TempGB.Height = i
             GroupBox11.Top = Button11.Bottom - 8
             If GroupBox11.Bottom <= Button11.Bottom Then
@@ -475,7 +475,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ExpandThread4()
         Dim ret As Integer = 0
-        Dim iterations As Integer = 15
+        Dim StepSize As Integer = 15
 
 
         GroupBox11.Top = Button11.Bottom - 8
@@ -495,7 +495,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step iterations
+        For i As Integer = ret To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox11.Top = Button11.Bottom - 8
             If GroupBox11.Bottom <= Button11.Bottom Then
@@ -568,7 +568,7 @@ Partial Public Class Form1
     ''' Collapses panel 14, 15 or 16.
     ''' </summary>
     Private Sub CompressThread5()
-        Dim iterations As Integer = -15
+        Dim StepSize As Integer = -15
         Dim CurrentTabIDHeight As Integer
 
         Select Case GroupBoxID
@@ -581,7 +581,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = CurrentTabIDHeight To 0 Step iterations
+        For i As Integer = CurrentTabIDHeight To 0 Step StepSize
             TempGB.Height = i
             GroupBox14.Top = Button14.Bottom - 8
             If GroupBox14.Bottom <= Button14.Bottom Then
@@ -618,7 +618,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ExpandThread5()
         Dim ret As Integer = 0
-        Dim iterations As Integer = 15
+        Dim StepSize As Integer = 15
 
 
         GroupBox14.Top = Button14.Bottom - 8
@@ -638,7 +638,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step iterations
+        For i As Integer = ret To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox14.Top = Button14.Bottom - 8
             If GroupBox14.Bottom <= Button14.Bottom Then
@@ -710,7 +710,7 @@ Partial Public Class Form1
     ''' Collapses panel 17, 18 or 19.
     ''' </summary>
     Private Sub CompressThreadAppru()
-        Dim iterations As Integer = -15
+        Dim StepSize As Integer = -15
         Dim CurrentTabIDHeight As Integer
 
         Select Case GroupBoxID
@@ -724,7 +724,7 @@ Partial Public Class Form1
 
 
 
-        For i As Integer = CurrentTabIDHeight To 0 Step iterations
+        For i As Integer = CurrentTabIDHeight To 0 Step StepSize
             TempGB.Height = i
             GroupBox17.Top = Button17.Bottom - 8
             If GroupBox17.Bottom <= Button17.Bottom Then
@@ -761,7 +761,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ExpandThreadAppru()
         Dim ret As Integer = 0
-        Dim iterations As Integer = 15
+        Dim StepSize As Integer = 15
 
         GroupBox17.Top = Button17.Bottom - 8
         GroupBox18.Top = Button18.Bottom - 8
@@ -780,7 +780,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step iterations
+        For i As Integer = ret To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox17.Top = Button17.Bottom - 8
             If GroupBox17.Bottom <= Button17.Bottom Then
