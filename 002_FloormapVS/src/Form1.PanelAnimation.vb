@@ -109,7 +109,7 @@ Partial Public Class Form1
     ''' boxes below it at every step.
     ''' </summary>
     Private Sub ExpandThread2()
-        Dim ret As Integer = 0
+        Dim StartHeight As Integer = 0
         Dim StepSize As Integer = 15
 
 
@@ -141,7 +141,7 @@ Partial Public Class Form1
         ' Heights step up by 15 from 0. For a target of 100 the steps are 0, 15 … 90, so the final
         ' height is the target rounded down to a multiple of 15. If GroupBoxID matches no case
         ' above, the target stays 0 and the loop runs once at height 0.
-        For i As Integer = ret To CurrentTabIDHeight Step StepSize
+        For i As Integer = StartHeight To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox5.Top = Button5.Bottom - 8
             If GroupBox5.Bottom <= Button5.Bottom Then
@@ -285,7 +285,7 @@ Partial Public Class Form1
     ''' Expands the panel chosen by GroupBoxID (8, 9, 10, 26, 49 or 30).
     ''' </summary>
     Private Sub ExpandThread3()
-        Dim ret As Integer = 0
+        Dim StartHeight As Integer = 0
         Dim StepSize As Integer = 15
 
         GroupBox8.Top = Button8.Bottom - 8
@@ -314,7 +314,7 @@ Partial Public Class Form1
                 CurrentTabIDHeight = GetLowestControlPoint(GroupBox30) + ExtraScroll
         End Select
 
-        For i As Integer = ret To CurrentTabIDHeight Step StepSize
+        For i As Integer = StartHeight To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox8.Top = Button8.Bottom - 8
 
@@ -474,7 +474,7 @@ Partial Public Class Form1
     ''' Expands panel 11, 12 or 13 and restacks the controls below it.
     ''' </summary>
     Private Sub ExpandThread4()
-        Dim ret As Integer = 0
+        Dim StartHeight As Integer = 0
         Dim StepSize As Integer = 15
 
 
@@ -495,7 +495,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step StepSize
+        For i As Integer = StartHeight To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox11.Top = Button11.Bottom - 8
             If GroupBox11.Bottom <= Button11.Bottom Then
@@ -617,7 +617,7 @@ Partial Public Class Form1
     ''' Expands panel 14, 15 or 16.
     ''' </summary>
     Private Sub ExpandThread5()
-        Dim ret As Integer = 0
+        Dim StartHeight As Integer = 0
         Dim StepSize As Integer = 15
 
 
@@ -638,7 +638,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step StepSize
+        For i As Integer = StartHeight To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox14.Top = Button14.Bottom - 8
             If GroupBox14.Bottom <= Button14.Bottom Then
@@ -760,7 +760,7 @@ Partial Public Class Form1
     ''' Expands panel 17, 18 or 19.
     ''' </summary>
     Private Sub ExpandThreadAppru()
-        Dim ret As Integer = 0
+        Dim StartHeight As Integer = 0
         Dim StepSize As Integer = 15
 
         GroupBox17.Top = Button17.Bottom - 8
@@ -780,7 +780,7 @@ Partial Public Class Form1
         End Select
 
 
-        For i As Integer = ret To CurrentTabIDHeight Step StepSize
+        For i As Integer = StartHeight To CurrentTabIDHeight Step StepSize
             TempGB.Height = i
             GroupBox17.Top = Button17.Bottom - 8
             If GroupBox17.Bottom <= Button17.Bottom Then
