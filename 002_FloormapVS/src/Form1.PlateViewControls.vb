@@ -959,7 +959,7 @@ Partial Public Class Form1
 		GroupBox24.Top = Button27.Bottom - 8
 
 		Dim x As Integer
-		Dim temp As Integer = 15
+		Dim StepSize As Integer = 15
 		Dim GB24Height As Integer = 0
 
 		Select Case GroupBoxID
@@ -971,7 +971,7 @@ Partial Public Class Form1
 
 		' Height steps up by 15. The last value is the largest multiple of 15 not above the
 		' target.
-		For x = 0 To GB24Height Step temp
+		For x = 0 To GB24Height Step StepSize
 
 			TempGB.Height = x
 
