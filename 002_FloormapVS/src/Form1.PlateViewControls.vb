@@ -746,21 +746,21 @@ Partial Public Class Form1
 			Application.DoEvents()
 
 			OffsetCalculate.DrawControlAnnularMove(PicGraphics, PictureBox1)
-			Dim BluePen As Pen = New Pen(Color.Red, 1)
-			BluePen.DashStyle = Drawing2D.DashStyle.Dash
+			Dim RedPen As Pen = New Pen(Color.Red, 1)
+			RedPen.DashStyle = Drawing2D.DashStyle.Dash
 
 			'horizontal
 			Dim RgnCoor As New RegionCoordinates
 
 			' Dashed lines mark the centre and the centre shifted by the Y offset. An arrow
 			' between them is drawn at one tenth of the width.
-			PicGraphics.DrawLine(BluePen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
-			PicGraphics.DrawLine(BluePen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset))
+			PicGraphics.DrawLine(RedPen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
+			PicGraphics.DrawLine(RedPen, 0, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), PictureBox1.Width, CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset))
 
-			BluePen.StartCap = Drawing2D.LineCap.ArrowAnchor
-			BluePen.EndCap = Drawing2D.LineCap.ArrowAnchor
+			RedPen.StartCap = Drawing2D.LineCap.ArrowAnchor
+			RedPen.EndCap = Drawing2D.LineCap.ArrowAnchor
 
-			PicGraphics.DrawLine(BluePen, CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
+			PicGraphics.DrawLine(RedPen, CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY + CommonAtt.YAnnularOffset), CSng(PictureBox1.Width / 10), CSng(RgnCoor.Coor.CentreY + CommonAtt.ScrollOffsetY))
 
 		Catch ex As Exception
 
@@ -782,8 +782,8 @@ Partial Public Class Form1
 
 
 			OffsetCalculate.DrawControlAnnularMove(PicGraphics, PictureBox1)
-			Dim BluePen As Pen = New Pen(Color.Red, 1)
-			BluePen.DashStyle = Drawing2D.DashStyle.Dash
+			Dim RedPen As Pen = New Pen(Color.Red, 1)
+			RedPen.DashStyle = Drawing2D.DashStyle.Dash
 
 			'Horizontal/Vertical border
 
@@ -791,14 +791,14 @@ Partial Public Class Form1
 
 			Dim RgnCoor As New RegionCoordinates
 
-			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), PictureBox1.Height)
+			PicGraphics.DrawLine(RedPen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), PictureBox1.Height)
 			' The X offset is multiplied by CommonAtt.Scale to get pixels. CentreX minus
 			' PictureBox1.Left puts the line in control coordinates.
-			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), PictureBox1.Height)
+			PicGraphics.DrawLine(RedPen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), 0, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), PictureBox1.Height)
 
-			BluePen.StartCap = Drawing2D.LineCap.ArrowAnchor
-			BluePen.EndCap = Drawing2D.LineCap.ArrowAnchor
-			PicGraphics.DrawLine(BluePen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), CSng(PictureBox1.Height / 20), CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), CSng(PictureBox1.Height / 20))
+			RedPen.StartCap = Drawing2D.LineCap.ArrowAnchor
+			RedPen.EndCap = Drawing2D.LineCap.ArrowAnchor
+			PicGraphics.DrawLine(RedPen, CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX), CSng(PictureBox1.Height / 20), CSng(RgnCoor.Coor.CentreX - PictureBox1.Left + CommonAtt.ScrollOffsetX + CommonAtt.XAnnularOffset * CommonAtt.Scale), CSng(PictureBox1.Height / 20))
 
 			PicGraphics.Dispose()
 
