@@ -33,7 +33,7 @@ Partial Public Class Form1
             Dim CurrXY As Point
             CurrXY = CurrentMousePos
 
-            Dim mini = 0
+            Dim MaxLoss = 0
             Dim kk As Integer
 
             'Display nearest measurements
@@ -108,8 +108,8 @@ Partial Public Class Form1
                     For i = 0 To tempShift
 
                         'Display details of nearest defect
-                        If SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Bottom AndAlso mini < SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss Then
-                            mini = SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss
+                        If SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Trans(k).Defects(i).Rect.Bottom AndAlso MaxLoss < SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss Then
+                            MaxLoss = SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss
                             Label74.Text = "Track: Transverse " & CStr(k + 1)
                             Label75.Text = "Loss: " & SinglePlateStruct.PriPlate.Trans(k).Defects(i).Loss
                             Label76.Text = "Channel: " & SinglePlateStruct.PriPlate.Trans(k).Defects(i).Channel
@@ -133,14 +133,14 @@ Track:
                     Exit For
                 End Try
                 For iDefect = 0 To defectShift 'Defect
-                    ' mini carries the best loss across both loops. A track defect replaces a
+                    ' MaxLoss carries the best loss across both loops. A track defect replaces a
                     ' transverse result only with a strictly larger loss, so on a tie the earlier
                     ' match stays.
                     If SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Rect.Bottom Then
 
                         Try
-                            If mini < SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss Then
-                                mini = SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss
+                            If MaxLoss < SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss Then
+                                MaxLoss = SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss
                                 Label74.Text = "Track: " & CStr(iTrack + 1)
                                 Label75.Text = "Loss: " & SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Loss
                                 Label76.Text = "Channel:" & SinglePlateStruct.PriPlate.Track(iTrack).Defects(iDefect).Channel
@@ -154,7 +154,7 @@ Track:
                 Next
             Next
             ' No qualifying defect in either loop clears all three defect labels.
-            If mini = 0 Then
+            If MaxLoss = 0 Then
                 Label75.Text = ""
                 Label76.Text = ""
                 Label74.Text = ""
@@ -177,7 +177,7 @@ Track:
             Dim CurrXY As Point
             CurrXY = CurrentMousePos
 
-            Dim mini = 0
+            Dim MaxLoss = 0
             Dim kk As Integer
 
             'Display nearest measurements
@@ -229,8 +229,8 @@ Track:
                     End Try
                     For i = 0 To tempShift
                         'Display details of nearest defect
-                        If SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Bottom AndAlso mini < SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss Then
-                            mini = SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss
+                        If SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Trans(k).Defects(i).Rect.Bottom AndAlso MaxLoss < SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss Then
+                            MaxLoss = SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss
                             Label79.Text = "Track: Transverse " & CStr(k + 1)
                             Label82.Text = "Loss: " & SinglePlateStruct.SecPlate.Trans(k).Defects(i).Loss
                             Label83.Text = "Channel: " & SinglePlateStruct.SecPlate.Trans(k).Defects(i).Channel
@@ -254,8 +254,8 @@ Track:
                     If SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss > 0 AndAlso CurrXY.X - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Rect.Left AndAlso CurrXY.X + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Rect.Right AndAlso CurrXY.Y - CompareBox_Scaled <= SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Rect.Top AndAlso CurrXY.Y + CompareBox_Scaled >= SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Rect.Bottom Then
 
                         Try
-                            If mini < SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss Then
-                                mini = SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss
+                            If MaxLoss < SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss Then
+                                MaxLoss = SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss
                                 Label79.Text = "Track: " & CStr(iTrack + 1)
                                 Label82.Text = "Loss: " & SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Loss
                                 Label83.Text = "Channel:" & SinglePlateStruct.SecPlate.Track(iTrack).Defects(iDefect).Channel
@@ -268,7 +268,7 @@ Track:
                     End If
                 Next
             Next
-            If mini = 0 Then
+            If MaxLoss = 0 Then
                 Label82.Text = ""
                 Label83.Text = ""
                 Label79.Text = ""
