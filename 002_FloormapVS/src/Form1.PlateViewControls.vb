@@ -270,7 +270,7 @@ Partial Public Class Form1
 	''' </summary>
 	Public Function PlateToRowPlate(ByVal PlateNumber As Integer) As System.Drawing.Point
 
-		Dim Test As Integer = 0
+		Dim PlateCount As Integer = 0
 		Dim RowLen As Integer
 		Dim PlateTotal As Integer = 0
 		Dim Row As Integer
@@ -284,13 +284,13 @@ Partial Public Class Form1
 				PlateTotal += RowLen - Plate
 			End If
 
-			PlateTotal = Test
+			PlateTotal = PlateCount
 
 
 			For Plate = 0 To (GraphicsData.DrawData.Row(Row).PlateArr.Length - 1)
-				Test += 1
+				PlateCount += 1
 
-				If Test = PlateNumber Then
+				If PlateCount = PlateNumber Then
 
 					If Not TankData.Tank.RowPlateRasterText Then
 						Return New System.Drawing.Point(Row + 1, Plate + 1) '--> Staring at 1
