@@ -115,7 +115,7 @@ Partial Public Class Form1
         Dim TrackLoopValue As Integer
         Dim TransverseLoopValue As Integer
         Dim L As Integer
-        Dim TransversedefArr As Integer
+        Dim PolygonLoss As Integer
         Dim ReturnStructure As PlateDefectInfo
         Dim DefectCounter As Integer = 0
 
@@ -224,15 +224,15 @@ Partial Public Class Form1
             ' and the outer Catch keeps the maximum and count gathered so far.
             If TankData.Tank.Row(Row).Plates(Plate).DefectPoly Is Nothing = False Then
                 For I = 0 To TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly.Length - 1
-                    TransversedefArr = TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(I).Loss
-                    If MaxDefect < TransversedefArr Then
-                        MaxDefect = TransversedefArr
+                    PolygonLoss = TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(I).Loss
+                    If MaxDefect < PolygonLoss Then
+                        MaxDefect = PolygonLoss
                     End If
-                    If TransversedefArr >= Common.CommonAtt.MinLossThreshold Then
+                    If PolygonLoss >= Common.CommonAtt.MinLossThreshold Then
                         If Common.CommonAtt.MaxLossThreshold = 100 Then
                             DefectCounter += 1
                         Else
-                            If TransversedefArr <= Common.CommonAtt.MaxLossThreshold Then
+                            If PolygonLoss <= Common.CommonAtt.MaxLossThreshold Then
 
                                 DefectCounter += 1
 
