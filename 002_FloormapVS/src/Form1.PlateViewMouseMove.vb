@@ -720,14 +720,14 @@ CheckPlateDrag:
 
         If TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly Is Nothing Then
         Else
-            Dim voice As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Loss.ToString) & " %" & vbNewLine
-            voice = voice & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Type
+            Dim PolygonText As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Loss.ToString) & " %" & vbNewLine
+            PolygonText = PolygonText & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Type
 
             ' A miss leaves the method above, so a result of 0 never reaches this test.
             If pt <> PreviousAnnularIndex Then
                 Common.CommonAtt.NotCommentMessage.Position.X = e.X
                 Common.CommonAtt.NotCommentMessage.Position.Y = e.Y
-                Common.CommonAtt.LabelText_PlateView = voice
+                Common.CommonAtt.LabelText_PlateView = PolygonText
             End If
         End If
 
@@ -755,17 +755,17 @@ CheckPlateDrag:
                     ' In edit mode the lookup uses the EditRow and EditPlate fields instead of the
                     ' parameters, and negative results are ignored.
                     If pt > 0 Then
-                        Dim voice As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
-                        voice = voice & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Type.ToString()
+                        Dim PolygonText As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
+                        PolygonText = PolygonText & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Type.ToString()
 
-                        Common.CommonAtt.LabelText_EditPlateView = voice
+                        Common.CommonAtt.LabelText_EditPlateView = PolygonText
                         PreviousPlateIndex = pt
                     End If
                 Else
-                    Dim voice As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
-                    voice = voice & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Type
+                    Dim PolygonText As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
+                    PolygonText = PolygonText & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Type
 
-                    Common.CommonAtt.LabelText_PlateView = voice
+                    Common.CommonAtt.LabelText_PlateView = PolygonText
 
                 End If
 
