@@ -709,9 +709,9 @@ CheckPlateDrag:
 
     Private Sub ShowPolygonLossOnAnnularView(ByVal e As MouseEventArgs, ByVal AnnularIndex As Integer, ByVal Scale As Double, ByVal IsEditPlate As Boolean)
 
-        Dim pt As Integer = CheckPoly(e.X, e.Y, AnnularIndex, Scale, Common.CommonAtt.AnnDefectOrigin)
+        Dim PolygonIndex As Integer = CheckPoly(e.X, e.Y, AnnularIndex, Scale, Common.CommonAtt.AnnDefectOrigin)
 
-        If pt = 0 Then
+        If PolygonIndex = 0 Then
             PreviousAnnularIndex = 0
             Label113.Visible = False
             Common.CommonAtt.LabelText_PlateView = ""
@@ -720,11 +720,11 @@ CheckPlateDrag:
 
         If TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly Is Nothing Then
         Else
-            Dim PolygonText As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Loss.ToString) & " %" & vbNewLine
-            PolygonText = PolygonText & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(pt).Type
+            Dim PolygonText As String = (TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(PolygonIndex).Loss.ToString) & " %" & vbNewLine
+            PolygonText = PolygonText & TankData.Tank.Annular.r(Common.CommonAtt.AnnularIndex).Poly(PolygonIndex).Type
 
             ' A miss leaves the method above, so a result of 0 never reaches this test.
-            If pt <> PreviousAnnularIndex Then
+            If PolygonIndex <> PreviousAnnularIndex Then
                 Common.CommonAtt.NotCommentMessage.Position.X = e.X
                 Common.CommonAtt.NotCommentMessage.Position.Y = e.Y
                 Common.CommonAtt.LabelText_PlateView = PolygonText
@@ -743,9 +743,9 @@ CheckPlateDrag:
         Try
 
 
-            Dim pt As Integer = CheckPoly_Plate(e.X, e.Y, RowIndex, PlateIndex, Scale, IsEditPlate)
+            Dim PolygonIndex As Integer = CheckPoly_Plate(e.X, e.Y, RowIndex, PlateIndex, Scale, IsEditPlate)
 
-            If pt = 0 Then
+            If PolygonIndex = 0 Then
                 Label113.Visible = False
                 Common.CommonAtt.LabelText_PlateView = ""
                 Exit Sub
@@ -754,16 +754,16 @@ CheckPlateDrag:
                 If IsEditPlate = True Then
                     ' In edit mode the lookup uses the EditRow and EditPlate fields instead of the
                     ' parameters, and negative results are ignored.
-                    If pt > 0 Then
-                        Dim PolygonText As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
-                        PolygonText = PolygonText & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(pt).Type.ToString()
+                    If PolygonIndex > 0 Then
+                        Dim PolygonText As String = (TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(PolygonIndex).Loss.ToString) & " %" & vbNewLine
+                        PolygonText = PolygonText & TankData.Tank.Row(EditRow).Plates(EditPlate).DefectPoly(0).Poly(PolygonIndex).Type.ToString()
 
                         Common.CommonAtt.LabelText_EditPlateView = PolygonText
-                        PreviousPlateIndex = pt
+                        PreviousPlateIndex = PolygonIndex
                     End If
                 Else
-                    Dim PolygonText As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Loss.ToString) & " %" & vbNewLine
-                    PolygonText = PolygonText & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(pt).Type
+                    Dim PolygonText As String = (TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(PolygonIndex).Loss.ToString) & " %" & vbNewLine
+                    PolygonText = PolygonText & TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectPoly(0).Poly(PolygonIndex).Type
 
                     Common.CommonAtt.LabelText_PlateView = PolygonText
 
