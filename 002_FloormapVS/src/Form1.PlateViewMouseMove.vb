@@ -139,8 +139,8 @@ Partial Public Class Form1
                 End If
 
                 If PatchPlateMouseDown = True Then
-                    Dim hwnd As Graphics
-                    hwnd = PictureBox3.CreateGraphics()
+                    Dim PicGraphics As Graphics
+                    PicGraphics = PictureBox3.CreateGraphics()
 
                     Dim y1 = PPStartPt.Y - e.Y
                     Dim x1 = PPStartPt.X - e.X
@@ -285,38 +285,38 @@ Partial Public Class Form1
                     TextBox29.Update()
 
                     '*** draw the mini view of the drag pointer
-                    hwnd.DrawImage(Common.CommonAttributes.PLATEBMP, PrevPatchRectangle, PrevPatchRectangle, GraphicsUnit.Pixel)
+                    PicGraphics.DrawImage(Common.CommonAttributes.PLATEBMP, PrevPatchRectangle, PrevPatchRectangle, GraphicsUnit.Pixel)
 
                     ' *** rectangle the drag pointer thu to reveal a vacuum  
-                    hwnd.DrawRectangle(Pens.Black, PrevPatchDimension)
+                    PicGraphics.DrawRectangle(Pens.Black, PrevPatchDimension)
 
                     ClipRect.X = ClipRect.X - ScreenRect.X
                     ClipRect.Y = ClipRect.Y - ScreenRect.Y
 
                     '*** draw the top left edge handle and cicle 
-                    hwnd.FillEllipse(Brushes.Red, ClipRect.X - 5, ClipRect.Y - 5, 10, 10)
+                    PicGraphics.FillEllipse(Brushes.Red, ClipRect.X - 5, ClipRect.Y - 5, 10, 10)
                     '*** draw the edge 
-                    hwnd.DrawEllipse(Pens.Black, ClipRect.X - 5, ClipRect.Y - 5, 10, 10)
+                    PicGraphics.DrawEllipse(Pens.Black, ClipRect.X - 5, ClipRect.Y - 5, 10, 10)
 
                     '*** draw the Top Right edge handle and cicle 
-                    hwnd.FillEllipse(Brushes.Red, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5, 10, 10)
+                    PicGraphics.FillEllipse(Brushes.Red, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5, 10, 10)
                     '*** draw the edge 
-                    hwnd.DrawEllipse(Pens.Black, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5, 10, 10)
+                    PicGraphics.DrawEllipse(Pens.Black, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5, 10, 10)
 
                     '*** draw the Bottom Left edge handle and cicle 
-                    hwnd.FillEllipse(Brushes.Red, ClipRect.X - 5, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
+                    PicGraphics.FillEllipse(Brushes.Red, ClipRect.X - 5, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
                     '*** draw the edge 
-                    hwnd.DrawEllipse(Pens.Black, ClipRect.X - 5, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
+                    PicGraphics.DrawEllipse(Pens.Black, ClipRect.X - 5, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
 
                     '*** draw the Bottom Right edge handle and cicle 
-                    hwnd.FillEllipse(Brushes.Red, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
+                    PicGraphics.FillEllipse(Brushes.Red, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
                     '*** draw the edge 
-                    hwnd.DrawEllipse(Pens.Black, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
+                    PicGraphics.DrawEllipse(Pens.Black, ClipRect.X - 5 + ClipRect.Width, ClipRect.Y - 5 + ClipRect.Height, 10, 10)
 
                     ' *** draw the START POINT
-                    hwnd.FillEllipse(Brushes.Blue, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
-                    hwnd.DrawEllipse(Pens.Black, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
-                    hwnd.Dispose()
+                    PicGraphics.FillEllipse(Brushes.Blue, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
+                    PicGraphics.DrawEllipse(Pens.Black, PPStartPt.X - 5, PPStartPt.Y - 5, 10, 10)
+                    PicGraphics.Dispose()
                     ' The saved rectangle is grown by 4 px on each side. The next move copies that
                     ' area back from PLATEBMP, which erases the black outline just drawn before
                     ' the new outline goes on.
