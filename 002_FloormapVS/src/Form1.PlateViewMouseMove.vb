@@ -370,9 +370,9 @@ Partial Public Class Form1
                         ' e.Y.
                         AnnularPatch.AnnularPatches.Annular_Patch(Common.CommonAtt.AnnularIndex).PatchPlate(SelectedPatch).Y -= MoveY / AnnularStruct.AnnPlate.PlateViewScale
 
-                        Dim X1 As New Patch
+                        Dim PatchDrawer As New Patch
                         '*** Draw patches in the current plate 
-                        X1.DrawSelectedPatches_Annular(PictureBox3.CreateGraphics, CurrentRow, CurrentPlate, AnnularStruct.AnnPlate.PlateViewScale, SelectedPatch, True, False)
+                        PatchDrawer.DrawSelectedPatches_Annular(PictureBox3.CreateGraphics, CurrentRow, CurrentPlate, AnnularStruct.AnnPlate.PlateViewScale, SelectedPatch, True, False)
 
                         ' *** the object of this line is to set the movement to the positive child value when the object is sized 
 
@@ -410,8 +410,8 @@ Partial Public Class Form1
                         TankData.Tank.Row(CurrentRow - 1).Plates(CurrentPlate - 1).PatchPlate(SelectedPatch).X += MoveX / SinglePlateStruct.PlateCoor.Scale
                         TankData.Tank.Row(CurrentRow - 1).Plates(CurrentPlate - 1).PatchPlate(SelectedPatch).Y += MoveY / SinglePlateStruct.PlateCoor.Scale
 
-                        Dim X1 As New Patch
-                        X1.DrawSelectedPatches(PictureBox3.CreateGraphics, CurrentRow - 1, CurrentPlate - 1, SinglePlateStruct.PlateCoor.Scale, SelectedPatch, True, False)
+                        Dim PatchDrawer As New Patch
+                        PatchDrawer.DrawSelectedPatches(PictureBox3.CreateGraphics, CurrentRow - 1, CurrentPlate - 1, SinglePlateStruct.PlateCoor.Scale, SelectedPatch, True, False)
 
                         ' *** the object of this line is to set the movement to the positive child value when the object is sized 
 
