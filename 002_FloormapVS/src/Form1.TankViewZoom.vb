@@ -379,18 +379,18 @@ Partial Public Class Form1
 
             Cursor = Cursors.WaitCursor
 
-            Dim PANELBMP As Graphics = Nothing
+            Dim PicGraphics As Graphics = Nothing
 
             Try
 
-                PANELBMP = PictureBox1.CreateGraphics
+                PicGraphics = PictureBox1.CreateGraphics
 
                 DGD.DrawControl(Me.PictureBox1, True)
 
             Catch ex As Exception
             End Try
 
-            PANELBMP.Dispose()
+            PicGraphics.Dispose()
             Cursor = Cursors.Default
 
             PictureBox1.Cursor = Cursors.Default
