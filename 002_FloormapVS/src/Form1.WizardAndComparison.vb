@@ -729,18 +729,18 @@ DONE:
 
             Dim factor = TrackBar16.Value / 100
             Dim PlateLength As Integer = CInt(TankData.Tank.Row(Common.CommonAtt.PriCurrRow - 1).Plates(Common.CommonAtt.PriCurrPlate - 1).PlateLength)
-            ' PlateLength * scaleOLD equals the box width times factor. For example, a 600-pixel
+            ' PlateLength * NewScale equals the box width times factor. For example, a 600-pixel
             ' box with TrackBar16 = 100 gives factor 1 and a scroll range of -300..300.
-            Dim scaleOLD = PictureBox15.Width / PlateLength * factor           'Added for new scaling algorithm
+            Dim NewScale = PictureBox15.Width / PlateLength * factor           'Added for new scaling algorithm
 
             'set the individual scales
-            SinglePlateStruct.PriPlate.Scale = scaleOLD
-            SinglePlateStruct.SecPlate.Scale = scaleOLD
+            SinglePlateStruct.PriPlate.Scale = NewScale
+            SinglePlateStruct.SecPlate.Scale = NewScale
 
-            HScrollBar3.Minimum = -(PlateLength * scaleOLD) / 2
-            HScrollBar3.Maximum = (PlateLength * scaleOLD) / 2
-            VScrollBar3.Minimum = -(PlateLength * scaleOLD) / 2
-            VScrollBar3.Maximum = (PlateLength * scaleOLD) / 2
+            HScrollBar3.Minimum = -(PlateLength * NewScale) / 2
+            HScrollBar3.Maximum = (PlateLength * NewScale) / 2
+            VScrollBar3.Minimum = -(PlateLength * NewScale) / 2
+            VScrollBar3.Maximum = (PlateLength * NewScale) / 2
 
 
             ' A zero-width old range is widened to 1 so the ratios below never divide by zero.
