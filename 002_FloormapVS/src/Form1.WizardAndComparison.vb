@@ -625,8 +625,8 @@ Partial Public Class Form1
     ''' </summary>
     Public Function PRICompSearchRowPlate(e As MouseEventArgs) As Cell
         Dim Result As Cell
-        Dim Freeze As New Cell()
-        Result = Freeze
+        Dim FoundCell As New Cell()
+        Result = FoundCell
         If Common.CommonAtt.LoadFlag = True Then
             Dim MouseY = e.Y
             Dim Load As New GraphicsData
@@ -646,15 +646,15 @@ Partial Public Class Form1
                             ' Row is recorded as soon as Y falls within a plate's height. If no
                             ' plate also contains X, the result carries that row with Plate left
                             ' unset.
-                            Freeze.Row = i + 1
+                            FoundCell.Row = i + 1
 
 
                             ' Edges are inclusive, so a point on a shared border belongs to the
                             ' plate found first.
                             If e.X >= GraphicsData.ComparasonTankPRI.Row(i).PlateArr(p).PlateRect.Left Then
                                 If e.X <= GraphicsData.ComparasonTankPRI.Row(i).PlateArr(p).PlateRect.Right Then
-                                    Freeze.Plate = p + 1
-                                    Result = Freeze
+                                    FoundCell.Plate = p + 1
+                                    Result = FoundCell
                                     GoTo Done
                                 End If
                             End If
@@ -672,8 +672,8 @@ DONE:
     ''' </summary>
     Public Function SECCompSearchRowPlate(e As MouseEventArgs) As Cell
         Dim Result As Cell
-        Dim Freeze As New Cell()
-        Result = Freeze
+        Dim FoundCell As New Cell()
+        Result = FoundCell
         If Common.CommonAtt.LoadFlag = True Then
             Dim MouseY = e.Y
             Dim Load As New GraphicsData
@@ -688,13 +688,13 @@ DONE:
                 For p = 0 To PlateArrQty
                     If e.Y >= GraphicsData.ComparasonTankSEC.Row(i).PlateArr(p).PlateRect.Top Then
                         If e.Y <= GraphicsData.ComparasonTankSEC.Row(i).PlateArr(p).PlateRect.Bottom Then
-                            Freeze.Row = i + 1
+                            FoundCell.Row = i + 1
 
 
                             If e.X >= GraphicsData.ComparasonTankSEC.Row(i).PlateArr(p).PlateRect.Left Then
                                 If e.X <= GraphicsData.ComparasonTankSEC.Row(i).PlateArr(p).PlateRect.Right Then
-                                    Freeze.Plate = p + 1
-                                    Result = Freeze
+                                    FoundCell.Plate = p + 1
+                                    Result = FoundCell
                                     GoTo Done
                                 End If
                             End If
