@@ -338,7 +338,7 @@ Partial Public Class Form1
             If result Then
                 CommonAtt.DrawAnnularPlate = True
                 ' DoEvents runs the messages queued by this value change before the view switches.
-                TrackBar12.Value = 8
+                TrackBar12.Value = PlateZoomDefault
                 Application.DoEvents()
                 RadioButton6.Enabled = False
                 CommonAtt.DrawAnnularPlate = True
@@ -464,7 +464,7 @@ Partial Public Class Form1
         Panel39.Visible = True
         Panel40.Visible = False
         If ResetPosition = True Then
-            TrackBar12.Value = 8
+            TrackBar12.Value = PlateZoomDefault
             Application.DoEvents()
             CommonAtt.PlateMouseX = 0 : CommonAtt.PlateMouseY = 0
             PlateCoor.Plate = CommonAtt.CurrPlate
