@@ -235,22 +235,16 @@ Partial Public Class Form1
     ''' before any rounding.
     ''' </summary>
     Function MMtoInch(mm As Single) As Single
-        Dim Inch As Single
-        Inch = (mm / 25.4)
-        Return Inch
+        Return (mm / 25.4)
     End Function
     Function InchtoMM(inch As Single) As Single
-        Dim mm As Single
-        mm = inch * 25.4
-        Return mm
+        Return inch * 25.4
     End Function
     ''' <summary>
     ''' One foot is 12 × 25.4 = 304.8 mm.
     ''' </summary>
     Function FeetToMM(ft As Single) As Single
-        Dim mm As Single
-        mm = ft * 12 * 25.4
-        Return mm
+        Return ft * 12 * 25.4
     End Function
 
 
