@@ -72,7 +72,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ComboBox2_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles ComboBox2.SelectionChangeCommitted
-        Dim Plate As New Statistics
+        Dim CStats As New Statistics
         'Edit combobox underneath picturebox
         Dim RowSel As Integer
         Try
@@ -90,7 +90,7 @@ Partial Public Class Form1
                             RowSel = 0
                             PlateSel = 0
                         End Try
-                        Plate.ShowPlate(PictureBox8, RowSel, PlateSel)
+                        CStats.ShowPlate(PictureBox8, RowSel, PlateSel)
                     End If
                 End If
             End If
@@ -99,17 +99,17 @@ Partial Public Class Form1
             ' box text is reset to match.
             RowSel = ComboBox1.SelectedIndex
             ComboBox2.Text = "1"
-            Plate.ShowPlate(PictureBox8, RowSel, 0)
+            CStats.ShowPlate(PictureBox8, RowSel, 0)
         End Try
     End Sub
 
     Private Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As System.EventArgs) Handles ComboBox1.SelectionChangeCommitted
         Dim RowSel, PlateSel As Integer
-        Dim Plate As New Statistics
+        Dim CStats As New Statistics
         Try
             ' Refills the plate list for the newly chosen row before reading ComboBox2. Its
             ' SelectedIndex then refers to the new row's plates.
-            Plate.STATSFillPlateCombo(ComboBox1.SelectedIndex)
+            CStats.STATSFillPlateCombo(ComboBox1.SelectedIndex)
             ComboBox1.Update()
             ComboBox2.Update()
             ' Skipped while the combo boxes are being filled from code, before any data is loaded,
@@ -125,7 +125,7 @@ Partial Public Class Form1
                             RowSel = 0
                             PlateSel = 0
                         End Try
-                        Plate.ShowPlate(PictureBox8, RowSel, PlateSel)
+                        CStats.ShowPlate(PictureBox8, RowSel, PlateSel)
                     End If
                 End If
             End If
@@ -323,10 +323,10 @@ Partial Public Class Form1
     Private Sub StatsPercentageFilter(ByVal PlatebyPlate As Boolean, ByVal PercentageSelector As Integer)
         If CommonAtt.LoadFlag Then
             If PlatebyPlate = False Then
-                Dim Tank As New Statistics
-                Tank.ShowTank(PictureBox8)
+                Dim CStats As New Statistics
+                CStats.ShowTank(PictureBox8)
             Else
-                Dim Plate As New Statistics
+                Dim CStats As New Statistics
                 Dim RowSel, PlateSel As Integer
                 Try
                     ' The combo boxes show 1-based numbers, so text "1" becomes index 0. Text that
@@ -337,7 +337,7 @@ Partial Public Class Form1
                     RowSel = 0
                     PlateSel = 0
                 End Try
-                Plate.ShowPlate(PictureBox8, RowSel, PlateSel)
+                CStats.ShowPlate(PictureBox8, RowSel, PlateSel)
             End If
         End If
     End Sub
