@@ -60,7 +60,7 @@ Partial Public Class Form1
             ' just left.
             ReDim Preserve polyPoints(0)
 
-        Catch ebv As Exception
+        Catch ex As Exception
 
         End Try
 
