@@ -17,7 +17,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
         Private Sub FillTrackCoordinates(Row As Integer, Plate As Integer)
         'Set the track's X, Y, Width and Height
 
-        Dim LastTrackInPlate, TrackNumber, temper, scale As Integer
+        Dim LastTrackInPlate, TrackNumber, temper, NotIndex As Integer
         Dim DefNum As Integer
         Dim NotEnd, NotStart, NotLength, XPix, YPix As Integer
         Dim Left, Right, Bottom, Top As Integer
@@ -186,7 +186,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' been used up as the trim at the start of the
                                                 ' track. When a track has only one entry, temper is
                                                 ' 0 and no notch is drawn for it.
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     ' A failure on one notch record skips only that
                                                     ' notch, and the loop carries on with the next
                                                     ' record.
@@ -196,23 +196,23 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                         ' so track index 2 draws the notches tagged 3. A
                                                         ' record tagged for some other track leaves its Nots
                                                         ' slot with a default rectangle.
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
                                                             ' Every notch uses PlateHeight, so a notch always
                                                             ' spans the full thickness of its track.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
                                                             ' Measured from Left, not from the trimmed track
                                                             ' start. With Left 50, Start 100, End 140 and Scale
                                                             ' 0.5, Width is 20 and X is 100, so the notch covers
                                                             ' 50 to 70 pixels in from the left edge.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                             ' Reads Y after the overlap call has run for this
                                                             ' track. Moving that call below this loop would
                                                             ' leave notches at the empty Y from the ReDim.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -274,21 +274,21 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
                                                                 ' Measured from the right, mirroring the
                                                                 ' left-anchored case. With Right 900, Start 100, End
                                                                 ' 140 and Scale 0.5, X is 830 and Width is 20, so
                                                                 ' the notch covers 50 to 70 pixels in from the right
                                                                 ' edge.
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -317,16 +317,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -412,21 +412,21 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
                                                             ' Right - End * Scale measures the notch in from the
                                                             ' right edge, matching the track's right anchor.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                             ' Track.Rect.Y is read only after OverlapPlateBottom
                                                             ' has run for this track, which happens just above
                                                             ' the notch block.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -482,16 +482,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -520,16 +520,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -615,16 +615,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -677,16 +677,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -714,16 +714,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -800,16 +800,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -860,16 +860,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Left + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -897,16 +897,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = CSng(Right - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Y
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1024,23 +1024,23 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
 
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
                                                             ' Notches take the track's full width and copy its
                                                             ' X, so a notch always lines up across its track.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
                                                             ' Measured up from the bottom. With Bottom 800,
                                                             ' Start 100, End 140 and Scale 0.5, Y is 730 and
                                                             ' Height is 20, so the notch covers 50 to 70 pixels
                                                             ' above the bottom edge.
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
 
                                                         End If
                                                     Catch ex13 As Exception
@@ -1099,19 +1099,19 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
                                                                 ' Measured down from the top. With Top 100, Start
                                                                 ' 100, End 140 and Scale 0.5, Y is 150, so the notch
                                                                 ' covers 50 to 70 pixels below the top edge.
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1140,16 +1140,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1233,16 +1233,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -1296,16 +1296,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1334,16 +1334,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1428,16 +1428,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
 
                                                         End If
                                                     Catch ex13 As Exception
@@ -1495,16 +1495,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1533,16 +1533,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1623,16 +1623,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                 ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                For scale = 1 To temper
+                                                For NotIndex = 1 To temper
                                                     Try
-                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                        If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                            NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                            NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                             NotLength = NotEnd - NotStart
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                            SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                         End If
                                                     Catch ex13 As Exception
                                                     End Try
@@ -1683,16 +1683,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Bottom - (NotEnd * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
@@ -1721,16 +1721,16 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
 
                                                     ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
 
-                                                    For scale = 1 To temper
+                                                    For NotIndex = 1 To temper
                                                         Try
-                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).TrackNumber = TrackNumber + 1 Then
-                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Ends
-                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(scale).Start
+                                                            If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
+                                                                NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
+                                                                NotStart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Start
                                                                 NotLength = NotEnd - NotStart
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Width = CSng(PlateHeight)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
-                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(scale).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Width = CSng(PlateHeight)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Height = CSng(NotLength * SinglePlateStruct.PlateCoor.Scale)
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.X = SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X
+                                                                SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(NotIndex).Rect.Y = CSng(Top + (NotStart * SinglePlateStruct.PlateCoor.Scale))
                                                             End If
                                                         Catch ex13 As Exception
                                                         End Try
