@@ -17,7 +17,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
         Private Sub FillTrackCoordinates(Row As Integer, Plate As Integer)
         'Set the track's X, Y, Width and Height
 
-        Dim LastTrackInPlate, TrackNumber, temper, NotIndex As Integer
+        Dim LastTrackInPlate, TrackNumber, LastNot, NotIndex As Integer
         Dim DefNum As Integer
         Dim NotEnd, NotStart, NotLength, XPix, YPix As Integer
         Dim Left, Right, Bottom, Top As Integer
@@ -132,7 +132,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' cut off the start of the track instead. An empty
                                                 ' NotsArr throws on index 0 here and ends up like no
                                                 ' notches at all, so nothing is trimmed. Later,
-                                                ' temper becomes -1, Nots is sized empty, and the
+                                                ' LastNot becomes -1, Nots is sized empty, and the
                                                 ' notch loop does not run.
                                                 Try
                                                     NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(0).Ends
@@ -170,7 +170,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                     ' If the notch count cannot be read, the track keeps
                                                     ' the rectangle set above and only its notches are
                                                     ' skipped.
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
 
                                                     Continue For
@@ -180,13 +180,13 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' one to one: NotsArr(k) is drawn into Nots(k). Slot
                                                 ' 0 and any slot tagged for another track keep a
                                                 ' default rectangle.
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
                                                 ' The loop starts at 1 because entry 0 has already
                                                 ' been used up as the trim at the start of the
-                                                ' track. When a track has only one entry, temper is
+                                                ' track. When a track has only one entry, LastNot is
                                                 ' 0 and no notch is drawn for it.
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     ' A failure on one notch record skips only that
                                                     ' notch, and the loop carries on with the next
                                                     ' record.
@@ -267,14 +267,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -310,14 +310,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -405,14 +405,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -475,14 +475,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -513,14 +513,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -608,14 +608,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -670,14 +670,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -707,14 +707,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -793,14 +793,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -853,14 +853,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -890,14 +890,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1017,14 +1017,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
 
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
@@ -1092,14 +1092,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch ex1 As Exception
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1133,14 +1133,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1226,14 +1226,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1289,14 +1289,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1327,14 +1327,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1421,14 +1421,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1488,14 +1488,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1526,14 +1526,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1616,14 +1616,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                             Else
                                                 Try
-                                                    temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                    LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                 Catch
                                                     Continue For
                                                 End Try
 
-                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                For NotIndex = 1 To temper
+                                                For NotIndex = 1 To LastNot
                                                     Try
                                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                             NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1676,14 +1676,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
@@ -1714,14 +1714,14 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr Is Nothing Then
                                                 Else
                                                     Try
-                                                        temper = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
+                                                        LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr.Length - 1
                                                     Catch
                                                         Continue For
                                                     End Try
 
-                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(temper)
+                                                    ReDim Preserve SinglePlateStruct.PlateCoor.Track(TrackNumber).Nots(LastNot)
 
-                                                    For NotIndex = 1 To temper
+                                                    For NotIndex = 1 To LastNot
                                                         Try
                                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).TrackNumber = TrackNumber + 1 Then
                                                                 NotEnd = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).NotsArr(NotIndex).Ends
