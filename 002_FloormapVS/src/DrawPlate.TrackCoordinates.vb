@@ -87,18 +87,18 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                         Select Case Ex
                             ' BL: Fixed tracks all grow from the left edge. Raster starts at the
                             ' left with track 0 and alternates sides. Y comes from
-                            ' OverlapPlateBottom, which is given XQT as the bottom edge.
+                            ' OverlapPlateBottom, which is given PlateBottom as the bottom edge.
                             Case "BL"
                                 ' M-1-2 Tank datum first board in bottom left of plate, plates arranged in a conventional manner
-                                Dim XQT As Integer
+                                Dim PlateBottom As Integer
                                 ' CInt rounds to nearest with ties to even, so an edge of 10.5
                                 ' becomes 10 and 11.5 becomes 12. Every track and notch position
                                 ' below is built on these rounded edges.
                                 Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
-                                ' XQT is declared inside each datum case, so its value never
+                                ' PlateBottom is declared inside each datum case, so its value never
                                 ' carries over between cases. In the horizontal cases it always
                                 ' holds the rounded bottom edge.
-                                XQT = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
+                                PlateBottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
                                 Right = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Right)
                                 Top = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Top)
 
@@ -155,7 +155,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             ' left edge, and the far end lands at Left + YPix.
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
                                             'Overlap for correct botom and top, depend on frist test shell
-                                            OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                            OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                             ' If NotsArr(0) is longer than the track itself, YPix
                                             ' - XPix is negative and so is this Width.
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
@@ -258,9 +258,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' 880, and the 20-pixel trim sits against the right
                                                 ' edge.
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
-                                                NotStart = CInt(XQT - ((TrackNumber + 1) * PlateHeight))
+                                                NotStart = CInt(PlateBottom - ((TrackNumber + 1) * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -301,9 +301,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' anchored at Left, with the trim against the left
                                                 ' edge and notches measured from Left.
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
-                                                NotStart = CInt(XQT - ((TrackNumber + 1) * PlateHeight))
+                                                NotStart = CInt(PlateBottom - ((TrackNumber + 1) * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -337,20 +337,20 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                         Next
 
                                 End Select
-                                ' XQT goes in as the bottom edge and PlateHeight as an unrounded
+                                ' PlateBottom goes in as the bottom edge and PlateHeight as an unrounded
                                 ' Double. This call runs after the scan Select whatever the scan
                                 ' method was, so an unmatched method still reaches it with empty
                                 ' track rectangles.
-                                FillTransDefects(Row, Plate, Left, Right, Top, XQT, PlateHeight, Ex)
+                                FillTransDefects(Row, Plate, Left, Right, Top, PlateBottom, PlateHeight, Ex)
 
                             ' BR: Fixed tracks all grow from the right edge. Raster starts at the
                             ' right with track 0 and alternates, so odd tracks grow from the left.
                             ' Y comes from OverlapPlateBottom, as in BL.
                             Case "BR"
                                 ' E-1 TestShell 1 in lower right corner, running up to other corner, then starting in top left of plate going to the right
-                                Dim XQT As Integer
+                                Dim PlateBottom As Integer
                                 Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
-                                XQT = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
+                                PlateBottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
                                 Right = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Right)
                                 Top = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Top)
                                 Select Case Scan
@@ -395,9 +395,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             ' X 400 and Width 475. The track ends at 875, with the
                                             ' trim against the right edge.
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
-                                            YPix = CInt(XQT - ((TrackNumber + 1) * PlateHeight))
+                                            YPix = CInt(PlateBottom - ((TrackNumber + 1) * PlateHeight))
                                             'Overlap for correct botom and top, depend on frist test shell
-                                            OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                            OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                             '*************************************************************
                                             ' This ONLY works for Fixed Scan Type as the Width is included in "PlateHeight"
                                             '*************************************************************
@@ -466,9 +466,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' Odd BR raster tracks run the other way, so the
                                                 ' trim sits against the left edge.
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
-                                                NotStart = CInt(XQT - ((TrackNumber + 1) * PlateHeight))
+                                                NotStart = CInt(PlateBottom - ((TrackNumber + 1) * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -504,9 +504,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 ' right-anchored, with the trim against the right
                                                 ' edge.
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
-                                                NotStart = CInt(XQT - ((TrackNumber + 1) * PlateHeight))
+                                                NotStart = CInt(PlateBottom - ((TrackNumber + 1) * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateBottom(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -542,7 +542,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                 End Select
                                 ' Ex carries the datum string through unchanged. It is the only
                                 ' argument that differs between the horizontal cases.
-                                FillTransDefects(Row, Plate, Left, Right, Top, XQT, PlateHeight, Ex)
+                                FillTransDefects(Row, Plate, Left, Right, Top, PlateBottom, PlateHeight, Ex)
 
 
                             ' TL: tracks grow from the left, as in BL, but Y comes from
@@ -550,9 +550,9 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                             ' with odd indices growing from the right.
                             Case "TL"
                                 ' E-2 TestShell 1 in upper left corner, running down to the other corner, then up the right of plate, down on the left, up on the right....
-                                Dim XQT As Integer
+                                Dim PlateBottom As Integer
                                 Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
-                                XQT = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
+                                PlateBottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
                                 Right = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Right)
                                 Top = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Top)
                                 Select Case Scan
@@ -590,7 +590,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             YPix = CInt(TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(TrackNumber).Length * SinglePlateStruct.PlateCoor.Scale)
 
                                             Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
-                                            XQT = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
+                                            PlateBottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
 
                                             ' Rect.Y is left to OverlapPlateTop, called below. The
                                             ' notch loop copies it afterwards, so that call must
@@ -598,7 +598,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
                                             NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                             'Overlap for correct botom and top, depend on frist test shell
-                                            OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                            OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
                                             '*************************************************************
@@ -663,7 +663,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
                                                 NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -700,7 +700,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
                                                 NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -734,15 +734,15 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                         Next
 
                                 End Select
-                                FillTransDefects(Row, Plate, Left, Right, Top, XQT, PlateHeight, Ex)
+                                FillTransDefects(Row, Plate, Left, Right, Top, PlateBottom, PlateHeight, Ex)
 
                             ' TR: tracks grow from the right, as in BR, with Y from
                             ' OverlapPlateTop. In Raster, odd indices grow from the left.
                             Case "TR"
                                 ' E-3  TestShell 1 in upper right corner,running down and back to the left to the upper left corner of the plate, then down the right of plate going to the left.....
-                                Dim XQT As Integer
+                                Dim PlateBottom As Integer
                                 Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
-                                XQT = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
+                                PlateBottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
                                 Right = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Right)
                                 Top = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Top)
                                 Select Case Scan
@@ -783,7 +783,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
                                             NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                             'Overlap for correct botom and top, depend on frist test shell
-                                            OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                            OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                             SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
                                             '*************************************************************
@@ -846,7 +846,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Left + XPix)
                                                 NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -883,7 +883,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.X = CSng(Right - YPix)
                                                 NotStart = CInt(Top + (TrackNumber * PlateHeight))
                                                 'Overlap for correct botom and top, depend on frist test shell
-                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, XQT, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
+                                                OverlapPlateTop(Row, Plate, SinglePlateStruct.PlateCoor, TrackNumber, Top, PlateBottom, PlateHeight, SinglePlateStruct.PlateCoor.Scale, False)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Width = CSng(YPix - XPix)
                                                 SinglePlateStruct.PlateCoor.Track(TrackNumber).Rect.Height = CSng(PlateHeight)
 
@@ -917,7 +917,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                         Next
 
                                 End Select
-                                FillTransDefects(Row, Plate, Left, Right, Top, XQT, PlateHeight, Ex)
+                                FillTransDefects(Row, Plate, Left, Right, Top, PlateBottom, PlateHeight, Ex)
 
                         End Select
 
@@ -945,7 +945,7 @@ Partial Public Class DrawPlate : Inherits FillGraphicData
                                 ' F-1
                                 Left = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Left)
                                 ' Bottom is used only in the vertical cases. The horizontal cases
-                                ' keep the bottom edge in XQT.
+                                ' keep the bottom edge in PlateBottom.
                                 Bottom = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Bottom)
                                 Right = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Right)
                                 Top = CInt(SinglePlateStruct.PlateCoor.PlateDimens.Top)
