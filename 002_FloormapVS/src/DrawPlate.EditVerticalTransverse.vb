@@ -226,7 +226,7 @@ Partial Public Class DrawPlate
     Private Sub TransEditDefects(ByVal LeftSide As Boolean, ByVal ToTop As Boolean, ByVal Row As Integer, ByVal Plate As Integer, ByVal Trans As Integer)
         Dim DefQt, I, BtmCoord As Integer
         Dim DefTop As Integer
-        Dim Dfstart, Dwidth, Brnstart As Integer
+        Dim Dfstart, Dwidth, DefLoss As Integer
         Dim Brn, Top As Double
 
         DefQt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr.length
@@ -267,13 +267,13 @@ Partial Public Class DrawPlate
 
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
                     Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
-                    Brnstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
+                    DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     ' Brn is the defect's distance from the track's own start, in drawing units.
                     ' Example: Distance 600, DistanceY 200 and Scale 0.5 give 200.
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = Brnstart
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
 
                     ' Channels count rightward from the left edge, one DefectWidth each, plus the
@@ -292,11 +292,11 @@ Partial Public Class DrawPlate
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
                     Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
-                    Brnstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
+                    DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = Brnstart
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * Dwidth - WidthofUTchanneltomove
@@ -313,11 +313,11 @@ Partial Public Class DrawPlate
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
                     Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
-                    Brnstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
+                    DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = Brnstart
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
 
                     ' Channels count leftward from the right edge, one DefectWidth each, and the
@@ -334,11 +334,11 @@ Partial Public Class DrawPlate
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
                     Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
-                    Brnstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
+                    DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = Brnstart
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
 
 
