@@ -226,7 +226,7 @@ Partial Public Class DrawPlate
     Private Sub TransEditDefects(ByVal LeftSide As Boolean, ByVal ToTop As Boolean, ByVal Row As Integer, ByVal Plate As Integer, ByVal Trans As Integer)
         Dim DefQt, I, BtmCoord As Integer
         Dim DefTop As Integer
-        Dim Dfstart, Dwidth, DefLoss As Integer
+        Dim Dfstart, DefChannel, DefLoss As Integer
         Dim Brn, Top As Double
 
         DefQt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr.length
@@ -266,7 +266,7 @@ Partial Public Class DrawPlate
                 For I = 0 To DefQt - 1
 
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
-                    Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
+                    DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     ' Brn is the defect's distance from the track's own start, in drawing units.
@@ -274,11 +274,11 @@ Partial Public Class DrawPlate
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
 
                     ' Channels count rightward from the left edge, one DefectWidth each, plus the
                     ' shift.
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Left + SinglePlateStruct.EditPlate.DefectWidth * Dwidth + WidthofUTchanneltomove
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Left + SinglePlateStruct.EditPlate.DefectWidth * DefChannel + WidthofUTchanneltomove
                     ' Subtracting DefectLength puts the mark's lower edge at the distance, so the
                     ' mark grows upward. DefTop is an Integer, so the result is rounded to a whole
                     ' value on assignment.
@@ -291,15 +291,15 @@ Partial Public Class DrawPlate
             Else
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
-                    Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
+                    DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
 
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * Dwidth - WidthofUTchanneltomove
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * DefChannel - WidthofUTchanneltomove
                     ' Going down from the top, the mark's upper edge sits at the distance.
                     DefTop = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + Brn
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = DefTop
@@ -312,17 +312,17 @@ Partial Public Class DrawPlate
             If ToTop Then
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
-                    Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
+                    DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
 
                     ' Channels count leftward from the right edge, one DefectWidth each, and the
                     ' shift moves the mark further left.
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * Dwidth - WidthofUTchanneltomove
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * DefChannel - WidthofUTchanneltomove
                     ' Top is a Double, so unlike DefTop the value is not rounded before it reaches
                     ' Rect.Y.
                     Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Bottom - Brn - SinglePlateStruct.EditPlate.DefectLength
@@ -333,18 +333,18 @@ Partial Public Class DrawPlate
             Else
                 For I = 0 To DefQt - 1
                     Dfstart = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Distance
-                    Dwidth = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
+                    DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
                     Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = Dwidth
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
 
 
-                    ' Dwidth + 1 puts channel 0 in the last DefectWidth before the right edge,
+                    ' DefChannel + 1 puts channel 0 in the last DefectWidth before the right edge,
                     ' less the shift.
-                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * (Dwidth + 1) - WidthofUTchanneltomove
+                    SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * (DefChannel + 1) - WidthofUTchanneltomove
                     Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + Brn
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = Top
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Width = SinglePlateStruct.EditPlate.DefectWidth
