@@ -227,7 +227,7 @@ Partial Public Class DrawPlate
         Dim DefQt, I, BtmCoord As Integer
         Dim DefTop As Integer
         Dim Dfstart, DefChannel, DefLoss As Integer
-        Dim Brn, Top As Double
+        Dim DefDistance, Top As Double
 
         DefQt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr.length
 
@@ -269,9 +269,9 @@ Partial Public Class DrawPlate
                     DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
-                    ' Brn is the defect's distance from the track's own start, in drawing units.
+                    ' DefDistance is the defect's distance from the track's own start, in drawing units.
                     ' Example: Distance 600, DistanceY 200 and Scale 0.5 give 200.
-                    Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
+                    DefDistance = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
@@ -282,7 +282,7 @@ Partial Public Class DrawPlate
                     ' Subtracting DefectLength puts the mark's lower edge at the distance, so the
                     ' mark grows upward. DefTop is an Integer, so the result is rounded to a whole
                     ' value on assignment.
-                    DefTop = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Bottom - Brn - SinglePlateStruct.EditPlate.DefectLength
+                    DefTop = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Bottom - DefDistance - SinglePlateStruct.EditPlate.DefectLength
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = DefTop
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Width = SinglePlateStruct.EditPlate.DefectWidth
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Height = SinglePlateStruct.EditPlate.DefectLength
@@ -294,14 +294,14 @@ Partial Public Class DrawPlate
                     DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
-                    Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
+                    DefDistance = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * DefChannel - WidthofUTchanneltomove
                     ' Going down from the top, the mark's upper edge sits at the distance.
-                    DefTop = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + Brn
+                    DefTop = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + DefDistance
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = DefTop
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Width = SinglePlateStruct.EditPlate.DefectWidth
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Height = SinglePlateStruct.EditPlate.DefectLength
@@ -315,7 +315,7 @@ Partial Public Class DrawPlate
                     DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
-                    Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
+                    DefDistance = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
@@ -325,7 +325,7 @@ Partial Public Class DrawPlate
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * DefChannel - WidthofUTchanneltomove
                     ' Top is a Double, so unlike DefTop the value is not rounded before it reaches
                     ' Rect.Y.
-                    Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Bottom - Brn - SinglePlateStruct.EditPlate.DefectLength
+                    Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Bottom - DefDistance - SinglePlateStruct.EditPlate.DefectLength
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = Top
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Width = SinglePlateStruct.EditPlate.DefectWidth
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Height = SinglePlateStruct.EditPlate.DefectLength
@@ -336,7 +336,7 @@ Partial Public Class DrawPlate
                     DefChannel = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Channel
                     DefLoss = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DefectArr(I).Loss
 
-                    Brn = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
+                    DefDistance = (Dfstart - TankData.Tank.Row(Row - 1).Plates(Plate - 1).Transverse(Trans).DistanceY) * SinglePlateStruct.EditPlate.Scale
 
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Loss = DefLoss
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Channel = DefChannel
@@ -345,7 +345,7 @@ Partial Public Class DrawPlate
                     ' DefChannel + 1 puts channel 0 in the last DefectWidth before the right edge,
                     ' less the shift.
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.X = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Right - SinglePlateStruct.EditPlate.DefectWidth * (DefChannel + 1) - WidthofUTchanneltomove
-                    Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + Brn
+                    Top = SinglePlateStruct.EditPlate.Trans(Trans).Rect.Top + DefDistance
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Y = Top
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Width = SinglePlateStruct.EditPlate.DefectWidth
                     SinglePlateStruct.EditPlate.Trans(Trans).Defects(I).Rect.Height = SinglePlateStruct.EditPlate.DefectLength
