@@ -27,7 +27,7 @@ Partial Public Class DrawPlate
         ScanningMehtodUsed.ToUpper()
         Dim EditPlate As New SinglePlateStruct
 
-        Dim Defectloop As Int32
+        Dim DefectDistance As Int32
         Dim MultiFactorXOffset, MultiFactorYOffset As Double
         MultiFactorXOffset = 0
         MultiFactorYOffset = 0
@@ -111,12 +111,12 @@ Partial Public Class DrawPlate
                                             ' halves to even. So Distance 12 gives 19.5 → 20,
                                             ' Distance 13 gives 20.5 → 20, and Distance 12.6 gives
                                             ' 20.1 → 20. Two neighbouring distances can therefore
-                                            ' land on the same Defectloop.
-                                            Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                            ' land on the same DefectDistance.
+                                            DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
                                             ' DefectX turns the loop count into drawing units.
-                                            ' Example: Defectloop 20 at Scale 2 gives 40.
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            ' Example: DefectDistance 20 at Scale 2 gives 40.
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             ' Right datum: the distance is measured leftward from
@@ -157,9 +157,9 @@ Partial Public Class DrawPlate
                                         ' True.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 ' Left-anchored: the rectangle's right edge lands at
@@ -184,9 +184,9 @@ Partial Public Class DrawPlate
 
                                         Else
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - DefectX + MultiFactorXOffset
@@ -207,9 +207,9 @@ Partial Public Class DrawPlate
                                 Select Case ScanningMehtodUsed
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
-                                            Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                            DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             ' The bottom-left datum uses the placement of odd
@@ -234,9 +234,9 @@ Partial Public Class DrawPlate
                                         ' back from DefectTop.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - DefectX + MultiFactorXOffset
@@ -255,9 +255,9 @@ Partial Public Class DrawPlate
                                             ' Even bottom-left Raster tracks repeat the
                                             ' bottom-left Fixed placement.
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (DefectX) - SinglePlateStruct.EditPlate.DefectLength
@@ -277,9 +277,9 @@ Partial Public Class DrawPlate
                                 Select Case ScanningMehtodUsed
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
-                                            Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                            DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             ' The top-left datum is left-anchored along the plate
@@ -308,9 +308,9 @@ Partial Public Class DrawPlate
                                         ' bottom-right Fixed placement.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - DefectX + MultiFactorXOffset
@@ -327,9 +327,9 @@ Partial Public Class DrawPlate
 
                                         Else
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (DefectX) - SinglePlateStruct.EditPlate.DefectLength
@@ -351,9 +351,9 @@ Partial Public Class DrawPlate
                                 Select Case ScanningMehtodUsed
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
-                                            Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                            DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - DefectX + MultiFactorXOffset
@@ -373,9 +373,9 @@ Partial Public Class DrawPlate
                                         ' channels from DefectBottom.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (DefectX) - SinglePlateStruct.EditPlate.DefectLength
@@ -394,9 +394,9 @@ Partial Public Class DrawPlate
                                             ' Even top-right Raster tracks repeat the
                                             ' right-anchored Fixed placement.
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
+                                                DefectDistance = CInt(System.Math.Round(TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance + 7.5))
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - DefectX + MultiFactorXOffset
@@ -427,9 +427,9 @@ Partial Public Class DrawPlate
                                             ' shift, so the same distance lands 7.5 × Scale closer
                                             ' to the datum edge than it would on a horizontal
                                             ' plate.
-                                            Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                            DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -463,9 +463,9 @@ Partial Public Class DrawPlate
                                         ' downward from the plate's Top.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -488,9 +488,9 @@ Partial Public Class DrawPlate
 
                                         Else
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 ' In this branch NS_7 uses channel - 1 and the other
@@ -516,9 +516,9 @@ Partial Public Class DrawPlate
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
 
-                                            Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                            DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -536,9 +536,9 @@ Partial Public Class DrawPlate
                                     Case "Raster"
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -555,9 +555,9 @@ Partial Public Class DrawPlate
 
                                         Else
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -583,9 +583,9 @@ Partial Public Class DrawPlate
                                 Select Case ScanningMehtodUsed
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
-                                            Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                            DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -605,9 +605,9 @@ Partial Public Class DrawPlate
                                         ' the plate's Bottom.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -624,9 +624,9 @@ Partial Public Class DrawPlate
 
                                         Else
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -650,9 +650,9 @@ Partial Public Class DrawPlate
                                 Select Case ScanningMehtodUsed
                                     Case "Fixed"
                                         For Defect = 0 To DefectCount - 1
-                                            Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                            DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                             DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                            DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                            DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                             SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                             If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -672,9 +672,9 @@ Partial Public Class DrawPlate
                                         ' plate-bottom placement.
                                         If System.Math.IEEERemainder(Convert.ToDouble(Track), 2) Then
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
@@ -693,11 +693,11 @@ Partial Public Class DrawPlate
                                             ' Even top-right Raster tracks repeat the Fixed
                                             ' placement from the right edge and plate Top.
                                             For Defect = 0 To DefectCount - 1
-                                                Defectloop = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
+                                                DefectDistance = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Distance
                                                 DefectChannel = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Channel
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
-                                                DefectX = Defectloop * SinglePlateStruct.EditPlate.Scale
+                                                DefectX = DefectDistance * SinglePlateStruct.EditPlate.Scale
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 If CommonAtt.MachineUsed = MachineType.NS_7 Then
                                                     SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectRight - (SinglePlateStruct.EditPlate.DefectWidth * DefectChannel) - MultiFactorYOffset
