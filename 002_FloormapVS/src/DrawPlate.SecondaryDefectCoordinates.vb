@@ -33,7 +33,7 @@ Partial Public Class DrawPlate
         TankDatum = TankDatum.ToUpper()
         Dim ScanMethod As String = TankData.SecTank.Row(Row).Plates(Plate).ScanMethod.ToString()
         ScanMethod.ToUpper()
-        Dim ICount As Integer
+        Dim DefectChannel As Integer
         Dim DefectX0 As Double = 0
         ' The loop is inclusive, so it handles NoOfTRacks + 1 tracks, indexes 0 through
         ' NoOfTRacks. PlateCoor.Track must hold that many entries or the ReDim below throws.
@@ -78,19 +78,19 @@ Partial Public Class DrawPlate
                             ' which also becomes 18. Only horizontal plates apply this offset; the
                             ' vertical branches use the recorded distance as it is.
                             NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             ' Example: NewDist 18 at Scale 0.5 places the defect 9 drawing units
                             ' from the reference edge.
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             ' Distance runs leftward from the plate's right edge.
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
                             ' Channel 1 occupies the band just above the track's bottom edge, and
                             ' higher channels stack upward. Example: PlateBottom 200, DefectWidth
                             ' 5 and Channel 3 give Y 185, a band from 185 to 190.
-                            Dim Num1 As Double = Math.Round(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                            Dim Num1 As Double = Math.Round(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -104,10 +104,10 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 ' Odd raster tracks measure distance rightward from the left edge
                                 ' instead.
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount
@@ -116,7 +116,7 @@ Partial Public Class DrawPlate
                                 ' channels here are counted downward from the top edge. Example:
                                 ' Top 150, DefectWidth 5 and Channel 1 give Y 155, one band below
                                 ' the top.
-                                Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -124,13 +124,13 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
-                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -141,16 +141,16 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             ' Subtracting DefectLength makes the rectangle's right edge, not its
                             ' left, land at the scaled distance from the left edge. Example: Left
                             ' 0, JCount 40 and DefectLength 10 give X 30, spanning 30 to 40.
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount - SinglePlateStruct.PlateCoor.DefectLength - DefectX0
 
-                            Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                            Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -159,16 +159,16 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 ' Odd BL raster tracks mirror to the right edge, with channels
                                 ' stacked up from the bottom as in the BR Fixed case.
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
 
-                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -176,13 +176,13 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount - SinglePlateStruct.PlateCoor.DefectLength - DefectX0
 
-                                Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - DefectX0 - HTrackDefectWidth + (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -194,16 +194,16 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount - SinglePlateStruct.PlateCoor.DefectLength - DefectX0
 
                             ' Channel - 1 puts channel 1 flush against the track's top edge,
                             ' unlike the whole-Channel offsets in the BR and BL branches. Example:
                             ' Top 100, DefectWidth 5 and Channel 1 give Y 100.
-                            Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)))
+                            Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)))
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -212,13 +212,13 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
-                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -226,13 +226,13 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount - SinglePlateStruct.PlateCoor.DefectLength - DefectX0
 
-                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)))
+                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -244,13 +244,13 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
-                            Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                            Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -259,15 +259,15 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount
 
                                 ' For TR, odd raster tracks measure from the left edge and set
                                 ' each channel Channel * DefectWidth below the top.
-                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -275,14 +275,14 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = CInt(TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance + 7.5)
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - JCount + DefectX0
 
 
-                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * ICount))
+                                Dim Num1 As Integer = CInt(PlateBottom - (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth
@@ -299,13 +299,13 @@ Partial Public Class DrawPlate
                             ' NewDist rounds any fractional distance, with halves going to the
                             ' even number.
                             NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             ' Channels run across a vertical track starting at its left edge, with
                             ' channel 1 flush against it.
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                             ' The rectangle's bottom edge lands at the scaled distance above the
                             ' plate bottom. Example: Bottom 400, JCount 30 and DefectLength 10
@@ -321,13 +321,13 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 ' Odd raster tracks count channels from the right edge. Channel *
                                 ' DefectWidth puts channel 1's right side flush with that edge.
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                                 ' Measured down from the top, DefectLength is added, so the
                                 ' rectangle starts one defect length past the scaled distance.
@@ -340,11 +340,11 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                                 Dim Num1 As Integer = CInt(PlateBottom - JCount - SinglePlateStruct.PlateCoor.DefectLength + DefectX0)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -358,11 +358,11 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                             Dim Num1 As Integer = CInt(PlateBottom - JCount - SinglePlateStruct.PlateCoor.DefectLength + DefectX0)
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -373,11 +373,11 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                                 ' No DefectLength is added here, so the rectangle's top edge sits
                                 ' exactly at the scaled distance from the plate top.
@@ -389,11 +389,11 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                                 Dim Num1 As Integer = CInt(PlateBottom - JCount - SinglePlateStruct.PlateCoor.DefectLength + DefectX0)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -407,14 +407,14 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                             ' For vertical TL and TR, the Fixed placement counts channels from the
                             ' right edge and distance down from the top. Their odd raster tracks
                             ' switch to the left-edge, bottom-up form used by BR Fixed.
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                             Dim Num1 As Integer = CInt(PlateTop + JCount - DefectX0 + SinglePlateStruct.PlateCoor.DefectLength)
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -425,13 +425,13 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 ' This is the same left-edge, bottom-up placement as vertical BR
                                 ' Fixed.
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                                 Dim Num1 As Integer = CInt(PlateBottom - JCount - SinglePlateStruct.PlateCoor.DefectLength + DefectX0)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -441,11 +441,11 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                                 Dim Num1 As Integer = CInt(PlateTop + JCount - DefectX0 + SinglePlateStruct.PlateCoor.DefectLength)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -459,11 +459,11 @@ Partial Public Class DrawPlate
                     If (ScanMethod = "Fixed") Then
                         For J As Integer = 0 To ArrLength - 1 Step 1
                             NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                            ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                            DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                             JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                            SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                             Dim Num1 As Integer = CInt(PlateTop + JCount - DefectX0 + SinglePlateStruct.PlateCoor.DefectLength)
                             SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -474,13 +474,13 @@ Partial Public Class DrawPlate
                         If (CInt(Math.IEEERemainder(Convert.ToDouble(I), 2)) <> 0) Then
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
                                 ' This is the same left-edge, bottom-up placement as vertical BR
                                 ' Fixed.
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (ICount - 1)
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)
 
                                 Dim Num1 As Integer = CInt(PlateBottom - JCount - SinglePlateStruct.PlateCoor.DefectLength + DefectX0)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
@@ -490,11 +490,11 @@ Partial Public Class DrawPlate
                         Else
                             For J As Integer = 0 To ArrLength - 1 Step 1
                                 NewDist = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Distance
-                                ICount = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
+                                DefectChannel = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Channel
                                 JCount = NewDist * SinglePlateStruct.PlateCoor.Scale
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Loss = TankData.SecTank.Row(Row).Plates(Plate).Track(I).DefectArr(J).Loss
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = ICount
-                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * ICount
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Channel = DefectChannel
+                                SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateRight - SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel
 
                                 Dim Num1 As Integer = CInt(PlateTop + JCount - DefectX0 + SinglePlateStruct.PlateCoor.DefectLength)
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
