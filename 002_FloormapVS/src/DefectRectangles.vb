@@ -1875,7 +1875,7 @@ Public Class DefectRectangles
     ''' <summary>
     ''' Returns the point that DistanceFromRefX/Y use for a rotated rectangle, worked from its
     ''' centre and half-diagonal. Example: corner (0, 0), size 6 by 8, angle 90. The centre is (3,
-    ''' 4), the half-diagonal 5 and the base angle 36.87. sin(53.13) = 0.8 gives Gk 4 and Dg 3, so
+    ''' 4), the half-diagonal 5 and the base angle 36.87. sin(53.13) = 0.8 gives XOffset 4 and YOffset 3, so
     ''' the result is (7, 1). Point holds integers, so the result is rounded.
     ''' </summary>
     Private Function RotationDistance(ByVal X As Double, ByVal Y As Double, ByVal PatchWidth As Double, ByVal PatchHeight As Double, ByVal RotationAngle As Integer) As Point
@@ -1884,24 +1884,24 @@ Public Class DefectRectangles
         Dim DiagonalDistance As Double = Math.Sqrt((PatchWidth / 2) ^ 2 + (PatchHeight / 2) ^ 2)
         Dim OgAangle As Double = GetAngle(PatchWidth / 2, CentreX, CentreY, DiagonalDistance)
         Dim NewYPosition As Double
-        Dim Gh As Double = Math.Sin((RotationAngle - OgAangle) * (Math.PI / 180))
-        Dim Gk As Double = Gh * DiagonalDistance 'X
-        Dim DistanceSquared As Double = DiagonalDistance ^ 2 - Gk ^ 2
+        Dim SinAngle As Double = Math.Sin((RotationAngle - OgAangle) * (Math.PI / 180))
+        Dim XOffset As Double = SinAngle * DiagonalDistance 'X
+        Dim DistanceSquared As Double = DiagonalDistance ^ 2 - XOffset ^ 2
         ' sqrt(sqrt(d^2)) is sqrt(|d|). DistanceSquared equals the half-diagonal squared times
         ' cos^2 of the angle, so it goes below zero only through rounding.
-        Dim Dg As Double = Math.Sqrt((Math.Sqrt(DistanceSquared ^ 2)))
+        Dim YOffset As Double = Math.Sqrt((Math.Sqrt(DistanceSquared ^ 2)))
         If DistanceSquared < 0 Then
-            NewYPosition = CentreY - -Dg
+            NewYPosition = CentreY - -YOffset
         Else
-            NewYPosition = CentreY - Dg
+            NewYPosition = CentreY - YOffset
         End If
         ' From 90 to 270 degrees past the base angle, the point is mirrored about the centre line
         ' to the other side.
         If ((RotationAngle > (90 + OgAangle)) And (RotationAngle < (270 + OgAangle))) Then
             NewYPosition = (2 * CentreY) - NewYPosition
         End If
-        Gk = Gk + CentreX
-        Return New Point With {.X = Gk, .Y = NewYPosition}
+        XOffset = XOffset + CentreX
+        Return New Point With {.X = XOffset, .Y = NewYPosition}
     End Function
     ''' <summary>
     ''' Returns asin(opposite / radius) in degrees, e.g. 3 over 5 gives 36.87.
