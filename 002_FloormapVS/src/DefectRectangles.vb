@@ -810,7 +810,7 @@ Public Class DefectRectangles
                 RadiiSize = TankData.Annular_tracks.Annular(AnnularNumber).DefectRectangles(DefectRectangleIndex).Rect.Height
             End If
 
-            Dim RadServer As Integer = (Radius2 / 100) * (RadiiSize / 2)
+            Dim CornerRadius As Integer = (Radius2 / 100) * (RadiiSize / 2)
         Catch ex As Exception
         End Try
 
