@@ -328,8 +328,8 @@ Partial Public Class DrawPlate
     End Sub
 
     Private Sub PrimaryFillPlateCoordinates(ByVal Ctrl As Control)
-        Dim Removed, RefPos As Integer
-        Removed = SinglePlateStruct.PriPlate.HorScroll
+        Dim HorScroll, RefPos As Integer
+        HorScroll = SinglePlateStruct.PriPlate.HorScroll
         If TankData.Tank.Row(SinglePlateStruct.PriPlate.Row - 1).Plates(SinglePlateStruct.PriPlate.Plate - 1).PlateOrientation = "H" Then
             ' The plate is centred vertically, then moved by the last vertical scroll value.
             SinglePlateStruct.PriPlate.PlateDimens.Y = CSng(Ctrl.Height / 2 - SinglePlateStruct.PriPlate.PlateWidth * SinglePlateStruct.PriPlate.Scale / 2 + SinglePlateStruct.PriPlate.PreviousVScrollBarValue)
@@ -338,14 +338,14 @@ Partial Public Class DrawPlate
             ' The plate is centred horizontally, then moved by HorScroll. For example, a control
             ' 800 wide with PlateLen 2000 and Scale 0.3 gives a width of 600 and a RefPos of 100.
             RefPos = CInt(Ctrl.Width / 2 - SinglePlateStruct.PriPlate.PlateDimens.Width / 2)
-            SinglePlateStruct.PriPlate.PlateDimens.X = CSng(RefPos + Removed)
+            SinglePlateStruct.PriPlate.PlateDimens.X = CSng(RefPos + HorScroll)
         Else
             ' In the vertical layout, length runs along Y and width along X.
             SinglePlateStruct.PriPlate.PlateDimens.Width = CSng(SinglePlateStruct.PriPlate.PlateWidth * SinglePlateStruct.PriPlate.Scale)
             SinglePlateStruct.PriPlate.PlateDimens.Height = CSng(SinglePlateStruct.PriPlate.PlateLen * SinglePlateStruct.PriPlate.Scale)
             SinglePlateStruct.PriPlate.PlateDimens.Y = CSng(Ctrl.Height / 2 - SinglePlateStruct.PriPlate.PlateLen * SinglePlateStruct.PriPlate.Scale / 2 + SinglePlateStruct.PriPlate.PreviousVScrollBarValue)
             RefPos = CInt((Ctrl.Width - SinglePlateStruct.PriPlate.PlateDimens.Width) / 2)
-            SinglePlateStruct.PriPlate.PlateDimens.X = CSng(RefPos + Removed)
+            SinglePlateStruct.PriPlate.PlateDimens.X = CSng(RefPos + HorScroll)
         End If
         GC.Collect()
     End Sub
