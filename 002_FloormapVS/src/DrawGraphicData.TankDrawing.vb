@@ -76,16 +76,16 @@ Partial Public Class DrawGraphicData
                         For Point_No = 0 To (TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly.Length - 1 - 2)
 
                             Dim Temp As Point = GetOriginOfPlate(i, j)
-                            Dim m_dblTempZoom As Point = CalculatePolygonPlatePosition(i, j)
+                            Dim DatumSign As Point = CalculatePolygonPlatePosition(i, j)
 
 
-                            pt1.X = Temp.X + (Scale * (TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No).X * m_dblTempZoom.X))
+                            pt1.X = Temp.X + (Scale * (TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No).X * DatumSign.X))
                             ' Plate Y is negated because it grows upward while screen Y grows
                             ' downward.
-                            pt1.Y = Temp.Y + (Scale * (-TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No).Y * m_dblTempZoom.Y))
+                            pt1.Y = Temp.Y + (Scale * (-TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No).Y * DatumSign.Y))
 
-                            pt2.X = Temp.X + (Scale * (TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No + 1).X * m_dblTempZoom.X))
-                            pt2.Y = Temp.Y + (Scale * (-TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No + 1).Y * m_dblTempZoom.Y))
+                            pt2.X = Temp.X + (Scale * (TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No + 1).X * DatumSign.X))
+                            pt2.Y = Temp.Y + (Scale * (-TankData.Tank.Row(i).Plates(j).DefectPoly(0).Poly(k).Poly(Point_No + 1).Y * DatumSign.Y))
 
                             path.AddLine(pt1, pt2)
 
