@@ -242,14 +242,14 @@ DrawDefectPolygons:
                         Origin = Forms.FormParent.GetOriginOfPlate_ViewPlate(Row, Plate)
                     End If
 
-                    Dim flp As Point = Forms.FormParent.CalculatePolygonPlatePosition(Row, Plate)
+                    Dim DatumSign As Point = Forms.FormParent.CalculatePolygonPlatePosition(Row, Plate)
                     Dim P1 As Point = TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(CurrentPolygon).Poly(CurrentPolyPoint)
                     Dim P2 As Point = TankData.Tank.Row(Row).Plates(Plate).DefectPoly(0).Poly(CurrentPolygon).Poly(CurrentPolyPoint + 1)
-                    ' Plate units to pixels. Y is negated because screen Y grows downward, and flp
+                    ' Plate units to pixels. Y is negated because screen Y grows downward, and DatumSign
                     ' multiplies each axis. Example: Origin (100, 200), Scale 0.5, point (40, 60)
-                    ' and flp (1, 1) give (120, 170). Results are rounded to whole pixels.
-                    Line1 = New Point(Origin.X + (Scale * P1.X * flp.X), Origin.Y + Scale * (-P1.Y * flp.Y))
-                    Line2 = New Point(Origin.X + (Scale * P2.X * flp.X), Origin.Y + Scale * (-P2.Y * flp.Y))
+                    ' and DatumSign (1, 1) give (120, 170). Results are rounded to whole pixels.
+                    Line1 = New Point(Origin.X + (Scale * P1.X * DatumSign.X), Origin.Y + Scale * (-P1.Y * DatumSign.Y))
+                    Line2 = New Point(Origin.X + (Scale * P2.X * DatumSign.X), Origin.Y + Scale * (-P2.Y * DatumSign.Y))
 
                     gpDefectPoly.AddLine(Line1, Line2)
 
