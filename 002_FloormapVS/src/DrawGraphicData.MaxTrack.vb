@@ -342,15 +342,15 @@ Partial Public Class DrawGraphicData
             Dim fill As New FillGraphicData
             Dim gData As New GraphicsData
             If (Common.CommonAtt.LoadFlag = False) Then Exit Sub ' Exit if no Data Loaded
-            Dim gagImage = New Bitmap(ctrl.Width, ctrl.Height)
-            Dim z As Graphics = Graphics.FromImage(gagImage)
+            Dim BlankImage = New Bitmap(ctrl.Width, ctrl.Height)
+            Dim z As Graphics = Graphics.FromImage(BlankImage)
             Dim gImage = New Bitmap(ctrl.Width, ctrl.Height)
             Dim newBit = New Bitmap(ctrl.Width, ctrl.Height)
             Dim g As Graphics = Graphics.FromImage(newBit)
             Dim gB = Graphics.FromImage(gImage)
             z.Clear(Color.White)
             g.Clear(Color.White)
-            gB.DrawImage(gagImage, 0, 0)
+            gB.DrawImage(BlankImage, 0, 0)
             Call PlateDrawing(gB)
             Call DrawCoordinateText(gB)
             ' The annular ring goes into its own bitmap so it can be laid over the plates
@@ -386,7 +386,7 @@ Partial Public Class DrawGraphicData
             z.Dispose()
             g.Dispose()
             gB.Dispose()
-            gagImage.Dispose()
+            BlankImage.Dispose()
             newBit.Dispose()
             gImage.Dispose()
 
@@ -397,15 +397,15 @@ Partial Public Class DrawGraphicData
             Dim fill As New FillGraphicData
             Dim gData As New GraphicsData
             If (Common.CommonAtt.LoadFlag = False) Then Exit Sub ' Exit if no Data Loaded
-            Dim gagImage As New Bitmap(ctrl.Width, ctrl.Height)
-            Dim z As Graphics = Graphics.FromImage(gagImage)
+            Dim BlankImage As New Bitmap(ctrl.Width, ctrl.Height)
+            Dim z As Graphics = Graphics.FromImage(BlankImage)
             Dim gImage = New Bitmap(ctrl.Width, ctrl.Height)
             Dim gB = New Bitmap(ctrl.Width, ctrl.Height)
             Dim gC As Graphics = Graphics.FromImage(gB)
             Dim g As Graphics = Graphics.FromImage(gImage)
             z.Clear(Color.White)
             gC.Clear(Color.White)
-            g.DrawImage(gagImage, 0, 0)
+            g.DrawImage(BlankImage, 0, 0)
             Call PlateDrawing(g, HighlightSeleted)
             Call DrawCoordinateText(g)
             Call PlateDrawingHollowLayout(g)
@@ -419,7 +419,7 @@ Partial Public Class DrawGraphicData
             g.Dispose()
             z.Dispose()
             gC.Dispose()
-            gagImage.Dispose()
+            BlankImage.Dispose()
             gB.Dispose()
             gImage.Dispose() 'Dispose of newly generated gImage
             System.GC.Collect()
