@@ -672,15 +672,15 @@ Endh:
             Dim BMPAnnularInner As New Bitmap(Ctrl.Width, Ctrl.Height)
 
             Dim grAnnularInner As Graphics = Graphics.FromImage(BMPAnnularInner)
-            Dim Grnull As Graphics = Graphics.FromImage(bmp_screen)
+            Dim grScreen As Graphics = Graphics.FromImage(bmp_screen)
 
             gr.Clear(Color.White)
             grAnnularInner.Clear(Color.White)
             ' Layer order: plates, max track, plate references, hollow outlines, annular ring,
             ' numbering, north arrow and datum.
-            Grnull.DrawImage(bmp_shot, 0, 0)
-            PlateDrawing(Grnull)
-            MaxTrackDrawing(Grnull, Ctrl, False)
+            grScreen.DrawImage(bmp_shot, 0, 0)
+            PlateDrawing(grScreen)
+            MaxTrackDrawing(grScreen, Ctrl, False)
 
             Try
                 Dim ic As Integer
@@ -694,7 +694,7 @@ Endh:
                     For PlateSize = 0 To TankData.Tank.Row(jc).Plates.Length - 1
 
                         If Common.CommonAtt.DrawTankPlateReference Then
-                            DrawTankPlateRefrence(Grnull, jc, PlateSize)
+                            DrawTankPlateRefrence(grScreen, jc, PlateSize)
                         End If
                     Next
                 Next
@@ -702,7 +702,7 @@ Endh:
 
             End Try
 
-            PlateDrawingHollow(Grnull, False, Common.CommonAtt.DrawTankPlateReference)
+            PlateDrawingHollow(grScreen, False, Common.CommonAtt.DrawTankPlateReference)
             Dim att = Common.CommonAtt
 
             ' ShowPatches takes the print setting before AnnularDrawing runs and keeps it
@@ -714,21 +714,21 @@ Endh:
 
             att = Common.CommonAtt
             If TankData.Tank.Annular.NoOfPlates >= 3 Then
-                Grnull.DrawImage(BMPAnnularInner, 0, 0)
+                grScreen.DrawImage(BMPAnnularInner, 0, 0)
             End If
 
             If Common.CommonAtt.PrintNumberingSystem = True Then
-                DrawCoordinateText(Grnull)
+                DrawCoordinateText(grScreen)
             End If
 
 
-            DrawNorth(Grnull, Ctrl)
-            DrawTankDatum(Grnull, bmp_screen)
+            DrawNorth(grScreen, Ctrl)
+            DrawTankDatum(grScreen, bmp_screen)
 
             clipped_image = CType(bmp_screen.Clone(), Bitmap)
             gr.Dispose()
             grAnnularInner.Dispose()
-            Grnull.Dispose()
+            grScreen.Dispose()
             BMPAnnularInner.Dispose()
 
         Catch ex As Exception
