@@ -50,7 +50,7 @@ Partial Public Class DrawPlate
             ' Track_End, Track_Strt and Track_Len are reused. They hold the leading gap first,
             ' then each hatch entry in turn, so after a hatch loop they hold the last entry read
             ' rather than the gap.
-            Dim Pt, Nots, Nt_Pls, Nts_Len, Nts_Cnt, Track_Len, Track_End, Track_Strt As Integer
+            Dim LastNot, Nots, Nt_Pls, Nts_Len, Nts_Cnt, Track_Len, Track_End, Track_Strt As Integer
 
             ' Only "H" and "V" are laid out. Any other orientation leaves every track at its
             ' default rectangle and never reaches a defect call.
@@ -126,7 +126,7 @@ Partial Public Class DrawPlate
                                             ' A missing NotsArr throws here, and Continue For
                                             ' skips only the hatching. The track rectangle set
                                             ' above is kept.
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
@@ -135,10 +135,10 @@ Partial Public Class DrawPlate
                                         ' filled, because the loop starts at 1. Track was
                                         ' re-created without Preserve at the top, so nothing from
                                         ' an earlier call survives here.
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
                                         ' The loop starts at 1 because entry 0 is the leading gap,
                                         ' which has already been taken off the track rectangle.
-                                        For Nots = 1 To Pt
+                                        For Nots = 1 To LastNot
                                             ' TrackNumber is one-based, hence Trk + 1. An entry
                                             ' filed under another track leaves its slot untouched,
                                             ' so Nots can hold unset slots between filled ones.
@@ -193,15 +193,15 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
                                             ' Nots is sized per NotsArr as in the fixed case, and
                                             ' slot 0 stays unset.
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -227,13 +227,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -307,13 +307,13 @@ Partial Public Class DrawPlate
                                         'Draw Hatching'**************************
                                         If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr IsNot Nothing Then
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -357,12 +357,12 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -384,12 +384,12 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -448,13 +448,13 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                         'Draw Hatching'**************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
 
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -491,13 +491,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -520,13 +520,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -578,13 +578,13 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                         'Draw Hatching'**************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
 
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -624,13 +624,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -652,13 +652,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = CSng(TrackWidth)
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -734,12 +734,12 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'*********************************************************************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -786,13 +786,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -817,13 +817,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'**************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -882,13 +882,13 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
 
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -932,13 +932,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*****************************************************************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -961,13 +961,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'******************************************************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1020,13 +1020,13 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
 
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1068,13 +1068,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*********************************************************************************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1098,13 +1098,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*********************************************************************************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1163,13 +1163,13 @@ Partial Public Class DrawPlate
                                         SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                         'Draw Hatching'******************************************************************************
                                         Try
-                                            Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                            LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                         Catch ex As Exception
                                             Continue For
                                         End Try
 
-                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                        For Nots = 1 To Pt
+                                        ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                        For Nots = 1 To LastNot
                                             If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                 Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                 Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1206,13 +1206,13 @@ Partial Public Class DrawPlate
                                             SinglePlateStruct.EditPlate.Track(Trk).Rect.Height = Nts_Cnt - Nts_Len
                                             'Draw Hatching'*****************************************************************************
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
 
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
@@ -1237,12 +1237,12 @@ Partial Public Class DrawPlate
                                             'Draw Hatching'******************************************************************
 
                                             Try
-                                                Pt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
+                                                LastNot = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr.Length - 1
                                             Catch ex As Exception
                                                 Continue For
                                             End Try
-                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(Pt)
-                                            For Nots = 1 To Pt
+                                            ReDim Preserve SinglePlateStruct.EditPlate.Track(Trk).Nots(LastNot)
+                                            For Nots = 1 To LastNot
                                                 If TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).TrackNumber = Trk + 1 Then
                                                     Track_End = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Ends
                                                     Track_Strt = TankData.Tank.Row(Row - 1).Plates(Plate - 1).Track(Trk).NotsArr(Nots).Start
