@@ -100,7 +100,7 @@ Partial Public Class DrawPlate
                                           PlateRight As Integer, PlateTop As Integer, PlateBottom As Integer,
                                           ScaledTrackwidth As Double, PlateReference As String)
         Dim NumTrans As Integer
-        Dim NumDefects As Integer
+        Dim LastNot As Integer
         NumTrans = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse.Length
         ' This replaces any track data left from the previous plate. It must come before
         ' SecondaryTransDefects, which writes into PlateCoor.Trans(Trans).
@@ -124,12 +124,12 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        ' This is an upper bound, not a count, so New Nots(NumDefects) holds
+                        ' This is an upper bound, not a count, so New Nots(LastNot) holds
                         ' NotsArr.Length elements. An empty NotsArr gives -1, which yields an
                         ' empty array and skips the loop.
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             ' Zones share the track's X and width, so this must follow the track's
                             ' X assignment.
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
@@ -153,9 +153,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             ' Top-anchored zones run down from the plate top, so Start gives the
                             ' top edge.
@@ -177,9 +177,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Ends * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
@@ -191,9 +191,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Start * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
@@ -211,9 +211,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Start * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
@@ -225,9 +225,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Ends * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
@@ -243,9 +243,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateTop + SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Start * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
@@ -257,9 +257,9 @@ Partial Public Class DrawPlate
                         PlateCoor.Trans(I).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Height = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).Length * PlateCoor.Scale - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).DistanceY * PlateCoor.Scale
                         PlateCoor.Trans(I).Rect.Width = ScaledTrackwidth
-                        NumDefects = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
-                        PlateCoor.Trans(I).Nots = New Nots(NumDefects) {}
-                        For J = 0 To NumDefects
+                        LastNot = SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr.Length - 1
+                        PlateCoor.Trans(I).Nots = New Nots(LastNot) {}
+                        For J = 0 To LastNot
                             PlateCoor.Trans(I).Nots(J).Rect.X = PlateCoor.Trans(I).Rect.X
                             PlateCoor.Trans(I).Nots(J).Rect.Y = PlateBottom - SecTank.Row(Row - 1).Plates(Plate - 1).Transverse(I).NotsArr(J).Ends * PlateCoor.Scale
                             PlateCoor.Trans(I).Nots(J).Rect.Width = ScaledTrackwidth
