@@ -106,7 +106,7 @@ Partial Public Class GetNewData
         Dim _Average_No_Of_Values_In_Series As Integer = 0
         Dim int_first_value_of_series As Integer = 0
         Dim PerimeterLoop As Integer = 0
-        Dim _periaptLoop_tester As Integer = 0
+        Dim fifteen_mm_defects_removed As Integer = 0
         Dim Multiplier As Single
 
         ' Rows 0 to 15 hold header values, and readings start at row 16. Each pass handles one
@@ -177,10 +177,10 @@ START_DEF:
                 int_first_value_of_series = DefDepth
                 _Average_Value_Of_Series = 0
                 _Average_No_Of_Values_In_Series = 0
-                _periaptLoop_tester = 0
+                fifteen_mm_defects_removed = 0
 
                 For _Defect_Perimeter_Loop_Pointer = DefTrackNumber To DefDepth + DefTrackNumber - 1
-                    _Highest_Defect_Value_In_Series = Single_defect_check(int_first_value_of_series, PerimeterLoop, _Defect_Perimeter_Loop_Pointer, a, _periaptLoop_tester)
+                    _Highest_Defect_Value_In_Series = Single_defect_check(int_first_value_of_series, PerimeterLoop, _Defect_Perimeter_Loop_Pointer, a, fifteen_mm_defects_removed)
                     If _Highest_Defect_Value_In_Series >= Common.CommonAtt.importThreshold Then
                         _Average_Value_Of_Series += _Highest_Defect_Value_In_Series
                         _Average_No_Of_Values_In_Series += 1
@@ -190,8 +190,8 @@ START_DEF:
                 Next
 
                 'something has gone wrong in the filter code or the get arc length bit
-                If _periaptLoop_tester > 0 And _Average_Value_Of_Series > 0 Then Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
-                _periaptLoop_tester = 0
+                If fifteen_mm_defects_removed > 0 And _Average_Value_Of_Series > 0 Then Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
+                fifteen_mm_defects_removed = 0
 
 
                 If _Average_No_Of_Values_In_Series > 0 Then
@@ -225,12 +225,12 @@ START_DEF:
 
             Else
 
-                _periaptLoop_tester = 0
+                fifteen_mm_defects_removed = 0
                 int_first_value_of_series = DefDepth
                 ' Without the filter, the series value is the highest single reading.
                 For _Defect_Perimeter_Loop_Pointer = DefTrackNumber To DefDepth + DefTrackNumber - 1
 
-                    _Highest_Defect_Value_In_Series = Single_defect_check(int_first_value_of_series, PerimeterLoop, _Defect_Perimeter_Loop_Pointer, a, _periaptLoop_tester)
+                    _Highest_Defect_Value_In_Series = Single_defect_check(int_first_value_of_series, PerimeterLoop, _Defect_Perimeter_Loop_Pointer, a, fifteen_mm_defects_removed)
 
                     y += 1 'for threshold check!
                     If _Highest_Defect_Value_In_Series > _Defect_Sum_Of_This_Series Then _Defect_Sum_Of_This_Series = _Highest_Defect_Value_In_Series
@@ -238,9 +238,9 @@ START_DEF:
                 Next
 
                 'something has gone wrong in the filter code or the get arc length bit
-                If _periaptLoop_tester > 0 And _Defect_Sum_Of_This_Series > 0 Then Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
+                If fifteen_mm_defects_removed > 0 And _Defect_Sum_Of_This_Series > 0 Then Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
 
-                _periaptLoop_tester = 0
+                fifteen_mm_defects_removed = 0
 
             End If
 
