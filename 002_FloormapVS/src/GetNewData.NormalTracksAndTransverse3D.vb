@@ -88,7 +88,7 @@ Partial Public Class GetNewData
             Dim fifteen_mm_readings As Integer
 
             Dim NotLength As Integer
-            Dim UTRLengthBlocks As Integer
+            Dim fifteen_mm_defects_removed As Integer
             Dim MinSum As Integer
             Dim MinCount As Integer
             Dim MinLoss As Integer
@@ -160,12 +160,12 @@ Partial Public Class GetNewData
                                 MinSum = 0
                                 MinCount = 0
                                 fifteen_mm_readings = 0
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 For i3 = DeepScount_3 To DeepLength + DeepScount_3 - 1 'Deep count used for position in Trackarr, defectsize is we need to go forward 
-                                    ' UTRLengthBlocks is a local that only Single_defect_check can
+                                    ' fifteen_mm_defects_removed is a local that only Single_defect_check can
                                     ' raise above zero. The counter passed in runs from 0 over the
                                     ' block's readings.
-                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, UTRLengthBlocks)
+                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, fifteen_mm_defects_removed)
 
                                     If tempDepth >= Common.CommonAtt.importThreshold Then
                                         MinSum = MinSum + tempDepth
@@ -177,10 +177,10 @@ Partial Public Class GetNewData
                                 Next
                                 ' The global fifteen_mm_of_defect_to_remove_count grows once per
                                 ' channel, not once per block.
-                                If UTRLengthBlocks > 0 And MinSum > 0 Then
+                                If fifteen_mm_defects_removed > 0 And MinSum > 0 Then
                                     Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
                                 End If
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 ' With the filter on, the loss is the mean of the readings at or
                                 ' above importThreshold times a factor. Fewer than 4 such readings
                                 ' give no defect. Example: readings 20, 22, 24 and 26 sum to 92,
@@ -208,7 +208,7 @@ Partial Public Class GetNewData
                                 MinCount = 0
                             Else
                                 fifteen_mm_readings = 0
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 OriginalDefectLength = DeepLength
                                 ' Without the filter, MinLoss ends as the deepest single reading
                                 ' of the block in this channel.
@@ -219,17 +219,17 @@ Partial Public Class GetNewData
                                         tempDepth = 0
                                     End Try
                                     deepScount += 1
-                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, UTRLengthBlocks)
+                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, fifteen_mm_defects_removed)
                                     If tempDepth > MinLoss Then
                                         'See if this defect is the deepest in the track
                                         MinLoss = tempDepth
                                     End If
                                     fifteen_mm_readings += 1
                                 Next
-                                If UTRLengthBlocks > 0 And MinLoss > 0 Then
+                                If fifteen_mm_defects_removed > 0 And MinLoss > 0 Then
                                     Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
                                 End If
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                             End If
 
                             ' DefectArr was sized to no_defects_in_plate_temp + 1 slots. More
@@ -329,9 +329,9 @@ Partial Public Class GetNewData
                                 MinSum = 0
                                 MinCount = 0
                                 fifteen_mm_readings = 0
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 For i3 = DeepScount_3 To DeepLength + DeepScount_3 - 1 'Deep count used for position in Trackarr, defectsize is we need to go forward 
-                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, UTRLengthBlocks)
+                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, fifteen_mm_defects_removed)
                                     If tempDepth >= Common.CommonAtt.importThreshold Then
                                         MinSum = MinSum + tempDepth
                                         MinCount = MinCount + 1
@@ -340,10 +340,10 @@ Partial Public Class GetNewData
                                     fifteen_mm_readings += 1
                                     tempDepth = 0
                                 Next
-                                If UTRLengthBlocks > 0 And MinSum > 0 Then
+                                If fifteen_mm_defects_removed > 0 And MinSum > 0 Then
                                     Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
                                 End If
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 If MinCount > 0 Then
                                     If MinCount >= 4 Then
                                         Dim x As Single = 0.0
@@ -365,9 +365,9 @@ Partial Public Class GetNewData
                             Else
                                 fifteen_mm_readings = 0
                                 OriginalDefectLength = DeepLength
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                                 For i3 = DeepScount_3 To DeepLength + DeepScount_3 - 1 'Deep count used for position in Trackarr, defectsize is we need to go forward 
-                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, UTRLengthBlocks)
+                                    tempDepth = Single_defect_check(OriginalDefectLength, fifteen_mm_readings, i3, i2, fifteen_mm_defects_removed)
                                     deepScount += 1
                                     If tempDepth > MinLoss Then
                                         'See if this defect is the deepest in the track
@@ -375,10 +375,10 @@ Partial Public Class GetNewData
                                     End If
                                     fifteen_mm_readings += 1
                                 Next
-                                If UTRLengthBlocks > 0 And MinLoss > 0 Then
+                                If fifteen_mm_defects_removed > 0 And MinLoss > 0 Then
                                     Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
                                 End If
-                                UTRLengthBlocks = 0
+                                fifteen_mm_defects_removed = 0
                             End If
                             If MinLoss >= Common.CommonAtt.importThreshold Then
                                 NO_of_defects += 1
