@@ -536,7 +536,7 @@ Partial Public Class GetNewData
                 Dim EndIndex As Integer = 0
                 Dim ScanDistance As Integer = 0
                 Dim PreviousScanDistance As Integer = 0
-                Dim UTRS As Integer = 0
+                Dim fifteen_mm_defects_removed As Integer = 0
                 Dim UTRE As Integer = 0
 
                 ' The Step only moves i. Blocks are advanced through DeepScount_3 by DefectLength,
@@ -603,7 +603,7 @@ Partial Public Class GetNewData
                             index = 0
                             ScanDistance = 0
                             DefectCount_5 = 0
-                            UTRS = 0
+                            fifteen_mm_defects_removed = 0
                             ReadingCount_5 = DefectLength
                             ' ChannelLoopAcross is a class field, not a local, so its value
                             ' outlives this call. DefectCount_5 keeps counting across the whole
@@ -616,7 +616,7 @@ Partial Public Class GetNewData
                                         tempDepth = 0
                                     End Try
                                     ScanDistance += 1
-                                    tempDepth = Single_defect_check(ReadingCount_5, DefectCount_5, index, i2, UTRS)
+                                    tempDepth = Single_defect_check(ReadingCount_5, DefectCount_5, index, i2, fifteen_mm_defects_removed)
                                     If tempDepth > MinDepth Then
                                         'See if this defect is the deepest in the track
                                         MinDepth = tempDepth
@@ -624,10 +624,10 @@ Partial Public Class GetNewData
                                     DefectCount_5 += 1
                                 Next
                             Next
-                            If UTRS > 0 And MinDepth > 0 Then
+                            If fifteen_mm_defects_removed > 0 And MinDepth > 0 Then
                                 Common.CommonAtt.fifteen_mm_of_defect_to_remove_count += 1
                             End If
-                            UTRS = 0
+                            fifteen_mm_defects_removed = 0
                             ' MinDepth is the deepest reading across the group's rows. Each group
                             ' gives at most one defect per block, and only at or above
                             ' importThreshold.
