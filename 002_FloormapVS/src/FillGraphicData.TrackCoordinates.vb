@@ -162,17 +162,17 @@ Partial Public Class FillGraphicData
                                                     ' CInt rounds halves to even. NotsLen 25 at Scale
                                                     ' 0.5 is 12.5 and becomes 12, while NotsLen 30 at
                                                     ' Scale 0.25 is 7.5 and becomes 8.
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
                                                     ' Example: dlx 100, trlen 200 and cut 15 give X 115
                                                     ' and Width 185. The right end stays at 300 = dlx +
                                                     ' trlen.
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                     Dim yPos As Integer = CInt(dly - (j + 1) * TrackLen)
                                                     OverlapPlateBottom(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
@@ -232,7 +232,7 @@ Partial Public Class FillGraphicData
                                                         NotsStart = 0
                                                         NotsLen = 0
                                                     End Try
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     ' IEEERemainder gives 0 for even j and 1 or -1 for
                                                     ' odd j (j = 1 gives 1, j = 3 gives -1). The test
@@ -247,7 +247,7 @@ Partial Public Class FillGraphicData
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dry - trlen
                                                         Dim yPos As Integer = CInt(dly - (j + 1) * TrackLen)
                                                         OverlapPlateBottom(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If Not (TankData.Tank.Row(m).Plates(i).Track(j).NotsArr Is Nothing) Then
                                                             Try
@@ -274,10 +274,10 @@ Partial Public Class FillGraphicData
                                                     Else
                                                         ' Even tracks are left-aligned, with the cut at the
                                                         ' left as in the Fixed case.
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                         Dim yPos As Integer = CInt(dly - (j + 1) * TrackLen)
                                                         OverlapPlateBottom(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If Not (TankData.Tank.Row(m).Plates(i).Track(j).NotsArr Is Nothing) Then
                                                             Try
@@ -333,7 +333,7 @@ Partial Public Class FillGraphicData
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     ' Re-read on every track from the same PlateRect.
                                                     ' After the loop, these are the values passed to
@@ -341,7 +341,7 @@ Partial Public Class FillGraphicData
                                                     dry = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Right)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
                                                     drx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Top)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                     ' Right-aligned as for BL Raster odd tracks: X stays
                                                     ' at dry - trlen, and the cut shortens the track at
@@ -393,7 +393,7 @@ Partial Public Class FillGraphicData
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -405,10 +405,10 @@ Partial Public Class FillGraphicData
                                                     If Not (n1 = 0) Then
                                                         ' Odd tracks here are left-aligned, the reverse of
                                                         ' BL Raster.
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                         Dim yPos As Integer = CInt(dly - (j + 1) * TrackLen)
                                                         OverlapPlateBottom(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If Not (TankData.Tank.Row(m).Plates(i).Track(j).NotsArr Is Nothing) Then
                                                             Try
@@ -438,7 +438,7 @@ Partial Public Class FillGraphicData
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dry - trlen
                                                         Dim yPos As Integer = CInt(dly - (j + 1) * TrackLen)
                                                         OverlapPlateBottom(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                     End If
 SkipNots:
@@ -503,14 +503,14 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                     Dim yPos As Integer = CInt(drx + j * TrackLen)
                                                     OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
@@ -553,7 +553,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -564,7 +564,7 @@ SkipNots:
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dry - trlen
                                                         Dim yPos As Integer = CInt(drx + j * TrackLen)
                                                         OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
@@ -589,9 +589,9 @@ SkipNots:
                                                     Else
                                                         ' Even tracks are left-aligned, with the cut at the
                                                         ' left as in the Fixed case.
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                         OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
@@ -643,7 +643,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -651,7 +651,7 @@ SkipNots:
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dry - trlen
                                                     Dim yPos As Integer = CInt(drx + j * TrackLen)
                                                     OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
@@ -696,7 +696,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -704,10 +704,10 @@ SkipNots:
                                                     drx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Top)
                                                     Dim n1 As Double = System.Math.IEEERemainder(j, 2)
                                                     If Not (n1 = 0) Then
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dlx + ScaledNotsLen
                                                         Dim yPos As Integer = CInt(drx + j * TrackLen)
                                                         OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
@@ -733,7 +733,7 @@ SkipNots:
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.X = dry - trlen
                                                         Dim yPos As Integer = CInt(drx + j * TrackLen)
                                                         OverlapPlateTop(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, drx, dly, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = CSng(trlen - ScaledNotsLen)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = TrackLen
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
@@ -801,7 +801,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -813,7 +813,7 @@ SkipNots:
                                                     ' give Y 500 and Height 280, ending at 780.
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
                                                             l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -862,7 +862,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     ' Only dlx and dly are re-read here. drx and dry
                                                     ' keep the values read from the same PlateRect
@@ -877,9 +877,9 @@ SkipNots:
                                                         ' moves the start down. Example: drx 200, trlen 300
                                                         ' and cut 20 give Y 220 and Height 280, ending at
                                                         ' 500 = drx + trlen.
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -906,7 +906,7 @@ SkipNots:
                                                         OverlapPlateLeft(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -964,7 +964,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -972,7 +972,7 @@ SkipNots:
                                                     OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
                                                             l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1016,7 +1016,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -1024,9 +1024,9 @@ SkipNots:
                                                     If Not (n1 = 0) Then
                                                         Dim xPos As Integer = CInt(dry - (j + 1) * TrackLen)
                                                         OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1052,7 +1052,7 @@ SkipNots:
                                                         OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1104,7 +1104,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -1112,9 +1112,9 @@ SkipNots:
                                                     OverlapPlateLeft(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                     ' Top-aligned: the cut moves the start down from
                                                     ' drx, and the bottom stays at drx + trlen.
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
                                                             l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1157,7 +1157,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -1167,7 +1167,7 @@ SkipNots:
                                                         OverlapPlateLeft(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1191,9 +1191,9 @@ SkipNots:
                                                     Else
                                                         Dim xPos As Integer = CInt(dlx + j * TrackLen)
                                                         OverlapPlateLeft(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1245,15 +1245,15 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
                                                     Dim xPos As Integer = CInt(dry - (j + 1) * TrackLen)
                                                     OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                     GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                    GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                     If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                         Try
                                                             l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1297,7 +1297,7 @@ SkipNots:
                                                             NotsLen = 0
                                                         End Try
                                                     End If
-                                                    Dim NotTrackMultiplier As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
+                                                    Dim ScaledNotsLen As Integer = CInt(NotsLen * Common.CommonAtt.Scale)
                                                     Dim trlen As Integer = CInt(TankData.Tank.Row(m).Plates(i).Track(j).Length * Common.CommonAtt.Scale)
                                                     dlx = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Left)
                                                     dly = CInt(GraphicsData.DrawData.Row(m).PlateArr(i).PlateRect.Bottom)
@@ -1307,7 +1307,7 @@ SkipNots:
                                                         OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = dly - trlen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
@@ -1331,9 +1331,9 @@ SkipNots:
                                                     Else
                                                         Dim xPos As Integer = CInt(dry - (j + 1) * TrackLen)
                                                         OverlapPlateRight(m, i, GraphicsData.DrawData.Row(m).PlateArr(i), j, dlx, dry, TrackLen, Common.CommonAtt.Scale)
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + NotTrackMultiplier
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Y = drx + ScaledNotsLen
                                                         GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Width = TrackLen
-                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - NotTrackMultiplier)
+                                                        GraphicsData.DrawData.Row(m).PlateArr(i).TrackArr(j).Rect.Height = CSng(trlen - ScaledNotsLen)
                                                         If TankData.Tank.Row(m).Plates(i).Track(j).NotsArr IsNot Nothing Then
                                                             Try
                                                                 l1 = TankData.Tank.Row(m).Plates(i).Track(j).NotsArr.Length - 1
