@@ -358,7 +358,7 @@ Partial Public Class GetNewData
         Diag.ShowReadOnly = False
         Diag.CheckFileExists = True
         Dim Val1 As Integer
-        Dim Returncode2 As Integer = 0
+        Dim HighestAnnularNumber As Integer = 0
         Dim import_logg As New Import_logg
         Common.CommonAtt.mm_of_defect_to_remove_count = 0
         Common.CommonAtt.fifteen_mm_of_defect_to_remove_count = 0
@@ -496,7 +496,7 @@ Partial Public Class GetNewData
             Try
                 sFilename2 = ""
                 Val1 = 0
-                Returncode2 = 0
+                HighestAnnularNumber = 0
                 Dim allfilesAnnular() As String = IO.Directory.GetFiles(DirectoryString, "*.fma")
                 For Each sFilename2 In allfilesAnnular
                     ' The section number is the file name without its first character and
@@ -508,9 +508,9 @@ Partial Public Class GetNewData
                         import_logg.write_to_log("Annular file skipped: " & Path.GetFileName(sFilename2))
                         Continue For
                     End If
-                    If Convert.ToInt32(Folder) > Returncode2 Then
+                    If Convert.ToInt32(Folder) > HighestAnnularNumber Then
                         ReDim Preserve Annular_FileList(Val1)
-                        Returncode2 = Convert.ToInt32(Folder)
+                        HighestAnnularNumber = Convert.ToInt32(Folder)
                     End If
 
                     Annular_FileList(Val1 - 1) = Path.GetFileName(sFilename2)
@@ -550,7 +550,7 @@ Partial Public Class GetNewData
         Dim Temp() As String = {""}
         Dim Val1 As Integer = 0
         Dim TempString As String
-        Dim Returncode As Integer = 0
+        Dim HighestAnnularNumber As Integer = 0
 
         ' Adds plates without resetting the tank, so the loaded rows, statistics and markers stay
         ' in place.
@@ -624,7 +624,7 @@ Partial Public Class GetNewData
             Try
                 sfilename = ""
                 Val1 = 0
-                Returncode = 0
+                HighestAnnularNumber = 0
                 Dim allfilesAnnular() As String = IO.Directory.GetFiles(DirectoryString, "*.fma")
                 For Each sfilename In allfilesAnnular
                     TempString = Path.GetFileName(sfilename).Substring(1, Path.GetFileName(sfilename).Length - (System.IO.Path.GetExtension(sfilename).Length + 1))
@@ -634,9 +634,9 @@ Partial Public Class GetNewData
                         import_logg.write_to_log("Annular file skipped: " & Path.GetFileName(sfilename))
                         Continue For
                     End If
-                    If Convert.ToInt32(TempString) > Returncode Then
+                    If Convert.ToInt32(TempString) > HighestAnnularNumber Then
                         ReDim Preserve Annular_FileList(Val1)
-                        Returncode = Convert.ToInt32(TempString)
+                        HighestAnnularNumber = Convert.ToInt32(TempString)
                     End If
                     Annular_FileList(Val1 - 1) = Path.GetFileName(sfilename)
                     FloormapVS.Form1.LowerLabel = Path.GetFileName(sfilename)
