@@ -362,7 +362,7 @@ Partial Public Class GetNewData
         Dim import_logg As New Import_logg
         Common.CommonAtt.mm_of_defect_to_remove_count = 0
         Common.CommonAtt.fifteen_mm_of_defect_to_remove_count = 0
-        Dim Folder As String
+        Dim AnnularNumberText As String
         Dim Selection As DialogResult
         ' With the override flag set, the preset path is used and no dialog is shown.
         If Common.CommonAtt.OverrideImport_Flag = True Then
@@ -503,14 +503,14 @@ Partial Public Class GetNewData
                     ' extension. For example "A7.fma" gives 7 and is stored at index 6. The list
                     ' grows to the highest number seen so far, so files may arrive in any order,
                     ' and missing numbers leave Nothing entries.
-                    Folder = Path.GetFileName(sFilename2).Substring(1, Path.GetFileName(sFilename2).Length - (System.IO.Path.GetExtension(sFilename2).Length + 1))
-                    If Not Integer.TryParse(Folder, Val1) Then
+                    AnnularNumberText = Path.GetFileName(sFilename2).Substring(1, Path.GetFileName(sFilename2).Length - (System.IO.Path.GetExtension(sFilename2).Length + 1))
+                    If Not Integer.TryParse(AnnularNumberText, Val1) Then
                         import_logg.write_to_log("Annular file skipped: " & Path.GetFileName(sFilename2))
                         Continue For
                     End If
-                    If Convert.ToInt32(Folder) > HighestAnnularNumber Then
+                    If Convert.ToInt32(AnnularNumberText) > HighestAnnularNumber Then
                         ReDim Preserve Annular_FileList(Val1)
-                        HighestAnnularNumber = Convert.ToInt32(Folder)
+                        HighestAnnularNumber = Convert.ToInt32(AnnularNumberText)
                     End If
 
                     Annular_FileList(Val1 - 1) = Path.GetFileName(sFilename2)
