@@ -259,7 +259,7 @@ Partial Public Class Printing
             Dim Patches As Integer
 
             If Not AllInfo Then
-                Dim AnnularCount As Integer
+                Dim PatchPlateLength As Integer
                 For RowCount = CommonAtt.RowCount To CoursesFor
                     ' -1 marks the annular section as not yet started. It is reset for every row
                     ' this call walks through, and the test before the annular list depends on it.
@@ -270,26 +270,26 @@ Partial Public Class Printing
                         Try
                             If Not TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate Is Nothing Then
 
-                                AnnularCount = TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate.Length
+                                PatchPlateLength = TankData.Tank.Row(RowCount).Plates(PlateCount).PatchPlate.Length
                                 ' Slot 0 of PatchPlate is never listed: the loop below starts at
                                 ' 1, and the count shown is Length - 1. A plate therefore needs at
                                 ' least two entries to appear.
-                                If AnnularCount > 1 Then
+                                If PatchPlateLength > 1 Then
                                     rect1.X = 0
                                     Dim ListPlateID As String
                                     Dim PlateHeadingDrawn As Boolean = False
                                     If TankData.Tank.RowPlateCUSTOMText Then
-                                        ListPlateID = "Plate " & TankData.Tank.Row(RowCount).Plates(PlateCount).CustomNumbering & ",  Total No Of Patches = " & AnnularCount - 1
+                                        ListPlateID = "Plate " & TankData.Tank.Row(RowCount).Plates(PlateCount).CustomNumbering & ",  Total No Of Patches = " & PatchPlateLength - 1
                                     ElseIf TankData.Tank.RowPlateRasterText And TankData.Tank.RowPlateNumbering = False Or
                                            TankData.Tank.RowPlateRasterText = False And TankData.Tank.RowPlateNumbering = False Then
-                                        ListPlateID = "Plate " & RowPlateNumberingClass.RowPlateToNumber(RowCount + 1, PlateCount + 1) & ",  Total No Of Patches = " & AnnularCount - 1
+                                        ListPlateID = "Plate " & RowPlateNumberingClass.RowPlateToNumber(RowCount + 1, PlateCount + 1) & ",  Total No Of Patches = " & PatchPlateLength - 1
                                     Else
-                                        ListPlateID = "Row " & RowCount + 1 & " Plate " & PlateCount + 1 & ",  Total No Of Patches = " & AnnularCount - 1
+                                        ListPlateID = "Row " & RowCount + 1 & " Plate " & PlateCount + 1 & ",  Total No Of Patches = " & PatchPlateLength - 1
                                     End If
                                     ' Begins one past the saved patch. When nothing has been
                                     ' saved, CommonAtt.PatchCount is 0, so listing starts at slot
                                     ' 1.
-                                    For PatchCount = CommonAtt.PatchCount + 1 To AnnularCount - 1
+                                    For PatchCount = CommonAtt.PatchCount + 1 To PatchPlateLength - 1
                                         ' A patch with zero or negative Height or Width is
                                         ' skipped. It is not printed, not counted and not added to
                                         ' the area.
@@ -525,15 +525,15 @@ Partial Public Class Printing
                             rect1.X = LeftMargin
                             For PlateCount = CommonAtt.AnnularCount To Patches
                                 Try
-                                    AnnularCount = AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate.Length
-                                    If AnnularCount > 0 Then
+                                    PatchPlateLength = AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate.Length
+                                    If PatchPlateLength > 0 Then
                                         rect1.X = 0
-                                        Dim ListPlateID As String = "Total No Of Patches on Annular " & PlateCount + 1 & " = " & AnnularCount - 1
+                                        Dim ListPlateID As String = "Total No Of Patches on Annular " & PlateCount + 1 & " = " & PatchPlateLength - 1
                                         Dim PlateHeadingDrawn As Boolean = False
                                         ' On a fresh start AnnularPatchCount is 0, so slot 0 is
                                         ' listed if its Height and Width are positive. The heading
                                         ' is drawn before the first patch listed on each page.
-                                        For PatchCount = CommonAtt.AnnularPatchCount To AnnularCount - 1
+                                        For PatchCount = CommonAtt.AnnularPatchCount To PatchPlateLength - 1
                                             If (AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Height > 0 And
                                                     AnnularPatch.AnnularPatches.Annular_Patch(PlateCount).PatchPlate(PatchCount).Width > 0) Then
                                                 If Not PlateHeadingDrawn Then
