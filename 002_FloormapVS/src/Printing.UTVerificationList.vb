@@ -259,10 +259,10 @@ Partial Public Class Printing
                                         ' skipped, 15 gives 1.5 → 2 → 20, and 25 gives 2.5 → 2 →
                                         ' 20.
                                         Dim ComparisonLength As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Width) / 10, 0) * 10, 0))
-                                        Dim ComparisonRadius As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height) / 10, 0) * 10, 0))
+                                        Dim RoundedHeight As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height) / 10, 0) * 10, 0))
                                         ' Areas that round to 0 in either direction are neither
                                         ' listed nor counted in TotalNoOfPatches.
-                                        If ComparisonLength > 0 And ComparisonRadius > 0 Then
+                                        If ComparisonLength > 0 And RoundedHeight > 0 Then
                                             Common.CommonAtt.TotalNoOfPatches += 1
 
                                             DetailBoxRec.X = StartPointX
