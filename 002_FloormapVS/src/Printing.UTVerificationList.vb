@@ -258,11 +258,11 @@ Partial Public Class Printing
                                         ' rounds halves to even. A width of 5 gives 0.5 → 0 and is
                                         ' skipped, 15 gives 1.5 → 2 → 20, and 25 gives 2.5 → 2 →
                                         ' 20.
-                                        Dim ComparisonLength As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Width) / 10, 0) * 10, 0))
+                                        Dim RoundedWidth As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Width) / 10, 0) * 10, 0))
                                         Dim RoundedHeight As Integer = CInt(Math.Round(Math.Round((TankData.Tank.Row(i).Plates(pl).UTProveUp(k).Rect.Height) / 10, 0) * 10, 0))
                                         ' Areas that round to 0 in either direction are neither
                                         ' listed nor counted in TotalNoOfPatches.
-                                        If ComparisonLength > 0 And RoundedHeight > 0 Then
+                                        If RoundedWidth > 0 And RoundedHeight > 0 Then
                                             Common.CommonAtt.TotalNoOfPatches += 1
 
                                             DetailBoxRec.X = StartPointX
