@@ -2512,7 +2512,6 @@ CheckTrackVertical:
     ''' </summary>
     Private Function FindANNULARTrack(ByVal x As Integer, ByVal y As Integer, ByVal AnnularNumber As Integer) As Integer
 
-        Dim TrackIndex As Integer
         ' TrackWidth must be set for this annular plate before it is read into TW.
         SetFloormapSettings_Annular(AnnularNumber)
         Dim SideOffset As Double = TankData.Annular_tracks.Annular(AnnularNumber).SideOffset
@@ -2538,8 +2537,7 @@ CheckTrackVertical:
             .Text = Iteration
         End With
 
-        TrackIndex = Iteration
-        Return TrackIndex
+        Return Iteration
     End Function
     ''' <summary>
     ''' Lays out the tracks across the plate in mm and returns the 1-based index of the first track
