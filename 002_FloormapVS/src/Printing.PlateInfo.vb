@@ -106,7 +106,7 @@ Partial Public Class Printing
         Dim loop1 As Integer
         Dim loop2 As Integer
 
-        Dim DefectPinBetweenThreshold As Integer
+        Dim NoOfDefects As Integer
 
         ' RowIndex and PlateIndex must be valid 0-based indices. These lookups sit outside any
         ' Try, so a bad index reaches the caller.
@@ -143,12 +143,12 @@ Partial Public Class Printing
             REM First we check the tracks
             For loop1 = 0 To TrackCount - 1
                 Try
-                    DefectPinBetweenThreshold = TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(loop1).DefectArr.Length
+                    NoOfDefects = TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(loop1).DefectArr.Length
                 Catch ex As Exception
-                    DefectPinBetweenThreshold = 0
+                    NoOfDefects = 0
                 End Try
 
-                For loop2 = 0 To DefectPinBetweenThreshold - 1
+                For loop2 = 0 To NoOfDefects - 1
                     ' Both ends are inclusive: with thresholds 20 and 40, a loss of 40 counts.
                     If TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(loop1).DefectArr(loop2).Loss >= LowerThreshold AndAlso TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(loop1).DefectArr(loop2).Loss <= UpperThreshold Then
                         Return True
@@ -161,12 +161,12 @@ Partial Public Class Printing
             For i = 0 To TransverseCount - 1
 
                 Try
-                    DefectPinBetweenThreshold = TankData.Tank.Row(RowIndex).Plates(PlateIndex).Transverse(i).DefectArr.Length
+                    NoOfDefects = TankData.Tank.Row(RowIndex).Plates(PlateIndex).Transverse(i).DefectArr.Length
                 Catch ex As Exception
-                    DefectPinBetweenThreshold = 0
+                    NoOfDefects = 0
                 End Try
 
-                For loop2 = 0 To DefectPinBetweenThreshold - 1
+                For loop2 = 0 To NoOfDefects - 1
 
                     If TankData.Tank.Row(RowIndex).Plates(PlateIndex).Transverse(i).DefectArr(loop2).Loss >= LowerThreshold AndAlso TankData.Tank.Row(RowIndex).Plates(PlateIndex).Transverse(i).DefectArr(loop2).Loss <= UpperThreshold Then
                         Return True
@@ -218,7 +218,7 @@ Partial Public Class Printing
         Dim AnnularCount As Integer
 
         Dim loop1 As Integer, loop2 As Integer
-        Dim DefectPinBetweenThreshold As Integer
+        Dim NoOfDefects As Integer
 
         REM Return true if loss is in between Threshold
 
@@ -257,12 +257,12 @@ Partial Public Class Printing
                 For loop1 = 0 To AnnularTrackCount - 1
 
                     Try
-                        DefectPinBetweenThreshold = TankData.Annular_tracks.Annular(AnnularIndex).Annular_track(loop1).DefectArr.Length
+                        NoOfDefects = TankData.Annular_tracks.Annular(AnnularIndex).Annular_track(loop1).DefectArr.Length
                     Catch ex As Exception
-                        DefectPinBetweenThreshold = 0
+                        NoOfDefects = 0
                     End Try
 
-                    For loop2 = 0 To DefectPinBetweenThreshold - 1
+                    For loop2 = 0 To NoOfDefects - 1
                         If TankData.Annular_tracks.Annular(AnnularIndex).Annular_track(loop1).DefectArr(loop2).Loss >= LowerThreshold AndAlso TankData.Annular_tracks.Annular(AnnularIndex).Annular_track(loop1).DefectArr(loop2).Loss <= UpperThreshold Then
                             Return True
                         End If
@@ -275,12 +275,12 @@ Partial Public Class Printing
                 For loop1 = 0 To AnnularCount - 1
 
                     Try
-                        DefectPinBetweenThreshold = TankData.Tank.Annular.r(AnnularIndex).Poly.Length
+                        NoOfDefects = TankData.Tank.Annular.r(AnnularIndex).Poly.Length
                     Catch ex As Exception
-                        DefectPinBetweenThreshold = 0
+                        NoOfDefects = 0
                     End Try
 
-                    For loop2 = 0 To DefectPinBetweenThreshold - 1
+                    For loop2 = 0 To NoOfDefects - 1
                         If TankData.Tank.Annular.r(AnnularIndex).Poly(loop2).Loss >= LowerThreshold AndAlso TankData.Tank.Annular.r(AnnularIndex).Poly(loop2).Loss <= UpperThreshold Then
                             Return True
                         End If
