@@ -215,7 +215,7 @@ Partial Public Class Printing
         Dim TankInfo As New TankData
 
         Dim AnnularTrackCount As Integer
-        Dim AnnularCount As Integer
+        Dim PolyCount As Integer
 
         Dim loop1 As Integer, loop2 As Integer
         Dim NoOfDefects As Integer
@@ -236,17 +236,17 @@ Partial Public Class Printing
             AnnularTrackCount = 0
         End If
 
-        ' When the index is past the polygon list, AnnularCount keeps its initial 0, so the
+        ' When the index is past the polygon list, PolyCount keeps its initial 0, so the
         ' polygon pass does nothing.
         If AnnularIndex < TankData.Tank.Annular.r.Length Then
             If TankData.Tank.Annular.r(AnnularIndex).Poly IsNot Nothing Then
                 Try
-                    AnnularCount = TankData.Tank.Annular.r(AnnularIndex).Poly.Length
+                    PolyCount = TankData.Tank.Annular.r(AnnularIndex).Poly.Length
                 Catch ex As Exception
-                    AnnularCount = 0
+                    PolyCount = 0
                 End Try
             Else
-                AnnularCount = 0
+                PolyCount = 0
             End If
         End If
 
@@ -272,7 +272,7 @@ Partial Public Class Printing
 
             REM Then check for Annular if track didn't satisfy our criteria
             If AnnularIndex < TankData.Tank.Annular.r.Length Then
-                For loop1 = 0 To AnnularCount - 1
+                For loop1 = 0 To PolyCount - 1
 
                     Try
                         NoOfDefects = TankData.Tank.Annular.r(AnnularIndex).Poly.Length
