@@ -183,7 +183,7 @@ Partial Public Class FillGraphicData
 		Try
 			If DrawData.Row IsNot Nothing Then
 				Dim maxRowLength As Double
-				Dim CrawlerRowIndex As Integer
+				Dim PlateIndex As Integer
 				Dim maxRowIndex As Integer
 				Dim RowIndex As Double
 				Dim RowLength As Integer
@@ -256,16 +256,16 @@ Partial Public Class FillGraphicData
 						Try
 							' When a row's Plates is Nothing the exception is caught by the outer
 							' Try, and that row keeps its unscaled rectangles.
-							For CrawlerRowIndex = 0 To TankData.Tank.Row(RowIndex).Plates.Length - 1
+							For PlateIndex = 0 To TankData.Tank.Row(RowIndex).Plates.Length - 1
 								Try
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.X += TankData.Tank.Row(RowIndex).Plates(CrawlerRowIndex).OffsetX
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.Y += TankData.Tank.Row(RowIndex).Plates(CrawlerRowIndex).OffsetY
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.X *= CommonAtt.Scale
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.Y *= CommonAtt.Scale
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.Width *= CommonAtt.Scale
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.Height *= CommonAtt.Scale
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.X += (RegionCoordinates.Coor.CentreX - Ctrl.Left)
-									DrawData.Row(RowIndex).PlateArr(CrawlerRowIndex).PlateRect.Y += RegionCoordinates.Coor.CentreY
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.X += TankData.Tank.Row(RowIndex).Plates(PlateIndex).OffsetX
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Y += TankData.Tank.Row(RowIndex).Plates(PlateIndex).OffsetY
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.X *= CommonAtt.Scale
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Y *= CommonAtt.Scale
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Width *= CommonAtt.Scale
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Height *= CommonAtt.Scale
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.X += (RegionCoordinates.Coor.CentreX - Ctrl.Left)
+									DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Y += RegionCoordinates.Coor.CentreY
 								Catch ex As Exception
 								End Try
 							Next
