@@ -18,11 +18,11 @@ namespace MilaBex.SignalProcessing
 
         
 
-        public WindowMinFilter(string sourceData, string outputData, int batches, int windowLength, bool consuming)
+        public WindowMinFilter(string sourceData, string outputData, int workOnBatches, int windowLength, bool consuming)
         {
             _source = sourceData;
             _output = outputData;
-            _workOnBatches = batches;
+            _workOnBatches = workOnBatches;
             _windowLength = windowLength;
             _consuming = consuming;
         }
@@ -36,7 +36,7 @@ namespace MilaBex.SignalProcessing
             int batchLength = sourceData.GetLength(1) / batches;
             for (int b = 0; b < batches; b++)
             {
-                // batches is a bitmask: bit b selects band b, e.g. 5 selects bands 0 and 2.
+                // _workOnBatches is a bitmask: bit b selects band b, e.g. 5 selects bands 0 and 2.
                 if (((_workOnBatches >> b) & 1) != 0)
                 {
                     int bandStart = b * batchLength;
