@@ -75,7 +75,7 @@ namespace MilaBex.Controls.Forms
                     {
                         // A folder is listed only if it holds a file named after the folder with
                         // the .fm3insp extension.
-                        if (!File.Exists($@"{Path.Combine(fsi.FullName, fsi.Name + ".fm3insp")}")) continue;
+                        if (!File.Exists(Path.Combine(fsi.FullName, fsi.Name + ".fm3insp"))) continue;
 
                         var name = Path.GetFileName(fsi.Name);
                         FolderList.Items.Add(name);
