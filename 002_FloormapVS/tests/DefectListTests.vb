@@ -72,7 +72,7 @@ Public Class DefectListTests
         Next
         Click(f.Button68)
         Assert.All(TankData.Tank.Row.SelectMany(Function(r) r.Plates), Sub(p) Assert.NotNull(p.DefectRectangles))
-        Assert.Equal({65, 33}, TankData.Tank.Row(1).Plates(0).DefectRectangles.Select(Function(d) CInt(d.Max)))
+        Assert.Equal({65, 33}, TankData.Tank.Row(1).Plates(0).DefectRectangles.Select(Function(d) d.Max))
     End Sub
 
     <Fact>
