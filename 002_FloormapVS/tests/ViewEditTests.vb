@@ -423,7 +423,7 @@ Public Class ViewEditTests
     <Fact>
     Public Sub ImageMarkerIsAddedWithItsPictureAndComment()
         OpenEditData()
-        Dim jpg = Path.Combine(Path.GetTempPath(), "h14-marker.jpg")
+        Dim jpg = Path.Combine(Path.GetTempPath(), "image-marker.jpg")
         Using b As New Bitmap(40, 30)
             b.Save(jpg, Imaging.ImageFormat.Jpeg)
         End Using
@@ -439,7 +439,7 @@ Public Class ViewEditTests
                          End Sub, Sub() f.MenuItem56.PerformClick())
         Dim marker = TankData.Real_Pictures.Row(Form1.EditRow).Plate(Form1.EditPlate).Real_Representation.Last()
         Assert.Equal("weld crack", marker.comment)
-        Assert.Equal("h14-marker.jpg", marker.picture_filename)
+        Assert.Equal("image-marker.jpg", marker.picture_filename)
     End Sub
 
     <Fact>
