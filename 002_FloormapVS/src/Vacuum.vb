@@ -171,8 +171,8 @@ Public Class Vacuum
     ''' caller's scale, offsets and TankData.Tank back.
     ''' </summary>
     Public Sub DrawVac(ByVal Ctrl As Control, ByVal Picturebox1 As PictureBox)
-        Dim IOnt As Integer = CInt(Common.CommonAtt.ScrollOffsetX)
-        Dim Int2 As Integer = CInt(Common.CommonAtt.ScrollOffsetY)
+        Dim savedScrollOffsetX As Integer = CInt(Common.CommonAtt.ScrollOffsetX)
+        Dim savedScrollOffsetY As Integer = CInt(Common.CommonAtt.ScrollOffsetY)
         Common.CommonAtt.ScrollOffsetX = 0
         Common.CommonAtt.ScrollOffsetY = 0
 
@@ -212,8 +212,8 @@ Public Class Vacuum
         GraphicsData.VacTank = GraphicsData.DrawData
         ' This is restored only after all drawing at 0.9 is done.
         Common.CommonAtt.Scale = currentScale
-        Common.CommonAtt.ScrollOffsetX = IOnt
-        Common.CommonAtt.ScrollOffsetY = Int2
+        Common.CommonAtt.ScrollOffsetX = savedScrollOffsetX
+        Common.CommonAtt.ScrollOffsetY = savedScrollOffsetY
     End Sub
 
 
