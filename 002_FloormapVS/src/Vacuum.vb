@@ -564,7 +564,7 @@ Public Class Vacuum
                 Me.AnnularNumber = 0
                 Dim translateX As Double = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + CentreX - ctrl.Left
                 Dim translateY As Double = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + CentreY - ctrl.Top
-                Dim circumference As Double
+                Dim radius As Double
                 Dim diameter As Double
 
                 Common.CommonAtt.InnerDiameter = TankData.Tank.Annular.InnerDiameter
@@ -576,12 +576,12 @@ Public Class Vacuum
                     diameter = TankData.Tank.Annular.InnerDiameter * Scale
                 End If
 
-                ' circumference is set to half the diameter, and the ring spans from it inward by
+                ' radius is set to half the diameter, and the ring spans from it inward by
                 ' thickness.
-                circumference = (diameter / 2)
+                radius = (diameter / 2)
                 Dim RectFInner As New Rectangle
-                RectFInner.X = CInt(-circumference + translateX)
-                RectFInner.Y = CInt(-circumference + translateY)
+                RectFInner.X = CInt(-radius + translateX)
+                RectFInner.Y = CInt(-radius + translateY)
                 RectFInner.Width = CInt(diameter)
                 RectFInner.Height = CInt(diameter)
 
@@ -603,15 +603,15 @@ Public Class Vacuum
                     startRad = startAng * (Math.PI / 180)
                     ' Sin for X and minus Cos for Y turn a bearing clockwise from the top into
                     ' screen coordinates, where Y grows downwards.
-                    sx = CInt(translateX + (circumference) * Math.Sin(startRad))
-                    sy = CInt(translateY - (circumference) * Math.Cos(startRad))
-                    innerX = CInt(translateX + (circumference - thickness) * Math.Sin(startRad))
-                    innerY = CInt(translateY - (circumference - thickness) * Math.Cos(startRad))
+                    sx = CInt(translateX + (radius) * Math.Sin(startRad))
+                    sy = CInt(translateY - (radius) * Math.Cos(startRad))
+                    innerX = CInt(translateX + (radius - thickness) * Math.Sin(startRad))
+                    innerY = CInt(translateY - (radius - thickness) * Math.Cos(startRad))
                     endRad = (startAng + annularSweep) * (Math.PI / 180)
-                    ex = CInt(translateX + (circumference - thickness) * Math.Sin(endRad))
-                    ey = CInt(translateY - (circumference - thickness) * Math.Cos(endRad))
-                    innerEX = CInt(translateX + (circumference) * Math.Sin(endRad))
-                    innerEY = CInt(translateY - (circumference) * Math.Cos(endRad))
+                    ex = CInt(translateX + (radius - thickness) * Math.Sin(endRad))
+                    ey = CInt(translateY - (radius - thickness) * Math.Cos(endRad))
+                    innerEX = CInt(translateX + (radius) * Math.Sin(endRad))
+                    innerEY = CInt(translateY - (radius) * Math.Cos(endRad))
                     gp2.StartFigure()
                     gp2.AddLine(innerX, innerY, sx, sy)
                     ' The arc lies on the full radius, and subtracting 90 turns the bearing into a
@@ -652,7 +652,7 @@ Public Class Vacuum
             Me.AnnularNumber = 0
             Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Scale + CentreX - ctrl.Left
             Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Scale + CentreY - ctrl.Top
-            Dim circumference As Double
+            Dim radius As Double
             Dim diameter As Double
             Common.CommonAtt.InnerDiameter = TankD.Tank.Annular.InnerDiameter
             If Common.CommonAtt.InnerDiameter = 0 Or Common.CommonAtt.InnerDiameter = 0 Then
@@ -663,10 +663,10 @@ Public Class Vacuum
             Else
                 diameter = TankD.Tank.Annular.InnerDiameter * Scale
             End If
-            circumference = diameter / 2
+            radius = diameter / 2
             Dim RectFInner As New RectangleF
-            RectFInner.X = -circumference + Xoffset
-            RectFInner.Y = -circumference + Yoffset
+            RectFInner.X = -radius + Xoffset
+            RectFInner.Y = -radius + Yoffset
             RectFInner.Width = diameter
             RectFInner.Height = diameter
 
@@ -684,8 +684,8 @@ Public Class Vacuum
             Dim RectF As New RectangleF
             ' This is the same enlarged rectangle as DrawMPIs, so the test area follows the drawn
             ' arcs.
-            RectF.X = -circumference + Xoffset - 10
-            RectF.Y = -circumference + Yoffset - 10
+            RectF.X = -radius + Xoffset - 10
+            RectF.Y = -radius + Yoffset - 10
             RectF.Width = diameter + 20
             RectF.Height = diameter + 20
             Dim Pen As New Pen(Color.Red, 9)
@@ -727,7 +727,7 @@ Public Class Vacuum
             Me.AnnularNumber = 0
             Dim Xoffset As Double = Common.CommonAtt.XAnnularOffset * Scale + CentreX - ctrl.Left
             Dim Yoffset As Double = Common.CommonAtt.YAnnularOffset * Scale + CentreY - ctrl.Top
-            Dim circumference As Double
+            Dim radius As Double
             Dim diameter As Double
             Common.CommonAtt.InnerDiameter = TankD.Tank.Annular.InnerDiameter
             If Common.CommonAtt.InnerDiameter = 0 Or Common.CommonAtt.InnerDiameter = 0 Then
@@ -738,11 +738,11 @@ Public Class Vacuum
             Else
                 diameter = TankD.Tank.Annular.InnerDiameter * Scale
             End If
-            circumference = diameter / 2
+            radius = diameter / 2
 
             Dim RectF As New RectangleF
-            RectF.X = -circumference + Xoffset
-            RectF.Y = -circumference + Yoffset
+            RectF.X = -radius + Xoffset
+            RectF.Y = -radius + Yoffset
             RectF.Width = diameter
             RectF.Height = diameter
             Dim g As Graphics = ctrl.CreateGraphics()
