@@ -107,8 +107,8 @@ Public Class Vacuum
             Dim TankD As New TankData
             ' This is the ring centre in PictureBox11 pixels: the annular offset scaled to pixels
             ' plus the canvas centre, less the picture box position.
-            Dim loopX As Double = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + CentreX - Forms.FormParent.PictureBox11.Left
-            Dim loopy As Double = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + CentreY - Forms.FormParent.PictureBox11.Top
+            Dim translateX As Double = Common.CommonAtt.XAnnularOffset * Common.CommonAtt.Scale + CentreX - Forms.FormParent.PictureBox11.Left
+            Dim translateY As Double = Common.CommonAtt.YAnnularOffset * Common.CommonAtt.Scale + CentreY - Forms.FormParent.PictureBox11.Top
             Dim diameter As Double
             Common.CommonAtt.InnerDiameter = TankData.Tank.Annular.InnerDiameter
             ' When the annular has no inner diameter, the tank diameter from VacTank is used as
@@ -134,8 +134,8 @@ Public Class Vacuum
             Dim RectF As New RectangleF
             ' The arc rectangle is 10 px larger than the diameter circle on every side, so the 9
             ' px red pen lies clear outside that circle.
-            RectF.X = -radius + loopX - 10
-            RectF.Y = -radius + loopy - 10
+            RectF.X = -radius + translateX - 10
+            RectF.Y = -radius + translateY - 10
             RectF.Width = diameter + 20
             RectF.Height = diameter + 20
 
