@@ -1159,7 +1159,7 @@ Public Class Vacuum
         Dim widthVac As Integer = 20
         Dim Changethis As New SinglePlateStruct
 
-        Dim opp As New Rectangle
+        Dim eraseRect As New Rectangle
         ' Sides 1 and 3 drag along X at Prevrect.Y, and sides 2 and 4 drag along Y at Prevrect.X.
         Select Case Prevside
             Case 1
@@ -1175,19 +1175,19 @@ Public Class Vacuum
                 End If
                 newRec.Height = widthVac
                 Try
-                    ' opp spans the pointer's last and current positions on the drag axis. Copying
-                    ' that part of BarePlate back erases the fill left over when the drag shrinks.
-                    ' On the first move PrevMouse is Nothing, so the exception is caught and opp
-                    ' stays empty.
+                    ' eraseRect spans the pointer's last and current positions on the drag axis.
+                    ' Copying that part of BarePlate back erases the fill left over when the drag
+                    ' shrinks. On the first move PrevMouse is Nothing, so the exception is caught
+                    ' and eraseRect stays empty.
                     If PrevMouse.X < VacMouse.X Then
-                        opp.X = PrevMouse.X
-                        opp.Width = VacMouse.X - PrevMouse.X
+                        eraseRect.X = PrevMouse.X
+                        eraseRect.Width = VacMouse.X - PrevMouse.X
                     Else
-                        opp.X = VacMouse.X
-                        opp.Width = PrevMouse.X - VacMouse.X
+                        eraseRect.X = VacMouse.X
+                        eraseRect.Width = PrevMouse.X - VacMouse.X
                     End If
-                    opp.Y = newRec.Y
-                    opp.Height = newRec.Height
+                    eraseRect.Y = newRec.Y
+                    eraseRect.Height = newRec.Height
                 Catch ex As Exception
 
                 End Try
@@ -1203,14 +1203,14 @@ Public Class Vacuum
                 End If
                 Try
                     If PrevMouse.Y < VacMouse.Y Then
-                        opp.Y = PrevMouse.Y
-                        opp.Height = VacMouse.Y - PrevMouse.Y
+                        eraseRect.Y = PrevMouse.Y
+                        eraseRect.Height = VacMouse.Y - PrevMouse.Y
                     Else
-                        opp.Y = VacMouse.Y
-                        opp.Height = PrevMouse.Y - VacMouse.Y
+                        eraseRect.Y = VacMouse.Y
+                        eraseRect.Height = PrevMouse.Y - VacMouse.Y
                     End If
-                    opp.X = newRec.X
-                    opp.Width = newRec.Width
+                    eraseRect.X = newRec.X
+                    eraseRect.Width = newRec.Width
                 Catch ex As Exception
 
                 End Try
@@ -1227,14 +1227,14 @@ Public Class Vacuum
                 newRec.Height = widthVac
                 Try
                     If PrevMouse.X < VacMouse.X Then
-                        opp.X = PrevMouse.X
-                        opp.Width = VacMouse.X - PrevMouse.X
+                        eraseRect.X = PrevMouse.X
+                        eraseRect.Width = VacMouse.X - PrevMouse.X
                     Else
-                        opp.X = VacMouse.X
-                        opp.Width = PrevMouse.X - VacMouse.X
+                        eraseRect.X = VacMouse.X
+                        eraseRect.Width = PrevMouse.X - VacMouse.X
                     End If
-                    opp.Y = newRec.Y
-                    opp.Height = newRec.Height
+                    eraseRect.Y = newRec.Y
+                    eraseRect.Height = newRec.Height
                 Catch ex As Exception
 
                 End Try
@@ -1250,20 +1250,20 @@ Public Class Vacuum
                 End If
                 Try
                     If PrevMouse.Y < VacMouse.Y Then
-                        opp.Y = PrevMouse.Y
-                        opp.Height = VacMouse.Y - PrevMouse.Y
+                        eraseRect.Y = PrevMouse.Y
+                        eraseRect.Height = VacMouse.Y - PrevMouse.Y
                     Else
-                        opp.Y = VacMouse.Y
-                        opp.Height = PrevMouse.Y - VacMouse.Y
+                        eraseRect.Y = VacMouse.Y
+                        eraseRect.Height = PrevMouse.Y - VacMouse.Y
                     End If
-                    opp.X = newRec.X
-                    opp.Width = newRec.Width
+                    eraseRect.X = newRec.X
+                    eraseRect.Width = newRec.Width
                 Catch ex As Exception
 
                 End Try
         End Select
         ' The erase comes before the outline and fill, so the new fill is drawn on top.
-        g.DrawImage(Common.CommonAtt.BarePlate, opp, opp, GraphicsUnit.Pixel)
+        g.DrawImage(Common.CommonAtt.BarePlate, eraseRect, eraseRect, GraphicsUnit.Pixel)
 
         g.DrawRectangle(Pens.Black, Prevrect)
         Try
