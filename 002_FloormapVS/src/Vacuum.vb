@@ -625,10 +625,10 @@ Public Class Vacuum
                     ' gp2 is never reset, so earlier figures stay in the path. None of them held
                     ' the point, or the loop would already have returned, so only the newest
                     ' figure can change the result.
-                    Dim result15 As Boolean = gp2.IsVisible(e.X, e.Y)
-                    If result15 Then
+                    Dim isInside As Boolean = gp2.IsVisible(e.X, e.Y)
+                    If isInside Then
                         AnnularNumber = segment + 1
-                        Return result15
+                        Return isInside
                     End If
                     startAng += annularSweep
                 Next segment
