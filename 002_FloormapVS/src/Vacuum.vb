@@ -412,11 +412,9 @@ Public Class Vacuum
     Private Function CrackStringSize(ByVal g As Graphics, ByVal str As String, ByVal StrFrmt As StringFormat) As SizeF
         Dim VacD As New SinglePlateStruct
         Dim size As New SizeF
-        Dim sizeF As SizeF
         size.Height = SinglePlateStruct.PlateCoor.PlateDimens.Height
         size.Width = SinglePlateStruct.PlateCoor.PlateDimens.Width
-        sizeF = g.MeasureString(str, CrackFont, size, StrFrmt)
-        Return sizeF
+        Return g.MeasureString(str, CrackFont, size, StrFrmt)
     End Function
 
     ''' <summary>
