@@ -149,41 +149,41 @@ Public Class FullScreenForm
       Dim Rd As New GraphicsData
       ' Rows are counted from TankData but read from DrawData. A missing DrawData row ends the
       ' search.
-      For mm = 0 To TankData.Tank.Row.Length - 1
+      For RowIndex = 0 To TankData.Tank.Row.Length - 1
          Dim PlateUpper As Integer
          Try
-            PlateUpper = GraphicsData.DrawData.Row(mm).PlateArr.Length - 1
+            PlateUpper = GraphicsData.DrawData.Row(RowIndex).PlateArr.Length - 1
          Catch
             Exit For
          End Try
-         For kk = 0 To PlateUpper
-            If Point.Y >= GraphicsData.DrawData.Row(mm).PlateArr(kk).PlateRect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(mm).PlateArr(kk).PlateRect.Bottom Then
+         For PlateIndex = 0 To PlateUpper
+            If Point.Y >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Bottom Then
                ' The row is set from Y alone, even when X falls outside that plate.
-               RowText = mm + 1
-               If Point.X >= GraphicsData.DrawData.Row(mm).PlateArr(kk).PlateRect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(mm).PlateArr(kk).PlateRect.Right Then
-                  Platetext = kk + 1
+               RowText = RowIndex + 1
+               If Point.X >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).PlateRect.Right Then
+                  Platetext = PlateIndex + 1
                   ' Tracks are only searched when LoadFlag is set.
                   If CommonAtt.LoadFlag Then
                      ' If TransArr is Nothing, this stays -1 and the search goes straight to the
                      ' normal tracks.
                      Dim TransUpper As Integer = -1
                      Try
-                        TransUpper = GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr.Length - 1
+                        TransUpper = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr.Length - 1
                      Catch
                      End Try
-                     For pp = 0 To TransUpper
-                        If Point.X >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransRect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransRect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransRect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransRect.Bottom Then
-                           NormTrack = "Transverse " & (pp + 1)
+                     For TransIndex = 0 To TransUpper
+                        If Point.X >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransRect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransRect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransRect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransRect.Bottom Then
+                           NormTrack = "Transverse " & (TransIndex + 1)
                            Dim TransDefectUpper As Integer
                            Try
-                              TransDefectUpper = GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect.Length - 1
+                              TransDefectUpper = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect.Length - 1
                            Catch
                               Exit Sub
                            End Try
-                           For zz = 0 To TransDefectUpper
-                              If Point.X >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Rect.Bottom Then
-                                 Loss = GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Loss
-                                 Chan = GraphicsData.DrawData.Row(mm).PlateArr(kk).TransArr(pp).TransDefect(zz).Channel
+                           For TransDefectIndex = 0 To TransDefectUpper
+                              If Point.X >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Rect.Bottom Then
+                                 Loss = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Loss
+                                 Chan = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TransArr(TransIndex).TransDefect(TransDefectIndex).Channel
                                  Exit Sub
                               End If
                            Next
@@ -194,28 +194,28 @@ Public Class FullScreenForm
                      Next
                      Dim TrackUpper As Integer
                      Try
-                        TrackUpper = GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr.Length - 1
+                        TrackUpper = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr.Length - 1
                      Catch
                         Exit Sub
                      End Try
-                     For z = 0 To TrackUpper
-                        If Point.X >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).Rect.Bottom Then
+                     For TrackIndex = 0 To TrackUpper
+                        If Point.X >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).Rect.Bottom Then
                            ' The track number is stored as plain digits, with no "Transverse"
                            ' prefix.
-                           NormTrack = z + 1
+                           NormTrack = TrackIndex + 1
                            Dim TrackDefectUpper As Integer
                            Try
-                              TrackDefectUpper = GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect.Length - 1
+                              TrackDefectUpper = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect.Length - 1
                            Catch
                               Exit Sub
                            End Try
                            ' There is no exit on a hit, so the last matching defect wins.
                            ' Likewise, a later overlapping track replaces NormTrack.
-                           For aa = 0 To TrackDefectUpper
-                              If Point.X >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Rect.Bottom Then
+                           For TrackDefectIndex = 0 To TrackDefectUpper
+                              If Point.X >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Rect.Left AndAlso Point.X <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Rect.Right AndAlso Point.Y >= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Rect.Top AndAlso Point.Y <= GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Rect.Bottom Then
                                  Try
-                                    Loss = GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Loss
-                                    Chan = GraphicsData.DrawData.Row(mm).PlateArr(kk).TrackArr(z).TrackDefect(aa).Channel
+                                    Loss = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Loss
+                                    Chan = GraphicsData.DrawData.Row(RowIndex).PlateArr(PlateIndex).TrackArr(TrackIndex).TrackDefect(TrackDefectIndex).Channel
                                  Catch
                                     Exit For
                                  End Try
