@@ -36,12 +36,12 @@ Public Class VacCaption
 
         Dim b As New TankData
         Dim _Dist1 As Integer, _Dist2 As Integer
-        Dim DistX As Integer
+        Dim LastVacIndex As Integer
         Dim PlateStruct As New SinglePlateStruct
 
         ' The values are written to the last Vacuum entry of the current plate. The current row
         ' and plate numbers are 1-based, hence the minus one.
-        DistX = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum.Length - 1
+        LastVacIndex = TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum.Length - 1
 
         Try
             _Dist1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
@@ -78,23 +78,23 @@ Public Class VacCaption
             ' stores only the caption.
             Select Case Common.CommonAtt.CurrentSide
                 Case 1
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).X1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).X2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Side = 1
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).X1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).X2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Side = 1
                 Case 2
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Y1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Y2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Side = 2
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Y1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Y2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Side = 2
                 Case 3
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).X1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).X2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Side = 3
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).X1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).X2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Side = 3
                 Case 4
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Y1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Y2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
-                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Side = 4
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Y1 = Forms.FormParent.Measure_ConvertToMM(TextBox1.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Y2 = Forms.FormParent.Measure_ConvertToMM(TextBox2.Text)
+                    TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Side = 4
             End Select
-            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(DistX).Caption = TextBox3.Text
+            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(LastVacIndex).Caption = TextBox3.Text
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Catch ex As Exception
