@@ -11,13 +11,13 @@ Public Class MeasurmentDialog
     ''' Only the Inches button sets DialogResult to OK. Callers can tell the choice from the result
     ''' as well as from ToInches.
     ''' </summary>
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mm_Button.Click
+    Private Sub mm_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mm_Button.Click
         Common.CommonAtt.ToInches = False
         Me.DialogResult = DialogResult.None
         Me.Close()
     End Sub
 
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Inches_Button.Click
+    Private Sub Inches_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Inches_Button.Click
         Common.CommonAtt.ToInches = True
         Me.DialogResult = DialogResult.OK
         Me.Close()
