@@ -28,13 +28,13 @@ Public Class EditSurface
         Dim val As Integer
 
         If RadioButton1.Checked = True Then
-            val = 100
+            val = SurfaceSetting.SurfaceDataSetting.Top
         ElseIf RadioButton2.Checked = True Then
-            val = 0
+            val = SurfaceSetting.SurfaceDataSetting.Bottom
         ElseIf RadioButton3.Checked = True Then
-            val = 200
+            val = SurfaceSetting.SurfaceDataSetting.ProveUp
         ElseIf RadioButton4.Checked = True Then
-            val = 150
+            val = SurfaceSetting.SurfaceDataSetting.TopAndBottom
         End If
 
         Return val
