@@ -20,10 +20,10 @@ Public Class Appruances
         Dim dr As New DrawGraphicData
         'Graphical bitmap
 
-        Dim gGu = New Bitmap(Ctrl.Width, Ctrl.Height)
-        gr = Graphics.FromImage(gGu)
+        Dim bmp = New Bitmap(Ctrl.Width, Ctrl.Height)
+        gr = Graphics.FromImage(bmp)
         gr.Dispose()
-        gGu.Dispose()
+        bmp.Dispose()
 
         Dim fill As New FillGraphicData
         ' Ctrl is filled first so RegionCoordinates.Coor holds its geometry when it is copied
