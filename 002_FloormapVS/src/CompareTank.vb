@@ -163,16 +163,16 @@ Public Class CompareTank
         PRIThumb.BackgroundImage = CommonAtt.PRIcompBMP.GetThumbnailImage(PRIThumb.Width, PRIThumb.Height, myCallback, IntPtr.Zero)
 
         'FORMALIZE COMPARISON IMAGE
-        Dim Image44 As New Bitmap(CommonAtt.SECcompBMP.Width, CommonAtt.SECcompBMP.Height)
+        Dim secondaryOnWhite As New Bitmap(CommonAtt.SECcompBMP.Width, CommonAtt.SECcompBMP.Height)
         ' The secondary image is drawn over white, so its transparent pixels show as white in the
         ' thumbnail.
-        Dim mainFigure As Graphics = Graphics.FromImage(Image44)
+        Dim mainFigure As Graphics = Graphics.FromImage(secondaryOnWhite)
         mainFigure.Clear(Color.White)
         mainFigure.DrawImage(CommonAtt.SECcompBMP, 0, 0)
 
-        SECThumb.BackgroundImage = Image44.GetThumbnailImage(SECThumb.Width, SECThumb.Height, myCallback, IntPtr.Zero)
+        SECThumb.BackgroundImage = secondaryOnWhite.GetThumbnailImage(SECThumb.Width, SECThumb.Height, myCallback, IntPtr.Zero)
         mainFigure.Dispose()
-        Image44.Dispose()
+        secondaryOnWhite.Dispose()
 
     End Sub
 
