@@ -223,26 +223,26 @@ Public Class Statistics
                     End Try
                     For intDefCnt = 0 To intDefLen - 1
                         Try
-                            Dim thickness As Integer = Tank.Row(RowCount).Plates(PlateCount).Track(intLp).DefectArr(intDefCnt).Loss
+                            Dim loss As Integer = Tank.Row(RowCount).Plates(PlateCount).Track(intLp).DefectArr(intDefCnt).Loss
 
                             ' Loss is an Integer, and each band is closed at both ends. For
                             ' example, 29 counts in 20-29 and 30 counts in 30-39. Only the last
                             ' band includes 100.
-                            If thickness >= 20 And thickness <= 29 Then
+                            If loss >= 20 And loss <= 29 Then
                                 S2030 += 1
-                            ElseIf thickness >= 30 And thickness <= 39 Then
+                            ElseIf loss >= 30 And loss <= 39 Then
                                 S3040 += 1
-                            ElseIf thickness >= 40 And thickness <= 49 Then
+                            ElseIf loss >= 40 And loss <= 49 Then
                                 S4050 += 1
-                            ElseIf thickness >= 50 And thickness <= 59 Then
+                            ElseIf loss >= 50 And loss <= 59 Then
                                 S5060 += 1
-                            ElseIf thickness >= 60 And thickness <= 69 Then
+                            ElseIf loss >= 60 And loss <= 69 Then
                                 S6070 += 1
-                            ElseIf thickness >= 70 And thickness <= 79 Then
+                            ElseIf loss >= 70 And loss <= 79 Then
                                 S7080 += 1
-                            ElseIf thickness >= 80 And thickness <= 89 Then
+                            ElseIf loss >= 80 And loss <= 89 Then
                                 S8090 += 1
-                            ElseIf thickness >= 90 And thickness <= 100 Then
+                            ElseIf loss >= 90 And loss <= 100 Then
                                 S90100 += 1
                             End If
                             intCnt += 1
@@ -261,23 +261,23 @@ Public Class Statistics
                     End Try
                     For intDefCnt = 0 To intDefLen - 1
                         Try
-                            Dim thickness As Integer = Tank.Row(RowCount).Plates(PlateCount).Transverse(intLp2).DefectArr(intDefCnt).Loss
+                            Dim loss As Integer = Tank.Row(RowCount).Plates(PlateCount).Transverse(intLp2).DefectArr(intDefCnt).Loss
 
-                            If thickness >= 20 And thickness <= 29 Then
+                            If loss >= 20 And loss <= 29 Then
                                 S2030 += 1
-                            ElseIf thickness >= 30 And thickness <= 39 Then
+                            ElseIf loss >= 30 And loss <= 39 Then
                                 S3040 += 1
-                            ElseIf thickness >= 40 And thickness <= 49 Then
+                            ElseIf loss >= 40 And loss <= 49 Then
                                 S4050 += 1
-                            ElseIf thickness >= 50 And thickness <= 59 Then
+                            ElseIf loss >= 50 And loss <= 59 Then
                                 S5060 += 1
-                            ElseIf thickness >= 60 And thickness <= 69 Then
+                            ElseIf loss >= 60 And loss <= 69 Then
                                 S6070 += 1
-                            ElseIf thickness >= 70 And thickness <= 79 Then
+                            ElseIf loss >= 70 And loss <= 79 Then
                                 S7080 += 1
-                            ElseIf thickness >= 80 And thickness <= 89 Then
+                            ElseIf loss >= 80 And loss <= 89 Then
                                 S8090 += 1
-                            ElseIf thickness >= 90 And thickness <= 100 Then
+                            ElseIf loss >= 90 And loss <= 100 Then
                                 S90100 += 1
                             End If
                             intCnt += 1
@@ -663,22 +663,22 @@ Public Class Statistics
             For intLp = 0 To (Tank.Row(Row).Plates(Plate).Track.Length) - 1
                 Try
                 For intDefCnt = 0 To (Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr.Length) - 1
-                    Dim thickness As Integer = Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr(intDefCnt).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr(intDefCnt).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
@@ -696,22 +696,22 @@ Public Class Statistics
             Dim intLp2 As Integer = 0
             For intLp2 = 0 To intTransLen - 1
                 For intDefCnt = 0 To (Tank.Row(Row).Plates(Plate).Transverse(intLp2).DefectArr.Length) - 1
-                    Dim thickness As Integer = Tank.Row(Row).Plates(Plate).Transverse(intLp2).DefectArr(intDefCnt).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Row(Row).Plates(Plate).Transverse(intLp2).DefectArr(intDefCnt).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
@@ -776,22 +776,22 @@ Public Class Statistics
 
             For intDefCnt = 0 To intDefLen - 1
                 Try
-                    Dim thickness As Integer = Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr(intDefCnt).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Row(Row).Plates(Plate).Track(intLp).DefectArr(intDefCnt).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt2 += 1
@@ -810,22 +810,22 @@ Public Class Statistics
 
             For intDefCnt = 0 To intDefLen - 1
                 Try
-                    Dim thickness As Integer = Tank.Row(Row).Plates(Plate).Transverse(intLp2).DefectArr(intDefCnt).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Row(Row).Plates(Plate).Transverse(intLp2).DefectArr(intDefCnt).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt2 += 1
@@ -864,22 +864,22 @@ Public Class Statistics
                     For intLp2 = 0 To (Annular_tracks.Annular(intLp3).Annular_track.Length - 1)
                         intArrLen = Annular_tracks.Annular(intLp3).Annular_track(intLp2).DefectArr.Length
                         For intLp = 0 To intArrLen - 1
-                            Dim thickness As Integer = Annular_tracks.Annular(intLp3).Annular_track(intLp2).DefectArr(intLp).Loss
-                            If thickness >= 20 And thickness <= 29 Then
+                            Dim loss As Integer = Annular_tracks.Annular(intLp3).Annular_track(intLp2).DefectArr(intLp).Loss
+                            If loss >= 20 And loss <= 29 Then
                                 AnnularStatistics(0) += 1
-                            ElseIf thickness >= 30 And thickness <= 39 Then
+                            ElseIf loss >= 30 And loss <= 39 Then
                                 AnnularStatistics(1) += 1
-                            ElseIf thickness >= 40 And thickness <= 49 Then
+                            ElseIf loss >= 40 And loss <= 49 Then
                                 AnnularStatistics(2) += 1
-                            ElseIf thickness >= 50 And thickness <= 59 Then
+                            ElseIf loss >= 50 And loss <= 59 Then
                                 AnnularStatistics(3) += 1
-                            ElseIf thickness >= 60 And thickness <= 69 Then
+                            ElseIf loss >= 60 And loss <= 69 Then
                                 AnnularStatistics(4) += 1
-                            ElseIf thickness >= 70 And thickness <= 79 Then
+                            ElseIf loss >= 70 And loss <= 79 Then
                                 AnnularStatistics(5) += 1
-                            ElseIf thickness >= 80 And thickness <= 89 Then
+                            ElseIf loss >= 80 And loss <= 89 Then
                                 AnnularStatistics(6) += 1
-                            ElseIf thickness >= 90 And thickness <= 100 Then
+                            ElseIf loss >= 90 And loss <= 100 Then
                                 AnnularStatistics(7) += 1
                             End If
                             intDefCnt += 1
@@ -897,22 +897,22 @@ Public Class Statistics
 
                     If intArrLen > 0 Then
                         For intLp2 = 0 To intArrLen - 1
-                            Dim thickness As Integer = Tank.Annular.r(intLp4).Poly(intLp2).Loss
-                            If thickness >= 20 And thickness <= 29 Then
+                            Dim loss As Integer = Tank.Annular.r(intLp4).Poly(intLp2).Loss
+                            If loss >= 20 And loss <= 29 Then
                                 AnnularStatistics(0) += 1
-                            ElseIf thickness >= 30 And thickness <= 39 Then
+                            ElseIf loss >= 30 And loss <= 39 Then
                                 AnnularStatistics(1) += 1
-                            ElseIf thickness >= 40 And thickness <= 49 Then
+                            ElseIf loss >= 40 And loss <= 49 Then
                                 AnnularStatistics(2) += 1
-                            ElseIf thickness >= 50 And thickness <= 59 Then
+                            ElseIf loss >= 50 And loss <= 59 Then
                                 AnnularStatistics(3) += 1
-                            ElseIf thickness >= 60 And thickness <= 69 Then
+                            ElseIf loss >= 60 And loss <= 69 Then
                                 AnnularStatistics(4) += 1
-                            ElseIf thickness >= 70 And thickness <= 79 Then
+                            ElseIf loss >= 70 And loss <= 79 Then
                                 AnnularStatistics(5) += 1
-                            ElseIf thickness >= 80 And thickness <= 89 Then
+                            ElseIf loss >= 80 And loss <= 89 Then
                                 AnnularStatistics(6) += 1
-                            ElseIf thickness >= 90 And thickness <= 100 Then
+                            ElseIf loss >= 90 And loss <= 100 Then
                                 AnnularStatistics(7) += 1
                             End If
                             intDefCnt += 1
@@ -949,22 +949,22 @@ Public Class Statistics
 
                     If intArrLen > 0 Then
                         For intLp2 = 0 To intArrLen - 1
-                            Dim thickness As Integer = Tank.Annular.r(intLp4).Poly(intLp2).Loss
-                            If thickness >= 20 And thickness <= 29 Then
+                            Dim loss As Integer = Tank.Annular.r(intLp4).Poly(intLp2).Loss
+                            If loss >= 20 And loss <= 29 Then
                                 AnnularStatistics(0) += 1
-                            ElseIf thickness >= 30 And thickness <= 39 Then
+                            ElseIf loss >= 30 And loss <= 39 Then
                                 AnnularStatistics(1) += 1
-                            ElseIf thickness >= 40 And thickness <= 49 Then
+                            ElseIf loss >= 40 And loss <= 49 Then
                                 AnnularStatistics(2) += 1
-                            ElseIf thickness >= 50 And thickness <= 59 Then
+                            ElseIf loss >= 50 And loss <= 59 Then
                                 AnnularStatistics(3) += 1
-                            ElseIf thickness >= 60 And thickness <= 69 Then
+                            ElseIf loss >= 60 And loss <= 69 Then
                                 AnnularStatistics(4) += 1
-                            ElseIf thickness >= 70 And thickness <= 79 Then
+                            ElseIf loss >= 70 And loss <= 79 Then
                                 AnnularStatistics(5) += 1
-                            ElseIf thickness >= 80 And thickness <= 89 Then
+                            ElseIf loss >= 80 And loss <= 89 Then
                                 AnnularStatistics(6) += 1
-                            ElseIf thickness >= 90 And thickness <= 100 Then
+                            ElseIf loss >= 90 And loss <= 100 Then
                                 AnnularStatistics(7) += 1
                             End If
                             intDefCnt += 1
@@ -1011,22 +1011,22 @@ Public Class Statistics
                 Try
                 intDefLen = (Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr.Length)
                 For intDefCnt = 0 To (intDefLen - 1)
-                    Dim thickness As Integer = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr(intDefCnt).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr(intDefCnt).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
@@ -1041,22 +1041,22 @@ Public Class Statistics
             intArrLen = Tank.Annular.r(Annular).Poly.Length
             If intArrLen > 0 Then
                 For intLp = 0 To intArrLen - 1
-                    Dim thickness As Integer = Tank.Annular.r(Annular).Poly(intLp).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Annular.r(Annular).Poly(intLp).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
@@ -1106,22 +1106,22 @@ Public Class Statistics
 
             For intLp2 = 0 To intDefLen - 1
                 Try
-                    Dim thickness As Integer = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr(intLp2).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Annular_tracks.Annular(Annular).Annular_track(intLp).DefectArr(intLp2).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
@@ -1133,22 +1133,22 @@ Public Class Statistics
             intDefLen = Tank.Annular.r(Annular).Poly.Length
             If intDefLen > 0 Then
                 For intLp3 = 0 To intDefLen - 1
-                    Dim thickness As Integer = Tank.Annular.r(Annular).Poly(intLp3).Loss
-                    If thickness >= 20 And thickness <= 29 Then
+                    Dim loss As Integer = Tank.Annular.r(Annular).Poly(intLp3).Loss
+                    If loss >= 20 And loss <= 29 Then
                         S2030 += 1
-                    ElseIf thickness >= 30 And thickness <= 39 Then
+                    ElseIf loss >= 30 And loss <= 39 Then
                         S3040 += 1
-                    ElseIf thickness >= 40 And thickness <= 49 Then
+                    ElseIf loss >= 40 And loss <= 49 Then
                         S4050 += 1
-                    ElseIf thickness >= 50 And thickness <= 59 Then
+                    ElseIf loss >= 50 And loss <= 59 Then
                         S5060 += 1
-                    ElseIf thickness >= 60 And thickness <= 69 Then
+                    ElseIf loss >= 60 And loss <= 69 Then
                         S6070 += 1
-                    ElseIf thickness >= 70 And thickness <= 79 Then
+                    ElseIf loss >= 70 And loss <= 79 Then
                         S7080 += 1
-                    ElseIf thickness >= 80 And thickness <= 89 Then
+                    ElseIf loss >= 80 And loss <= 89 Then
                         S8090 += 1
-                    ElseIf thickness >= 90 And thickness <= 100 Then
+                    ElseIf loss >= 90 And loss <= 100 Then
                         S90100 += 1
                     End If
                     intCnt += 1
