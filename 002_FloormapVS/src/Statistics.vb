@@ -318,15 +318,15 @@ Public Class Statistics
                 g = Graphics.FromImage(b)
                 g.Clear(Color.White)
                 ' Both margins come from the width. For a 600x400 control: dist = 40, graphwid =
-                ' 520, GraphHi = 320, LW = 40, TW = 560, TH = 40 and kHi = 360, which is the pixel
-                ' row of the x axis.
+                ' 520, GraphHi = 320, LW = 40, TW = 560, TH = 40 and XAxisY = 360, which is the
+                ' pixel row of the x axis.
                 dist = CInt(Ctrl.Width / 15)
                 graphwid = Ctrl.Width - (2 * dist)
                 GraphHi = Ctrl.Height - (2 * dist)
                 LW = dist
                 TW = graphwid + dist
                 TH = dist
-                Dim kHi As Integer = GraphHi + dist
+                Dim XAxisY As Integer = GraphHi + dist
 
                 rect.X = dist
                 rect.Y = dist
@@ -358,9 +358,9 @@ Public Class Statistics
                 If Max = 0 Then
                     Max = 1000
                 End If
-                ' Pixels per counted defect. With kHi 360, TH 40 and Max 20, hei = 16, and a band
+                ' Pixels per counted defect. With XAxisY 360, TH 40 and Max 20, hei = 16, and a band
                 ' of 5 gets a bar 80 px tall from Y = 280.
-                Dim hei As Double = (kHi - TH) / Max
+                Dim hei As Double = (XAxisY - TH) / Max
                 ' Each bar fills two thirds of its slot. With 520 px: xwid = 65 and BarWid is
                 ' about 43.3, which leaves a gap of about 22 px.
                 BarWid = (TW - LW) / (Number * 1.5)
@@ -392,8 +392,8 @@ Public Class Statistics
                     End If
 
                     ' The Double result is rounded to the nearest Integer on assignment.
-                    trect.Y = kHi - (hei * val1)
-                    trect.Height = kHi - trect.Y
+                    trect.Y = XAxisY - (hei * val1)
+                    trect.Height = XAxisY - trect.Y
                     trect.Width = CInt(BarWid)
                     StatisticsDimensions(i).X = CInt((TW - LW) / Number)
                     StatisticsDimensions(i).Width = CInt((TW - LW) / Number)
@@ -407,9 +407,9 @@ Public Class Statistics
                         ' The arithmetic binds tighter than &. For i = 7 the label is "90% -
                         ' 100%"; the other bars end one below the next band, for example i = 0
                         ' gives "20% - 29%".
-                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(kHi + 10), SF)
+                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(XAxisY + 10), SF)
                     Else
-                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 - 1 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(kHi + 10), SF)
+                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 - 1 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(XAxisY + 10), SF)
                     End If
                     ' The count is drawn one font height above the top of the bar.
                     g.DrawString(val1, Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(trect.Y - Font.Height), SF)
@@ -419,12 +419,12 @@ Public Class Statistics
                 Pen.StartCap = LineCap.ArrowAnchor
                 ' The y axis starts half a margin above the plot, for example from y 20 to 360
                 ' when dist is 40, and has its arrowhead at the top.
-                g.DrawLine(Pen, LW, TH - (dist \ 2), LW, kHi)
+                g.DrawLine(Pen, LW, TH - (dist \ 2), LW, XAxisY)
 
                 Pen.StartCap = LineCap.NoAnchor
                 Pen.EndCap = LineCap.ArrowAnchor
                 ' The x axis has its arrowhead at the right end, TW.
-                g.DrawLine(Pen, LW, kHi, TW, kHi)
+                g.DrawLine(Pen, LW, XAxisY, TW, XAxisY)
 
                 Dim FontName = New Font("Arial", 12, FontStyle.Bold)
                 Dim sf2 = New StringFormat()
@@ -454,10 +454,10 @@ Public Class Statistics
                 sf2.Alignment = StringAlignment.Center
                 Dim brushx = New SolidBrush(Color.Blue)
                 Dim RectX As New RectangleF()
-                RectX.Y = kHi + 10
+                RectX.Y = XAxisY + 10
                 RectX.X = 0
                 RectX.Width = Ctrl.Width
-                RectX.Height = Ctrl.Height - kHi
+                RectX.Height = Ctrl.Height - XAxisY
                 g.DrawString("X Axis:  Grouped Percentages (10% per bar)", FontName, (brushx), RectX, sf2)
                 Dim rectGraphic As RectangleF
                 ' The container restores the transform at EndContainer, so the 180 degree rotation
@@ -519,7 +519,7 @@ Public Class Statistics
                 LW = dist
                 TW = graphwid + dist
                 TH = dist
-                Dim kHi As Integer = GraphHi + dist
+                Dim XAxisY As Integer = GraphHi + dist
                 rect.X = dist
                 rect.Y = dist
                 rect.Height = GraphHi
@@ -536,7 +536,7 @@ Public Class Statistics
                 Else
                     Max = FindMax(AnnularStatistics)
                 End If
-                Dim hei As Double = (kHi - TH) / Max
+                Dim hei As Double = (XAxisY - TH) / Max
                 BarWid = (TW - LW) / (Number * 1.5)
                 Dim xwid As Integer = CInt((TW - LW) / Number)
                 Dim val1 As Integer
@@ -558,19 +558,19 @@ Public Class Statistics
                     Try
                         ' Converting infinity or NaN to an Integer throws an OverflowException.
                         ' The bar is then drawn flat on the x axis.
-                        trect.Y = kHi - (hei * val1)
+                        trect.Y = XAxisY - (hei * val1)
                     Catch
-                        trect.Y = kHi
+                        trect.Y = XAxisY
                     End Try
-                    trect.Height = kHi - trect.Y
+                    trect.Height = XAxisY - trect.Y
                     trect.Width = CInt(BarWid)
                     Dim brush As New SolidBrush(GetColour(i + 2))
                     g.FillRectangle(brush, trect)
                     g.DrawRectangle(Pens.Black, trect)
                     If i = 7 Then
-                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(kHi + 10), SF)
+                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(XAxisY + 10), SF)
                     Else
-                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 - 1 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(kHi + 10), SF)
+                        g.DrawString(((i + 1) * 10) + 10 & "% - " & ((i + 2) * 10) + 10 - 1 & "%", Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(XAxisY + 10), SF)
                     End If
 
                     g.DrawString(val1, Font, Brushes.Black, CSng(trect.X + (BarWid / 2)), CSng(trect.Y - Font.Height), SF)
@@ -578,11 +578,11 @@ Public Class Statistics
                 Next
                 Dim Pen = New Pen(Color.Black, 2)
                 Pen.StartCap = LineCap.ArrowAnchor
-                g.DrawLine(Pen, LW, TH - (dist \ 2), LW, kHi)
+                g.DrawLine(Pen, LW, TH - (dist \ 2), LW, XAxisY)
 
                 Pen.StartCap = LineCap.NoAnchor
                 Pen.EndCap = LineCap.ArrowAnchor
-                g.DrawLine(Pen, LW, kHi, TW, kHi)
+                g.DrawLine(Pen, LW, XAxisY, TW, XAxisY)
 
                 Dim FontName = New Font("Arial", 12, FontStyle.Bold)
                 Dim sf2 = New StringFormat()
@@ -612,10 +612,10 @@ Public Class Statistics
                 sf2.Alignment = StringAlignment.Center
                 Dim brushx = New SolidBrush(Color.Blue)
                 Dim RectX As New RectangleF()
-                RectX.Y = kHi + 10
+                RectX.Y = XAxisY + 10
                 RectX.X = 0
                 RectX.Width = ctrl.Width
-                RectX.Height = ctrl.Height - kHi
+                RectX.Height = ctrl.Height - XAxisY
                 g.DrawString("X Axis:  Grouped Percentages (10% per bar)", FontName, (brushx), RectX, sf2)
                 Dim rectGraphic As RectangleF
                 Dim state = g.BeginContainer()
