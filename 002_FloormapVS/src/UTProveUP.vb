@@ -765,24 +765,24 @@ Public Class UTProveUP
                 buildPath.AddLine(PointTZ, PointLT)
                 buildPath.AddArc(PointLTArc, 180, 90)
             Else
-                Dim PointTL_Lonely As New PointF
-                Dim PointTL_Lonlier As New PointF
-                Dim PointTL_LonelyZ As New PointF
+                Dim PointNotchTop As New PointF
+                Dim PointNotchCorner As New PointF
+                Dim PointNotchLeft As New PointF
 
-                PointTL_Lonely.Y = y
-                PointTL_Lonely.X = x + TopTriangley
+                PointNotchTop.Y = y
+                PointNotchTop.X = x + TopTriangley
 
-                PointTL_Lonlier.X = PointTL_Lonely.X
-                PointTL_Lonlier.Y = y + TopTriangley
+                PointNotchCorner.X = PointNotchTop.X
+                PointNotchCorner.Y = y + TopTriangley
 
-                PointTL_LonelyZ.Y = y + TopTriangley
-                PointTL_LonelyZ.X = x
+                PointNotchLeft.Y = y + TopTriangley
+                PointNotchLeft.X = x
 
 
-                buildPath.AddLine(PointTL_TopLeft, PointTL_Lonely)
-                buildPath.AddLine(PointTL_Lonely, PointTL_Lonlier)
-                buildPath.AddLine(PointTL_Lonlier, PointTL_LonelyZ)
-                buildPath.AddLine(PointTL_LonelyZ, PointLT)
+                buildPath.AddLine(PointTL_TopLeft, PointNotchTop)
+                buildPath.AddLine(PointNotchTop, PointNotchCorner)
+                buildPath.AddLine(PointNotchCorner, PointNotchLeft)
+                buildPath.AddLine(PointNotchLeft, PointLT)
                 buildPath.AddArc(PointLTArc, 180, 90)
             End If
         End If
