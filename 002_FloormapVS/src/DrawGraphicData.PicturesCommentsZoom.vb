@@ -28,6 +28,27 @@ Partial Public Class DrawGraphicData
                 If Not line_loop < 0 Then
                     For sample_loop As Integer = 0 To line_loop
                         Try
+                            ' The pin is the 20 x 20 circle the tank view draws, offset inward from
+                            ' the plate corner named by TankDatum.
+                            Dim pin_x As Integer = TankData.Real_Pictures.Row(plate).Plate(row).Real_Representation(sample_loop).X * att.Scale
+                            Dim pin_y As Integer = TankData.Real_Pictures.Row(plate).Plate(row).Real_Representation(sample_loop).Y * att.Scale
+                            Dim pin_rect As New Rectangle(0, 0, 20, 20)
+                            Select Case TankData.Tank.Row(plate).Plates(row).TankDatum
+                                Case "BR"
+                                    pin_rect.X = updated_rectangle.PlateRect.Right - 10 - pin_x
+                                    pin_rect.Y = updated_rectangle.PlateRect.Bottom - 10 - pin_y
+                                Case "BL"
+                                    pin_rect.X = updated_rectangle.PlateRect.X - 10 + pin_x
+                                    pin_rect.Y = updated_rectangle.PlateRect.Bottom - 10 - pin_y
+                                Case "TL"
+                                    pin_rect.X = updated_rectangle.PlateRect.X - 10 + pin_x
+                                    pin_rect.Y = updated_rectangle.PlateRect.Y - 10 + pin_y
+                                Case "TR"
+                                    pin_rect.X = updated_rectangle.PlateRect.Right - 10 - pin_x
+                                    pin_rect.Y = updated_rectangle.PlateRect.Y - 10 + pin_y
+                            End Select
+                            new_graphic_path.Reset()
+                            new_graphic_path.AddEllipse(pin_rect)
                             If new_graphic_path.IsVisible(mouse_X, mouse_Y) = True Then
                                 Draw_pic_ref_thumbnail(plate, row, sample_loop, 0, False, new_graphic_path)
                                 pic_name = ""
