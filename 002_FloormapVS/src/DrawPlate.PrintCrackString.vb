@@ -26,86 +26,83 @@ Partial Public Class DrawPlate
         If (DCalculate > 0) Then
             Select Case SideIndex
                 Case 1
-                    ' The label text is read from the plate chosen by CurrentVacRow and
-                    ' CurrectVacPlate, shifted down by one to be zero-based. It is not read from
-                    ' the Row and Plate arguments that gave SideIndex and DCalculate.
-                    If (TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 < TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2) Then
+                    If (TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 < TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2) Then
                         ' In VB, "-" binds tighter than "&", so X2 - X1 is worked out as a number
                         ' before it is joined to the text. For example, X1 = 10 and X2 = 40 give
                         ' "Length: 30" followed by UnitTxt.
                         CrackStrPrint =
-                    "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 &
+                    "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                    "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 & vbCrLf &
-                    "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 & vbCrLf &
-                    "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                    "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 & vbCrLf &
+                    "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 & vbCrLf &
+                    "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     Else
                         ' When X1 >= X2, Start shows X2 and End shows X1, but Length is still X2 -
                         ' X1. For example, X1 = 40 and X2 = 10 give Start 10, End 40 and Length
                         ' -30.
                         CrackStrPrint =
-                    "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 &
+                    "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                    "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 & vbCrLf &
-                    "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 & vbCrLf &
-                    "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                    "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 & vbCrLf &
+                    "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 & vbCrLf &
+                    "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     End If
                 Case 3
-                    If (TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 < TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2) Then
+                    If (TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 < TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2) Then
                         CrackStrPrint =
-                    "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 &
+                    "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                    "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 & vbCrLf &
-                    "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 & vbCrLf &
-                    "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                    "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 & vbCrLf &
+                    "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 & vbCrLf &
+                    "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     Else
                         CrackStrPrint =
-                    "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 &
+                    "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                    "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X2 & vbCrLf &
-                    "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).X1 & vbCrLf &
-                    "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                    "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X2 & vbCrLf &
+                    "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).X1 & vbCrLf &
+                    "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     End If
                 ' Sides 2 and 4 build the same text from Y1 and Y2.
                 Case 2
-                    If (TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 < TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2) Then
+                    If (TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 < TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2) Then
                         CrackStrPrint =
-                        "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 &
+                        "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                        "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 & vbCrLf &
-                        "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 & vbCrLf &
-                        "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                        "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 & vbCrLf &
+                        "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 & vbCrLf &
+                        "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     Else
                         CrackStrPrint =
-                        "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 &
+                        "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                        "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 & vbCrLf &
-                        "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 & vbCrLf &
-                        "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                        "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 & vbCrLf &
+                        "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 & vbCrLf &
+                        "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     End If
                 Case 4
-                    If (TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 < TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2) Then
+                    If (TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 < TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2) Then
                         CrackStrPrint =
-                        "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 &
+                        "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                        "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 & vbCrLf &
-                        "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 & vbCrLf &
-                        "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                        "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 & vbCrLf &
+                        "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 & vbCrLf &
+                        "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     Else
                         CrackStrPrint =
-                        "Length: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 -
-                            TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 &
+                        "Length: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 -
+                            TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 &
                             " " & Common.CommonAtt.UnitTxt & vbCrLf &
-                        "Start: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y2 & vbCrLf &
-                        "End: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Y1 & vbCrLf &
-                        "Caption: " & TankData.Tank.Row(Common.CommonAtt.CurrentVacRow - 1).Plates(Common.CommonAtt.CurrectVacPlate - 1).Vacuum(Xloop).Caption
+                        "Start: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y2 & vbCrLf &
+                        "End: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Y1 & vbCrLf &
+                        "Caption: " & TankData.Tank.Row(Row).Plates(Plate).Vacuum(Xloop).Caption
                     End If
             End Select
             'Find suitable display font rectangle
