@@ -422,7 +422,7 @@ Partial Public Class Form1
 		' The event args are stored so the thread started below can read the mouse position.
 		CommonAtt.ZoomBoxMouse = e
 
-		Dim ZoomBoxThread As New Thread(AddressOf ZoomBoxMouseMoveThread)
+		Dim ZoomBoxThread As New Thread(Sub() Invoke(New MethodInvoker(AddressOf ZoomBoxMouseMoveThread)))
 		ZoomBoxThread.Start()
 
 		'Concurrent drawing issue

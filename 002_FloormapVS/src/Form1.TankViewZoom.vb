@@ -429,7 +429,7 @@ Partial Public Class Form1
             ' new thread starts for every move.
             ZoomBoxMouse = e
 
-            Dim ZThread As New Thread(AddressOf ZoomBoxMouseMoveThread)
+            Dim ZThread As New Thread(Sub() Invoke(New MethodInvoker(AddressOf ZoomBoxMouseMoveThread)))
             ZThread.Start()
 
             Dim g As Graphics = PictureBox2.CreateGraphics()
