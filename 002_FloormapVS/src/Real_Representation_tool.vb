@@ -112,8 +112,7 @@ Public Class Real_Representation_tool
 
     ''' <summary>
     ''' Appends one marker to the plate's or annular segment's list and returns its index in
-    ''' CurrLen, which the caller uses to set the comment. Arguments are ByRef, so any change to
-    ''' ring_index below is seen by the caller.
+    ''' CurrLen, which the caller uses to set the comment.
     ''' </summary>
     Public Sub AddRealRepresentation(ByRef x%, ByRef y%, ByRef Filename$, ByRef IsAnnular As Boolean, ByRef CurrLen%, ByRef ring_index%, ByRef annular_index%, ByRef Row As Integer, ByRef Plate As Integer)
         If IsAnnular = True Then
@@ -128,10 +127,10 @@ Public Class Real_Representation_tool
                 Try
                     ReDim TankData.Real_Pictures.Ring(ring_index).Annular(annular_index).Real_Representation(0)
                 Catch ex2 As Exception
-                    ' Last resort switches to ring 0 and rebuilds its Annular array with a single
-                    ' element.
-                    ring_index = 0
-                    ReDim TankData.Real_Pictures.Ring(ring_index).Annular(0)
+                    ' The ring or its Annular list is missing or too short: ReDim Preserve grows
+                    ' them just far enough to hold the indices and keeps the other markers.
+                    If TankData.Real_Pictures.Ring.Length <= ring_index Then ReDim Preserve TankData.Real_Pictures.Ring(ring_index)
+                    ReDim Preserve TankData.Real_Pictures.Ring(ring_index).Annular(annular_index)
                     ReDim TankData.Real_Pictures.Ring(ring_index).Annular(annular_index).Real_Representation(0)
                 End Try
                 CurrLen = 0

@@ -429,17 +429,32 @@ Public Class ViewEditTests
         End Using
         Dim r = SinglePlateStruct.EditPlate.PlateDimens
         Raise(f.PictureBox10, "OnMouseMove", Mouse(r.X + 100, r.Y + 50, MouseButtons.None))
-        TestUi.Answering(Sub(w)
-                             If TypeOf w Is Real_Representation Then
-                                 CType(w, Real_Representation).TextBox1.Text = "weld crack"
-                                 CType(w, Real_Representation).Button1.PerformClick()
-                             Else
-                                 TestUi.AnswerFileDialog(w, jpg)
-                             End If
-                         End Sub, Sub() f.MenuItem56.PerformClick())
+        Dim comment = "weld crack"
+        Dim answer = Sub(w As Form)
+                         If TypeOf w Is Real_Representation Then
+                             CType(w, Real_Representation).TextBox1.Text = comment
+                             CType(w, Real_Representation).Button1.PerformClick()
+                         Else
+                             TestUi.AnswerFileDialog(w, jpg)
+                         End If
+                     End Sub
+        TestUi.Answering(answer, Sub() f.MenuItem56.PerformClick())
         Dim marker = TankData.Real_Pictures.Row(Form1.EditRow).Plate(Form1.EditPlate).Real_Representation.Last()
         Assert.Equal("weld crack", marker.comment)
         Assert.Equal("image-marker.jpg", marker.picture_filename)
+        ' On an annular the marker goes to the ring in the ring box; a ring with no markers yet
+        ' gets its own list and leaves ring 1's markers as they were.
+        f.RadioButton20.Checked = True
+        f.ComboBox9.SelectedIndex = 1
+        comment = "ring 1"
+        TestUi.Answering(answer, Sub() f.MenuItem59.PerformClick())
+        f.TextBox33.Text = "2"
+        Raise(f.TextBox33, "OnKeyUp", New KeyEventArgs(Keys.Return))
+        comment = "ring 2"
+        TestUi.Answering(answer, Sub() f.MenuItem59.PerformClick())
+        Common.CommonAtt.annular_ring_number = 0
+        Assert.Equal("ring 1", TankData.Real_Pictures.Ring(0).Annular(1).Real_Representation.Last().comment)
+        Assert.Equal("ring 2", TankData.Real_Pictures.Ring(1).Annular(1).Real_Representation.Last().comment)
     End Sub
 
     <Fact>
