@@ -540,7 +540,7 @@ Partial Public Class GetNewData
                 Dim UTRE As Integer = 0
 
                 ' The Step only moves i. Blocks are advanced through DeepScount_3 by DefectLength,
-                ' and a zero DefectLength does not advance DeepScount_3.
+                ' and a zero DefectLength (a row whose distance is not a whole number) by one row.
                 For i = 16 To TrackDataLen Step Common.CommonAtt.NumberOfReadingsPerDefectBlock_3D
                     DefectLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     ' Gaps are recorded only for bottom-surface scans.
@@ -663,7 +663,7 @@ Partial Public Class GetNewData
                         End Try
 
                     Next
-                    DeepScount_3 += DefectLength
+                    DeepScount_3 += Math.Max(DefectLength, 1)
                     If DeepScount_3 >= TrackData.Length Then
                         Exit For
                     Else

@@ -273,8 +273,9 @@ START_DEF:
             'Only want the top defect
             If a <= 18 Then GoTo START_DEF
 
-            ' This moves on to the next series. DefectArc becomes the position of its first row.
-            DefTrackNumber = DefTrackNumber + DefDepth
+            ' This moves on to the next series, or one row on when no series starts at this row (a
+            ' distance that is not a whole number). DefectArc becomes the position of its first row.
+            DefTrackNumber = DefTrackNumber + Math.Max(DefDepth, 1)
 
 
             If DefTrackNumber >= TrackData.Length Then Exit For
