@@ -26,7 +26,7 @@ Partial Public Class GetNewData
     Dim EndOfPreviousTrack As Integer
 
     Private Declare Function GetVolumeInformation Lib "kernel32" Alias "GetVolumeInformationA" (ByVal lpRootPathName As String, ByVal lpVolumeNameBuffer As String, ByVal nVolumeNameSize As Long, ByVal lpVolumeSerialNumber As Long, ByVal lpMaximumComponentLength As Long, ByVal lpFileSystemFlags As Long, ByVal lpFileSystemNameBuffer As String, ByVal nFileSystemNameSize As Long) As Long
-    Private Declare Function DeviceIoControl Lib "kernel32" (ByVal hDevice As Long, ByVal dwIoControlCode As Long, ByVal lpInBuffer As Integer, ByVal nInBufferSize As Integer, ByVal lpOutBuffer As Long, ByVal nOutBufferSize As Long, ByVal lpBytesReturned As Long, ByVal lpOverlapped As IntPtr) As Long
+    Private Declare Function DeviceIoControl Lib "kernel32" (ByVal hDevice As Long, ByVal dwIoControlCode As Long, ByRef lpInBuffer As Short, ByVal nInBufferSize As Integer, ByVal lpOutBuffer As Long, ByVal nOutBufferSize As Long, ByRef lpBytesReturned As Integer, ByVal lpOverlapped As IntPtr) As Long
     Private Declare Function CreateFile Lib "kernel32" Alias "CreateFileA" (ByVal lpFileName As String, ByVal dwDesiredAccess As Long, ByVal dwShareMode As Long, ByVal lpSecurityAttributes As Long, ByVal dwCreationDisposition As Long, ByVal dwFlagsAndAttributes As Long, ByVal hTemplateFile As Long) As Long
     Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Long) As Long
     Private Declare Function GetFileAttributes Lib "kernel32" Alias "GetFileAttributesA" (lpFileName As String) As Long
@@ -673,7 +673,7 @@ Partial Public Class GetNewData
         Const NULL_BUFFER As Long = 0
         Const CREATE_ALWAYS As Long = 3
         Const COMPRESSION_FORMAT_DEFAULT As Long = 1
-        Const GENERIC_READ_WRITE As Long = &H80000000
+        Const GENERIC_READ_WRITE As Long = &HC0000000
 
         lngFileHandle = CreateFile(sFilename, GENERIC_READ_WRITE, 0, 0, _
                                    CREATE_ALWAYS, _
