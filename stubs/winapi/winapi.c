@@ -51,8 +51,8 @@ int64_t CreateFileA(const char *fileName, int64_t access, int64_t share, int64_t
     return -1;
 }
 
-int64_t DeviceIoControl(int64_t device, int64_t code, int32_t inBuffer, int32_t inSize, int64_t outBuffer,
-                        int64_t outSize, int64_t bytesReturned, HANDLE overlapped)
+int64_t DeviceIoControl(int64_t device, int64_t code, const int16_t *inBuffer, int32_t inSize, int64_t outBuffer,
+                        int64_t outSize, int32_t *bytesReturned, HANDLE overlapped)
 {
     return 0;
 }
