@@ -301,9 +301,11 @@ Partial Public Class Printing
                 Summary_data_rectangle.Y = Summary_data_rectangle.Y + row_spacing
                 Summary_data_rectangle.Y = Summary_data_rectangle.Y + row_spacing
 
+                ' The total line goes on the next page. Its resume plate is one past the last, so
+                ' that page lists no annular plate again.
                 If TextArea.Y + (row_spacing * 5) >= PageHeight Then
                     CommonAtt.RowCount = k
-                    CommonAtt.PlateCount = i
+                    CommonAtt.PlateCount = TankData.Tank.Annular.NoOfPlates
                     CommonAtt.PatchCount = p
                     PlateListMorePages = True
                     Exit Sub

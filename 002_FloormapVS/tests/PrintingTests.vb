@@ -74,6 +74,43 @@ Public Class PrintingTests
     End Sub
 
     <Fact>
+    Public Sub PlateListEndsWhenTheAnnularTotalGoesOnANewPage()
+        Dim f = DemoTank()
+        ' With 46 annular plates the last annular row lands within five rows of the page bottom,
+        ' so the total line goes on a page of its own.
+        TankData.Tank.Annular.NoOfPlates = 46
+        ReDim Preserve TankData.Annular_tracks.Annular(45)
+        Dim previewed As PrintDocument = Nothing
+        TestUi.Answering(
+            Sub(w)
+                If TypeOf w Is ReportGenerator Then
+                    Dim rg = DirectCast(w, ReportGenerator)
+                    rg.CheckBox21.Checked = True ' Plate list
+                    rg.BeginInvoke(New Action(Sub()
+                                                  rg.Button40.PerformClick()
+                                                  rg.Close()
+                                              End Sub))
+                ElseIf TypeOf w Is PrintPreviewDialog Then
+                    previewed = DirectCast(w, PrintPreviewDialog).Document
+                    w.Close()
+                Else
+                    w.Close() ' the logo question, or a window another test left open
+                End If
+            End Sub, Sub() f.PrintReportToolStripMenuItem.PerformClick())
+        ' The previewed document's pages, rendered once more without a printer, and cut at 20: a
+        ' list that starts over on each page never ends.
+        Dim printed = 0
+        AddHandler previewed.PrintPage, Sub(s, e)
+                                            printed += 1
+                                            If printed = 20 Then e.HasMorePages = False
+                                        End Sub
+        previewed.PrintController = New PreviewPrintController
+        previewed.Print()
+        Common.CommonAtt.PrintPlateList = False ' unticked, as the next Print Report dialog shows it
+        Assert.True(printed < 20)
+    End Sub
+
+    <Fact>
     Public Sub PrintCurrentPlatePrintsOnePageFromThePreviewsPrintButton()
         Dim f = DemoTank()
         Dim tabs = f.TabControl1.Handle ' tab changes are raised once the tab control has its window
