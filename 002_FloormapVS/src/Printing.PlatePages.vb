@@ -118,6 +118,8 @@ Partial Public Class Printing
                         End If
 
                     Next
+                    ' Only the resumed track starts part-way through its defects.
+                    DefectCount = 0
                 Next
                 ' The track list is finished. Later calls skip straight to the transverse list,
                 ' and its loops restart at index 0 because both counters are cleared here.
@@ -157,6 +159,7 @@ Partial Public Class Printing
                     End If
 
                 Next
+                DefectCount = 0
             Next
             ' Both lists are done. The flags and counters are cleared below, so PlateListMorePages
             ' ends False and the next plate starts from a clean state.
