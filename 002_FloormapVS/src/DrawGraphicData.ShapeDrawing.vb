@@ -51,8 +51,11 @@ Partial Public Class DrawGraphicData
 
             End Try
             ' AppBMP and BMPWithoutShapes are both cloned before any shape is drawn. Shapes then
-            ' go onto AppBMP only, so BMPWithoutShapes keeps the bare background.
+            ' go onto AppBMP only, so BMPWithoutShapes keeps the bare background. The old
+            ' BMPWithoutShapes is only ever cloned from, so it is disposed; the old AppBMP may still
+            ' be PictureBox17's image and is left to the collector.
             Common.CommonAtt.AppBMP = Bmp2.Clone
+            If Common.CommonAtt.BMPWithoutShapes IsNot Nothing Then Common.CommonAtt.BMPWithoutShapes.Dispose()
             Common.CommonAtt.BMPWithoutShapes = Bmp2.Clone
             Try
                 Dim Bmp2GrShape As Graphics = Graphics.FromImage(Common.CommonAtt.AppBMP)
