@@ -163,6 +163,11 @@ Public Class DefectListExport
                     PlateSettings.SelectedRow = RowIndex
                     PlateSettings.SelectedPlate = PlateIndex
                     FileNameAddress = FolderName + GetPlateName(RowIndex, PlateIndex) + ExportString
+                    Dim BonusNumber = 1
+                    While System.IO.File.Exists(FileNameAddress)
+                        FileNameAddress = FolderName + GetPlateName(RowIndex, PlateIndex) + BonusNumber.ToString + ExportString
+                        BonusNumber += 1
+                    End While
                     UpdateProgress(FileNameAddress, CurrentProcess / NoOfInnerPlates, CurrentProcess)
                     ExportSinglePlate(PlateSettings, FileNameAddress)
                 Next

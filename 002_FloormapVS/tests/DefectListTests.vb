@@ -108,16 +108,18 @@ Public Class DefectListTests
     End Sub
 
     ''' <summary>
-    ''' Options > Discontinuity List - Export All into Folder in the dialog's Format (0 CSV, 1 Excel); returns
-    ''' the exception that escaped its OK, if any (the dialog is then closed).
+    ''' Options > Discontinuity List - Export All into Folder in the dialog's Format (0 CSV, 1 Excel), of every
+    ''' plate and annular or, with PlatesOnly, of the plates; returns the exception that escaped its OK, if any
+    ''' (the dialog is then closed).
     ''' </summary>
-    Private Function ExportAll(ByVal Folder As String, ByVal Format As Integer, Optional ByVal SingleCsv As Boolean = False) As Exception
+    Private Function ExportAll(ByVal Folder As String, ByVal Format As Integer, Optional ByVal SingleCsv As Boolean = False, Optional ByVal PlatesOnly As Boolean = False) As Exception
         Dim Escaped As Exception = Nothing
         TestUi.Answering(Sub(w)
                              Dim Dialog = TryCast(w, DefectListExport)
                              If Dialog Is Nothing Then Answer(w, Folder) : Return
                              Dialog.ComboBox_DataFormat.SelectedIndex = Format
                              If SingleCsv Then Dialog.CheckBox_ExportAllDefectsToSingleCSVFile.Checked = True
+                             If PlatesOnly Then Dialog.RadioButton1.Checked = True
                              Dialog.BeginInvoke(New Action(Sub()
                                                                Try
                                                                    Dialog.Button_OK.PerformClick()
@@ -142,6 +144,20 @@ Public Class DefectListTests
         Dim Merged = IO.File.ReadAllLines(IO.Path.Combine(Folder, "1_All_Tank.csv")).Skip(1).OrderBy(Function(l) l)
         Dim Parts = IO.Directory.GetFiles(Folder, "*.csv").Where(Function(p) IO.Path.GetFileName(p) <> "1_All_Tank.csv")
         Assert.Equal(Parts.SelectMany(Function(p) IO.File.ReadAllLines(p).Skip(1)).OrderBy(Function(l) l), Merged)
+    End Sub
+
+    <Fact>
+    Public Sub ExportAllPlatesKeepsAFileForEachPlateThatSharesACustomName()
+        ' Every plate named "Floor": each still gets its file, Floor.csv, Floor1.csv and on.
+        TankData.Tank.RowPlateCUSTOMText = True
+        For r = 0 To TankData.Tank.Row.Length - 1
+            For p = 0 To TankData.Tank.Row(r).Plates.Length - 1
+                TankData.Tank.Row(r).Plates(p).CustomNumbering = "Floor"
+            Next
+        Next
+        Dim Folder = IO.Path.Combine(Dir, "plates")
+        ExportAll(Folder, 0, PlatesOnly:=True)
+        Assert.Equal(7, IO.Directory.GetFiles(Folder, "*.csv").Length)
     End Sub
 
     <Fact>
