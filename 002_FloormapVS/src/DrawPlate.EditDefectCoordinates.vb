@@ -379,11 +379,13 @@ Partial Public Class DrawPlate
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(Track).DefectArr(Defect).Loss
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Channel = DefectChannel
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.X = DefectLeft + (DefectX) - SinglePlateStruct.EditPlate.DefectLength
-                                                ' No machine split here. NS_7 and the other models
-                                                ' both use channel × width from DefectBottom, so
-                                                ' NS_7 sits one width further out than in the
-                                                ' top-left Fixed case.
-                                                DefectY = DefectBottom + (SinglePlateStruct.EditPlate.DefectWidth * DefectChannel) + MultiFactorYOffset
+                                                ' As in the top-left Fixed case, NS_7 uses channel - 1
+                                                ' and the other models use channel.
+                                                If CommonAtt.MachineUsed = MachineType.NS_7 Then
+                                                    DefectY = DefectBottom + (SinglePlateStruct.EditPlate.DefectWidth * (DefectChannel - 1)) + MultiFactorYOffset
+                                                Else
+                                                    DefectY = DefectBottom + (SinglePlateStruct.EditPlate.DefectWidth * DefectChannel) + MultiFactorYOffset
+                                                End If
 
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.Y = DefectY
                                                 SinglePlateStruct.EditPlate.Track(Track).Defects(Defect).Rect.Width = SinglePlateStruct.EditPlate.DefectLength

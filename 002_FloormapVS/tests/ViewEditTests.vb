@@ -373,6 +373,22 @@ Public Class ViewEditTests
     End Sub
 
     <Fact>
+    Public Sub TopRightRasterReturnPassDrawsChannelsOneToSixteenInsideTheTrack()
+        OpenEditData()
+        ' A VS2 (NS_7) tank numbers its 16 channels from 1; track 2 of a horizontal top-right raster
+        ' plate runs back from the left edge and counts them down from the track's top.
+        With TankData.Tank.Row(Form1.EditRow).Plates(Form1.EditPlate)
+            .PlateOrientation = "H" : .TankDatum = "TR" : .ScanMethod = "Raster"
+            .Track(1).DefectArr = {New DataStruct.Defect With {.Channel = 1, .Distance = 1000, .Loss = 41},
+                                   New DataStruct.Defect With {.Channel = 16, .Distance = 1000, .Loss = 42}}
+        End With
+        Common.CommonAtt.MachineUsed = Common.MachineType.NS_7
+        Call New DrawPlate().DrawEditPlate(Form1.EditRow, Form1.EditPlate, f.PictureBox10, Common.CommonAtt.EditPlateScale, False)
+        Dim track = SinglePlateStruct.EditPlate.Track(1)
+        Assert.All(track.Defects, Sub(d) Assert.InRange(d.Rect.Y, track.Rect.Top - 1, track.Rect.Bottom - d.Rect.Height + 1))
+    End Sub
+
+    <Fact>
     Public Sub AreaSelectionDeletesTheDiscontinuitiesInside()
         OpenEditData()
         Dim r = SinglePlateStruct.EditPlate.PlateDimens
