@@ -346,10 +346,14 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(l).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(l).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(l).Defects(i).Channel = Channel_2
                                 ' Odd tracks measure from the left edge and stack channels down
-                                ' from Top using Channel for every machine type, so channel 0 lies
-                                ' flush on Top whatever the machine.
+                                ' from Top as in TL Fixed: channel 1 on machine 0, or channel 0 on
+                                ' other machines, lies flush on Top.
                                 SinglePlateStruct.PlateCoor.Track(l).Defects(i).Rect.X = Left + TmpTkDatmCorrd - SinglePlateStruct.PlateCoor.DefectLength - Xcorrd
-                                TkDatm = Top + SinglePlateStruct.PlateCoor.DefectWidth * Channel_2 + Ycorrd
+                                If Common.CommonAtt.MachineUsed = 0 Then
+                                    TkDatm = Top + SinglePlateStruct.PlateCoor.DefectWidth * (Channel_2 - 1) + Ycorrd
+                                Else
+                                    TkDatm = Top + SinglePlateStruct.PlateCoor.DefectWidth * Channel_2 + Ycorrd
+                                End If
                                 SinglePlateStruct.PlateCoor.Track(l).Defects(i).Rect.Y = TkDatm
 
                                 SinglePlateStruct.PlateCoor.Track(l).Defects(i).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength

@@ -266,8 +266,8 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.X = PlateLeft + JCount
 
                                 ' For TR, odd raster tracks measure from the left edge and set
-                                ' each channel Channel * DefectWidth below the top.
-                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * DefectChannel))
+                                ' each channel (Channel - 1) * DefectWidth below the top, as TL does.
+                                Dim Num1 As Integer = CInt(PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (DefectChannel - 1)))
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Y = Num1
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(I).Defects(J).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth

@@ -325,9 +325,14 @@ Partial Public Class DrawPlate
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Loss = TankData.Tank.Row(Row).Plates(Plate).Track(itrack).DefectArr(i).Loss
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Channel = Channel
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.X = PlateLeft + DefectY
-                                ' All machines share one formula here, so channel 0 starts
-                                ' at the track top. Top 100, DefectWidth 4 and Channel 2 give 108.
-                                DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * Channel) + PenDefectDataWidthOffset
+                                ' As in TL Fixed, VS2 uses Channel - 1 and the others Channel.
+                                ' Top 100, DefectWidth 4 and Channel 2 give 104 for VS2 and 108
+                                ' otherwise.
+                                If CommonAtt.MachineUsed = MachineType.VS2 Then
+                                    DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * (Channel - (1))) + PenDefectDataWidthOffset
+                                Else
+                                    DefectTop = PlateTop + (SinglePlateStruct.PlateCoor.DefectWidth * Channel) + PenDefectDataWidthOffset
+                                End If
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Y = DefectTop
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Width = SinglePlateStruct.PlateCoor.DefectLength
                                 SinglePlateStruct.PlateCoor.Track(itrack).Defects(i).Rect.Height = SinglePlateStruct.PlateCoor.DefectWidth

@@ -386,6 +386,10 @@ Public Class ViewEditTests
         Call New DrawPlate().DrawEditPlate(Form1.EditRow, Form1.EditPlate, f.PictureBox10, Common.CommonAtt.EditPlateScale, False)
         Dim track = SinglePlateStruct.EditPlate.Track(1)
         Assert.All(track.Defects, Sub(d) Assert.InRange(d.Rect.Y, track.Rect.Top - 1, track.Rect.Bottom - d.Rect.Height + 1))
+        ' The Plate View draws them so too.
+        OpenPlate(Form1.EditRow + 1, Form1.EditPlate + 1)
+        track = SinglePlateStruct.PlateCoor.Track(1)
+        Assert.All(track.Defects, Sub(d) Assert.InRange(d.Rect.Y, track.Rect.Top - 1, track.Rect.Bottom - d.Rect.Height + 1))
     End Sub
 
     <Fact>
