@@ -680,7 +680,7 @@ Public Class DefectRectangles
                 Matrix_MouseOver.Reset()
                 GetRectangleGraphcisBlob_Annular(PatchRect, Matrix_MouseOver, SinglePlateStruct.PlateCoor, AnnularNumber, X)
 
-                gp_MouseOver.ClearMarkers()
+                gp_MouseOver.Reset()
                 gp_MouseOver.AddRectangle(PatchRect)
 
                 gp_MouseOver.Transform(Matrix_MouseOver)

@@ -76,6 +76,21 @@ Public Class DefectListTests
     End Sub
 
     <Fact>
+    Public Sub HoverOnAnAnnularFindsOnlyTheRectangleUnderTheMouse()
+        ' Annular 1 at scale 1 from the left edge, bottom at 500: the rectangles span 10-20 x 400-410 and
+        ' 100-110 x 200-210.
+        AnnularStruct.AnnPlate.PlateViewScale = 1 : AnnularStruct.AnnPlate.innerLeft = 0 : AnnularStruct.AnnPlate.bottom = 500
+        TankData.Annular_tracks.Annular(0).StartCorner = 2
+        TankData.Annular_tracks.Annular(0).DefectRectangles = {
+            New DataStruct.RectangleInformation With {.Rect = New RectangleF(10, 100, 10, 10), .Max = 1},
+            New DataStruct.RectangleInformation With {.Rect = New RectangleF(100, 300, 10, 10), .Max = 2}}
+        Dim Hover = Function(x As Integer, y As Integer) New DefectRectangles().MouseOverBlob(New MouseEventArgs(MouseButtons.None, 0, x, y, 0), SinglePlateStruct.PlateCoor, 0).Max
+        ' Each is found under the mouse; at 115, 605, where the first one moved on by the second's offset
+        ' would lie, nothing is.
+        Assert.Equal({1, 2, 0}, {Hover(15, 405), Hover(105, 205), Hover(115, 605)})
+    End Sub
+
+    <Fact>
     Public Sub ListDiscontinuitiesShowsThePlatesBlobs()
         Assert.Empty(TestUi.Answering(Nothing, Sub() Click(f.Button70)))
         Assert.True(f.Panel_DefectList.Visible)
