@@ -372,7 +372,9 @@ Partial Public Class Form1
 
                         Dim PatchDrawer As New Patch
                         '*** Draw patches in the current plate 
-                        PatchDrawer.DrawSelectedPatches_Annular(PictureBox3.CreateGraphics, CurrentRow, CurrentPlate, AnnularStruct.AnnPlate.PlateViewScale, SelectedPatch, True, False)
+                        Using PatchGraphics As Graphics = PictureBox3.CreateGraphics
+                            PatchDrawer.DrawSelectedPatches_Annular(PatchGraphics, CurrentRow, CurrentPlate, AnnularStruct.AnnPlate.PlateViewScale, SelectedPatch, True, False)
+                        End Using
 
                         ' *** the object of this line is to set the movement to the positive child value when the object is sized 
 
@@ -411,7 +413,9 @@ Partial Public Class Form1
                         TankData.Tank.Row(CurrentRow - 1).Plates(CurrentPlate - 1).PatchPlate(SelectedPatch).Y += MoveY / SinglePlateStruct.PlateCoor.Scale
 
                         Dim PatchDrawer As New Patch
-                        PatchDrawer.DrawSelectedPatches(PictureBox3.CreateGraphics, CurrentRow - 1, CurrentPlate - 1, SinglePlateStruct.PlateCoor.Scale, SelectedPatch, True, False)
+                        Using PatchGraphics As Graphics = PictureBox3.CreateGraphics
+                            PatchDrawer.DrawSelectedPatches(PatchGraphics, CurrentRow - 1, CurrentPlate - 1, SinglePlateStruct.PlateCoor.Scale, SelectedPatch, True, False)
+                        End Using
 
                         ' *** the object of this line is to set the movement to the positive child value when the object is sized 
 
