@@ -326,6 +326,8 @@ Public Class Wizard
                 Me.Visible = True
             End If
         End If
+        ' Import3D exits above; else (no folder permission, no top file) the wizard comes back.
+        Me.Visible = True
     End Sub
     ''' <summary>
     ''' Same flow as ImportVS, but it calls ImportFM3DProcess.

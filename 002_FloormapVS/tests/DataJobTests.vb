@@ -112,6 +112,24 @@ Public Class DataJobTests
         AssertTankDrawn()
     End Sub
 
+    ''' <summary>The start wizard, on a fresh full-version start.</summary>
+    Private Function StartWizard() As Wizard
+        Start(Full:=True)
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is Main)
+    End Function
+
+    <Fact>
+    Public Sub StartWizardComesBackWhenThe3DConversionWritesNoTopFile()
+        Dim wizard = StartWizard()
+        Dim inspection = Path.Combine(Folder, "T.fm3insp")
+        File.WriteAllText(inspection, "")
+
+        Run(Sub() wizard.BtnImportFM3D.PerformClick(), inspection, "Set")
+
+        Assert.True(wizard.Visible)
+    End Sub
+
     <Fact>
     Public Sub SaveWritesTheTankFileAndItsPartsIntoAFolderNamedAfterIt()
         LoadDemo()
