@@ -394,8 +394,10 @@ Public Class Wizard
         Try
             FormParent.Import2000Process()
             If LoadFlag = True Then
+                Me.Visible = True
                 Button6.Text = "Apply changes"
                 Panel4.Visible = True
+                Panel4.BringToFront()
                 Panel4.Top = PictureBox1.Top
                 FormParent.Focus()
                 TextBox1.Focus()

@@ -131,6 +131,18 @@ Public Class DataJobTests
     End Sub
 
     <Fact>
+    Public Sub StartWizardShowsTheAnnularPanelAfterAFloormap2000Import()
+        Dim wizard = StartWizard()
+        ImportFiles.WritePla(Folder, 1, 1, 0)
+
+        Run(Sub() wizard.Button3.PerformClick(), Path.Combine(Folder, "r1p1.pla"), "Set", "OK")
+
+        Assert.Equal("T-2000", TankData.Tank.TankID)
+        Assert.True(wizard.Visible)
+        Assert.Equal(0, wizard.Controls.GetChildIndex(wizard.Panel4))
+    End Sub
+
+    <Fact>
     Public Sub SaveWritesTheTankFileAndItsPartsIntoAFolderNamedAfterIt()
         LoadDemo()
 
