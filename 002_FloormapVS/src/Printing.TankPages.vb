@@ -332,8 +332,9 @@ Partial Public Class Printing
         TankCount = 0
         FinishedAnnularsVerification = False
         ' Setup runs a second time because the counting pass advanced the same counters and flags
-        ' that the real pages read. This also re-fills the saved view fields, so they now hold the
-        ' values left by the first setup.
+        ' that the real pages read. The view values the first setup saved are put back before it,
+        ' so it saves the user's values again, not those left by the first setup and the count.
+        DocTank_EndPrint(sender, e)
         SetUpPrint()
     End Sub
 

@@ -37,6 +37,7 @@ Public Class PrintingTests
     <Fact>
     Public Sub PrintReportPreviewsAndPrintsTheTankMapAndEachPlateInTheThresholds()
         Dim f = DemoTank()
+        Common.CommonAtt.ZoomFactor = 1.3 ' the view's zoom, which each print gives back
         Dim lo = Common.CommonAtt.MinLossThreshold, hi = Common.CommonAtt.MaxLossThreshold
         ' The tank map, then one page per plate with a defect inside the loss thresholds.
         Dim expected = 1 + TankData.Tank.Row.SelectMany(Function(r) r.Plates).Count(
@@ -71,6 +72,7 @@ Public Class PrintingTests
         previewed.Print()
         Assert.Equal(expected, pages.GetPreviewPageInfo().Length)
         Assert.Equal(expected, PrintedPages(since))
+        Assert.Equal(1.3, Common.CommonAtt.ZoomFactor)
     End Sub
 
     <Fact>
