@@ -292,6 +292,8 @@ Partial Public Class DrawGraphicData
 
             ' In max-track mode the normal layers are skipped entirely.
             SourceBMP = PrintMaxTrack(ctrl)
+            ScrollOffsetX = XDIM
+            ScrollOffsetY = YDIM
             Return SourceBMP.Clone
 
 
