@@ -146,17 +146,15 @@ Partial Public Class GetNewData
                 No_defects_in_track = 0
 
                 For Column = Defect_Ch10 To maxtrack
-                    ' A return of 0 means no block starts at this row. The start moves one row on,
-                    ' DefectTrack is read from the row after the new start, and
-                    ' PreviousNots_external counts the rows passed this way.
+                    ' A return of 0 means no block starts at this row (its distance is not a whole
+                    ' number). The start moves one row on, DefectTrack is read from the new start,
+                    ' and PreviousNots_external counts the rows passed this way.
                     ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                     If ColumnLoop = 0 Then
-                        ' Together with Next, this moves Column two rows for each skipped row
-                        ' while Defect_Ch10 moves one. Column is brought back in step after each
-                        ' block.
-                        Column += 1
+                        ' Column is put in step with Defect_Ch10; Next moves it one row on with it.
+                        Column = Defect_Ch10
                         Defect_Ch10 += 1
-                        DefectTrack = CInt(TrackData(Defect_Ch10 + 1)(0))
+                        DefectTrack = CInt(TrackData(Defect_Ch10)(0))
                         PreviousNots_external += 1
                     Else
 
@@ -333,9 +331,9 @@ Partial Public Class GetNewData
                 For Column = Defect_Ch10 To maxtrack
                     ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                     If ColumnLoop = 0 Then
-                        Column += 1
+                        Column = Defect_Ch10
                         Defect_Ch10 += 1
-                        DefectTrack = CInt(TrackData(Defect_Ch10 + 1)(0))
+                        DefectTrack = CInt(TrackData(Defect_Ch10)(0))
                         PreviousNots_external += 1
                     Else
                         If ColumnLoop + Defect_Ch10 < TrackData.Length Then
@@ -604,9 +602,9 @@ Partial Public Class GetNewData
             For Column = Defect_Ch10 To maxtrack
                 ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                 If ColumnLoop = 0 Then
-                    Column += 1
+                    Column = Defect_Ch10
                     Defect_Ch10 += 1
-                    DefectTrack = CInt(GetTrackDataValue(Defect_Ch10 + 1, 0))
+                    DefectTrack = CInt(GetTrackDataValue(Defect_Ch10, 0))
                     PreviousNots_external += 1
                 Else
                     If ColumnLoop + Defect_Ch10 < TrackData.Length Then

@@ -104,13 +104,15 @@ Partial Public Class GetNewData
                 'Array Loop
                 For i = 16 To ArrayLength Step 1
                     ' The DeepLength rows starting at DeepScount_3 form one block, reported at the
-                    ' first row's distance (DefDistance). Zero means no block starts here, so the
-                    ' scan moves on one row and counts it in blankReadings.
+                    ' first row's distance (DefDistance). Zero means no block starts here (a row
+                    ' whose distance is not a whole number), so the scan and i move on one row,
+                    ' the next block is looked for at that row and the row is counted in
+                    ' blankReadings.
                     DeepLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     If DeepLength = 0 Then
-                        i += 1
+                        i = DeepScount_3
                         DeepScount_3 += 1
-                        DefDistance = TrackData(DeepScount_3 + 1)(0)
+                        DefDistance = TrackData(DeepScount_3)(0)
                         blankReadings += 1
                     Else
                         'Outer Defect Loop'
@@ -283,9 +285,9 @@ Partial Public Class GetNewData
 
                     DeepLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     If DeepLength = 0 Then
-                        i += 1
+                        i = DeepScount_3
                         DeepScount_3 += 1
-                        DefDistance = TrackData(DeepScount_3 + 1)(0)
+                        DefDistance = TrackData(DeepScount_3)(0)
                         blankReadings += 1
                     Else
                         'Outer Defect Loop'

@@ -210,6 +210,28 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub ReadingAtADistanceThatIsNotAWholeNumberLeavesTheRestOfTheTrackRead()
+        WriteVsTank()
+        ' A1.fma: an annular's header, then the tracks of r1p2.
+        File.WriteAllLines(Path.Combine(folder, "A1.fma"), {"Number:1", "Length:2000", "Width:1000", "Radius:4500", "Height:1000",
+            "Theta:10", "StartCorner:2", "Tracks:4", "Surface:Both"}.Concat(File.ReadAllLines(Path.Combine(folder, "r1p2.fm2")).Skip(14)))
+        For Each name In {"r1p2.fm2", "A1.fma"}
+            ' Track 2: 200 blank readings at 100.5 mm after the one at 100 mm, before the loss at 400 mm.
+            Dim lines = File.ReadAllLines(Path.Combine(folder, name)).ToList()
+            Dim at = lines.FindIndex(lines.IndexOf("Current Track : 2"), Function(l) l.StartsWith("100 "))
+            lines.InsertRange(at + 1, Enumerable.Repeat("100.5" & lines(at).Substring(3), 200))
+            File.WriteAllLines(Path.Combine(folder, name), lines)
+        Next
+
+        Run(f.FloormapVSDataToolStripMenuItem, Path.Combine(folder, "r1p1.fm2"))
+
+        Dim track = Plate(1, 2).Track(1)
+        Assert.Equal({45, 400, 6, 2000}, {track.DefectArr(0).Loss, track.DefectArr(0).Distance, track.DefectArr(0).Channel, track.Length})
+        Dim annular = TankData.Annular_tracks.Annular(0).Annular_track(1)
+        Assert.Equal({45, 400, 6, 2000}, {annular.DefectArr(0).Loss, annular.DefectArr(0).Distance, annular.DefectArr(0).Channel, annular.Length})
+    End Sub
+
+    <Fact>
     Public Sub CancelledFileDialogImportsNothingAndReportsNoSuccess()
         Dim seen = Run(f.FloormapVSDataToolStripMenuItem, Nothing)
 
