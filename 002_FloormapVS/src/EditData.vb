@@ -1390,18 +1390,17 @@ CheckTrackVertical:
         Dim TrackLen As Integer
 
         Try
-            TrackLen = TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track.Length
+            TrackLen = TankData.Annular_tracks.Annular(AnnNo).Annular_track.Length
         Catch ex As Exception
             TrackLen = 0
         End Try
 
-        ' This grows TankData.Tank.Row(EditPlate.Row).Plates(EditPlate.Plate).Track, the
-        ' floor-plate arrays rather than Annular_tracks, so index Track - 1 exists. New tracks get
-        ' a one-element DefectArr, and a Nothing Track array counts as length 0.
+        ' This grows the annular's Annular_track array so index Track - 1 exists. New tracks get
+        ' a one-element DefectArr, and a Nothing Annular_track array counts as length 0.
         If Track > TrackLen Then
-            ReDim Preserve TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(Track - 1)
+            ReDim Preserve TankData.Annular_tracks.Annular(AnnNo).Annular_track(Track - 1)
             For i = TrackLen To Track - 1
-                ReDim TankData.Tank.Row(RowIndex).Plates(PlateIndex).Track(i).DefectArr(0)
+                ReDim TankData.Annular_tracks.Annular(AnnNo).Annular_track(i).DefectArr(0)
             Next
 
         End If

@@ -359,6 +359,19 @@ Public Class ViewEditTests
     End Sub
 
     <Fact>
+    Public Sub ApplyDiscontinuityOnAnAnnularLeavesTheEditedPlatesTracksAsTheyWere()
+        OpenEditData()
+        ' The plate last edited is an edge plate of two tracks, fewer than the annular's three.
+        ReDim Preserve TankData.Tank.Row(Form1.EditRow).Plates(Form1.EditPlate).Track(1)
+        f.RadioButton20.Checked = True
+        f.ComboBox9.SelectedIndex = 1
+        f.TextBox9.Text = "3000" : f.TextBox10.Text = "600" : f.TextBox8.Text = "60"
+        Click(f.Button29)
+        Assert.Contains(TankData.Annular_tracks.Annular(1).Annular_track(2).DefectArr, Function(d) d.Loss = 60)
+        Assert.Equal(2, EditedPlate().Track.Length)
+    End Sub
+
+    <Fact>
     Public Sub EditDiscontinuityChangesTheLossOfTheOneUnderTheMouse()
         OpenEditData()
         Dim ep = SinglePlateStruct.EditPlate
