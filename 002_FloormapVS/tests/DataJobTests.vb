@@ -97,12 +97,17 @@ Public Class DataJobTests
         AssertTankDrawn()
     End Sub
 
+    ''' <summary>The start wizard, on a fresh start.</summary>
+    Private Function StartWizard(Optional ByVal Full As Boolean = False) As Wizard
+        Start(Full)
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is Main)
+    End Function
+
     <Fact>
     Public Sub StartWizardLoadsATankFileAndDrawsIt()
         Form1.DrawWithLoad = False ' as the program starts
-        Start()
-        Application.DoEvents()
-        Dim wizard = Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is Main)
+        Dim wizard = StartWizard()
 
         Run(Sub() wizard.Button1.PerformClick(), Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Demo", "Demo.tkf"))
 
@@ -112,16 +117,9 @@ Public Class DataJobTests
         AssertTankDrawn()
     End Sub
 
-    ''' <summary>The start wizard, on a fresh full-version start.</summary>
-    Private Function StartWizard() As Wizard
-        Start(Full:=True)
-        Application.DoEvents()
-        Return Application.OpenForms.OfType(Of Wizard).Single(Function(w) w.Owner Is Main)
-    End Function
-
     <Fact>
     Public Sub StartWizardComesBackWhenThe3DConversionWritesNoTopFile()
-        Dim wizard = StartWizard()
+        Dim wizard = StartWizard(Full:=True)
         Dim inspection = Path.Combine(Folder, "T.fm3insp")
         File.WriteAllText(inspection, "")
 
@@ -132,7 +130,7 @@ Public Class DataJobTests
 
     <Fact>
     Public Sub StartWizardShowsTheAnnularPanelAfterAFloormap2000Import()
-        Dim wizard = StartWizard()
+        Dim wizard = StartWizard(Full:=True)
         ImportFiles.WritePla(Folder, 1, 1, 0)
 
         Run(Sub() wizard.Button3.PerformClick(), Path.Combine(Folder, "r1p1.pla"), "Set", "OK")
