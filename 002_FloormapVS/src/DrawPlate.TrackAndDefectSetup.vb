@@ -63,8 +63,10 @@ Partial Public Class DrawPlate
         ScaledDefectWidth = CDbl(CDec(TrackWidth * Scale) / 16)
 
       Case MachineType.FM3D
-        ' Unlike the plate overload, the annular width is used as stored, with no fallback.
+        ' Like the plate overload, an annular whose data width is zero or negative takes the
+        ' common 3D track width instead.
         TrackWidth = TankData.Annular_tracks.Annular(AnnularIndex).FloormapDataWidth
+        If TrackWidth <= 0 Then TrackWidth = CommonAtt.TrackWidth3D
         DefectWidth = CommonAtt.DefectWidthinMM_3D
         DefectLength = CommonAtt.DefectLengthinMM_3D
         ScaledDefectLength = CDbl(CDec(CommonAtt.DefectLengthinMM_3D * Scale))

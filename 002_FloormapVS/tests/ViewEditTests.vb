@@ -276,6 +276,22 @@ Public Class ViewEditTests
     End Sub
 
     <Fact>
+    Public Sub AnnularOfA3DScanWithoutADataWidthShowsItsTracksAtTheScannersWidth()
+        LoadDemo()
+        ' A 3D tank whose annular files give no data width: their tracks take the scanner's width,
+        ' on the ring of the Tank View and on the annular's Plate View.
+        Common.CommonAtt.MachineUsed = Common.MachineType.FM3D
+        For a = 0 To TankData.Annular_tracks.Annular.Length - 1
+            TankData.Annular_tracks.Annular(a).FloormapDataWidth = 0
+        Next
+        Slide(TrackBar1(), 10)
+        Assert.Equal(Common.CommonAtt.TrackWidth3D * Common.CommonAtt.Scale, GraphicsData.DrawData.Annular_data(1).TrackArr(0).Rect.Height, 1)
+        f.ComboBox13.Text = "2"
+        Click(f.ComboBox13)
+        Assert.Equal(Common.CommonAtt.TrackWidth3D * AnnularStruct.AnnPlate.PlateViewScale, SinglePlateStruct.PlateCoor.Track(0).Rect.Height, 1)
+    End Sub
+
+    <Fact>
     Public Sub PlateMenuShowsTheBottomSurfaceOnly()
         LoadDemo()
         OpenPlate(2, 3)
