@@ -760,7 +760,7 @@ Partial Public Class DrawGraphicData
 
                 For k = 0 To iCount
                     If CommonAtt.DrawTracksCheckBox Then
-                        If TankData.Tank.Row(i).Plates(j).Track(k).IsVirtual = False Then
+                        If TankData.Tank.Row(i).Plates(j).Transverse(k).IsVirtual = False Then
                             r1 = GraphicsData.DrawData.Row(i).PlateArr(j).TransArr(k).TransRect
                             r1.X = r1.X + CSng(XOffset)
                             r1.Y = r1.Y + CSng(YOffset)
