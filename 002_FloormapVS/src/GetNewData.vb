@@ -99,7 +99,7 @@ Partial Public Class GetNewData
 
         Else
             ' Only this branch catches read errors. A failed plate is tagged through its Operator
-            ' text instead of stopping the import.
+            ' text, and the error is passed on so the caller reports the failed substitution.
             Try
                 ReadData(FileName)
                 If SplitData() = True Then
@@ -110,6 +110,7 @@ Partial Public Class GetNewData
                 End If
             Catch ex As Exception
                 TankData.Tank.Row(RowIndex).Plates(PlateIndex).Operator = Common.CommonAtt.NotAvailableString
+                Throw
             End Try
 
         End If

@@ -247,14 +247,15 @@ Public Class DataJobTests
     End Sub
 
     ''' <summary>
-    ''' Picks row 2, plate 1 on the Edit Data tab and replaces it with File through Button55.
+    ''' Picks row 2, plate 1 on the Edit Data tab and replaces it with File through Button55, then returns
+    ''' the windows' titles.
     ''' </summary>
-    Private Sub ReplacePlate(ByVal File As String)
+    Private Function ReplacePlate(ByVal File As String) As List(Of String)
         Main.TabControl1.SelectedIndex = 2
         Main.ComboBox7.Text = "2"
         Main.ComboBox6.Text = "1"
-        Run(Sub() Main.Button55.PerformClick(), File, "OK")
-    End Sub
+        Return Run(Sub() Main.Button55.PerformClick(), File, "OK")
+    End Function
 
     <Fact>
     Public Sub ReplacePlateTakesThePlateFromAnFm2File()
@@ -278,6 +279,16 @@ Public Class DataJobTests
         ReplacePlate(Path.Combine(Folder, "r2p1.fm2"))
 
         Assert.Equal(before, Bytes(TankData.Tank.Row(1).Plates(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ReplacePlateReportsAFileThatBreaksOffAfterItsHeader()
+        LoadDemo(Full:=True)
+        File.WriteAllLines(Path.Combine(Folder, "r2p1.fm2"), {"Row:2", "Plate:1"})
+
+        Dim seen = ReplacePlate(Path.Combine(Folder, "r2p1.fm2"))
+
+        Assert.Contains("Tankview Inspection Mapping System", seen)
     End Sub
 
     ''' <summary>
