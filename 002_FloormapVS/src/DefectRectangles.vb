@@ -707,7 +707,7 @@ Public Class DefectRectangles
             If TankData.Tank.Row Is Nothing Then Exit Sub
             If TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectRectangles Is Nothing Then Exit Sub
             Dim TotalDefects As Integer = TankData.Tank.Row(RowIndex).Plates(PlateIndex).DefectRectangles.Length - 1
-            If TotalDefects = 0 Then Exit Sub
+            If TotalDefects = -1 Then Exit Sub
             Dim PatchRect As Rectangle
             Dim Matrix As New Drawing2D.Matrix
             Dim GraphicsData As New GraphicsData
