@@ -126,8 +126,8 @@ Public Class FullScreenForm
          Label1.Font = F
          ' Six lines are needed: a leading blank line and five lines of text.
          Label1.Height = strHeight * 6
-         ' SearchRowPlate never clears RowText, Loss, Chan or NormTrack, so the values from the
-         ' last hit stay on screen.
+         ' SearchRowPlate clears RowText, Platetext, Loss, Chan and NormTrack first, so only what
+         ' lies under the cursor now is shown.
          Label1.Text = vbNewLine + "   X:" + CStr(FullScreenMouse.X) + "   Y:" + CStr(FullScreenMouse.Y) + vbNewLine + "   Row:" + CStr(RowText) + "   Plate:" + CStr(Platetext) + vbNewLine + "   Track: " + NormTrack + vbNewLine + "   Discontinuity Loss: " + CStr(Loss) + vbNewLine + "   Discontinuity Channel:" + CStr(Chan)
       End If
    End Sub
@@ -145,6 +145,7 @@ Public Class FullScreenForm
    Sub SearchRowPlate()
       Dim Point As MouseEventArgs = FullScreenMouse
       Dim CursorY As Integer = Point.Y
+      RowText = 0 : Platetext = 0 : Loss = 0 : Chan = 0 : NormTrack = ""
       Dim DrawTrData As New TankData()
       Dim Rd As New GraphicsData
       ' Rows are counted from TankData but read from DrawData. A missing DrawData row ends the

@@ -221,6 +221,13 @@ Public Class ViewEditTests
         Dim full = Application.OpenForms.OfType(Of FullScreenForm).Single()
         Assert.False(f.Visible)
         Assert.True(BandPixels(full.PictureBox1.Image) > 0)
+        ' The overlay shows the discontinuity under the cursor, and nothing of it once the cursor is off the plates.
+        Dim d = (From p In GraphicsData.DrawData.Row.SelectMany(Function(r) r.PlateArr), t In If(p.TrackArr, {}), x In If(t.TrackDefect, {})
+                 Let at = New Point(CInt(x.Rect.X + x.Rect.Width / 2), CInt(x.Rect.Y + x.Rect.Height / 2)) Where x.Loss > 0 AndAlso t.Rect.Contains(at) Select x, at).First()
+        Raise(full.PictureBox1, "OnMouseMove", Mouse(d.at.X, d.at.Y, MouseButtons.None))
+        Assert.Contains("Discontinuity Loss: " & d.x.Loss, full.Label1.Text)
+        Raise(full.PictureBox1, "OnMouseMove", Mouse(1, 1, MouseButtons.None))
+        Assert.Contains("Row:0   Plate:0" & vbNewLine & "   Track: " & vbNewLine & "   Discontinuity Loss: 0" & vbNewLine, full.Label1.Text)
         Raise(full, "OnKeyUp", New KeyEventArgs(Keys.Escape))
         Assert.True(f.Visible)
     End Sub
