@@ -275,8 +275,8 @@ Public Class Form3
 
 
     ''' <summary>
-    ''' Applies the gap between PercentModify and the last applied value for the chosen surface. It
-    ''' works on one plate when PlateModify is set, otherwise on every plate.
+    ''' Applies the gap between PercentModify and the last applied value for the chosen surface: on
+    ''' one plate (its own stored offset) when PlateModify is set, otherwise on every plate (the global Prev).
     ''' </summary>
     Private Sub PercentageModifier()
         Dim row As Integer
@@ -302,23 +302,23 @@ Public Class Form3
                     Exit Sub
                 End Try
 
-                ' Top, Bottom and Both each keep their own last applied value. Case Else falls
-                ' back to Bottom.
+                ' The plate's offsets are absolute (the whole-tank branch stores them so too), so
+                ' the target here is the slider value itself, not its gap from the global Prev.
                 Select Case SurfaceDefectsToModify
                     Case Common.SurfaceType.Both
-                        PercentageModification = Common.CommonAtt.PercentModify - Common.CommonAtt.PrevPercentModifyBoth
+                        PercentageModification = Common.CommonAtt.PercentModify
                     Case Common.SurfaceType.Top
-                        PercentageModification = Common.CommonAtt.PercentModify - Common.CommonAtt.PrevPercentModifyTop
+                        PercentageModification = Common.CommonAtt.PercentModify
                     Case Common.SurfaceType.Bottom
-                        PercentageModification = Common.CommonAtt.PercentModify - Common.CommonAtt.PrevPercentModifyBottom
+                        PercentageModification = Common.CommonAtt.PercentModify
                     Case Else
-                        PercentageModification = Common.CommonAtt.PercentModify - Common.CommonAtt.PrevPercentModifyBottom
+                        PercentageModification = Common.CommonAtt.PercentModify
 
                 End Select
 
                 Dim PlateOffset As Integer = If(SurfaceDefectsToModify = Common.SurfaceType.Top, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetTop, If(SurfaceDefectsToModify = Common.SurfaceType.Bottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetBottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffset))
-                ' Worked example: PercentModify 10, PrevBoth 0 and PercentageOffset 0 give +10.
-                ' The plate's stored offset for the chosen surface is subtracted.
+                ' Worked example: PercentModify 30 and a stored offset of 20 (say from a whole-tank
+                ' apply at 20) give +10. The plate's stored offset for the chosen surface is subtracted.
                 For track = 0 To TankData.Tank.Row(row_no).Plates(plate_no).Track.Length - 1
                     Try
                         For defect = 0 To TankData.Tank.Row(row_no).Plates(plate_no).Track(track).DefectArr.Length - 1

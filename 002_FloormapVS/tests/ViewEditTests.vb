@@ -555,6 +555,20 @@ Public Class ViewEditTests
                              End If
                          End Sub, Sub() Click(f.Button38))
         Assert.Equal(before + 10, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
+        ' After the whole tank at 10, the first plate alone at 20 ends 20 above its original losses.
+        TestUi.Answering(Sub(w)
+                             If TypeOf w Is Form3 Then
+                                 CType(w, Form3).RadioButton2.Checked = True
+                                 CType(w, Form3).TrackBar6.Value = 20
+                                 w.BeginInvoke(Sub()
+                                                   CType(w, Form3).Button2.PerformClick()
+                                                   w.Close()
+                                               End Sub)
+                             Else
+                                 Press(w, "Yes")
+                             End If
+                         End Sub, Sub() Click(f.Button38))
+        Assert.Equal(before + 20, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
         ' One plate's bottom surface set to 20, then to 30: the second apply adds only the 10 between.
         Dim bottom = Function() Defects(TankData.Tank.Row(1).Plates(0)).Where(Function(d) d.TopOrBottom = 0).Max(Function(d) d.Loss)
         Dim first = 0
