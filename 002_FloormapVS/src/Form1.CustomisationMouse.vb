@@ -341,7 +341,7 @@ Partial Public Class Form1
                 ModifyShape(ShapeIndex)
             Else
                 'Height
-                ShapeTemp.Height = Measure_Display(TextBox17.Text)
+                ShapeTemp.Height = Measure_ConvertToMM(TextBox17.Text)
                 RefreshShapeModification(ShapeTemp, False)
             End If
         Catch ex As Exception
@@ -356,7 +356,7 @@ Partial Public Class Form1
 
             Else
                 'Width
-                ShapeTemp.Width = Measure_Display(TextBox18.Text)
+                ShapeTemp.Width = Measure_ConvertToMM(TextBox18.Text)
                 RefreshShapeModification(ShapeTemp, False)
             End If
         Catch ex As Exception

@@ -677,6 +677,23 @@ Public Class ViewEditTests
             m.Position = 0
             Assert.Equal("manway", CType(fmt.Deserialize(m), DataStruct.ShapeList).Shapes.Last().Type)
         End Using
+        ' A square placed on its own, picked and given a new height in the box takes that height.
+        Click(f.Button33)
+        Drag(f.PictureBox17, 600, 150, 600, 150)
+        Drag(f.PictureBox17, 600, 150, 600, 150)
+        f.TextBox17.Text = "500"
+        Assert.Equal(500.0, TankData.Tank.shapes.Shapes.Last().Height)
+        ' In inches, a new square's size typed before it is placed is held in millimetres.
+        f.SetImperial()
+        Try
+            Click(f.Button33)
+            f.TextBox17.Text = "20"
+            f.TextBox18.Text = "10"
+            Drag(f.PictureBox17, 600, 400, 600, 400)
+            Assert.Equal({508.0, 254.0}, {TankData.Tank.shapes.Shapes.Last().Height, TankData.Tank.shapes.Shapes.Last().Width}.Select(Function(v) Math.Round(v, 1)))
+        Finally
+            f.SetMetric()
+        End Try
     End Sub
 
     <Fact>
