@@ -107,9 +107,9 @@ Partial Public Class Printing
                             ' The check runs after the row has been drawn and Y advanced. So a
                             ' page ends once the next row would start at or below
                             ' MarginBounds.Bottom. The saved position lets the next call pick up
-                            ' from this defect.
+                            ' from the defect after this one, which is already on this page.
                             If RectSinglePlate.Y >= e.MarginBounds.Bottom Then
-                                DefectCount = CounterX
+                                DefectCount = CounterX + 1
                                 TrackCount = CounterY
                                 PlateListMorePages = True
                                 Exit Sub
@@ -150,7 +150,7 @@ Partial Public Class Printing
                         RectSinglePlate.Y += TextHeight
 
                         If RectSinglePlate.Y >= e.MarginBounds.Bottom Then
-                            DefectCount = CounterX
+                            DefectCount = CounterX + 1
                             TrackCount = CounterY
                             PlateListMorePages = True
                             Exit Sub
