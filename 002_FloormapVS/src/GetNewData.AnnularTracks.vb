@@ -148,12 +148,14 @@ Partial Public Class GetNewData
                 For Column = Defect_Ch10 To maxtrack
                     ' A return of 0 means no block starts at this row (its distance is not a whole
                     ' number). The start moves one row on, DefectTrack is read from the new start,
-                    ' and PreviousNots_external counts the rows passed this way.
+                    ' and PreviousNots_external counts the rows passed this way. Past the last row
+                    ' the scan ends.
                     ColumnLoop = GetDeepDefectLength(Defect_Ch10, DefectTrack)
                     If ColumnLoop = 0 Then
                         ' Column is put in step with Defect_Ch10; Next moves it one row on with it.
                         Column = Defect_Ch10
                         Defect_Ch10 += 1
+                        If Defect_Ch10 >= TrackData.Length Then Exit For
                         DefectTrack = CInt(TrackData(Defect_Ch10)(0))
                         PreviousNots_external += 1
                     Else
@@ -316,8 +318,8 @@ Partial Public Class GetNewData
                         Column = Defect_Ch10 - 1
                     End If
                 Next
-                ' Track length is the distance of the last row reached.
-                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).Length = Convert.ToInt32(TrackData(Defect_Ch10 - 1)(0))
+                ' Track length is the distance of the last row reached, rounded to a whole number.
+                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).Length = CInt(TrackData(Defect_Ch10 - 1)(0))
                 TrackNo += 1
             Else
                 Dim maxtrack As Integer = TrackData.Length

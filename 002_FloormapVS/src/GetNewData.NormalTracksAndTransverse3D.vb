@@ -107,11 +107,12 @@ Partial Public Class GetNewData
                     ' first row's distance (DefDistance). Zero means no block starts here (a row
                     ' whose distance is not a whole number), so the scan and i move on one row,
                     ' the next block is looked for at that row and the row is counted in
-                    ' blankReadings.
+                    ' blankReadings. Past the last row the scan ends.
                     DeepLength = GetDeepDefectLength(DeepScount_3, DefDistance)
                     If DeepLength = 0 Then
                         i = DeepScount_3
                         DeepScount_3 += 1
+                        If DeepScount_3 >= TrackData.Length Then Exit For
                         DefDistance = TrackData(DeepScount_3)(0)
                         blankReadings += 1
                     Else
@@ -266,8 +267,8 @@ Partial Public Class GetNewData
                     End If
 
                 Next
-                ' The track length is the distance of the last row read.
-                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).Length = Convert.ToInt32(GetTrackDataValue(DeepScount_3 - 1, 0))
+                ' The track length is the distance of the last row read, rounded to a whole number.
+                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).Length = CType(TrackData(DeepScount_3 - 1)(0), Integer)
 
                 TrackNo += 1
 

@@ -216,10 +216,13 @@ Public Class ImportTests
         File.WriteAllLines(Path.Combine(folder, "A1.fma"), {"Number:1", "Length:2000", "Width:1000", "Radius:4500", "Height:1000",
             "Theta:10", "StartCorner:2", "Tracks:4", "Surface:Both"}.Concat(File.ReadAllLines(Path.Combine(folder, "r1p2.fm2")).Skip(14)))
         For Each name In {"r1p2.fm2", "A1.fma"}
-            ' Track 2: 200 blank readings at 100.5 mm after the one at 100 mm, before the loss at 400 mm.
+            ' Track 2: 200 blank readings at 100.5 mm after the one at 100 mm, before the loss at 400 mm,
+            ' and one at 2000.5 mm after the last reading.
             Dim lines = File.ReadAllLines(Path.Combine(folder, name)).ToList()
             Dim at = lines.FindIndex(lines.IndexOf("Current Track : 2"), Function(l) l.StartsWith("100 "))
             lines.InsertRange(at + 1, Enumerable.Repeat("100.5" & lines(at).Substring(3), 200))
+            Dim last = lines.FindIndex(at, Function(l) l.StartsWith("2000 "))
+            lines.Insert(last + 1, "2000.5" & lines(last).Substring(4))
             File.WriteAllLines(Path.Combine(folder, name), lines)
         Next
 
