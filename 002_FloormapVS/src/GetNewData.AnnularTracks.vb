@@ -324,9 +324,9 @@ Partial Public Class GetNewData
             Else
                 Dim maxtrack As Integer = TrackData.Length
 
-                ' This branch takes the first reading's distance as the length. Its gap test
+                ' This branch takes the first reading's distance, rounded, as the length. Its gap test
                 ' expects distances to fall, so the first row is the far end.
-                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).Length = Convert.ToInt32(TrackData(16)(0))
+                TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).Length = CInt(TrackData(16)(0))
 
                 ReDim TankData.Annular_tracks.Annular(Plate).Annular_track(TrackNo).DefectArr(Common.CommonAtt.no_defects_in_plate_temp)
 

@@ -275,8 +275,8 @@ Partial Public Class GetNewData
             Else
 
                 Dim ArrayLength As Integer = TrackData.Length
-                ' On this path, the length comes from the first reading row instead of the last.
-                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).Length = Convert.ToInt32(GetTrackDataValue(16, 0))
+                ' On this path, the length is the first reading row's distance, rounded to a whole number.
+                TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).Length = CType(TrackData(16)(0), Integer)
                 'Arrays
 
                 ReDim TankData.Tank.Row(row).Plates(Plate).Track(TrackNo).DefectArr(Common.CommonAtt.no_defects_in_plate_temp)

@@ -223,6 +223,11 @@ Public Class ImportTests
             lines.InsertRange(at + 1, Enumerable.Repeat("100.5" & lines(at).Substring(3), 200))
             Dim last = lines.FindIndex(at, Function(l) l.StartsWith("2000 "))
             lines.Insert(last + 1, "2000.5" & lines(last).Substring(4))
+            ' Track 3 runs to the datum, from a blank reading at 2000.5 mm down to 0 mm.
+            Dim third = lines.IndexOf("Current Track : 3")
+            lines(third + 14) = "FromDatum: False"
+            lines.Reverse(third + 16, 201)
+            lines.Insert(third + 16, "2000.5" & lines(third + 16).Substring(4))
             File.WriteAllLines(Path.Combine(folder, name), lines)
         Next
 
@@ -232,6 +237,7 @@ Public Class ImportTests
         Assert.Equal({45, 400, 6, 2000}, {track.DefectArr(0).Loss, track.DefectArr(0).Distance, track.DefectArr(0).Channel, track.Length})
         Dim annular = TankData.Annular_tracks.Annular(0).Annular_track(1)
         Assert.Equal({45, 400, 6, 2000}, {annular.DefectArr(0).Loss, annular.DefectArr(0).Distance, annular.DefectArr(0).Channel, annular.Length})
+        Assert.Equal(2000, Plate(1, 2).Track(2).Length)
     End Sub
 
     <Fact>
