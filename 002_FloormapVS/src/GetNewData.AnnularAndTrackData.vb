@@ -180,7 +180,7 @@ Partial Public Class GetNewData
 
 
                         Dim Start As Integer = GetTrackDataValue(16, 0)
-                        Dim dir As Boolean = GetTrackDataValue(14, 1)
+                        Dim dir As Boolean = TrackData(14)(1)
 
 
                         FillAnnularTracks(Plate, Tracks, dir, TrackLength)

@@ -237,7 +237,7 @@ Public Class ImportTests
         Assert.Equal({45, 400, 6, 2000}, {track.DefectArr(0).Loss, track.DefectArr(0).Distance, track.DefectArr(0).Channel, track.Length})
         Dim annular = TankData.Annular_tracks.Annular(0).Annular_track(1)
         Assert.Equal({45, 400, 6, 2000}, {annular.DefectArr(0).Loss, annular.DefectArr(0).Distance, annular.DefectArr(0).Channel, annular.Length})
-        Assert.Equal(2000, Plate(1, 2).Track(2).Length)
+        Assert.Equal({2000, 2000}, {Plate(1, 2).Track(2).Length, TankData.Annular_tracks.Annular(0).Annular_track(2).Length})
     End Sub
 
     <Fact>
