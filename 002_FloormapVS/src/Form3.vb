@@ -429,18 +429,19 @@ Public Class Form3
                             System.Windows.Forms.Application.DoEvents()
                         Catch ex As Exception
                         End Try
-                        ' In this branch each plate stores the absolute PercentModify, not the
-                        ' gap. GetOriginalPercentageOffset later reads it back for the slider.
+                        ' Each plate's absolute offset moves by the gap, so it becomes PercentModify
+                        ' unless the plate was set on its own before. GetOriginalPercentageOffset later
+                        ' reads it back for the slider.
                         Try
                             Select Case SurfaceDefectsToModify
                                 Case Common.SurfaceType.Both
-                                    TankData.Tank.Row(row).Plates(plate).PercentageOffset = Common.CommonAtt.PercentModify
+                                    TankData.Tank.Row(row).Plates(plate).PercentageOffset += CInt(PercentageModification)
                                 Case Common.SurfaceType.Top
-                                    TankData.Tank.Row(row).Plates(plate).PercentageOffsetTop = Common.CommonAtt.PercentModify
+                                    TankData.Tank.Row(row).Plates(plate).PercentageOffsetTop += CInt(PercentageModification)
                                 Case Common.SurfaceType.Bottom
-                                    TankData.Tank.Row(row).Plates(plate).PercentageOffsetBottom = Common.CommonAtt.PercentModify
+                                    TankData.Tank.Row(row).Plates(plate).PercentageOffsetBottom += CInt(PercentageModification)
                                 Case Else
-                                    TankData.Tank.Row(row).Plates(plate).PercentageOffset = Common.CommonAtt.PercentModify
+                                    TankData.Tank.Row(row).Plates(plate).PercentageOffset += CInt(PercentageModification)
                             End Select
                         Catch ex As Exception
                         End Try

@@ -543,32 +543,30 @@ Public Class ViewEditTests
     Public Sub PercentageModificationRaisesTheLossesOfThePlate()
         OpenEditData()
         Dim before = Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss)
-        TestUi.Answering(Sub(w)
-                             If TypeOf w Is Form3 Then
-                                 CType(w, Form3).TrackBar6.Value = 10
-                                 w.BeginInvoke(Sub()
-                                                   CType(w, Form3).Button2.PerformClick()
-                                                   w.Close()
-                                               End Sub)
-                             Else
-                                 Press(w, "Yes")
-                             End If
-                         End Sub, Sub() Click(f.Button38))
+        Dim apply = Sub(PlateAlone As Boolean, Value As Integer)
+                        TestUi.Answering(Sub(w)
+                                             If TypeOf w Is Form3 Then
+                                                 CType(w, Form3).RadioButton2.Checked = PlateAlone
+                                                 CType(w, Form3).TrackBar6.Value = Value
+                                                 w.BeginInvoke(Sub()
+                                                                   CType(w, Form3).Button2.PerformClick()
+                                                                   w.Close()
+                                                               End Sub)
+                                             Else
+                                                 Press(w, "Yes")
+                                             End If
+                                         End Sub, Sub() Click(f.Button38))
+                    End Sub
+        apply(False, 10)
         Assert.Equal(before + 10, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
         ' After the whole tank at 10, the first plate alone at 20 ends 20 above its original losses.
-        TestUi.Answering(Sub(w)
-                             If TypeOf w Is Form3 Then
-                                 CType(w, Form3).RadioButton2.Checked = True
-                                 CType(w, Form3).TrackBar6.Value = 20
-                                 w.BeginInvoke(Sub()
-                                                   CType(w, Form3).Button2.PerformClick()
-                                                   w.Close()
-                                               End Sub)
-                             Else
-                                 Press(w, "Yes")
-                             End If
-                         End Sub, Sub() Click(f.Button38))
+        apply(True, 20)
         Assert.Equal(before + 20, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
+        ' The whole tank then at 15 lifts that plate by 5 as well; the plate alone at 15 after
+        ' that brings it back to 15 above its original losses.
+        apply(False, 15)
+        apply(True, 15)
+        Assert.Equal(before + 15, Defects(TankData.Tank.Row(0).Plates(0)).Max(Function(d) d.Loss))
         ' One plate's bottom surface set to 20, then to 30: the second apply adds only the 10 between.
         Dim bottom = Function() Defects(TankData.Tank.Row(1).Plates(0)).Where(Function(d) d.TopOrBottom = 0).Max(Function(d) d.Loss)
         Dim first = 0
