@@ -304,17 +304,7 @@ Public Class Form3
 
                 ' The plate's offsets are absolute (the whole-tank branch stores them so too), so
                 ' the target here is the slider value itself, not its gap from the global Prev.
-                Select Case SurfaceDefectsToModify
-                    Case Common.SurfaceType.Both
-                        PercentageModification = Common.CommonAtt.PercentModify
-                    Case Common.SurfaceType.Top
-                        PercentageModification = Common.CommonAtt.PercentModify
-                    Case Common.SurfaceType.Bottom
-                        PercentageModification = Common.CommonAtt.PercentModify
-                    Case Else
-                        PercentageModification = Common.CommonAtt.PercentModify
-
-                End Select
+                PercentageModification = Common.CommonAtt.PercentModify
 
                 Dim PlateOffset As Integer = If(SurfaceDefectsToModify = Common.SurfaceType.Top, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetTop, If(SurfaceDefectsToModify = Common.SurfaceType.Bottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffsetBottom, TankData.Tank.Row(row_no).Plates(plate_no).PercentageOffset))
                 ' Worked example: PercentModify 30 and a stored offset of 20 (say from a whole-tank
