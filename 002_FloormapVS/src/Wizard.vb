@@ -322,11 +322,10 @@ Public Class Wizard
 
                 Next
 
-            Else
-                Me.Visible = True
             End If
         End If
-        ' Import3D exits above; else (no folder permission, no top file) the wizard comes back.
+        ' Import3D exits above; else (no folder permission, a cancelled dialog, no top file) the
+        ' wizard comes back.
         Me.Visible = True
     End Sub
     ''' <summary>
